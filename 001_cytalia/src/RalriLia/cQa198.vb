@@ -1,0 +1,16 @@
+Namespace RalriLia
+    Public Class cQa198 : Inherits cytalia.RalriLia.MelteLorCommand
+        Public Sub New()
+            '기본생성자
+            MyBase.New()
+        End Sub
+
+        '''<summary>
+        ''' Run Overrides
+        '''</summary>
+        Public Overrides Sub Run()
+            ' Shown modeless, so Run returns at once while the form stays open afterwards.
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(New Sol.frmQA198(Me.GetType.Name))
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,24 @@
+Namespace RalriLia
+    Public Class cQa207 : Inherits cytalia.RalriLia.MelteLorCommand
+        Public Sub New()
+            '기본생성자
+            MyBase.New()
+        End Sub
+
+        '''<summary>
+        ''' Run Overrides
+        '''</summary>
+        Public Overrides Sub Run()
+            Try
+                ' A modeless show returns at once, so the lock holds only while the form is built
+                ' and shown.
+                Admin.AutoCad.Global.QAFormWorkLock = True
+                Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(New Sol.frmQA207(Me.GetType.Name))
+            Catch ex As Exception
+
+            Finally
+                Admin.AutoCad.Global.QAFormWorkLock = False
+            End Try
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,25 @@
+Namespace RalriLia
+    Public Class cQa208 : Inherits cytalia.RalriLia.MelteLorCommand
+        Public Sub New()
+            '기본생성자
+            MyBase.New()
+        End Sub
+
+        '''<summary>
+        ''' Run Overrides
+        '''</summary>
+        Public Overrides Sub Run()
+            Dim CLayer As New cytalia.cCmd_LayerOnOff
+            ' Layer 0 is switched on for the slab step; the returned flag decides whether it is
+            ' switched off again.
+            Dim blOnOk As Boolean = CLayer.OnOffLayer("0", True)
+
+            Dim CCommand As New cytalia.cCmd_DrawingSlab
+            CCommand.RunStepSelect(cytalia.cCmd_DrawingSlab.DRAWTYPEENUM.DefPointsLayer)
+
+            If blOnOk = True Then '실행전에 없는 경우.
+                CLayer.OnOffLayer("0", False)
+            End If
+        End Sub
+    End Class
+End Namespace

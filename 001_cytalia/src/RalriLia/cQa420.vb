@@ -1,0 +1,29 @@
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.ApplicationServices.Core
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Runtime
+Imports Autodesk.AutoCAD.EditorInput
+
+Imports System.Windows.Forms
+Imports acadApp = Autodesk.AutoCAD.ApplicationServices.Core.Application  ' 별칭으로 선언 
+Imports cytalia.Sol
+Imports cytalia.Common
+Namespace RalriLia
+''' <summary>
+''' Command that runs the drawing summary.
+''' </summary>
+Public Class cQa420
+    Inherits MelteLorCommand
+
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+    Public Overrides Sub Run()
+        ' All work happens in cCmd_SumNe.RunCad; no prompt or transaction is opened here.
+        Dim cSum As New cCmd_SumNe
+        cSum.RunCad()
+    End Sub
+
+End Class
+End Namespace

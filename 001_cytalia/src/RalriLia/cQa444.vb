@@ -1,0 +1,21 @@
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports cytalia.Admin
+Imports cytalia.RalriLia
+
+Namespace RalriLia
+''' <summary>
+''' Copies through SolWDCopy.CopyAtPoint instead of a selection. The command text is looked up by
+''' this type's name.
+''' </summary>
+Public Class cQa444
+    Inherits MelteLorCommand
+    Public Overrides Sub Run()
+        Dim mDocumentManager As DocumentManager = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager
+        Dim mEditor As Autodesk.AutoCAD.EditorInput.Editor = mDocumentManager.MdiActiveDocument.Editor
+        Dim mCommand As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim mSolWDCopy As Admin.AutoCad.Util.SolWDCopy = New Admin.AutoCad.Util.SolWDCopy
+        '# 포인트 복사
+        mSolWDCopy.CopyAtPoint(mCommand)
+    End Sub
+End Class
+End Namespace

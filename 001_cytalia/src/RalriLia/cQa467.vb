@@ -1,0 +1,10 @@
+Namespace RalriLia
+Public Class cQa467
+    Inherits MelteLorCommand
+    '
+    Public Overrides Sub Run()
+        Dim act As New cCmd_Sprinkler(cytalia.RalriLia.cCmd_Sprinkler.SprinklerType.Fix2)
+        act.Make()
+    End Sub
+End Class
+End Namespace

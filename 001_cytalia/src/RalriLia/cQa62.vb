@@ -1,0 +1,18 @@
+Namespace RalriLia
+Public Class cQa62
+    Inherits cytalia.Admin.MelteLorCommand
+
+    Public Sub New()
+
+    End Sub
+
+    Public Overrides Sub Run()
+
+        Dim cmd As New cCmd_DrawingEntity
+        ' Same as cQa61, except that it uses DrawOption.Girder.
+        cmd.DrawEntity(cCmd_DrawingEntity.DrawOption.Girder, cCmd_DrawingEntity.DrawMethodOption.Normal)
+
+    End Sub
+
+End Class
+End Namespace

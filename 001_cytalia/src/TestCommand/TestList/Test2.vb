@@ -1,0 +1,21 @@
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.EditorInput
+
+Namespace TestCommand.TestList
+Class Test2
+
+    Public Sub New()
+
+    End Sub
+
+    ''' <summary>
+    ''' Run has an empty body, so calling it does nothing.
+    ''' </summary>
+    Public Sub Run()
+
+    End Sub
+
+
+
+End Class
+End Namespace
