@@ -16,7 +16,7 @@ Friend Class uIconEquip
                 ctrl.Name.StartsWith("btn") AndAlso
                 IsNumeric(ctrl.Name.Remove(0, 3)) Then
                 i = CInt(ctrl.Name.Remove(0, 3))
-                tt.SetToolTip(ctrl, SolCADGlobal.gQACommands.GetCommandText("QA" & i))
+                tt.SetToolTip(ctrl, RalriLia.RalriLiaGlobal.gQACommands.GetCommandText("QA" & i))
                 AddHandler ctrl.Click, AddressOf btnClick
             End If
         Next

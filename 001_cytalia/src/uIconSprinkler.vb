@@ -14,7 +14,7 @@ Friend Class uIconSprinkler
                 AndAlso IsNumeric(c.Name.Remove(0, 3)) Then
 
                 Dim i As Integer = c.Name.Remove(0, 3)
-                tt.SetToolTip(c, SolCAD.SolCADGlobal.gQACommands.GetCommandText("QA" & i))
+                tt.SetToolTip(c, RalriLia.RalriLiaGlobal.gQACommands.GetCommandText("QA" & i))
 
                 AddHandler c.Click, AddressOf btnClick
             End If

@@ -71,7 +71,7 @@ Namespace Admin
 
             ' If the database has no MSanDec property, it is created with "0.000" so that the
             ' rounding places can always be read.
-            If Not SolGeneral.gfIsThere(gMainDB.Properties, "MSanDec") Then
+            If Not Prinevik.PrinevikGeneral.gfIsThere(gMainDB.Properties, "MSanDec") Then
                 gMainDB.Properties.Append(gMainDB.CreateProperty("MSanDec", Access.Dao.DataTypeEnum.dbText, "0.000", Reflection.Missing.Value))
             End If
             _SanFormat = Common.Util.MathUtil.RoundPoint(CStr(gMainDB.Properties("MSanDec").Value))

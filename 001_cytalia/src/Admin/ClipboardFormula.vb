@@ -301,7 +301,7 @@ Class ClipboardFormula
                             ' Rounding is away from zero, so 2.5 with zero decimals gives 3 rather
                             ' than banker's 2. Dec is set only for the Value kind, which is the
                             ' only branch that reads it.
-                            Value = CStr(Math.Round(Sol.SolGeneral.gfTextCalc(FormulaItem.Value().ToString(), False), Dec, MidpointRounding.AwayFromZero))
+                            Value = CStr(Math.Round(Prinevik.PrinevikGeneral.gfTextCalc(FormulaItem.Value().ToString(), False), Dec, MidpointRounding.AwayFromZero))
                         Case ClipboardFormula.WriteKind.Formula
                             Value = FormulaItem.Value().ToString()
                         Case Else
@@ -436,7 +436,7 @@ Class ClipboardFormula
                             ' The summed formula text goes to the formula column. Its evaluated
                             ' value, rounded away from zero to the current decimal setting, goes
                             ' to the quantity column of the same row.
-                            Dim Value As Decimal = Math.Round(Sol.SolGeneral.gfTextCalc(FormulaText, False), Dec, MidpointRounding.AwayFromZero)
+                            Dim Value As Decimal = Math.Round(Prinevik.PrinevikGeneral.gfTextCalc(FormulaText, False), Dec, MidpointRounding.AwayFromZero)
                             WS.Cells(Row, ExcelColumnOption.Formula).Value = FormulaText
                             WS.Cells(Row, ExcelColumnOption.Qty).Value = Value
                             Modify += 1

@@ -69,7 +69,7 @@ Friend Class Code
 
         ' 11 is the same code length GetCode cuts out of a 13-character path, and gfLenH must
         ' agree with the character count too.
-        Return Code.Length = 11 AndAlso Code.Length = SolGeneral.gfLenH(Code)
+        Return Code.Length = 11 AndAlso Code.Length = Prinevik.PrinevikGeneral.gfLenH(Code)
     End Function
 
     ''' <summary>

@@ -244,7 +244,7 @@ Friend Class Grid
 
         ' MColWidth is a "|"-separated field property. Element 1 is taken and DPI-converted, and a
         ' field without the property gets 66.
-        If Not SolGeneral.gfIsThere(FD.Properties, "MColWidth") Then
+        If Not Prinevik.PrinevikGeneral.gfIsThere(FD.Properties, "MColWidth") Then
 
             Return DEFAULT_COL_WIDTH
 
@@ -260,7 +260,7 @@ Friend Class Grid
     Private Shared Function GetColAlignment(ByVal FD As Dao.Field) As Integer
         Dim DEFAULT_DPI As Integer = 1
 
-        If SolGeneral.gfIsThere(FD.Properties, "MColAlign") Then
+        If Prinevik.PrinevikGeneral.gfIsThere(FD.Properties, "MColAlign") Then
 
             ' MColAlign uses the same "|" layout, and Val gives 0 for text that is not numeric.
             Return CType(Val(CStr(FD.Properties("MColAlign").Value).Split("|")(DEFAULT_DPI)), Int32)

@@ -16,7 +16,7 @@ Friend Class Rule
             Dim TempHori As Double
             Dim TempVert As Double
 
-            isRectangle = SolCAD.SolCADGeometry.gfIsRectangle(Polyline)
+            isRectangle = RalriLia.RalriLiaGeometry.gfIsRectangle(Polyline)
 
             If isRectangle Then
                 Hori = Common.AutoCad.Util.GetHorizontal(Polyline)
@@ -47,7 +47,7 @@ Friend Class Rule
             Dim TempVert As Double
             Dim len As Double
 
-            isRectangle = SolCAD.SolCADGeometry.gfIsRectangle(Polyline)
+            isRectangle = RalriLia.RalriLiaGeometry.gfIsRectangle(Polyline)
 
             If isRectangle Then
 

@@ -71,7 +71,7 @@ Namespace Old
                         ' is a second test on top of the window selection.
                         Dim ObjBestFit As Autodesk.AutoCAD.DatabaseServices.Extents3d = Common.AutoCad.Geometry.GeometryExtentsBestFit(Entity)
                         Dim ObjectCenter As Autodesk.AutoCAD.Geometry.Point3d = Common.AutoCad.Geometry.GetCenter2d(ObjBestFit.MinPoint, ObjBestFit.MaxPoint)
-                        If SolCAD.SolCADGeometry.gfIsContainBoxPoint_Round(BoxMinPoint, BoxMaxPoint, ObjectCenter) = True Then
+                        If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(BoxMinPoint, BoxMaxPoint, ObjectCenter) = True Then
                             Entity.UpgradeOpen()
                             Entity.Erase()
                         End If

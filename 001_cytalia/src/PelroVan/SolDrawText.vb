@@ -163,7 +163,7 @@ Friend Class SolDrawText
         If IsNumeric(_Text) Then
             _TextValue = Decimal.Parse(_Text)
         Else
-            _TextValue = CDec(Sol.SolGlobal.gCalc.Evaluate(Sol.SolGeneral.gfRemoveForCalc(_Text)))
+            _TextValue = CDec(Sol.SolGlobal.gCalc.Evaluate(Prinevik.PrinevikGeneral.gfRemoveForCalc(_Text)))
         End If
     End Sub
 

@@ -407,13 +407,13 @@ Friend Class Util
             ' The layer row for Path and ItemCode must already exist. 수동 is read before Edit and
             ' is added only to Layer.Qty, so 수량 keeps the drawn part alone. For example, a drawn
             ' 5.5 and a 수동 of "2" store 5.5 and give Layer.Qty 7.5.
-            PoorQty = Convert.ToDecimal(SolGlobal.gCalc.Evaluate(SolGeneral.gfRemoveForCalc("" & .Fields("수동").Value)))
+            PoorQty = Convert.ToDecimal(SolGlobal.gCalc.Evaluate(Prinevik.PrinevikGeneral.gfRemoveForCalc("" & .Fields("수동").Value)))
             .Edit()
             .Fields("소스갯수").Value = OtherFunc
             .Fields("산식").Value = sb.ToString()
             ' Rounds to QtySanMinerity places with midpoints away from zero, so 2.345 at two
             ' places becomes 2.35.
-            NewQty = Common.Util.MathUtil.Round(CDec(SolGlobal.gCalc.Evaluate(SolGeneral.gfRemoveForCalc(sb.ToString()))), QtySanMinerity, MidpointRounding.AwayFromZero)
+            NewQty = Common.Util.MathUtil.Round(CDec(SolGlobal.gCalc.Evaluate(Prinevik.PrinevikGeneral.gfRemoveForCalc(sb.ToString()))), QtySanMinerity, MidpointRounding.AwayFromZero)
             .Fields("수량").Value = NewQty
             If OtherFunc = 0 Then
                 .Fields("소스파일").Value = Nothing
@@ -444,9 +444,9 @@ Friend Class Util
                         NewSb.Append(SanSikManual)
                     End If
                 End If
-                Dim SanSikStr As String = SolGeneral.gfSanMaxCon(
+                Dim SanSikStr As String = Prinevik.PrinevikGeneral.gfSanMaxCon(
                     Admin.MainSanUtil.SanSikUtil.TrimPlus(NewSb.ToString()), gMainSanLineMax(0), False)
-                Dim vQty As Decimal = Common.Util.MathUtil.Round(CDec(gCalc.Evaluate(SolGeneral.gfRemoveForCalc(SanSikStr))), QtySanMinerity, MidpointRounding.AwayFromZero)
+                Dim vQty As Decimal = Common.Util.MathUtil.Round(CDec(gCalc.Evaluate(Prinevik.PrinevikGeneral.gfRemoveForCalc(SanSikStr))), QtySanMinerity, MidpointRounding.AwayFromZero)
                 .Edit()
                 .Fields("산식").Value = SanSikStr
                 .Fields("수량").Value = vQty

@@ -264,8 +264,8 @@ Namespace PelroVan
                         If WriteArc(TotalBytes, Arc) Then
                             If WorkLayerDict.ContainsKey(EntityLayer) Then
                                 ' The arc is written as an arc record. Its draw item, however, is
-                                ' built from the polyline that SolCAD.cPolyline makes from it.
-                                Dim Pline As New SolCAD.cPolyline(Arc)
+                                ' built from the polyline that RalriLia.cPolyline makes from it.
+                                Dim Pline As New RalriLia.cPolyline(Arc)
                                 Dim Bulges As Double() = Nothing
                                 Dim Points As yaong.Drawing.Point2D() = GetPolylinePoints(Pline.BasePolyline, Bulges)
                                 SolDrawItem = New SolDrawPolyline(Pline.BasePolyline, Nothing, Points, Bulges)
@@ -275,7 +275,7 @@ Namespace PelroVan
                     Case TypeOf Entity Is Ellipse
                         ' The file has no ellipse record type, so the ellipse is converted first
                         ' and the result is written as a polyline record.
-                        Dim Pline As New SolCAD.cPolyline(DirectCast(Entity, Ellipse))
+                        Dim Pline As New RalriLia.cPolyline(DirectCast(Entity, Ellipse))
                         If WritePolyline(TotalBytes, Pline.BasePolyline) Then
                             If WorkLayerDict.ContainsKey(EntityLayer) Then
                                 Dim Bulges As Double() = Nothing

@@ -158,7 +158,7 @@ Public Class frmAutoCadNordaToCode
     End Sub
 
     Private Sub frmAutoCadNordaTo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        gsPrinevikPathStandBy()
+        gsSolPathStandBy()
 
         psLoadOption()
     End Sub
@@ -175,7 +175,7 @@ Public Class frmAutoCadNordaToCode
     Private Sub psLoadOption()
         Dim DB As Microsoft.Office.Interop.Access.Dao.Database
 
-        DB = Common.Database.MDB.DaoDBEngine.OpenDatabase(PrinevikGlobal.gConfigName)
+        DB = Common.Database.MDB.DaoDBEngine.OpenDatabase(Sol.SolGlobal.gConfigName)
 
         If gfIsThere(DB.Properties, "MAutoCad_KindSanSep") = False Then
             DB.Properties.Append(DB.CreateProperty("MAutoCad_KindSanSep", DataTypeEnum.dbText, "^"))
@@ -237,7 +237,7 @@ Public Class frmAutoCadNordaToCode
     Private Sub psSaveOption()
         Dim DB As Microsoft.Office.Interop.Access.Dao.Database
 
-        DB = Common.Database.MDB.DaoDBEngine.OpenDatabase(PrinevikGlobal.gConfigName)
+        DB = Common.Database.MDB.DaoDBEngine.OpenDatabase(Sol.SolGlobal.gConfigName)
 
         DB.Properties("MAutoCad_KindSanSep").Value = txtFileNameSanPaser.Text
         DB.Properties("MAutoCad_KindSep").Value = txtFileNameNePaser.Text
@@ -363,7 +363,7 @@ Public Class frmAutoCadNordaToCode
 
                         Try
                             ' 산출을 추가
-                            Dim TmpSan As New cytalia.PrinevikCAD.cNordatoTmpSan
+                            Dim TmpSan As New cytalia.RalriLia.cNordatoTmpSan
                             ' Errors from one drawing are swallowed so the remaining files still
                             ' run; any lines that drawing already wrote remain.
                             TmpSan.Run(False, _SubKind, _SubSanKind, _CodeMethod, acDoc, acDocDB)
@@ -391,7 +391,7 @@ Public Class frmAutoCadNordaToCode
 
                 psSanWork(TmpFile2)
 
-                Dim ResetData As New cytalia.Prinevik.Database.ResetFormulaLineAndLength(PrinevikGlobal.gMainDB, PrinevikGlobal.gMainSanRS)
+                Dim ResetData As New cytalia.Prinevik.Database.ResetFormulaLineAndLength(Sol.SolGlobal.gMainDB, Sol.SolGlobal.gMainSanRS)
 
                 ResetData.Run()
 

@@ -5,9 +5,9 @@ Imports Microsoft.Office.Interop.Access.Dao
 
 Imports cytalia.Common.Windows
 Imports cytalia.Prinevik.PrinevikGeneral
-Imports cytalia.Prinevik.PrinevikGrid
-Imports cytalia.Prinevik.PrinevikGlobal
-Imports cytalia.Prinevik.PrinevikDatabase
+Imports cytalia.Sol.SolGrid
+Imports cytalia.Sol.SolGlobal
+Imports cytalia.Sol.SolDatabase
 
 Namespace Prinevik
 Public Class frmFind
@@ -389,7 +389,7 @@ Public Class frmFind
             ' The rule check runs only when no text is selected in the cell. A result of 0
             ' swallows the key.
             If .EditSelLength = 0 Then                      '셀에 문자가 선택되지 않은 상태면
-                sResult = PrinevikDatabase.gfFieldEditRule(_DB.TableDefs.Item("사전").Fields(.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, e.Col)),
+                sResult = Sol.SolDatabase.gfFieldEditRule(_DB.TableDefs.Item("사전").Fields(.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, e.Col)),
                                    Asc(e.KeyChar), .EditText)
 
                 If sResult = 0 Then

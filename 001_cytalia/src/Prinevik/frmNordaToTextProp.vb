@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.MathF
 Imports cytalia.Common.Windows
-Imports cytalia.PrinevikCAD.mPrinevikCADAutoCAD
+Imports cytalia.RalriLia.mRalriLiaAutoCAD
 
 Namespace Prinevik
 Public Class frmNordaToTextProp

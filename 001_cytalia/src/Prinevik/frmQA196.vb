@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.PrinevikCAD
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common
-Imports cytalia.PrinevikCAD.PrinevikCADGeometry
+Imports cytalia.RalriLia.RalriLiaGeometry
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 Namespace Prinevik
@@ -285,19 +285,19 @@ Public Class frmQA196
 
 
   Private Function GetPrinevikKnown(ByVal Editor As Editor, ByVal Trans As Transaction) As List(Of Entity)
-    Dim AreaBox As PrinevikAreaBox
+    Dim AreaBox As SolAreaBox
 
     ' Index 0 of the work-area list means the whole drawing. Any other index is one past its
     ' position in _PrinevikAreaList.
     If Me.tscWorkArea.SelectedIndex = 0 Then
       AreaBox = Nothing
     Else
-      Dim CurrentBox As PrinevikAreaBox = Me._PrinevikAreaList(Me.tscWorkArea.SelectedIndex - 1)
-      AreaBox = New PrinevikAreaBox(CurrentBox.MinPoint, CurrentBox.MaxPoint, String.Empty)
+      Dim CurrentBox As SolAreaBox = Me._PrinevikAreaList(Me.tscWorkArea.SelectedIndex - 1)
+      AreaBox = New SolAreaBox(CurrentBox.MinPoint, CurrentBox.MaxPoint, String.Empty)
     End If
 
-    Dim PrinevikSelect As New PrinevikSelect()
-    Return PrinevikSelect.GetPrinevikKnownList(Editor, Trans, AreaBox)
+    Dim SolSelect As New SolSelect()
+    Return SolSelect.GetSolKnownList(Editor, Trans, AreaBox)
 
   End Function
 
@@ -386,7 +386,7 @@ Public Class frmQA196
           '일단 번호로 
           Dim LayerNumber As Int32 = ListNumber.Item(Idx)
 
-          Dim LayerName As String = Layer.GetPrinevikTypeLayerNameByNumber(LayerNumber)
+          Dim LayerName As String = Layer.GetSolTypeLayerNameByNumber(LayerNumber)
 
           Dim LayerColor As Int32 = Layer.GetLayerColorIndexByMod6(LayerNumber)
 
@@ -634,7 +634,7 @@ Public Class frmQA196
 
         Else
 
-          Dim Target As PrinevikAreaBox = Me._PrinevikAreaList(AreaComboIndex - 1)
+          Dim Target As SolAreaBox = Me._PrinevikAreaList(AreaComboIndex - 1)
           Dim MinPoint As Point3d
           Dim MaxPoint As Point3d
 
@@ -692,14 +692,14 @@ Public Class frmQA196
       Dim Trans As Transaction = Database.TransactionManager.StartTransaction()
 
       Try
-        Dim Target As PrinevikAreaBox
+        Dim Target As SolAreaBox
 
         If AreaComboIndex = 0 Then
           GetAll = True
           Target = Nothing
         Else
-          Dim CurrentBox As PrinevikAreaBox = Me._PrinevikAreaList(AreaComboIndex - 1)
-          Target = New PrinevikAreaBox(CurrentBox.MinPoint, CurrentBox.MaxPoint, String.Empty)
+          Dim CurrentBox As SolAreaBox = Me._PrinevikAreaList(AreaComboIndex - 1)
+          Target = New SolAreaBox(CurrentBox.MinPoint, CurrentBox.MaxPoint, String.Empty)
         End If
 
         Dim MinPoint As Point3d
@@ -764,14 +764,14 @@ Public Class frmQA196
       Dim Trans As Transaction = Database.TransactionManager.StartTransaction()
 
       Try
-        Dim Target As PrinevikAreaBox
+        Dim Target As SolAreaBox
 
         If AreaComboIndex = 0 Then
           GetAll = True
           Target = Nothing
         Else
-          Dim CurrentBox As PrinevikAreaBox = Me._PrinevikAreaList(AreaComboIndex - 1)
-          Target = New PrinevikAreaBox(CurrentBox.MinPoint, CurrentBox.MaxPoint, String.Empty)
+          Dim CurrentBox As SolAreaBox = Me._PrinevikAreaList(AreaComboIndex - 1)
+          Target = New SolAreaBox(CurrentBox.MinPoint, CurrentBox.MaxPoint, String.Empty)
         End If
 
         Dim MinPoint As Point3d

@@ -101,7 +101,7 @@ Public Class frmQA205
         grdList.FixedRows = 1
 
         grdList.Rows = grdList.FixedRows
-        grdList.ColWidth(0) = PrinevikGlobal.gCOLWIDTH
+        grdList.ColWidth(0) = Sol.SolGlobal.gCOLWIDTH
         grdList.ColAlignment(1) = AlignmentSettings.flexAlignLeftCenter
         grdList.ColAlignment(2) = AlignmentSettings.flexAlignCenterCenter
         grdList.TextMatrix(0, 1) = _ITEM
@@ -156,14 +156,14 @@ Public Class frmQA205
 
     Private Function GetGirderList(Editor As Editor, Trans As Transaction) As List(Of Entity)
 
-        Dim v_Select As New Admin.AutoCad.PrinevikSelect
+        Dim v_Select As New Admin.AutoCad.SolSelect
         Return v_Select.GetGirderList(Editor, Trans, GetComboWorkArea)
 
     End Function
 
     Private Function GetSymbolList(Editor As Editor, Trans As Transaction) As List(Of DBText)
 
-        Dim v_Select As New Admin.AutoCad.PrinevikSelect
+        Dim v_Select As New Admin.AutoCad.SolSelect
         Return v_Select.GetPrinevikSymbolList(Editor, Trans, GetComboWorkArea, Nothing)
 
     End Function
@@ -281,7 +281,7 @@ Public Class frmQA205
 
     End Sub
 
-    Private Function FindTextAtGirderAndWall(p As PrinevikCAD.cPolyline, ByRef Texts() As DBText) As String
+    Private Function FindTextAtGirderAndWall(p As RalriLia.cPolyline, ByRef Texts() As DBText) As String
 
         For Each v_Text In Texts
             If p.IsOnPoint(v_Text.Position) Then

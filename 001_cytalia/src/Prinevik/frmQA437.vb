@@ -7,7 +7,7 @@ Namespace Prinevik
 	Public Class frmQA437
 		Inherits frmQAToolBase
 
-		Private Const _BlockName = "-Prinevik-E1"
+		Private Const _BlockName = "-Sol-E1"
 		Public DBObjectHandleList As List(Of Autodesk.AutoCAD.DatabaseServices.Handle)
 		Sub New(CommandClassName As String, DBObjectHandleList As List(Of Autodesk.AutoCAD.DatabaseServices.Handle))
 			MyBase.New(CommandClassName)

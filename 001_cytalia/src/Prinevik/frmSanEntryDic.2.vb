@@ -6,7 +6,7 @@ Imports cytalia.Admin
 Imports cytalia.Common
 Imports cytalia.Common.Database
 
-Namespace Prinevik
+Namespace Sol
 Partial Public Class frmSanEntryDic
 	Inherits System.Windows.Forms.Form
 
@@ -571,7 +571,7 @@ Partial Public Class frmSanEntryDic
 
 		Try
 			' If the upgrade fails, the database stays closed and _VarDBOpened stays False.
-			If Not PrinevikDatabase.gfUpgradeVarDicDB(sPath) Then
+			If Not Sol.SolDatabase.gfUpgradeVarDicDB(sPath) Then
 				Exit Sub
 			End If
 
@@ -627,7 +627,7 @@ Partial Public Class frmSanEntryDic
 		' Only a numeric entry is written, and it goes to every row of 사전.
 		If sColor.Length = 0 OrElse Not IsNumeric(sColor) Then Exit Sub
 
-		sColor = PrinevikDatabase.gfSQLFindTextConvert(sColor)
+		sColor = Sol.SolDatabase.gfSQLFindTextConvert(sColor)
 		Dim sSQL As String = "Update 사전 Set 색상=" & sColor
 
 		_DB.Execute(sSQL)

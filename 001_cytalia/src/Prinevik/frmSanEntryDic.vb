@@ -6,7 +6,7 @@ Imports cytalia.Common.Windows
 Imports cytalia.PrinevikCAD
 Imports cytalia.Prinevik.Database
 
-Namespace Prinevik
+Namespace Sol
 Partial Public Class frmSanEntryDic
     Inherits System.Windows.Forms.Form
 
@@ -44,9 +44,9 @@ Partial Public Class frmSanEntryDic
                 If .SelectedRows < 2 Then Exit Sub
 
                 '계산
-                Dim nColCode As Integer = PrinevikGrid.gfGridCol(grdDic, "자재코드")
-                Dim nColColor As Integer = PrinevikGrid.gfGridCol(grdDic, "색상")
-                Dim nColEntry As Integer = PrinevikGrid.gfGridCol(grdDic, "요소")
+                Dim nColCode As Integer = Sol.SolGrid.gfGridCol(grdDic, "자재코드")
+                Dim nColColor As Integer = Sol.SolGrid.gfGridCol(grdDic, "색상")
+                Dim nColEntry As Integer = Sol.SolGrid.gfGridCol(grdDic, "요소")
 
                 Dim strHeadAndNumber() As String   '사전번호 분리
                 ' The head and digits come from the first selected row's own entry, so numbering
@@ -233,7 +233,7 @@ Partial Public Class frmSanEntryDic
         '찾는 문자 변환
         Dim strFindText As String
         ' The converted text, not sFindText, is what goes into the SQL string.
-        strFindText = PrinevikDatabase.gfSQLFindTextConvert(sFindText)
+        strFindText = Sol.SolDatabase.gfSQLFindTextConvert(sFindText)
 
         '-Field Count
         Dim nFieldCount As Integer
@@ -363,7 +363,7 @@ Partial Public Class frmSanEntryDic
             For nPoint = 0 To sFieldNames.Length - 1
                 Dim strField As String = sFieldNames(nPoint)    'Field 명칭
                 ' Width and alignment are copied from grdDic for both tables, even for 목록 results.
-                Dim nCol As Integer = PrinevikGrid.gfGridCol(grdDic, strField)   '*sRowData에서의 Col 번호
+                Dim nCol As Integer = Sol.SolGrid.gfGridCol(grdDic, strField)   '*sRowData에서의 Col 번호
                 nRowLavel = nPoint + 1
 
                 .grdResult.TextMatrix(0, nRowLavel) = strField
@@ -423,7 +423,7 @@ Partial Public Class frmSanEntryDic
     Private Sub psFind_Locate_Class(ByVal sKey As Integer)
         '분류 찾기
         With grdClass
-            Dim nCol_Key As Integer = PrinevikGrid.gfGridCol(grdClass, "키")
+            Dim nCol_Key As Integer = Sol.SolGrid.gfGridCol(grdClass, "키")
             Dim nFindRow As Integer = .FindRow(sKey.ToString, .FixedRows, nCol_Key)
             ' A result below FixedRows means FindRow found nothing; selection is left unchanged.
             If nFindRow < .FixedRows Then Exit Sub
@@ -438,7 +438,7 @@ Partial Public Class frmSanEntryDic
     Private Sub psFind_Locate_List(ByVal sKey As Integer)
         'Row 찾기
         With grdList
-            Dim nCol_Key As Integer = PrinevikGrid.gfGridCol(grdList, "키")
+            Dim nCol_Key As Integer = Sol.SolGrid.gfGridCol(grdList, "키")
             Dim nFindRow As Integer = .FindRow(sKey.ToString, .FixedRows, nCol_Key)
             If nFindRow < .FixedRows Then Exit Sub
             Try
@@ -452,8 +452,8 @@ Partial Public Class frmSanEntryDic
         'Row 찾기
         With grdDic
 
-            Dim nCol_Code As Integer = PrinevikGrid.gfGridCol(grdDic, "자재코드")
-            Dim nCol_Color As Integer = PrinevikGrid.gfGridCol(grdDic, "색상")
+            Dim nCol_Code As Integer = Sol.SolGrid.gfGridCol(grdDic, "자재코드")
+            Dim nCol_Color As Integer = Sol.SolGrid.gfGridCol(grdDic, "색상")
 
             Dim nPoint As Integer
             ' There is no early exit, so if a code and color pair appears twice, the last match
@@ -495,7 +495,7 @@ Partial Public Class frmSanEntryDic
         If strDicFile.Length = 0 Then Exit Sub
 
         '체크
-        If Not PrinevikDatabase.gfIsOldPrinevikDB(strDicFile) Then
+        If Not Sol.SolDatabase.gfIsOldSolDB(strDicFile) Then
             MsgBox("selvavex 공사 파일이 아닙니다." + vbNewLine + vbNewLine + strDicFile, MsgBoxStyle.Information, "PrinevikNetApi")
             Exit Sub
         End If
@@ -576,7 +576,7 @@ Partial Public Class frmSanEntryDic
             If sGrid.Name = grdList.Name Then       '목록
                 _Clip.Kind = _KINDENUM.KIND_LIST
                 strKind = "목록"
-                Dim nColKey As Integer = PrinevikGrid.gfGridCol(sGrid, "키")
+                Dim nColKey As Integer = Sol.SolGrid.gfGridCol(sGrid, "키")
                 Dim nPoint As Integer
                 Dim nRow As Integer
                 For nPoint = 0 To .SelectedRows - 1
@@ -591,8 +591,8 @@ Partial Public Class frmSanEntryDic
             ElseIf sGrid.Name = grdDic.Name Then    '사전
                 _Clip.Kind = _KINDENUM.KIND_DIC
                 strKind = "사전"
-                Dim nColCode As Integer = PrinevikGrid.gfGridCol(sGrid, "자재코드")
-                Dim nColColor As Integer = PrinevikGrid.gfGridCol(sGrid, "색상")
+                Dim nColCode As Integer = Sol.SolGrid.gfGridCol(sGrid, "자재코드")
+                Dim nColColor As Integer = Sol.SolGrid.gfGridCol(sGrid, "색상")
 
                 Dim nPoint As Integer
                 Dim nRow As Integer

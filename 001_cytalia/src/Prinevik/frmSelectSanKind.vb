@@ -71,8 +71,8 @@ Public Class frmSelectSanKind
 
             .FixedAlignment(0) = AlignmentSettings.flexAlignLeftCenter
 
-            .RowHeight(0) = PrinevikGlobal.gROWHEIGHTHEAD
-            .RowHeightMin = PrinevikGlobal.gROWHEIGHTMIN
+            .RowHeight(0) = Sol.SolGlobal.gROWHEIGHTHEAD
+            .RowHeightMin = Sol.SolGlobal.gROWHEIGHTMIN
 
             .ResumeLayout()
         End With

@@ -530,7 +530,7 @@ Public Class frmTextEditor
                         Dim LayerTable As LayerTable = CType(t.GetObject(db.LayerTableId, OpenMode.ForWrite), LayerTable)
                         Layer.CreateLayer(t, db, LayerTable, "!임시텍스트", 256)
 
-                        Dim TextStyleId As ObjectId = PrinevikTextStyle.CreateStylePrinevikArial(t, db.TextStyleTableId)
+                        Dim TextStyleId As ObjectId = SolTextStyle.CreateStyleSolArial(t, db.TextStyleTableId)
 
                         Dim NewTextLocalApi As New TextBoxGrid
                         NewTextLocalApi.Print(t, ModelSpace, StartPoint, TextStyleId, Data)

@@ -216,7 +216,7 @@ Public Class frmTextReplace
         Dim DecKind As Integer = Me.GetDecKind
         ' The DecKind number is cast straight to RoundMode, so the 0/1/2 used by GetDecKind and
         ' LoadOption must stay in the same order as that enum.
-        Dim Value As Decimal = Common.MathF.Round(CDec(PrinevikGlobal.gCalc.Evaluate(Me.txtFormula.Text)), CInt(Me.cboDec.Text), CType(DecKind, Common.MathF.RoundMode))
+        Dim Value As Decimal = Common.MathF.Round(CDec(Sol.SolGlobal.gCalc.Evaluate(Me.txtFormula.Text)), CInt(Me.cboDec.Text), CType(DecKind, Common.MathF.RoundMode))
         Me.txtValue.Text = Value
     End Sub
     Private Sub optDec_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles optDecDown.CheckedChanged, optDecRound.CheckedChanged, optDecUp.CheckedChanged
@@ -235,7 +235,7 @@ Public Class frmTextReplace
     Private Sub LoadText()
         Dim doc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Dim ed As Editor = doc.Editor
-        Dim CommandText As String = PrinevikCAD.PrinevikCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+        Dim CommandText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
 
         Using tr As Transaction = doc.Database.TransactionManager.StartTransaction()
             Try
@@ -425,8 +425,8 @@ Public Class frmTextReplace
     Private Sub InitGrid()
         Me.grdEdit.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse
         Me.grdEdit.ExplorerBar = C1.Win.C1FlexGrid.Classic.ExplorerBarSettings.flexExNone
-        Me.grdEdit.RowHeightMin = PrinevikGlobal.gROWHEIGHTMIN
-        Me.grdEdit.ColWidthMin = PrinevikGlobal.gROWHEIGHTMIN
+        Me.grdEdit.RowHeightMin = Sol.SolGlobal.gROWHEIGHTMIN
+        Me.grdEdit.ColWidthMin = Sol.SolGlobal.gROWHEIGHTMIN
         Me.grdEdit.BackColorFixed = Color.Gold
         Me.grdEdit.ExtendLastCol = True
 
@@ -434,8 +434,8 @@ Public Class frmTextReplace
 
         Me.grdList.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDNone
         Me.grdList.ExplorerBar = C1.Win.C1FlexGrid.Classic.ExplorerBarSettings.flexExNone
-        Me.grdList.RowHeightMin = PrinevikGlobal.gROWHEIGHTMIN
-        Me.grdList.ColWidthMin = PrinevikGlobal.gROWHEIGHTMIN
+        Me.grdList.RowHeightMin = Sol.SolGlobal.gROWHEIGHTMIN
+        Me.grdList.ColWidthMin = Sol.SolGlobal.gROWHEIGHTMIN
         Dim R As Rectangle = Screen.GetWorkingArea(Me.Location)
         Me.grdList.ColWidthMax = CInt((R.Width - Me.grdEdit.Width) * 0.9) '화면에 걸리지 않도록!!
         Me.grdList.BackColorFixed = Color.Gold

@@ -1,4 +1,4 @@
-Namespace Prinevik
+Namespace Sol
 Partial Public Class frmVarDic
     Inherits System.Windows.Forms.Form
 
@@ -11,7 +11,7 @@ Partial Public Class frmVarDic
     Private Sub pfLoadFieldProp_Formula()
 
         ';-- 산식 Grid 속성 설정
-        If (_Opened = True) Then PrinevikGlobal.gGridListing = True
+        If (_Opened = True) Then Sol.SolGlobal.gGridListing = True
         Try
 
             With grdFormula
@@ -27,10 +27,10 @@ Partial Public Class frmVarDic
                 ';-- 머리글 개수가 DB필드개수 + 1 개
                 .Rows = 1
                 .FixedRows = 1
-                .set_RowHeight(0, PrinevikGlobal.gROWHEIGHTHEAD)                ';-- Header 행 높이
+                .set_RowHeight(0, Sol.SolGlobal.gROWHEIGHTHEAD)                ';-- Header 행 높이
 
-                .RowHeightMin = PrinevikGlobal.gROWHEIGHTMIN                   ';-- 행 최소사이즈
-                .set_ColWidth(0, PrinevikGlobal.gCOLWIDTH)                     ';-- 선택열 넓이
+                .RowHeightMin = Sol.SolGlobal.gROWHEIGHTMIN                   ';-- 행 최소사이즈
+                .set_ColWidth(0, Sol.SolGlobal.gCOLWIDTH)                     ';-- 선택열 넓이
                 .set_ColAlignment(0, C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter) ';-- 선택열 정렬
 
                 ';-- 열 데이터 형식
@@ -85,7 +85,7 @@ Partial Public Class frmVarDic
                 Next liCol
             End With
 
-            If (_Opened = True) Then PrinevikGlobal.gGridListing = False
+            If (_Opened = True) Then Sol.SolGlobal.gGridListing = False
         Catch ex As Exception
 
         End Try
@@ -159,7 +159,7 @@ Partial Public Class frmVarDic
     Private Sub psLoadFileName()
         ' A file supplied by the CAD side takes precedence. Only in that case are the label and
         ' colour updated here.
-        Dim lsFileName As String = PrinevikCAD.mPrinevikCADAutoCAD.gfGetVarDicMDBFile()
+        Dim lsFileName As String = RalriLia.mRalriLiaAutoCAD.gfGetVarDicMDBFile()
         If (lsFileName.Length() = 0) Then
             _DBName = GetSetting("SOLNETAPI", "변수사전", "FileName", "")
         Else
@@ -240,8 +240,8 @@ Partial Public Class frmVarDic
             End If
 
 
-            Dim liKey As Integer = PrinevikGrid.gfGridCol(sGrid, "키")
-            Dim liSapyoSeq As Integer = PrinevikGrid.gfGridCol(sGrid, "화면순서")
+            Dim liKey As Integer = Sol.SolGrid.gfGridCol(sGrid, "키")
+            Dim liSapyoSeq As Integer = Sol.SolGrid.gfGridCol(sGrid, "화면순서")
 
             sRS.Index = "키"
             Dim liSeq As Integer = 0
@@ -307,11 +307,11 @@ Partial Public Class frmVarDic
         With grdClass
 
             ' Programmatic filling or row moves must not be written back.
-            If PrinevikGlobal.gGridListing OrElse PrinevikGlobal.gGridMoving Then Exit Sub
+            If Sol.SolGlobal.gGridListing OrElse Sol.SolGlobal.gGridMoving Then Exit Sub
 
             ';-- Escape 코드에 의한 취소
             If _EditCancel Then
-                .Text = PrinevikGlobal.gBeforeText
+                .Text = Sol.SolGlobal.gBeforeText
                 Exit Sub
             End If
 
@@ -328,7 +328,7 @@ Partial Public Class frmVarDic
 
             ';-- vsGrid 이 아니면 0 열을 찾고 2차원배열값(변수사전용) 이면 0차원도 확인
             ';-- 키 를 찾아서 컬럼번호 반환
-            Dim liRow As Integer = PrinevikGrid.gfGridCol(grdClass, "키")
+            Dim liRow As Integer = Sol.SolGrid.gfGridCol(grdClass, "키")
 
             ' liRow holds the 키 column index and is used here as the column argument. 키 is hidden
             ' but still holds the record key.
@@ -340,10 +340,10 @@ Partial Public Class frmVarDic
                 ' text.
                 .set_TextMatrix(.Row, liCol, lsValue)       ';-- 넣어준다... 내가.. TextBox 에서 값 받아서.. 변환했으므로
                 ' The cursor moves according to the key that ended the edit, kept in _EditVKey.
-                PrinevikGrid.gsGridCellDown(grdClass, _EditVKey)
+                Sol.SolGrid.gsGridCellDown(grdClass, _EditVKey)
             Else
                 ' A failed database update restores the previous text.
-                .Text = PrinevikGlobal.gBeforeText
+                .Text = Sol.SolGlobal.gBeforeText
             End If
 
         End With
@@ -365,7 +365,7 @@ Partial Public Class frmVarDic
             lsName = .get_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, e.Col)
             '' 분류키 이면 수정 불가,,, 여기서는 삭제 못한다.
             If lsName = "분류키" OrElse lsName = "키" OrElse lsName = "화면순서" Then e.Cancel = True : Exit Sub
-            PrinevikGlobal.gBeforeText = .Text
+            Sol.SolGlobal.gBeforeText = .Text
         End With
     End Sub
 
@@ -383,7 +383,7 @@ Partial Public Class frmVarDic
     End Sub
 
     Private Sub grdClass_EnterCell(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdClass.EnterCell
-        If PrinevikGlobal.gGridMoving OrElse PrinevikGlobal.gGridListing Then Exit Sub
+        If Sol.SolGlobal.gGridMoving OrElse Sol.SolGlobal.gGridListing Then Exit Sub
 
         ' The lower grids follow the selected class row. This is skipped while rows are being
         ' filled or moved.
@@ -479,7 +479,7 @@ Partial Public Class frmVarDic
             Dim loFld As Microsoft.Office.Interop.Access.Dao.Field = _DB.TableDefs("분류").Fields(.get_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, e.Col))
             ' The field is found by header text. A result of 0 from gfFieldEditRule rejects the
             ' keystroke.
-            If PrinevikDatabase.gfFieldEditRule(loFld, Asc(e.KeyChar), .EditText) = 0 Then e.Handled = True : Exit Sub
+            If Sol.SolDatabase.gfFieldEditRule(loFld, Asc(e.KeyChar), .EditText) = 0 Then e.Handled = True : Exit Sub
         End With
     End Sub
 
@@ -491,7 +491,7 @@ Partial Public Class frmVarDic
 
     Private Sub grdClass_LeaveEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles grdClass.LeaveEdit
         psMenuEnabled_Edit(True)
-        PrinevikGlobal.gisEditing = False
+        Sol.SolGlobal.gisEditing = False
 
     End Sub
 
@@ -517,11 +517,11 @@ Partial Public Class frmVarDic
         With grdList
 
 
-            If PrinevikGlobal.gGridListing OrElse PrinevikGlobal.gGridMoving Then Exit Sub
+            If Sol.SolGlobal.gGridListing OrElse Sol.SolGlobal.gGridMoving Then Exit Sub
 
             ';-- Escape 코드에 의한 취소
             If _EditCancel Then
-                .Text = PrinevikGlobal.gBeforeText
+                .Text = Sol.SolGlobal.gBeforeText
                 Exit Sub
             End If
 
@@ -540,25 +540,25 @@ Partial Public Class frmVarDic
             ' The name is checked after conversion. Restricted characters restore the old text and
             ' nothing is saved.
             If PrinevikGeneral.gfIsFault_VarDic_ListName(lsValue) Then
-                .Text = PrinevikGlobal.gBeforeText
+                .Text = Sol.SolGlobal.gBeforeText
 
                 MessageBox.Show("목록명칭에 사용할 수 없는 문자가 있는지 확인하세요." & vbCrLf _
-                                & "제한문자(" & PrinevikGlobal.gFAULT_VARDIC_LISTNAME & ")", "제한문자 사용!")
+                                & "제한문자(" & Sol.SolGlobal.gFAULT_VARDIC_LISTNAME & ")", "제한문자 사용!")
                 Exit Sub
             End If
 
             ';-- vsGrid 이 아니면 0 열을 찾고 2차원배열값(변수사전용) 이면 0차원도 확인
             ';-- 키 를 찾아서 컬럼번호 반환
-            Dim liRow As Integer = PrinevikGrid.gfGridCol(grdList, "키")
+            Dim liRow As Integer = Sol.SolGrid.gfGridCol(grdList, "키")
 
             Dim liKey As Integer = grdList.get_TextMatrix(grdList.Row, liRow)                  ';-- 현재 행 키
 
 
             If (pfRecordEdit(_ListRS, liKey, lsFieldName, lsValue)) Then
                 .set_TextMatrix(.Row, liCol, lsValue)       ';-- 넣어준다... 내가.. TextBox 에서 값 받아서.. 변환했으므로
-                PrinevikGrid.gsGridCellDown(grdList, _EditVKey)
+                Sol.SolGrid.gsGridCellDown(grdList, _EditVKey)
             Else
-                .Text = PrinevikGlobal.gBeforeText
+                .Text = Sol.SolGlobal.gBeforeText
             End If
 
         End With
@@ -585,7 +585,7 @@ Partial Public Class frmVarDic
             ';-- 목록키 이면 수정 불가,,, 여기서는 삭제 못한다.
             If lsName = "목록키" OrElse lsName = "키" OrElse lsName = "화면순서" Then e.Cancel = True : Exit Sub
 
-            PrinevikGlobal.gBeforeText = .Text
+            Sol.SolGlobal.gBeforeText = .Text
 
         End With
     End Sub
@@ -603,7 +603,7 @@ Partial Public Class frmVarDic
 
 
     Private Sub grdList_EnterCell(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdList.EnterCell
-        If PrinevikGlobal.gGridMoving OrElse PrinevikGlobal.gGridListing Then Exit Sub
+        If Sol.SolGlobal.gGridMoving OrElse Sol.SolGlobal.gGridListing Then Exit Sub
 
         ';-- 변수
         pfLoadVar()

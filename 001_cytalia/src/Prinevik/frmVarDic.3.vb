@@ -2,7 +2,7 @@ Imports C1.Win.C1FlexGrid.Classic
 Imports Microsoft.Office.Interop.Access
 Imports cytalia.Common.Database.MDB
 
-Namespace Prinevik
+Namespace Sol
 Partial Public Class frmVarDic
 	Inherits System.Windows.Forms.Form
 
@@ -16,7 +16,7 @@ Partial Public Class frmVarDic
 		Dim lKey, lClassKey, lRowFinish, lRow, lCol, lFixedRow As Integer
 		Dim lVarRow As Integer
 
-		lClassKey = grdClass.TextMatrix(grdClass.Row, PrinevikGrid.gfGridCol(grdClass, "키"))
+		lClassKey = grdClass.TextMatrix(grdClass.Row, Sol.SolGrid.gfGridCol(grdClass, "키"))
 
 		With grdList
 			lRow = 0
@@ -24,7 +24,7 @@ Partial Public Class frmVarDic
 			' in the fixed rows.
 			lFixedRow = IIf(.Row < .FixedRows, .FixedRows, .Row + 1)
 			lRowFinish = lFixedRow
-			lCol = PrinevikGrid.gfGridCol(grdList, "키")
+			lCol = Sol.SolGrid.gfGridCol(grdList, "키")
 
 			gGridListing = True
 			.Redraw = RedrawSettings.flexRDNone
@@ -94,7 +94,7 @@ Partial Public Class frmVarDic
 		Dim lClassKey, lKeyRow, lFinishRow, lRow, lFixedRow As Integer
 		Dim lKeyCol As Integer
 
-		lClassKey = grdClass.TextMatrix(grdClass.Row, PrinevikGrid.gfGridCol(grdClass, "키"))
+		lClassKey = grdClass.TextMatrix(grdClass.Row, Sol.SolGrid.gfGridCol(grdClass, "키"))
 
 		With grdList
 			lRow = 0
@@ -102,7 +102,7 @@ Partial Public Class frmVarDic
 			' cursor.
 			lFixedRow = IIf(sCurrRow < .FixedRows, .FixedRows, sCurrRow + 1)
 			lKeyRow = lFixedRow
-			lKeyCol = PrinevikGrid.gfGridCol(grdList, "키")
+			lKeyCol = Sol.SolGrid.gfGridCol(grdList, "키")
 
 			For Each sPastName As String In sPastNameList
 
@@ -160,7 +160,7 @@ Partial Public Class frmVarDic
 					Exit Sub
 				End If
 
-				lKeyCol = PrinevikGrid.gfGridCol(grdList, "키")
+				lKeyCol = Sol.SolGrid.gfGridCol(grdList, "키")
 				lListKey = .TextMatrix(.Row, lKeyCol)
 			End With
 
@@ -262,7 +262,7 @@ Partial Public Class frmVarDic
 					Exit Sub
 				End If
 
-				lKeyCol = PrinevikGrid.gfGridCol(grdList, "키")
+				lKeyCol = Sol.SolGrid.gfGridCol(grdList, "키")
 				lListKey = .TextMatrix(.Row, lKeyCol)
 			End With
 

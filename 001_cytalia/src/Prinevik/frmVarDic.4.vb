@@ -3,7 +3,7 @@ Imports acApp = Autodesk.AutoCAD.ApplicationServices.Core.Application
 Imports acApp64 = Autodesk.AutoCAD.ApplicationServices.Application
 
 
-Namespace Prinevik
+Namespace Sol
 Partial Public Class frmVarDic
     Inherits System.Windows.Forms.Form
 
@@ -53,7 +53,7 @@ Partial Public Class frmVarDic
                         Dim staFieldName As String = sFieldNames(iFor)
                         ' The width and alignment of each result column come from the source grid
                         ' column with the same field name.
-                        Dim iCol As Integer = PrinevikGrid.gfGridCol(grdClass, staFieldName)
+                        Dim iCol As Integer = Sol.SolGrid.gfGridCol(grdClass, staFieldName)
                         Dim iCol_Find As Integer = iFor + 1
 
                         .TextMatrix(0, iCol_Find) = staFieldName
@@ -78,7 +78,7 @@ Partial Public Class frmVarDic
 
                     For iFor As Integer = 0 To sFieldNames.Length - 1
                         Dim staFieldName As String = sFieldNames(iFor)
-                        Dim iCol As Integer = PrinevikGrid.gfGridCol(grdList, staFieldName)
+                        Dim iCol As Integer = Sol.SolGrid.gfGridCol(grdList, staFieldName)
                         Dim iCol_Find As Integer = iFor + 1
 
                         .TextMatrix(0, iCol_Find) = staFieldName
@@ -103,7 +103,7 @@ Partial Public Class frmVarDic
 
                     For iFor As Integer = 0 To sFieldNames.Length - 1
                         Dim staFieldName As String = sFieldNames(iFor)
-                        Dim iCol As Integer = PrinevikGrid.gfGridCol(grdVar, staFieldName)
+                        Dim iCol As Integer = Sol.SolGrid.gfGridCol(grdVar, staFieldName)
                         Dim iCol_Find As Integer = iFor + 1
 
                         .TextMatrix(0, iCol_Find) = staFieldName
@@ -128,7 +128,7 @@ Partial Public Class frmVarDic
 
                     For iFor As Integer = 0 To sFieldNames.Length - 1
                         Dim staFieldName As String = sFieldNames(iFor)
-                        Dim iCol As Integer = PrinevikGrid.gfGridCol(grdFormula, staFieldName)
+                        Dim iCol As Integer = Sol.SolGrid.gfGridCol(grdFormula, staFieldName)
                         Dim iCol_Find As Integer = iFor + 1
 
                         .TextMatrix(0, iCol_Find) = staFieldName
@@ -214,7 +214,7 @@ Partial Public Class frmVarDic
         'sKey: 분류키
 
         With grdClass
-            Dim iKey As Integer = PrinevikGrid.gfGridCol(grdClass, "키")
+            Dim iKey As Integer = Sol.SolGrid.gfGridCol(grdClass, "키")
             ' FindRow gives a row before FixedRows (-1) when the key is absent, so the first data
             ' row is used instead.
             Dim iRow As Integer = .FindRow(sKey.ToString, .FixedRows, iKey)
@@ -237,7 +237,7 @@ Partial Public Class frmVarDic
 
     Private Sub psFind_Locate_List(ByVal sKey As Integer)
         With grdList
-            Dim iKey As Integer = PrinevikGrid.gfGridCol(grdList, "키")
+            Dim iKey As Integer = Sol.SolGrid.gfGridCol(grdList, "키")
             Dim iRow As Integer = .FindRow(sKey.ToString, .FixedRows, iKey)
 
             ' An absent key falls back to the first data row.
@@ -261,7 +261,7 @@ Partial Public Class frmVarDic
         'sKey: 변수키
 
         With grdVar
-            Dim iKey As Integer = PrinevikGrid.gfGridCol(grdVar, "키")
+            Dim iKey As Integer = Sol.SolGrid.gfGridCol(grdVar, "키")
             Dim iRow As Integer = .FindRow(sKey.ToString, .FixedRows, iKey)
 
             ' An absent key falls back to the first data row.
@@ -279,7 +279,7 @@ Partial Public Class frmVarDic
         'sKey: 산식키
 
         With grdFormula
-            Dim iKey As Integer = PrinevikGrid.gfGridCol(grdFormula, "키")
+            Dim iKey As Integer = Sol.SolGrid.gfGridCol(grdFormula, "키")
             Dim iRow As Integer = .FindRow(sKey.ToString, .FixedRows, iKey)
 
             ' An absent key falls back to the first data row.
@@ -302,8 +302,8 @@ Partial Public Class frmVarDic
         End If
 
         Dim iRow As Integer = grdList.Row
-        Dim iCol_Name As Integer = PrinevikGrid.gfGridCol(grdList, "명칭")
-        Dim iCol_Key As Integer = PrinevikGrid.gfGridCol(grdList, "키")
+        Dim iCol_Name As Integer = Sol.SolGrid.gfGridCol(grdList, "명칭")
+        Dim iCol_Key As Integer = Sol.SolGrid.gfGridCol(grdList, "키")
         Dim staCopyFloorListName As String = grdList.TextMatrix(iRow, iCol_Name)
         ' The name and key are read before the modal dialog opens. CInt throws if the key cell is
         ' blank.
@@ -352,8 +352,8 @@ Partial Public Class frmVarDic
             gGridListing = True
 
             Dim lnanPastedRows As New List(Of Integer)
-            Dim iCol_Name As Integer = PrinevikGrid.gfGridCol(grdList, "명칭")
-            Dim iCol_Key As Integer = PrinevikGrid.gfGridCol(grdList, "키")
+            Dim iCol_Name As Integer = Sol.SolGrid.gfGridCol(grdList, "명칭")
+            Dim iCol_Key As Integer = Sol.SolGrid.gfGridCol(grdList, "키")
 
             '선택된 행은 변하면 안되므로... 위로부터 순서대로!!!!!
             Dim iEnd As Integer = .SelectedRows - 1
@@ -463,7 +463,7 @@ Partial Public Class frmVarDic
     Private Sub cmsFormula_PartCopy_Click(sender As Object, e As EventArgs) Handles cmsFormula_PartCopy.Click
         If cmsFormula.Enabled = False Then Exit Sub
 
-        Dim iCol_Part As Integer = PrinevikGrid.gfGridCol(grdFormula, "부위")
+        Dim iCol_Part As Integer = Sol.SolGrid.gfGridCol(grdFormula, "부위")
 
         With grdFormula
             ' Copied parts are kept in selection order. With no selection the list becomes
@@ -486,9 +486,9 @@ Partial Public Class frmVarDic
         ' recordset.
         If cmsFormula.Enabled = False OrElse pPartList Is Nothing Then Exit Sub
 
-        Dim iCol_Key As Integer = PrinevikGrid.gfGridCol(grdFormula, "키")
-        Dim iCol_Part As Integer = PrinevikGrid.gfGridCol(grdFormula, "부위")
-        Dim iCol_Entry As Integer = PrinevikGrid.gfGridCol(grdFormula, "요소")
+        Dim iCol_Key As Integer = Sol.SolGrid.gfGridCol(grdFormula, "키")
+        Dim iCol_Part As Integer = Sol.SolGrid.gfGridCol(grdFormula, "부위")
+        Dim iCol_Entry As Integer = Sol.SolGrid.gfGridCol(grdFormula, "요소")
         Dim iCount As Integer = pPartList.Count - 1
         Dim iCounter As Integer = -1
 
@@ -542,7 +542,7 @@ Partial Public Class frmVarDic
     Private Sub cmsFormula_EntryCopy_Click(sender As Object, e As EventArgs) Handles cmsFormula_EntryCopy.Click
         If cmsFormula.Enabled = False Then Exit Sub
 
-        Dim iCol_Entry As Integer = PrinevikGrid.gfGridCol(grdFormula, "요소")
+        Dim iCol_Entry As Integer = Sol.SolGrid.gfGridCol(grdFormula, "요소")
 
         With grdFormula
             ' Copied element names are kept in selection order. With no selection the list becomes

@@ -10,7 +10,7 @@ Imports cytalia.Common.Math
 Imports cytalia.Common.Utility.Array
 Imports cytalia.Common.Utility.File
 
-Namespace Prinevik
+Namespace Sol
 Partial Public Class frmVarDic
 	Inherits System.Windows.Forms.Form
 	Private _DB As Microsoft.Office.Interop.Access.Dao.Database 'DB 연결(지역)
@@ -68,7 +68,7 @@ Partial Public Class frmVarDic
 
 			oNewDB.TableDefs.Append(oTDf)
 
-			PrinevikDatabase.gsDefaultValueSet(oTDf)
+			Sol.SolDatabase.gsDefaultValueSet(oTDf)
 			oTDf = Nothing
 
 			'*****UDT 인덱스 생성
@@ -110,7 +110,7 @@ Partial Public Class frmVarDic
 
 			oNewDB.TableDefs.Append(oTDf)
 
-			PrinevikDatabase.gsDefaultValueSet(oTDf)
+			Sol.SolDatabase.gsDefaultValueSet(oTDf)
 			oTDf = Nothing
 
 			'*****UDT 인덱스 생성
@@ -165,7 +165,7 @@ Partial Public Class frmVarDic
 
 			oNewDB.TableDefs.Append(oTDf)
 
-			PrinevikDatabase.gsDefaultValueSet(oTDf)
+			Sol.SolDatabase.gsDefaultValueSet(oTDf)
 			oTDf = Nothing
 
 			'*****UDT 인덱스 생성
@@ -228,7 +228,7 @@ Partial Public Class frmVarDic
 
 			oNewDB.TableDefs.Append(oTDf)
 
-			PrinevikDatabase.gsDefaultValueSet(oTDf)
+			Sol.SolDatabase.gsDefaultValueSet(oTDf)
 			oTDf = Nothing
 
 			'*****UDT 인덱스 생성

@@ -1,6 +1,6 @@
 Imports Microsoft.Office.Interop.Access.Dao
 
-Namespace Prinevik
+Namespace Sol
 Partial Public Class frmVarDicShared
 	Inherits System.Windows.Forms.Form
 

@@ -32,13 +32,13 @@ Namespace PrinevikCAD
         Public Overrides Sub Run()
             Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
             Dim tr As Transaction = ed.Document.Database.TransactionManager.StartTransaction()
-            Dim cn As String = PrinevikCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+            Dim cn As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
             Dim db As Dao.Database = Nothing
             Dim rs As Dao.Recordset = Nothing
 
             Try
                 ' 변수사전 정보 가져오기
-                Dim vardicfile As String = mPrinevikCADAutoCAD.gfGetVarDicFile()
+                Dim vardicfile As String = RalriLia.mRalriLiaAutoCAD.gfGetVarDicFile()
                 ' Returning inside the Try still runs the Finally block, so the transaction is
                 ' disposed on every early exit.
                 If vardicfile.Length = 0 Then
@@ -49,7 +49,7 @@ Namespace PrinevikCAD
                 Try
                     ' The dictionary file is upgraded before it is opened, and nothing is checked
                     ' if the upgrade reports failure.
-                    If Not Prinevik.PrinevikDatabase.gfUpgradeVarDicDB(vardicfile) Then Exit Sub
+                    If Not Sol.SolDatabase.gfUpgradeVarDicDB(vardicfile) Then Exit Sub
                     db = Common.Database.MDB.DaoDBEngine.OpenDatabase(vardicfile)
                     ' Seek needs a table-type recordset with Index set. The lookup key is the "명칭"
                     ' index of the "목록" table.
@@ -133,7 +133,7 @@ Namespace PrinevikCAD
             Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
             Dim db As Database = ed.Document.Database
             Dim tr As Transaction = db.TransactionManager.StartTransaction()
-            Dim cn As String = PrinevikCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+            Dim cn As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
             Dim preText As String
             Dim prs As PromptEntityResult
             Dim textEnt As DBText
@@ -180,7 +180,7 @@ Namespace PrinevikCAD
 
         Public Overrides Sub Run()
             Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-            Dim cn As String = PrinevikCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+            Dim cn As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
             Admin.AutoCad.Editor.WriteMessage(ed, cn)
 
 
@@ -241,12 +241,12 @@ Namespace PrinevikCAD
 
         Public Overrides Sub Run()
             Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-            Dim cn As String = PrinevikCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+            Dim cn As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
             Admin.AutoCad.Editor.WriteMessage(ed, cn)
 
             Dim tr As Transaction = ed.Document.Database.TransactionManager.StartTransaction()
             Try
-                Dim ss As SelectionSet = mAutoCADSelection.gfGetTextUserSelection(ed, "-Prinevik-E1")
+                Dim ss As SelectionSet = mAutoCADSelection.gfGetTextUserSelection(ed, "-Sol-E1")
                 If ss Is Nothing Then Exit Sub
 
                 Dim tCount As Integer = 0

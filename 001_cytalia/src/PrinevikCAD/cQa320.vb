@@ -19,13 +19,13 @@ Public Class cQa320
 
     Public Overrides Sub Run()
         Dim Ed As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim STitle As String = PrinevikCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim STitle As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
 
 
         ' 시작 메시지
         cytalia.Admin.AutoCad.Editor.WriteMessage(Ed, STitle)
 
-        Dim Sel As New PrinevikSelect
+        Dim Sel As New SolSelect
         Dim sset As SelectionSet = GetUserSelection(Ed)
 
         If Not sset Is Nothing Then

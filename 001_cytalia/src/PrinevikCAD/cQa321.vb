@@ -7,8 +7,8 @@ Public Class cQa321
 
     Public Overrides Sub Run()
         Dim Ed As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim STitle As String = PrinevikCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
-        Dim Sel As New PrinevikSelect
+        Dim STitle As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim Sel As New SolSelect
         ' Window mode. cQa322 makes the same call with Crossing, so the two commands differ only
         ' in this argument.
         Sel.SetImpliedSelectionByPolygonPrinevikWD(Ed, STitle, PolygonSelectionMode.Window)

@@ -8,8 +8,8 @@ Public Class cQa322
 
     Public Overrides Sub Run()
         Dim Ed As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim STitle As String = PrinevikCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
-        Dim Sel As New PrinevikSelect
+        Dim STitle As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim Sel As New SolSelect
         ' Crossing mode, otherwise the same as cQa321. Crossing also picks objects that the
         ' polygon's edge passes through, not only those wholly inside.
         Sel.SetImpliedSelectionByPolygonPrinevikWD(Ed, STitle, PolygonSelectionMode.Crossing)

@@ -18,7 +18,7 @@ Public Class cQa323
 
     Public Overrides Sub Run()
         Dim Ed As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim STitle As String = PrinevikCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim STitle As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
 
         ' 시작 메시지
         cytalia.Admin.AutoCad.Editor.WriteMessage(Ed, STitle)

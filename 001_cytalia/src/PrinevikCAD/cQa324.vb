@@ -11,12 +11,12 @@ Public Class cQa324
 
     Public Overrides Sub Run()
         Dim Ed As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim STitle As String = PrinevikCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim STitle As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
         ' 시작 메시지
         cytalia.Admin.AutoCad.Editor.WriteMessage(Ed, STitle)
 
 
-        Dim Sel As New PrinevikSelect
+        Dim Sel As New SolSelect
         Dim sset As Autodesk.AutoCAD.EditorInput.SelectionSet = GetPolylineSelection(Ed)
         If Not sset Is Nothing Then
 
@@ -32,7 +32,7 @@ Public Class cQa324
 
                     Dim layername As String = "-0004"
                     ' Called once, before any line is drawn on this layer.
-                    Layer.CreateLayerPrinevikNumberType(tr, db, lt, layername)
+                    Layer.CreateLayerSolNumberType(tr, db, lt, layername)
 
                     Dim Successcount As Integer
                     Dim LineList As New List(Of Line)

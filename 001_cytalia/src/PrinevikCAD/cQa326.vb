@@ -11,12 +11,12 @@ Public Class cQa326
 
     Public Overrides Sub Run()
         Dim Ed As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim STitle As String = PrinevikCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim STitle As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
 
         ' 시작 메시지
         cytalia.Admin.AutoCad.Editor.WriteMessage(Ed, STitle)
 
-        Dim Sel As New PrinevikSelect
+        Dim Sel As New SolSelect
         Dim sset As Autodesk.AutoCAD.EditorInput.SelectionSet = GetPolylineSelection(Ed)
         If Not sset Is Nothing Then
 
@@ -33,8 +33,8 @@ Public Class cQa326
                     Dim layername1 As String = "-0004"
                     Dim layername2 As String = "-0005"
                     ' Both layers are set up once, before any line is drawn.
-                    Layer.CreateLayerPrinevikNumberType(tr, db, lt, layername1)
-                    Layer.CreateLayerPrinevikNumberType(tr, db, lt, layername2)
+                    Layer.CreateLayerSolNumberType(tr, db, lt, layername1)
+                    Layer.CreateLayerSolNumberType(tr, db, lt, layername2)
 
                     Dim Successcount As Integer
                     Dim LineList As New List(Of Line)

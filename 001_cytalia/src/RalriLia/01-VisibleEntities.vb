@@ -293,7 +293,7 @@ Namespace RalriLia
             Dim ACED As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
             ' The text is looked up by this class's type name, so renaming the class changes the
             ' lookup key.
-            Dim qaText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+            Dim qaText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
             ACED.WriteMessage(vbLf & qaText & "...")
 
             ' Nothing means there are no Sol areas. The command reports completion and stops
@@ -326,7 +326,7 @@ Namespace RalriLia
         Public Overrides Sub Run()
 
             Dim ACED As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-            Dim qaText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+            Dim qaText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
             ACED.WriteMessage(vbLf & qaText & "...")
 
             Dim WorkAreas() As Admin.AutoCad.SolAreaBox = Admin.AutoCad.SolAreaBox.GetWorkAreasUseFlexHeight

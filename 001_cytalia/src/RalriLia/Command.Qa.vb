@@ -19,7 +19,7 @@ Public Class cQa26
         Dim oDoc = Acad.DocumentManager.MdiActiveDocument
         Dim oEd As Editor = oDoc.Editor
         Dim oDb As Database = oEd.Document.Database
-        Dim sTitle As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+        Dim sTitle As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
 
         ' An existing pickfirst selection is used first, and the user is prompted only when there
         ' is none.
@@ -118,7 +118,7 @@ Public Class cQa28
         Dim oEd As Editor = oDoc.Editor
         Dim oDb As Database = oEd.Document.Database
         Dim oTr As Transaction = oDb.TransactionManager.StartTransaction
-        Dim sTitle As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+        Dim sTitle As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
 
 
         ' A null ObjectId means nothing usable was picked, and the check after the Try block
@@ -154,7 +154,7 @@ Public Class cQa28
             oTr.Dispose()
         End Try
         If oEntObjID.IsNull Then Exit Sub
-        Using frm As New Sol.frmNordaToTextProp
+        Using frm As New Prinevik.frmNordaToTextProp
             frm._ObjectId = oEntObjID
             Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(frm)
         End Using
@@ -166,7 +166,7 @@ Public Class cQa29
     Public Overrides Sub Run()
         Dim oDoc = Acad.DocumentManager.MdiActiveDocument
         Dim oEd As Editor = oDoc.Editor
-        Dim sTitle As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+        Dim sTitle As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
         Global.cytalia.Admin.AutoCad.Editor.WriteMessage(oEd, sTitle)
         Dim oTr As Transaction = oEd.Document.Database.TransactionManager.StartTransaction
         Try

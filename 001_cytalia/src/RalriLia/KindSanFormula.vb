@@ -84,7 +84,7 @@ Friend Class KindSanFormula
             If LayerName = "!임시텍스트" Then
                 IndexKindSanText.Add(New PositionText(DBText))
 
-            ElseIf Admin.AutoCad.Layer.IsVelreVelLayer(LayerName) Then
+            ElseIf Admin.AutoCad.Layer.IsSolTypeLayer(LayerName) Then
                 IndexFormulaText.Add(New PositionText(DBText))
             End If
 

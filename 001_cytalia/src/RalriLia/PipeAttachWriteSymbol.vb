@@ -421,7 +421,7 @@ Namespace RalriLia
 
                 For Each RefLine In RefLineList
                     With RefLine
-                        If RalriLiaGeometry.gfIsIntersectBoxLine(MinPoint, MaxPoint, .StartPoint, .EndPoint) Then
+                        If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(MinPoint, MaxPoint, .StartPoint, .EndPoint) Then
                             InstersectCount += 1
                             ' A new _RefLine is built so that Angle, which gets a value only here,
                             ' is set on a per-block copy rather than on the entries of the shared
@@ -434,8 +434,8 @@ Namespace RalriLia
                                 .EndPoint = RefLine.EndPoint,
                                 .Angle = CInt(Common.AutoCad.Geometry.GetAngleCAD(RefLine.StartPoint, RefLine.EndPoint))
                                 }
-                            If RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, .StartPoint) OrElse
-                                                 RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, .EndPoint) Then
+                            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, .StartPoint) OrElse
+                                                 RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, .EndPoint) Then
                                 EndPointCount += 1
                                 If EndPointCount > 4 Then Return Nothing
                                 EndPointRefLineList.Add(RefLine2)
@@ -519,13 +519,13 @@ Namespace RalriLia
                         ' apart, "S" when about 0° apart, and "K" or "U" otherwise.
                         If EndPointRefLineList(0).LayerNumber = EndPointRefLineList(1).LayerNumber Then
                             Dim sKindName As String = Admin.AutoCad.Layer.GetSolTypeLayerNameByNumberWithOutHyphen(EndPointRefLineList(0).LayerNumber)
-                            If RalriLiaGeometry.gfIsAngle90Around(EndPointRefLineList(0).Angle, EndPointRefLineList(1).Angle) Then
+                            If RalriLia.RalriLiaGeometry.gfIsAngle90Around(EndPointRefLineList(0).Angle, EndPointRefLineList(1).Angle) Then
                                 If IsMachineEquip Then
                                     r = New String() {"E-" & LayerNumber & sKindName}
                                 Else
                                     r = New String() {"E-" & LayerNumber & sKindName & "-" & sKindName}
                                 End If
-                            ElseIf RalriLiaGeometry.gfIsAngle0Around(EndPointRefLineList(0).Angle, EndPointRefLineList(1).Angle) Then
+                            ElseIf RalriLia.RalriLiaGeometry.gfIsAngle0Around(EndPointRefLineList(0).Angle, EndPointRefLineList(1).Angle) Then
                                 ' Fire-equipment runs on sol-type blocks add a second text, a "T"
                                 ' with a fixed "-0025" last part.
                                 If RunOption = PipeAttachWriteSymbol.RunOption.FireEquipment Then
@@ -549,8 +549,8 @@ Namespace RalriLia
                                 ' an endpoint inside the box.
                                 Dim IsThoughBlock As Boolean = False
                                 For Each RefLine1 In RefTempLineList
-                                    If RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, RefLine1.StartPoint) OrElse
-                                       RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, RefLine1.EndPoint) Then
+                                    If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, RefLine1.StartPoint) OrElse
+                                       RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, RefLine1.EndPoint) Then
                                         IsThoughBlock = True
                                         Exit For
                                     End If
@@ -575,8 +575,8 @@ Namespace RalriLia
                             End If
                             Dim IsThoughBlock As Boolean = False
                             For Each RefLine1 In RefTempLineList
-                                If RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, RefLine1.StartPoint) OrElse
-                                   RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, RefLine1.EndPoint) Then
+                                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, RefLine1.StartPoint) OrElse
+                                   RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, RefLine1.EndPoint) Then
                                     IsThoughBlock = True
                                     Exit For
                                 End If
@@ -594,16 +594,16 @@ Namespace RalriLia
                         ' from the third end. The pairs are tried as (0,1), (1,2), (2,0). Any
                         ' other three-way layout gets "Y".
                         Dim Is_TE As Boolean = False
-                        If RalriLiaGeometry.gfIsAngle0Around(EndPointRefLineList(0).Angle, EndPointRefLineList(1).Angle) Then
-                            If RalriLiaGeometry.gfIsAngle90Around(EndPointRefLineList(0).Angle, EndPointRefLineList(2).Angle) Then
+                        If RalriLia.RalriLiaGeometry.gfIsAngle0Around(EndPointRefLineList(0).Angle, EndPointRefLineList(1).Angle) Then
+                            If RalriLia.RalriLiaGeometry.gfIsAngle90Around(EndPointRefLineList(0).Angle, EndPointRefLineList(2).Angle) Then
                                 Is_TE = True
                             End If
-                        ElseIf RalriLiaGeometry.gfIsAngle0Around(EndPointRefLineList(1).Angle, EndPointRefLineList(2).Angle) Then
-                            If RalriLiaGeometry.gfIsAngle90Around(EndPointRefLineList(1).Angle, EndPointRefLineList(0).Angle) Then
+                        ElseIf RalriLia.RalriLiaGeometry.gfIsAngle0Around(EndPointRefLineList(1).Angle, EndPointRefLineList(2).Angle) Then
+                            If RalriLia.RalriLiaGeometry.gfIsAngle90Around(EndPointRefLineList(1).Angle, EndPointRefLineList(0).Angle) Then
                                 Is_TE = True
                             End If
-                        ElseIf RalriLiaGeometry.gfIsAngle0Around(EndPointRefLineList(2).Angle, EndPointRefLineList(0).Angle) Then
-                            If RalriLiaGeometry.gfIsAngle90Around(EndPointRefLineList(2).Angle, EndPointRefLineList(1).Angle) Then
+                        ElseIf RalriLia.RalriLiaGeometry.gfIsAngle0Around(EndPointRefLineList(2).Angle, EndPointRefLineList(0).Angle) Then
+                            If RalriLia.RalriLiaGeometry.gfIsAngle90Around(EndPointRefLineList(2).Angle, EndPointRefLineList(1).Angle) Then
                                 Is_TE = True
                             End If
                         End If
@@ -678,7 +678,7 @@ Namespace RalriLia
                 For Each RefLine In SameLineList
                     For Each RefBlock In RefBlockList
                         If ResultObjectIdHash.ContainsKey(RefBlock.ObjectId) Then Continue For
-                        If Not RalriLiaGeometry.gfIsIntersectBoxLine(RefBlock.MinPoint, RefBlock.MaxPoint, RefLine.StartPoint, RefLine.EndPoint) Then Continue For
+                        If Not RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(RefBlock.MinPoint, RefBlock.MaxPoint, RefLine.StartPoint, RefLine.EndPoint) Then Continue For
                         ResultObjectIdHash.Add(RefBlock.ObjectId, 0)
                         Cnt += 1
                     Next
@@ -703,13 +703,13 @@ Namespace RalriLia
                     Dim EPoint2 As New Point3d(.EndPoint.X + 1, .EndPoint.Y + 1, .EndPoint.Z)
                     For Each RefLine In RefLineList
                         If ResultObjectIdHash.ContainsKey(RefLine.ObjectId) Then Continue For
-                        If RalriLiaGeometry.gfIsContainBoxPoint(SPoint1, SPoint2, RefLine.StartPoint) OrElse RalriLiaGeometry.gfIsContainBoxPoint(SPoint1, SPoint2, RefLine.EndPoint) Then
+                        If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(SPoint1, SPoint2, RefLine.StartPoint) OrElse RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(SPoint1, SPoint2, RefLine.EndPoint) Then
                             ResultLineList.Add(RefLine)
                             ResultObjectIdHash.Add(RefLine.ObjectId, 0)
                             FindSameLine(ResultObjectIdHash, ResultLineList, RefLine, RefLineList)
                             Continue For
                         End If
-                        If RalriLiaGeometry.gfIsContainBoxPoint(EPoint1, EPoint2, RefLine.StartPoint) OrElse RalriLiaGeometry.gfIsContainBoxPoint(EPoint1, EPoint2, RefLine.EndPoint) Then
+                        If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(EPoint1, EPoint2, RefLine.StartPoint) OrElse RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(EPoint1, EPoint2, RefLine.EndPoint) Then
                             ResultLineList.Add(RefLine)
                             ResultObjectIdHash.Add(RefLine.ObjectId, 0)
                             FindSameLine(ResultObjectIdHash, ResultLineList, RefLine, RefLineList)
@@ -739,7 +739,7 @@ Namespace RalriLia
                         TextLen += 1
                         If TextLen > 1 Then PutPos = New Point3d(PutPos.X, PutPos.Y - TextHeight * 2, PutPos.Z)
 
-                        If RalriLiaGeometry.gfIsContainBoxPoint_Round(SPoint1, SPoint2, PutPos) Then
+                        If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(SPoint1, SPoint2, PutPos) Then
                             If Not TextHash.ContainsKey(EraseText.ObjectId) Then
                                 EraseTexts.Add(EraseText.ObjectId)
                                 TextHash.Add(EraseText.ObjectId, 0)
@@ -806,7 +806,7 @@ Namespace RalriLia
                 For Each EraseText In TextList
                     Dim SPoint1 As New Point3d(EraseText.Position.X - 1, EraseText.Position.Y - 1, EraseText.Position.Z)
                     Dim SPoint2 As New Point3d(EraseText.Position.X + 1, EraseText.Position.Y + 1, EraseText.Position.Z)
-                    If RalriLiaGeometry.gfIsIntersectBoxLine(SPoint1, SPoint2, MinPoint, MaxPoint) Then
+                    If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(SPoint1, SPoint2, MinPoint, MaxPoint) Then
                         If Not TextHash.ContainsKey(EraseText.ObjectId) Then
                             EraseTexts.Add(EraseText.ObjectId)
                             TextHash.Add(EraseText.ObjectId, 0)
@@ -864,7 +864,7 @@ Namespace RalriLia
 
                     ' The font height comes from the file value and defaults to 200. A non-numeric
                     ' value makes CDbl throw, which fails the whole run.
-                    Dim TextSize As String = Admin.AutoCad.ExtDict.GetFileValue("RALRILIA_ENTRY_FONTHEIGHT")
+                    Dim TextSize As String = Admin.AutoCad.ExtDict.GetFileValue("SOLCAD_ENTRY_FONTHEIGHT")
                     If TextSize.Length = 0 Then TextSize = CStr(200)
                     Dim TextHeight As Double = CDbl(TextSize)
                     Dim DeleteTextList As New List(Of _DELETETEXT)

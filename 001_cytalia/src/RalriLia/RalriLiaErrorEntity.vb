@@ -98,7 +98,7 @@ Public Class cQa468
             ' first containing box in selection order. This way no text is moved twice.
             If usedTexts.Contains(t) Then Continue For
             ' Only the text's Position point is tested, not its extents.
-            If RalriLiaGeometry.gfIsContainBoxPoint(box.MinPoint, box.MaxPoint, t.Position) Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(box.MinPoint, box.MaxPoint, t.Position) Then
               box.AddText(t)
               usedTexts.Add(t)
             End If
@@ -232,7 +232,7 @@ Public Class cQa
   End Sub
   Public Overrides Sub Run()
 
-    CadMenu.RalviVanUserButton.ShowQAMenu()
+    CadMenu.SolNetApiUserButton.ShowQAMenu()
   End Sub
 End Class
 

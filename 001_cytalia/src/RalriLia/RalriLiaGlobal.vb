@@ -119,17 +119,17 @@ Module RalriLiaGlobal
     ''' 환경설정 이름(윈도우부호x좌표)
     ''' </summary>
     ''' <remarks></remarks>
-    Public Const gCAD_CFGNAME_WINDOWSYMBOL_X As String = "RALRILIA_WINDOWSYMBOL_X"
+    Public Const gCAD_CFGNAME_WINDOWSYMBOL_X As String = "SOLCAD_WINDOWSYMBOL_X"
     ''' <summary>
     ''' 환경설정 이름(윈도우부호y좌표)
     ''' </summary>
     ''' <remarks></remarks>
-    Public Const gCAD_CFGNAME_WINDOWSYMBOL_Y As String = "RALRILIA_WINDOWSYMBOL_Y"
+    Public Const gCAD_CFGNAME_WINDOWSYMBOL_Y As String = "SOLCAD_WINDOWSYMBOL_Y"
     ''' <summary>
     ''' 환경설정 이름(윈도우부호높이)
     ''' </summary>
     ''' <remarks></remarks>
-    Public Const gCAD_CFGNAME_WINDOWSYMBOL_H As String = "RALRILIA_WINDOWSYMBOL_H"
+    Public Const gCAD_CFGNAME_WINDOWSYMBOL_H As String = "SOLCAD_WINDOWSYMBOL_H"
     ''' <summary>
     ''' 환경설정 디폴트값(윈도우부호x)
     ''' </summary>
@@ -150,17 +150,17 @@ Module RalriLiaGlobal
     ''' 환경설정 이름(산그림 사전입력창 폰트높이)
     ''' </summary>
     ''' <remarks></remarks>
-    Public Const gCAD_CFGNAME_SANBLOCK_ENTRY_FONTHEIGHT As String = "RALRILIA_ENTRY_FONTHEIGHT"
+    Public Const gCAD_CFGNAME_SANBLOCK_ENTRY_FONTHEIGHT As String = "SOLCAD_ENTRY_FONTHEIGHT"
     ''' <summary>
     ''' 환경설정 이름(산그림안의 텍스트들 일반 폰트높이)
     ''' </summary>
     ''' <remarks></remarks>
-    Public Const gCAD_CFGNAME_SANBLOCK_NORMAL_FONTHEIGHT As String = "RALRILIA_FONTHEIGHT"
+    Public Const gCAD_CFGNAME_SANBLOCK_NORMAL_FONTHEIGHT As String = "SOLCAD_FONTHEIGHT"
     ''' <summary>
     ''' 환경설정 이름(산그림안의 텍스트들 산출 요소용 폰트높이)
     ''' </summary>
     ''' <remarks></remarks>
-    Public Const gCAD_CFGNAME_SANBLOCK_ELEMENT_FONTHEIGHT As String = "RALRILIA_ELEMENT_FONTHEIGHT"
+    Public Const gCAD_CFGNAME_SANBLOCK_ELEMENT_FONTHEIGHT As String = "SOLCAD_ELEMENT_FONTHEIGHT"
     ''' <summary>
     ''' 환경설정 이름(울력 's1 print bim' 옵션용 건물정보) - 의미없음
     ''' </summary>
@@ -169,7 +169,7 @@ Module RalriLiaGlobal
     ''' <summary>
     ''' 환경설정 이름(간판 조합)
     ''' </summary>
-    Public Const gCAD_CFGNAME_SANBLOCK_COMPOSITION As String = "RALRILIA_SANBLOCK_COMPOSITION"
+    Public Const gCAD_CFGNAME_SANBLOCK_COMPOSITION As String = "SOLCAD_SANBLOCK_COMPOSITION"
     ''' <summary>
     ''' 환경설정 이름(간판 조합)
     ''' </summary>
@@ -206,47 +206,47 @@ Module RalriLiaGlobal
     ''' <summary>
     ''' 환경설정 이름(사업명)
     ''' </summary>
-    Public Const gCAD_CFGNAME_CONSTRUCTSUM_PROJECTNAME As String = "RALRILIA_CONSTRUCTSUM_PROJECTNAME"
+    Public Const gCAD_CFGNAME_CONSTRUCTSUM_PROJECTNAME As String = "SOLCAD_CONSTRUCTSUM_PROJECTNAME"
 
     ''' <summary>
     ''' 환경설정 이름(회사명)
     ''' </summary>
-    Public Const gCAD_CFGNAME_CONSTRUCTSUM_COMPANY As String = "RALRILIA_CONSTRUCTSUM_COMPANY"
+    Public Const gCAD_CFGNAME_CONSTRUCTSUM_COMPANY As String = "SOLCAD_CONSTRUCTSUM_COMPANY"
 
     ''' <summary>
     ''' 환경설정 이름(구조개산서 출력제목(평면도))
     ''' </summary>
-    Public Const gCAD_CFGNAME_CONSTRUCTSUM_FLOORPRINTTITLE As String = "RALRILIA_CONSTRUCTSUM_FLOORPRINTTITLE"
+    Public Const gCAD_CFGNAME_CONSTRUCTSUM_FLOORPRINTTITLE As String = "SOLCAD_CONSTRUCTSUM_FLOORPRINTTITLE"
     ''' <summary>
     ''' 환경설정 이름(구조개산서 출력제목(SAN도))
     ''' </summary>
-    Public Const gCAD_CFGNAME_CONSTRUCTSUM_SANPRINTTITLE As String = "RALRILIA_CONSTRUCTSUM_SANPRINTTITLE"
+    Public Const gCAD_CFGNAME_CONSTRUCTSUM_SANPRINTTITLE As String = "SOLCAD_CONSTRUCTSUM_SANPRINTTITLE"
 
 #End Region
 
     ''' <summary>
     ''' 환경설정 이름(디폴트간판그림 변환 테이블 파일 주소)
     ''' </summary>
-    Public Const gCAD_MDBFILE_SANDIC As String = "RALRILIA_MDBFILE_ENTRYDIC"
+    Public Const gCAD_MDBFILE_SANDIC As String = "SOLCAD_MDBFILE_ENTRYDIC"
 
     ''' <summary>
     ''' 사본쓰기현장변수 파일 주소
     ''' </summary>
-    Public Const gCAD_MDBFILE_VARDIC As String = "RALRILIA_MDBFILE_VARDIC"
+    Public Const gCAD_MDBFILE_VARDIC As String = "SOLCAD_MDBFILE_VARDIC"
 
     ''' <summary>
     ''' 환경설정 이름(작업파일주소)
     ''' </summary>
-    Public Const gCAD_CFGNAME_FILE_WORK As String = "RALRILIA_FILE_WORK"
+    Public Const gCAD_CFGNAME_FILE_WORK As String = "SOLCAD_FILE_WORK"
 
     ''' <summary>
     ''' 환경설정 이름(주메뉴 탭파일주소)
     ''' </summary>
-    Public Const gCAD_CFGNAME_FILE_MAIN As String = "RALRILIA_FILE_MAIN"
+    Public Const gCAD_CFGNAME_FILE_MAIN As String = "SOLCAD_FILE_MAIN"
     ''' <summary>
     ''' 환경설정 이름(편집용 탭파일주소)
     ''' </summary>
-    Public Const gCAD_CFGNAME_FILE_MAINSUB As String = "RALRILIA_FILE_MAINSUB"
+    Public Const gCAD_CFGNAME_FILE_MAINSUB As String = "SOLCAD_FILE_MAINSUB"
 #End Region
 
 #Region "레지스트리 - names "

@@ -1,5 +1,5 @@
 Imports System.Runtime.InteropServices
-Imports cytalia.SolCADGlobal
+Imports cytalia.RalriLia.RalriLiaGlobal
 Imports cytalia.Sol
 '------- 자동화 명령(Macro)
 Imports Autodesk.AutoCAD.ApplicationServices
@@ -372,7 +372,7 @@ Namespace RalriLia
 
         Public Overrides Sub Run()
             Dim cMakeSanBlock As New cCmd_MakeSanBlock
-            cMakeSanBlock.Run(True, SolCADGlobal.gENUM_MAKESANBLOCK.Pillar_Girder_Slab_Wall)
+            cMakeSanBlock.Run(True, RalriLia.RalriLiaGlobal.gENUM_MAKESANBLOCK.Pillar_Girder_Slab_Wall)
         End Sub
     End Class
     Public Class cQa2

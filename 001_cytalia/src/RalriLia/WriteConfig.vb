@@ -34,8 +34,8 @@ Public Class WriteConfig
         SaveSetting("SOLNETAPI", _RegSection, _RegSubDicFile, String.Empty)
 
         Try
-            Admin.AutoCad.ExtDict.SetFileValue("RALRILIA_FILE_MAIN", DicFile)
-            Admin.AutoCad.ExtDict.SetFileValue("RALRILIA_FILE_MAINSUB", SubDicFile)
+            Admin.AutoCad.ExtDict.SetFileValue("SOLCAD_FILE_MAIN", DicFile)
+            Admin.AutoCad.ExtDict.SetFileValue("SOLCAD_FILE_MAINSUB", SubDicFile)
             Admin.AutoCad.Editor.WriteMessageComplete(Editor, ProcessName)
         Catch ex As Exception
             Admin.AutoCad.Editor.WriteMessageError(Editor, ProcessName, ex)

@@ -161,7 +161,7 @@ Namespace RalriLia
             Dim Editor As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
             ' The label comes from the class name, so every RunKind reports under the same command
             ' text.
-            Dim WorkName As String = SolCADGlobal.gQACommands.GetCommandText(MyClass.GetType().Name)
+            Dim WorkName As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(MyClass.GetType().Name)
             Dim GridFile As String = GetSetting("SOLNETAPI", _RegSection, _RegKeyGridFile, "")
             If GridFile.Length = 0 Then Exit Sub
             Dim GridData As New GridData(GridFile, 200)
@@ -177,7 +177,7 @@ Namespace RalriLia
         End Sub
         Public Sub RunGridDataOfCodeNameSizeUnit(GridData As GridData)
             Dim Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-            Dim WorkName As String = SolCADGlobal.gQACommands.GetCommandText(MyClass.GetType().Name)
+            Dim WorkName As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(MyClass.GetType().Name)
             RunGridData(Editor, WorkName, GridData, RunKind.WriteGridOfCode)
         End Sub
         Public Sub RunGridDataLayer(WorkName As String, KCNSNTLList As List(Of Admin.KCNSNTL))

@@ -25,7 +25,6 @@ Partial Friend Class cCmd_AreaBoxNordatoText
     Private _SanDicRS As Microsoft.Office.Interop.Access.Dao.Recordset
     Private _IsOldDB As Boolean
     Private _MainDB As Microsoft.Office.Interop.Access.Dao.Database
-    Private _MainSanRS As Microsoft.Office.Interop.Access.Dao.Recordset
     Private _Entry_TextHeight As Double
     Private _SymBolList As List(Of _SymbolText)
     Private _SymbolBoxList As List(Of _SymbolBox)
@@ -34,20 +33,13 @@ Partial Friend Class cCmd_AreaBoxNordatoText
     Private _LevelList As List(Of _Level)
 
     Private _MasterSanCodeHash As Dictionary(Of String, String) '산출부호 => 산출목표부호
-    Private _MasterDicHash As Dictionary(Of String, Integer)
-    Private _MasterSanHash As Dictionary(Of String, Integer)
 
 
     Private Const _DecimalPoint_Qty As Integer = 3
     Private Const _DecimalPoint_QtySan As Integer = 4
 
-    Private Const _DefaultColorIndex As String = "기본"
-    Private Const _SUMNAME As String = "집계표"
-    Private Const _SUMNAMEDETAIL As String = "산출근거"
 
     Private _IsSanQty As Boolean '산출수량 여부
-    Private _ExcelOption As ExcelOption
-    Private _Separator() As Char
 
     Private _IsColorUse As Boolean
     Private _ColorConfigIndexHash As Dictionary(Of String, Admin.Config.QtySum.ColorItem)
@@ -360,7 +352,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
 
                         ' A text is kept only when the center of its extents lies inside the box.
                         ' A text that merely overlaps the box edge is skipped.
-                        If SolCADGeometry.gfIsContainBoxPoint_Round(SymbolBox.MinPoint, SymbolBox.MaxPoint, CenterPos) Then
+                        If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(SymbolBox.MinPoint, SymbolBox.MaxPoint, CenterPos) Then
                             Dim NordaToText As New _NordaToText(DbTex2)
 
                             If _IsColorUse Then
@@ -425,7 +417,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             Dim SymbolTextMaxPoint As Point3d = SymbolText.PosMaxPoint
 
             For Each SymbolBox As _SymbolBox In _SymbolBoxList
-                If SolCADGeometry.gfIsContainBoxPoint_Round(SymbolTextMinPoint, SymbolTextMaxPoint, SymbolBox.CheckPosition) Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(SymbolTextMinPoint, SymbolTextMaxPoint, SymbolBox.CheckPosition) Then
                     SymbolText.SymbolBox = SymbolBox
                     Exit For
                 End If
@@ -443,7 +435,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
                 For Each SymbolText As _SymbolText In _SymBolList
                     Dim SymbolTextPosition As Point3d = SymbolText.Position
                     For Each KindBox As SolAreaBox In KindBoxs
-                        If SolCADGeometry.gfIsContainBoxPoint_Round(KindBox.MinPoint, KindBox.MaxPoint, SymbolTextPosition) Then
+                        If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(KindBox.MinPoint, KindBox.MaxPoint, SymbolTextPosition) Then
                             SymbolText.SetBoxText(KindBox.Text)
                             Exit For
                         End If
@@ -453,7 +445,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
                 For Each SymbolText As _SymbolText In _SymBolList
                     Dim SymbolTextPosition As Point3d = SymbolText.Position
                     For Each KindBox As SolAreaBox In KindBoxs
-                        If SolCADGeometry.gfIsContainBoxPoint_Round(KindBox.MinPoint, KindBox.MaxPoint, SymbolTextPosition) Then
+                        If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(KindBox.MinPoint, KindBox.MaxPoint, SymbolTextPosition) Then
                             SymbolText.SetBoxText(KindBox.Text)
                             ' The level is the number of delimiter-separated names after trimming
                             ' outer delimiters. For example, three names joined by two delimiters
@@ -474,7 +466,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
                     Dim ColorIndex As Integer = SymbolText.ColorIndex
 
                     For Each KindBox As SolAreaBox In KindBoxs
-                        If SolCADGeometry.gfIsContainBoxPoint_Round(KindBox.MinPoint, KindBox.MaxPoint, SymbolTextPosition) Then
+                        If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(KindBox.MinPoint, KindBox.MaxPoint, SymbolTextPosition) Then
                             SymbolText.SetBoxText(KindBox.Text)
                             Dim level As Integer = KindBox.Text.TrimStart(_Separator).TrimEnd(_Separator).Split(_Separator).Length
                             ' The key comes from ReadySymbolList; a color missing there throws
@@ -496,7 +488,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
                     Dim Entry As String = SymbolText.Entry
 
                     For Each KindBox As SolAreaBox In KindBoxs
-                        If SolCADGeometry.gfIsContainBoxPoint_Round(KindBox.MinPoint, KindBox.MaxPoint, SymbolTextPosition) Then
+                        If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(KindBox.MinPoint, KindBox.MaxPoint, SymbolTextPosition) Then
                             SymbolText.SetBoxText(KindBox.Text)
                             Dim level As Integer = KindBox.Text.TrimStart(_Separator).TrimEnd(_Separator).Split(_Separator).Length
                             Dim OldLevel As Integer = _LevelHash(Entry)

@@ -19,10 +19,10 @@ Partial Friend Class cCmd_AreaNordatoTextItem
         Dim sNrFmt3 As String
         Dim sNrFmt4 As String
 
-        sNrFmt1 = SolCADGeneral.gfExcelRoundFormat(sDecFormat(0)) '소수점 
-        sNrFmt2 = SolCADGeneral.gfExcelRoundFormat(sDecFormat(1)) '소수점 
-        sNrFmt3 = SolCADGeneral.gfExcelRoundFormat(sDecFormat(2)) '소수점 
-        sNrFmt4 = SolCADGeneral.gfExcelRoundFormat(4) '소수점 
+        sNrFmt1 = RalriLia.RalriLiaGeneral.gfExcelRoundFormat(sDecFormat(0)) '소수점 
+        sNrFmt2 = RalriLia.RalriLiaGeneral.gfExcelRoundFormat(sDecFormat(1)) '소수점 
+        sNrFmt3 = RalriLia.RalriLiaGeneral.gfExcelRoundFormat(sDecFormat(2)) '소수점 
+        sNrFmt4 = RalriLia.RalriLiaGeneral.gfExcelRoundFormat(4) '소수점 
 
 
         With sWS
@@ -80,7 +80,7 @@ Partial Friend Class cCmd_AreaNordatoTextItem
     Private Sub psExcelPerPyung_PerSubNameColFormat(ByRef sWS As Object, ByRef sDecFormat() As String)
 
         Dim sNrFmt4 As String
-        sNrFmt4 = SolCADGeneral.gfExcelRoundFormat(4) '소수점 
+        sNrFmt4 = RalriLia.RalriLiaGeneral.gfExcelRoundFormat(4) '소수점 
         With sWS
             .Activate
             .Parent.Parent.ActiveWindow.DisplayZeros = False
@@ -109,9 +109,9 @@ Partial Friend Class cCmd_AreaNordatoTextItem
         Dim sNrFmt2 As String
         Dim sNrFmt3 As String
 
-        sNrFmt1 = SolCADGeneral.gfExcelRoundFormat(sDecFormat(0)) '소수점 
-        sNrFmt2 = SolCADGeneral.gfExcelRoundFormat(sDecFormat(1)) '소수점 
-        sNrFmt3 = SolCADGeneral.gfExcelRoundFormat(sDecFormat(2)) '소수점 
+        sNrFmt1 = RalriLia.RalriLiaGeneral.gfExcelRoundFormat(sDecFormat(0)) '소수점 
+        sNrFmt2 = RalriLia.RalriLiaGeneral.gfExcelRoundFormat(sDecFormat(1)) '소수점 
+        sNrFmt3 = RalriLia.RalriLiaGeneral.gfExcelRoundFormat(sDecFormat(2)) '소수점 
 
 
         With sWS

@@ -180,8 +180,8 @@ Namespace RalriLia
             For Each E In Entitys.Keys
                 Dim Ext = Common.AutoCad.Geometry.GeometryExtentsBestFit(E)
 
-                minP = RalriLiaGeometry.gfPoint3dMinRound4(Ext.MinPoint, minP)
-                maxP = RalriLiaGeometry.gfPoint3dMaxRound4(Ext.MaxPoint, maxP)
+                minP = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(Ext.MinPoint, minP)
+                maxP = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(Ext.MaxPoint, maxP)
 
             Next
 

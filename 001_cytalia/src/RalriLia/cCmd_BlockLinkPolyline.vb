@@ -201,7 +201,7 @@ Friend Class cCmd_BlockLinkPolyline
                 PLine.AddVertexAt(2, New Point2d(SortEndPoint.X, SortEndPoint.Y), 0, 0, 0)
                 RemoveVertex(PLine, 3)
                 If Chamfer Then
-                    SolCADGeometry.gfConvertCornerChamfer(PLine, ChamferRadius)
+                    RalriLia.RalriLiaGeometry.gfConvertCornerChamfer(PLine, ChamferRadius)
                 End If
             Case DrawMethod.RightAngleY
                 PLine.AddVertexAt(0, New Point2d(SortStartPoint.X, SortStartPoint.Y), 0, 0, 0)
@@ -210,7 +210,7 @@ Friend Class cCmd_BlockLinkPolyline
                 PLine.AddVertexAt(2, New Point2d(SortEndPoint.X, SortEndPoint.Y), 0, 0, 0)
                 RemoveVertex(PLine, 3)
                 If Chamfer Then
-                    SolCADGeometry.gfConvertCornerChamfer(PLine, ChamferRadius)
+                    RalriLia.RalriLiaGeometry.gfConvertCornerChamfer(PLine, ChamferRadius)
                 End If
             Case DrawMethod.RoundUp
                 Dim YVAL As Double
@@ -227,7 +227,7 @@ Friend Class cCmd_BlockLinkPolyline
                 PLine.AddVertexAt(3, New Point2d(SortEndPoint.X, SortEndPoint.Y), 0, 0, 0)
                 RemoveVertex(PLine, 4)
                 If Chamfer Then
-                    SolCADGeometry.gfConvertCornerChamfer(PLine, ChamferRadius)
+                    RalriLia.RalriLiaGeometry.gfConvertCornerChamfer(PLine, ChamferRadius)
                 End If
             Case DrawMethod.RoundDown
                 Dim YVAL As Double
@@ -243,7 +243,7 @@ Friend Class cCmd_BlockLinkPolyline
                 PLine.AddVertexAt(3, New Point2d(SortEndPoint.X, SortEndPoint.Y), 0, 0, 0)
                 RemoveVertex(PLine, 4)
                 If Chamfer Then
-                    SolCADGeometry.gfConvertCornerChamfer(PLine, ChamferRadius)
+                    RalriLia.RalriLiaGeometry.gfConvertCornerChamfer(PLine, ChamferRadius)
                 End If
             Case DrawMethod.RoundLeft
                 Dim XVAL As Double
@@ -260,7 +260,7 @@ Friend Class cCmd_BlockLinkPolyline
                 PLine.AddVertexAt(3, New Point2d(SortEndPoint.X, SortEndPoint.Y), 0, 0, 0)
                 RemoveVertex(PLine, 4)
                 If Chamfer Then
-                    SolCADGeometry.gfConvertCornerChamfer(PLine, ChamferRadius)
+                    RalriLia.RalriLiaGeometry.gfConvertCornerChamfer(PLine, ChamferRadius)
                 End If
             Case DrawMethod.RoundRight
                 Dim XVAL As Double
@@ -277,7 +277,7 @@ Friend Class cCmd_BlockLinkPolyline
                 PLine.AddVertexAt(3, New Point2d(SortEndPoint.X, SortEndPoint.Y), 0, 0, 0)
                 RemoveVertex(PLine, 4)
                 If Chamfer Then
-                    SolCADGeometry.gfConvertCornerChamfer(PLine, ChamferRadius)
+                    RalriLia.RalriLiaGeometry.gfConvertCornerChamfer(PLine, ChamferRadius)
                 End If
             Case Else
                 Exit Sub
@@ -642,7 +642,7 @@ Friend Class cCmd_BlockLinkPolyline
             Try
                 For Each SelectObject As SelectedObject In SelectSet
                     Dim Poly As Polyline = Transaction.GetObject(SelectObject.ObjectId, OpenMode.ForWrite)
-                    If SolCADGeometry.gfConvertCornerChamfer(Poly, ChamferRadius) Then Count += 1
+                    If RalriLia.RalriLiaGeometry.gfConvertCornerChamfer(Poly, ChamferRadius) Then Count += 1
                 Next
                 Transaction.Commit()
                 Editor.WriteMessage(vbLf & CommandDescription & " 완료! " & "(" & Count.ToString & " 개)")

@@ -102,9 +102,9 @@ Friend Class cCmd_BlockRef_AttachNumerMake
                     For i As Integer = 1 To TempPoint3dArray.Length - 1
                         Dim Point1 As Point3d = TempPoint3dArray(i - 1)
                         Dim Point2 As Point3d = TempPoint3dArray(i)
-                        If RalriLiaGeometry.gfIsIntersectBoxLine(MinPoint, MaxPoint, Point1, Point2) Then
+                        If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(MinPoint, MaxPoint, Point1, Point2) Then
                             Dim TempLineStru As New _LINESTRU
-                            If RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, Point1) OrElse RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, Point2) Then
+                            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, Point1) OrElse RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, Point2) Then
                                 TempLineStru.IsEndPoint = True
                             Else
                                 TempLineStru.IsEndPoint = False
@@ -161,9 +161,9 @@ Friend Class cCmd_BlockRef_AttachNumerMake
                             ' Layer names are compared case-insensitively.
                             If .LayerName.ToUpper = TempLineStruList(1).LayerName.ToUpper Then
                                 ' 수직코너(S)(라인이같고, 90도)
-                                If RalriLiaGeometry.gfIsAngle90(.Angle, TempLineStruList(1).Angle) Then
+                                If RalriLia.RalriLiaGeometry.gfIsAngle90(.Angle, TempLineStruList(1).Angle) Then
                                     Return 1
-                                ElseIf RalriLiaGeometry.gfIsAngle0(.Angle, TempLineStruList(1).Angle) Then
+                                ElseIf RalriLia.RalriLiaGeometry.gfIsAngle0(.Angle, TempLineStruList(1).Angle) Then
                                     '일자
                                     Return 5
                                 Else
@@ -171,7 +171,7 @@ Friend Class cCmd_BlockRef_AttachNumerMake
                                 End If
                             Else
                                 ' 수평코너(L)
-                                If RalriLiaGeometry.gfIsAngle0(.Angle, TempLineStruList(1).Angle) Then
+                                If RalriLia.RalriLiaGeometry.gfIsAngle0(.Angle, TempLineStruList(1).Angle) Then
                                     Return 3
                                 Else
                                     Return 8

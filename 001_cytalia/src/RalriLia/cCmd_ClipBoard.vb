@@ -80,7 +80,7 @@ Friend Class cCmd_ClipBoard
                 Dim strArrColText() As String = strClipBoardText(i).Split(vbTab)
                 For j = 0 To nColCount
                     Dim strCellText As String = strArrColText(j)
-                    Dim dblTextWidth As Double = dblFontWidth * Sol.SolGeneral.gfLenH(strCellText)
+                    Dim dblTextWidth As Double = dblFontWidth * Prinevik.PrinevikGeneral.gfLenH(strCellText)
                     If dblMaxWidth(j) < dblTextWidth Then
                         dblMaxWidth(j) = dblTextWidth
                     End If
@@ -349,9 +349,9 @@ SkipNext:
                 Dim blnContain As Boolean
                 ' A curve matches when either end lies inside the label square; its middle passing
                 ' through does not count.
-                If RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptSt) = True Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptSt) = True Then
                     blnContain = True
-                ElseIf RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptEd) = True Then
+                ElseIf RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptEd) = True Then
                     blnContain = True
                 End If
                 If blnContain = False Then
@@ -367,9 +367,9 @@ SkipNext:
                 Dim ptSt As Point3d = oLine.StartPoint
                 Dim ptEd As Point3d = oLine.EndPoint
                 Dim blnContain As Boolean
-                If RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptSt) = True Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptSt) = True Then
                     blnContain = True
-                ElseIf RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptEd) = True Then
+                ElseIf RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptEd) = True Then
                     blnContain = True
                 End If
                 If blnContain = False Then
@@ -384,9 +384,9 @@ SkipNext:
                 Dim ptSt As Point3d = oArc.StartPoint
                 Dim ptEd As Point3d = oArc.EndPoint
                 Dim blnContain As Boolean
-                If RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptSt) = True Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptSt) = True Then
                     blnContain = True
-                ElseIf RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptEd) = True Then
+                ElseIf RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptEd) = True Then
                     blnContain = True
                 End If
                 If blnContain = False Then
@@ -398,9 +398,9 @@ SkipNext:
                 Dim ptSt As Point3d = oCircle.StartPoint
                 Dim ptEd As Point3d = oCircle.EndPoint
                 Dim blnContain As Boolean
-                If RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptSt) = True Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptSt) = True Then
                     blnContain = True
-                ElseIf RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptEd) = True Then
+                ElseIf RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptEd) = True Then
                     blnContain = True
                 End If
                 If blnContain = False Then
@@ -412,9 +412,9 @@ SkipNext:
                 Dim ptSt As Point3d = oEllipse.StartPoint
                 Dim ptEd As Point3d = oEllipse.EndPoint
                 Dim blnContain As Boolean
-                If RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptSt) = True Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptSt) = True Then
                     blnContain = True
-                ElseIf RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptEd) = True Then
+                ElseIf RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptEd) = True Then
                     blnContain = True
                 End If
                 If blnContain = False Then
@@ -426,9 +426,9 @@ SkipNext:
                 Dim ptSt As Point3d = oCurve.StartPoint
                 Dim ptEd As Point3d = oCurve.EndPoint
                 Dim blnContain As Boolean
-                If RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptSt) = True Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptSt) = True Then
                     blnContain = True
-                ElseIf RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptEd) = True Then
+                ElseIf RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptEd) = True Then
                     blnContain = True
                 End If
                 If blnContain = False Then
@@ -442,7 +442,7 @@ SkipNext:
                 ' A hatch is matched by the centre of its extents, not by its boundary.
                 Dim ptCenter As Point3d = Geometry.GetCenter2d(oHatch.GeometricExtents.MinPoint, oHatch.GeometricExtents.MaxPoint)
                 Dim blnContain As Boolean
-                If RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptCenter) = True Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, ptCenter) = True Then
                     blnContain = True
                 End If
                 If blnContain = False Then
@@ -453,7 +453,7 @@ SkipNext:
                 Dim oBlock As BlockReference = Entity
                 Dim blnContain As Boolean
                 ' A block is matched only by its insertion point.
-                If RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, oBlock.Position) = True Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, oBlock.Position) = True Then
                     blnContain = True
                 End If
                 If blnContain = False Then

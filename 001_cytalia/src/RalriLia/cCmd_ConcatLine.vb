@@ -757,7 +757,7 @@ NewRun:
                                 Dim Target As New _Target(CType(Obj, Arc))
                                 List_BlockTarget.Add(Target)
 
-                                Dim Position As Point3d = SolCADGeometry.gfRound4Point2d(Target.Position)
+                                Dim Position As Point3d = RalriLia.RalriLiaGeometry.gfRound4Point2d(Target.Position)
 
                                 If Not (RoundDic.ContainsKey(Position)) Then
                                     RoundDic.Add(Position, True)
@@ -766,7 +766,7 @@ NewRun:
                                 Dim Target As New _Target(CType(Obj, Circle))
                                 List_BlockTarget.Add(Target)
 
-                                Dim Position As Point3d = SolCADGeometry.gfRound4Point2d(Target.Position)
+                                Dim Position As Point3d = RalriLia.RalriLiaGeometry.gfRound4Point2d(Target.Position)
 
                                 If Not (RoundDic.ContainsKey(Position)) Then
                                     RoundDic.Add(Position, True)
@@ -775,7 +775,7 @@ NewRun:
                                 Dim BlockInfo As New cBlock(CType(Obj, BlockReference))
                                 List_Block.Add(BlockInfo)
 
-                                Dim Position As Point3d = SolCADGeometry.gfRound4Point2d(BlockInfo.Position)
+                                Dim Position As Point3d = RalriLia.RalriLiaGeometry.gfRound4Point2d(BlockInfo.Position)
                                 If Not (RoundDic.ContainsKey(Position)) Then
                                     RoundDic.Add(Position, True)
                                 End If
@@ -862,7 +862,7 @@ NewRun:
                         ' neither extended nor gap-joined later.
                         If LineTemp.IsChangeStartPoint Then
                             '시작- 시작
-                            If LineTemp.StartPoint.Equals(SolCADGeometry.gfPoint3dMinRound4(LineTemp.StartPoint, LineTemp.EndPoint)) Then
+                            If LineTemp.StartPoint.Equals(RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(LineTemp.StartPoint, LineTemp.EndPoint)) Then
                                 Item.MinPointTargetClosed = True
                             Else
                                 Item.MaxPointTargetClosed = True
@@ -870,7 +870,7 @@ NewRun:
                         End If
                         If LineTemp.IsChangeEndPoint Then
                             '끝 - 끝
-                            If LineTemp.EndPoint.Equals(SolCADGeometry.gfPoint3dMaxRound4(LineTemp.StartPoint, LineTemp.EndPoint)) Then
+                            If LineTemp.EndPoint.Equals(RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(LineTemp.StartPoint, LineTemp.EndPoint)) Then
                                 Item.MaxPointTargetClosed = True
                             Else
                                 Item.MinPointTargetClosed = True
@@ -1010,7 +1010,7 @@ NewRun:
                             ' first one.
                             If (EqualPoint2d(PrevLine.MaxPoint, CurrentLine.MinPoint)) Then
 
-                                If RoundDic.ContainsKey(SolCADGeometry.gfRound4Point2d(PrevLine.MaxPoint)) Then
+                                If RoundDic.ContainsKey(RalriLia.RalriLiaGeometry.gfRound4Point2d(PrevLine.MaxPoint)) Then
                                     PrevLine = CurrentLine
                                 Else
                                     PrevLine.MaxPoint = CurrentLine.MaxPoint
@@ -1217,7 +1217,7 @@ NewRun:
     ''' rounded to 4 decimals.
     ''' </summary>
     Private Function pfAddLine_AtArc(ByVal Target As _Target, ByRef Lines() As _Line) As _Line
-        Dim PointAtRound4 As Point3d = SolCADGeometry.gfRound4Point2d(Target.Position)
+        Dim PointAtRound4 As Point3d = RalriLia.RalriLiaGeometry.gfRound4Point2d(Target.Position)
         Dim RoundPoint As Point3d
 
         Dim FindAngles As New List(Of Double)
@@ -1228,7 +1228,7 @@ NewRun:
 
             ' Lines merged away in the second pass no longer count as meeting the arc.
             If Line.Deleted = False Then
-                RoundPoint = SolCADGeometry.gfRound4Point2d(Line.MinPoint)
+                RoundPoint = RalriLia.RalriLiaGeometry.gfRound4Point2d(Line.MinPoint)
 
                 If (PointAtRound4.Equals(RoundPoint)) Then
                     Dim Angle As Double = Math.Round(GetAngle(RoundPoint, Line.MaxPoint), 4)
@@ -1239,7 +1239,7 @@ NewRun:
                     End If
                 End If
 
-                RoundPoint = SolCADGeometry.gfRound4Point2d(Line.MaxPoint)
+                RoundPoint = RalriLia.RalriLiaGeometry.gfRound4Point2d(Line.MaxPoint)
 
                 If (PointAtRound4.Equals(RoundPoint)) Then
                     Dim Angle As Double = Math.Round(GetAngle(RoundPoint, Line.MinPoint), 4)
@@ -1280,7 +1280,7 @@ NewRun:
             If (Using_CenterAngle) AndAlso (Using_CenterAnglePerpendicularX) Then
 
                 Dim NewAngle As Double = (VerticalAngle + 180) Mod 360
-                Dim newPosition As Point3d = SolCADGeometry.gfGetMovePoint(Target.Position, NewAngle, 200)
+                Dim newPosition As Point3d = RalriLia.RalriLiaGeometry.gfGetMovePoint(Target.Position, NewAngle, 200)
 
                 Return New _Line(Target.Position, newPosition, "-0001")
             Else
@@ -1718,7 +1718,7 @@ NewRun:
         Public Key As String
 
         Public Sub New(ByVal Point1 As Point3d, ByVal Point2 As Point3d)
-            If (SolCADGeometry.gfIsRightLine(Point1, Point2)) Then
+            If (RalriLia.RalriLiaGeometry.gfIsRightLine(Point1, Point2)) Then
                 Me.MinPoint = Point1
                 Me.MaxPoint = Point2
             Else
@@ -1726,8 +1726,8 @@ NewRun:
                 Me.MaxPoint = Point1
             End If
 
-            SolCADGeometry.gfRound4Point2d(Point1)
-            SolCADGeometry.gfRound4Point2d(Point2)
+            RalriLia.RalriLiaGeometry.gfRound4Point2d(Point1)
+            RalriLia.RalriLiaGeometry.gfRound4Point2d(Point2)
 
             Me.Key = Me.MinPoint.X & "|" & Me.MinPoint.Y &
                      "|" & Me.MaxPoint.X & "|" & Me.MaxPoint.Y
@@ -1896,8 +1896,8 @@ NewRun:
             With Line
                 Me._ObjectId = .ObjectId
                 Me._LayerName = .Layer
-                Me._MinPoint = SolCADGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
-                Me._MaxPoint = SolCADGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
+                Me._MinPoint = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
+                Me._MaxPoint = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
 
                 '계산값 노출
                 Call Changed_Point()
@@ -1913,8 +1913,8 @@ NewRun:
             With Polyline
                 Me._ObjectId = .ObjectId
                 Me._LayerName = .Layer
-                Me._MinPoint = SolCADGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
-                Me._MaxPoint = SolCADGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
+                Me._MinPoint = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
+                Me._MaxPoint = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
 
                 '계산값 노출
                 Call Changed_Point()
@@ -1928,8 +1928,8 @@ NewRun:
         Public Sub New(ByVal StartPoint As Point3d, ByVal EndPoint As Point3d, ByVal LayerName As String)
 
             Me._LayerName = LayerName
-            Me._MinPoint = SolCADGeometry.gfPoint3dMinRound4(StartPoint, EndPoint)
-            Me._MaxPoint = SolCADGeometry.gfPoint3dMaxRound4(StartPoint, EndPoint)
+            Me._MinPoint = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(StartPoint, EndPoint)
+            Me._MaxPoint = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(StartPoint, EndPoint)
 
             '계산값 노출
             Call Changed_Point()
@@ -1938,7 +1938,7 @@ NewRun:
 
         Private Sub Changed_Point()
 
-            SolCADGeometry.gsSetYInterceptAndTilt(_MinPoint, _MaxPoint, _Bevel, _Xaxis, _Yaxis)
+            RalriLia.RalriLiaGeometry.gsSetYInterceptAndTilt(_MinPoint, _MaxPoint, _Bevel, _Xaxis, _Yaxis)
             Me._Angle = Math.Round(GetAngle(_MinPoint, _MaxPoint), 4, MidpointRounding.AwayFromZero)
 
         End Sub

@@ -74,7 +74,7 @@ Friend Class cCmd_DrawWidthLine
   Private _Entry_TextHeight As Double
 
   Public Sub New()
-    Dim sText As String = GetFileValue("RALRILIA_ENTRY_FONTHEIGHT")
+    Dim sText As String = GetFileValue("SOLCAD_ENTRY_FONTHEIGHT")
     ' The default height is 200 when the setting is empty.
     If sText.Length = 0 Then sText = 200
     _Entry_TextHeight = CDbl(sText)

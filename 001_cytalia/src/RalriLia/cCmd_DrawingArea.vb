@@ -261,7 +261,7 @@ Friend Class cCmd_DrawingArea
         objAccess = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(SolGlobal.gConfigName)
 
         Dim tagName = "MAutoCad_KindSanSep"
-        If SolGeneral.gfIsThere(objAccess.Properties, tagName) = False Then
+        If Prinevik.PrinevikGeneral.gfIsThere(objAccess.Properties, tagName) = False Then
             objAccess.Properties.Append(objAccess.CreateProperty(tagName, Microsoft.Office.Interop.Access.Dao.DataTypeEnum.dbText, "^"))
         End If
         ' Read after the append, so the value is either the stored one or the default just
@@ -269,7 +269,7 @@ Friend Class cCmd_DrawingArea
         _KindSanPaser = objAccess.Properties(tagName).Value
 
         tagName = "MAutoCad_KindSep"
-        If SolGeneral.gfIsThere(objAccess.Properties, tagName) = False Then
+        If Prinevik.PrinevikGeneral.gfIsThere(objAccess.Properties, tagName) = False Then
             objAccess.Properties.Append(objAccess.CreateProperty(tagName, Microsoft.Office.Interop.Access.Dao.DataTypeEnum.dbText, "@"))
         End If
         _KindPaser = objAccess.Properties(tagName).Value

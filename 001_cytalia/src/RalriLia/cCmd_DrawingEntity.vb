@@ -44,7 +44,7 @@ Friend Class cCmd_DrawingEntity
         ' attempt are kept.
         _Trans = _DB.TransactionManager.StartTransaction
 
-        Dim v As String = Admin.AutoCad.ExtDict.GetFileValue("RALRILIA_ENTRY_FONTHEIGHT")
+        Dim v As String = Admin.AutoCad.ExtDict.GetFileValue("SOLCAD_ENTRY_FONTHEIGHT")
         ' An empty stored value falls back to a text height of 200.
         If v.Length = 0 Then v = CStr(200.0)
         _Entry_TextHeight = CDbl(v)
@@ -337,7 +337,7 @@ Friend Class cCmd_DrawingEntity
         With txt
             .Layer = layerName
             .Height = _Entry_TextHeight
-            .Position = RalriLiaGeometry.gfGetPointLineOnPercent(ptA, ptB, 0.493)
+            .Position = RalriLia.RalriLiaGeometry.gfGetPointLineOnPercent(ptA, ptB, 0.493)
             If IsGirder Then
                 .TextString = "G1"
                 .ColorIndex = 3

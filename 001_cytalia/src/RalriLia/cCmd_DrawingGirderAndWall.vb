@@ -102,7 +102,7 @@ Friend Class cCmd_DrawingGirderAndWall
 
             ' Spacing between the two lines, rounded half away from zero to a whole unit: 199.5
             ' becomes 200 and 199.4 becomes 199. Half of it is the offset used below.
-            Dim tDis As Double = Math.Round(SolCADGeometry.gfGetDistanceAtParallel(Line1.MinPoint, Line1.MaxPoint, Line2.MinPoint, Line2.MaxPoint), 0, MidpointRounding.AwayFromZero)
+            Dim tDis As Double = Math.Round(RalriLia.RalriLiaGeometry.gfGetDistanceAtParallel(Line1.MinPoint, Line1.MaxPoint, Line2.MinPoint, Line2.MaxPoint), 0, MidpointRounding.AwayFromZero)
             ' Pairs MinPoint with MinPoint and MaxPoint with MaxPoint. This relies on both _Line
             ' objects ordering their ends the same way.
             Dim tCenterLine As New _Line(Common.AutoCad.Geometry.GetCenter2d(Line1.MinPoint, Line2.MinPoint), Common.AutoCad.Geometry.GetCenter2d(Line1.MaxPoint, Line2.MaxPoint))
@@ -327,14 +327,14 @@ Friend Class cCmd_DrawingGirderAndWall
             Dim Line3 As _Line = tList(2)
             Dim Line4 As _Line = tList(3)
 
-            Dim tDis As Double = Math.Round(SolCADGeometry.gfGetDistanceAtParallel(Line1.MinPoint, Line1.MaxPoint, Line2.MinPoint, Line2.MaxPoint), 0, MidpointRounding.AwayFromZero)
+            Dim tDis As Double = Math.Round(RalriLia.RalriLiaGeometry.gfGetDistanceAtParallel(Line1.MinPoint, Line1.MaxPoint, Line2.MinPoint, Line2.MaxPoint), 0, MidpointRounding.AwayFromZero)
             Dim tCenterLine As New _Line(Common.AutoCad.Geometry.GetCenter2d(Line1.MinPoint, Line2.MinPoint), Common.AutoCad.Geometry.GetCenter2d(Line1.MaxPoint, Line2.MaxPoint))
 
             Dim tBasicLine As _Line = GetRightAngleLine(tCenterLine, If(Line1.Length < Line2.Length, Line1, Line2), tDis)
             ' The ends are the crossings of tBasicLine with Line3 and Line4, as
             ' gfGetIntersectBeamBeam computes them, not tBasicLine's own ends.
-            Dim tPoint1 As Point3d = SolCADGeometry.gfGetIntersectBeamBeam(tBasicLine.MinPoint, tBasicLine.MaxPoint, Line3.MinPoint, Line3.MaxPoint)
-            Dim tPoint2 As Point3d = SolCADGeometry.gfGetIntersectBeamBeam(tBasicLine.MinPoint, tBasicLine.MaxPoint, Line4.MinPoint, Line4.MaxPoint)
+            Dim tPoint1 As Point3d = RalriLia.RalriLiaGeometry.gfGetIntersectBeamBeam(tBasicLine.MinPoint, tBasicLine.MaxPoint, Line3.MinPoint, Line3.MaxPoint)
+            Dim tPoint2 As Point3d = RalriLia.RalriLiaGeometry.gfGetIntersectBeamBeam(tBasicLine.MinPoint, tBasicLine.MaxPoint, Line4.MinPoint, Line4.MaxPoint)
 
             Dim acLyrTbl As LayerTable = CType(Trans.GetObject(Database.LayerTableId, OpenMode.ForWrite), LayerTable)
             Dim acBlkTblRec As BlockTableRecord = CType(Trans.GetObject(Database.CurrentSpaceId, OpenMode.ForWrite), BlockTableRecord)
@@ -523,17 +523,17 @@ Friend Class cCmd_DrawingGirderAndWall
                         ' character widths. With tWidth 40 and gfLenH returning 4, the shift is
                         ' 200. The a*b label moves forward by the same rule for tStr2, so the
                         ' three labels do not overlap.
-                        tCenter2 = New Point3d(tCenter1.X - tWidth * (Sol.SolGeneral.gfLenH(tStr) + 1), tCenter1.Y, tCenter1.Z)
+                        tCenter2 = New Point3d(tCenter1.X - tWidth * (Prinevik.PrinevikGeneral.gfLenH(tStr) + 1), tCenter1.Y, tCenter1.Z)
                     Else
-                        tCenter2 = New Point3d(tCenter1.X, tCenter1.Y - tWidth * (Sol.SolGeneral.gfLenH(tStr) + 1), tCenter1.Z)
+                        tCenter2 = New Point3d(tCenter1.X, tCenter1.Y - tWidth * (Prinevik.PrinevikGeneral.gfLenH(tStr) + 1), tCenter1.Z)
                     End If
 
                     Dim tCenter3 As Point3d
 
                     If IsHorizontal Then
-                        tCenter3 = New Point3d(tCenter1.X + tWidth * (Sol.SolGeneral.gfLenH(tStr2) + 1), tCenter1.Y, tCenter1.Z)
+                        tCenter3 = New Point3d(tCenter1.X + tWidth * (Prinevik.PrinevikGeneral.gfLenH(tStr2) + 1), tCenter1.Y, tCenter1.Z)
                     Else
-                        tCenter3 = New Point3d(tCenter1.X, tCenter1.Y + tWidth * (Sol.SolGeneral.gfLenH(tStr2) + 1), tCenter1.Z)
+                        tCenter3 = New Point3d(tCenter1.X, tCenter1.Y + tWidth * (Prinevik.PrinevikGeneral.gfLenH(tStr2) + 1), tCenter1.Z)
                     End If
 
                     '------------------------------------------------------------------------
@@ -793,9 +793,9 @@ Friend Class cCmd_DrawingGirderAndWall
                 ' The width label sits back toward the trace start, the length label at the
                 ' middle, and the a*b label forward toward the end. Each function also returns, in
                 ' degrees, the angle of the segment it lands on.
-                Dim tCenter1 As Point3d = GetLineCenterGoLeftPoint(TracePoints, (tWidth * (Sol.SolGeneral.gfLenH(tStr) + 1)), tRotate1)
+                Dim tCenter1 As Point3d = GetLineCenterGoLeftPoint(TracePoints, (tWidth * (Prinevik.PrinevikGeneral.gfLenH(tStr) + 1)), tRotate1)
                 Dim tCenter2 As Point3d = GetLineCenterPoint(TracePoints, tRotate2)
-                Dim tCenter3 As Point3d = GetLineCenterGoRightPoint(TracePoints, (tWidth * (Sol.SolGeneral.gfLenH(tStr2) + 1)), tRotate3)
+                Dim tCenter3 As Point3d = GetLineCenterGoRightPoint(TracePoints, (tWidth * (Prinevik.PrinevikGeneral.gfLenH(tStr2) + 1)), tRotate3)
 
                 tRotate1 = Common.AutoCad.Geometry.GetRadianFromDegree(tRotate1)
                 tRotate2 = Common.AutoCad.Geometry.GetRadianFromDegree(tRotate2)
@@ -909,7 +909,7 @@ Friend Class cCmd_DrawingGirderAndWall
 
         For Each tSelectedObject As SelectedObject In tSelectResult.Value
             Dim tEntity As Polyline = CType(Trans.GetObject(tSelectedObject.ObjectId, OpenMode.ForRead), Polyline)
-            If SolCADGeometry.gfIsPointOnCurveByGetClosestPointTo(tEntity, FindPoint, Tolerance.Global.EqualPoint) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsPointOnCurveByGetClosestPointTo(tEntity, FindPoint, Tolerance.Global.EqualPoint) = True Then
                 Return tEntity
             End If
         Next
@@ -1129,9 +1129,9 @@ Friend Class cCmd_DrawingGirderAndWall
                     Dim tRotate2 As Double
                     Dim tRotate3 As Double
 
-                    Dim tCenter1 As Point3d = GetLineCenterGoLeftPoint(TracePoints, (tWidth * (Sol.SolGeneral.gfLenH(tStr) + 1)), tRotate1)
+                    Dim tCenter1 As Point3d = GetLineCenterGoLeftPoint(TracePoints, (tWidth * (Prinevik.PrinevikGeneral.gfLenH(tStr) + 1)), tRotate1)
                     Dim tCenter2 As Point3d = GetLineCenterPoint(TracePoints, tRotate2)
-                    Dim tCenter3 As Point3d = GetLineCenterGoRightPoint(TracePoints, (tWidth * (Sol.SolGeneral.gfLenH(tStr2) + 1)), tRotate3)
+                    Dim tCenter3 As Point3d = GetLineCenterGoRightPoint(TracePoints, (tWidth * (Prinevik.PrinevikGeneral.gfLenH(tStr2) + 1)), tRotate3)
 
                     tRotate1 = Common.AutoCad.Geometry.GetRadianFromDegree(tRotate1)
                     tRotate2 = Common.AutoCad.Geometry.GetRadianFromDegree(tRotate2)
@@ -1359,17 +1359,17 @@ Friend Class cCmd_DrawingGirderAndWall
                 Dim tCenter2 As Point3d
 
                 If IsHorizontal Then
-                    tCenter2 = New Point3d(tCenter1.X - tWidth * (Sol.SolGeneral.gfLenH(tStr) + 1), tCenter1.Y, tCenter1.Z)
+                    tCenter2 = New Point3d(tCenter1.X - tWidth * (Prinevik.PrinevikGeneral.gfLenH(tStr) + 1), tCenter1.Y, tCenter1.Z)
                 Else
-                    tCenter2 = New Point3d(tCenter1.X, tCenter1.Y - tWidth * (Sol.SolGeneral.gfLenH(tStr) + 1), tCenter1.Z)
+                    tCenter2 = New Point3d(tCenter1.X, tCenter1.Y - tWidth * (Prinevik.PrinevikGeneral.gfLenH(tStr) + 1), tCenter1.Z)
                 End If
 
                 Dim tCenter3 As Point3d
 
                 If IsHorizontal Then
-                    tCenter3 = New Point3d(tCenter1.X + tWidth * (Sol.SolGeneral.gfLenH(tStr2) + 1), tCenter1.Y, tCenter1.Z)
+                    tCenter3 = New Point3d(tCenter1.X + tWidth * (Prinevik.PrinevikGeneral.gfLenH(tStr2) + 1), tCenter1.Y, tCenter1.Z)
                 Else
-                    tCenter3 = New Point3d(tCenter1.X, tCenter1.Y + tWidth * (Sol.SolGeneral.gfLenH(tStr2) + 1), tCenter1.Z)
+                    tCenter3 = New Point3d(tCenter1.X, tCenter1.Y + tWidth * (Prinevik.PrinevikGeneral.gfLenH(tStr2) + 1), tCenter1.Z)
                 End If
 
                 '------------------------------------------------------------------------
@@ -1604,7 +1604,7 @@ Friend Class cCmd_DrawingGirderAndWall
         Dim VarRS As Dao.Recordset = Nothing
 
         Try
-            Dim tVarDicFile As String = mSolCADAutoCAD.gfGetVarDicFile()
+            Dim tVarDicFile As String = RalriLia.mRalriLiaAutoCAD.gfGetVarDicFile()
             If tVarDicFile.Length = 0 Then Return ""
 
             Try
@@ -1854,9 +1854,9 @@ Friend Class cCmd_DrawingGirderAndWall
         For Index As Integer = 0 To tMaxIndex
             Dim tPoint As Point3d = Points(Index)
 
-            If SolCADGeometry.gfIsIntersectBoxLine(CornerPoint1, CornerPoint2, tPrePoint, tPoint) Then
-                FindedInsertPoint = SolCADGeometry.gfGetPointMostShort(tPrePoint, tPoint, FindPoint)
-                IsRight = SolCADGeometry.gfIsRightLine(tPrePoint, tPoint)
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(CornerPoint1, CornerPoint2, tPrePoint, tPoint) Then
+                FindedInsertPoint = RalriLia.RalriLiaGeometry.gfGetPointMostShort(tPrePoint, tPoint, FindPoint)
+                IsRight = RalriLia.RalriLiaGeometry.gfIsRightLine(tPrePoint, tPoint)
 
                 ' When IsRight is True, the edge's end vertex is returned and the trace runs
                 ' forward. Otherwise its start vertex is returned and the trace runs backward.
@@ -1890,9 +1890,9 @@ Friend Class cCmd_DrawingGirderAndWall
         For Index As Integer = 1 To tMaxIndex
             Dim tPoint As Point3d = Points(Index)
 
-            If SolCADGeometry.gfIsIntersectBoxLine(CornerPoint1, CornerPoint2, tPrePoint, tPoint) Then
-                FindedInsertPoint = SolCADGeometry.gfGetPointMostShort(tPrePoint, tPoint, FindPoint)
-                IsRight = SolCADGeometry.gfIsRightLine(tPrePoint, tPoint)
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(CornerPoint1, CornerPoint2, tPrePoint, tPoint) Then
+                FindedInsertPoint = RalriLia.RalriLiaGeometry.gfGetPointMostShort(tPrePoint, tPoint, FindPoint)
+                IsRight = RalriLia.RalriLiaGeometry.gfIsRightLine(tPrePoint, tPoint)
 
                 If IsRight Then
                     Return Index
@@ -1935,7 +1935,7 @@ Friend Class cCmd_DrawingGirderAndWall
             ' duplicate point.
             If tLen > 0 Then
                 If tTraceLength + tLen >= Length Then
-                    Dim tP As Point3d = SolCADGeometry.gfGetLineOnDistancePoint_NoRound(tStartP, tCurrentP, Length - tTraceLength)
+                    Dim tP As Point3d = RalriLia.RalriLiaGeometry.gfGetLineOnDistancePoint_NoRound(tStartP, tCurrentP, Length - tTraceLength)
                     tTraceLength += tLen
 
                     tFindPoints.Add(tP)
@@ -1995,7 +1995,7 @@ Friend Class cCmd_DrawingGirderAndWall
 
             If tLen > 0 Then
                 If tTraceLength + tLen >= Length Then
-                    Dim tP As Point3d = SolCADGeometry.gfGetLineOnDistancePoint_NoRound(tStartP, tCurrentP, Length - tTraceLength)
+                    Dim tP As Point3d = RalriLia.RalriLiaGeometry.gfGetLineOnDistancePoint_NoRound(tStartP, tCurrentP, Length - tTraceLength)
                     ' Adding the full step keeps tTraceLength at or above Length, which the check
                     ' after the loop reads as finished.
                     tTraceLength += tLen
@@ -2081,7 +2081,7 @@ Friend Class cCmd_DrawingGirderAndWall
             '------------------------------------------------------------------------
             ' 두선 사이의 각도가 같으면 패스한다.
             '------------------------------------------------------------------------
-            If SolCADGeometry.gfIsEqualAngleAround(tSetLine_Angle, aLine.Angle) Then
+            If RalriLia.RalriLiaGeometry.gfIsEqualAngleAround(tSetLine_Angle, aLine.Angle) Then
                 ' Lines at the same angle, within the tolerance of gfIsEqualAngleAround, never
                 ' cross and are skipped.
                 Continue For
@@ -2090,7 +2090,7 @@ Friend Class cCmd_DrawingGirderAndWall
             '------------------------------------------------------------------------
             ' 교점을 구한다.
             '------------------------------------------------------------------------
-            Dim Point_Line As Point3d = SolCADGeometry.gfGetIntersectBeamBeam(aLine.MinPoint, aLine.MaxPoint, tSetLine_MinPoint, tSetLine_MaxPoint)
+            Dim Point_Line As Point3d = RalriLia.RalriLiaGeometry.gfGetIntersectBeamBeam(aLine.MinPoint, aLine.MaxPoint, tSetLine_MinPoint, tSetLine_MaxPoint)
 
             ' 교점을 기준으로 1씩 증가시키면 박스값이 나온다.
             Dim aPoint1 As New Point3d(Point_Line.X - 1, Point_Line.Y - 1, Point_Line.Z)
@@ -2098,7 +2098,7 @@ Friend Class cCmd_DrawingGirderAndWall
 
             ' The 2 by 2 box around the crossing must touch aLine. The crossing therefore has to
             ' lie on that line within about 1 unit, not on its extension.
-            If SolCADGeometry.gfIsIntersectBoxLine(aPoint1, aPoint2, aLine.MinPoint, aLine.MaxPoint) Then
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(aPoint1, aPoint2, aLine.MinPoint, aLine.MaxPoint) Then
                 ' 속해있다.
 
                 ' 교점이 서로 같은 경우에는
@@ -2115,7 +2115,7 @@ Friend Class cCmd_DrawingGirderAndWall
                 If tPointX.IsEqualTo(tPoint1) OrElse tPointX.IsEqualTo(tPoint2) Then Continue For
 
                 ' 기준 점에 속한 상대선의 교점인지 체크 해야한다.
-                If SolCADGeometry.gfIsIntersectBoxLine(CenterMinPoint, CenterMaxPoint, SetLine.MinPoint, Point_Line) Then
+                If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(CenterMinPoint, CenterMaxPoint, SetLine.MinPoint, Point_Line) Then
                     ' 기준점에 속해있을때에는 거리가 작은것으로 체크한다.
                     Dim tLength As Double = Common.AutoCad.Geometry.GetLineLength2d(SetLine.MinPoint, Point_Line)
                     ' A length of 0 means not found yet. The first candidate is taken, and later
@@ -2132,7 +2132,7 @@ Friend Class cCmd_DrawingGirderAndWall
                         End If
                     End If
                 Else
-                    If SolCADGeometry.gfIsIntersectBoxLine(CenterMinPoint, CenterMaxPoint, SetLine.MaxPoint, Point_Line) Then
+                    If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(CenterMinPoint, CenterMaxPoint, SetLine.MaxPoint, Point_Line) Then
                         Dim tLength As Double = Common.AutoCad.Geometry.GetLineLength2d(SetLine.MaxPoint, Point_Line)
                         If tMax_Length = 0 Then
                             tMax_Index = Index
@@ -2195,7 +2195,7 @@ Friend Class cCmd_DrawingGirderAndWall
             '------------------------------------------------------------------------
             ' 교점을 구한다.
             '------------------------------------------------------------------------
-            Dim tPoint_Pillar As Point3d = SolCADGeometry.gfGetIntersectBeamBeam(tPillar.MinPoint, tPillar.MaxPoint, tSetLine_MinPoint, tSetLine_MaxPoint)
+            Dim tPoint_Pillar As Point3d = RalriLia.RalriLiaGeometry.gfGetIntersectBeamBeam(tPillar.MinPoint, tPillar.MaxPoint, tSetLine_MinPoint, tSetLine_MaxPoint)
             ' Nothing for a Point3d is the default (0,0,0). A crossing exactly at the origin is
             ' therefore skipped, the same as a missing one.
             If tPoint_Pillar = Nothing Then Continue For
@@ -2203,9 +2203,9 @@ Friend Class cCmd_DrawingGirderAndWall
             Dim tPoint1_Pillar As New Point3d(tPoint_Pillar.X - 1, tPoint_Pillar.Y - 1, tPoint_Pillar.Z)
             Dim tPoint2_Pillar As New Point3d(tPoint_Pillar.X + 1, tPoint_Pillar.Y + 1, tPoint_Pillar.Z)
 
-            If SolCADGeometry.gfIsIntersectBoxLine(tPoint1_Pillar, tPoint2_Pillar, tPillar.MinPoint, tPillar.MaxPoint) Then
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(tPoint1_Pillar, tPoint2_Pillar, tPillar.MinPoint, tPillar.MaxPoint) Then
                 ' 기준점에 속해있을때에는 거리가 작은것으로 체크한다.
-                If SolCADGeometry.gfIsIntersectBoxLine(CenterMinPoint, CenterMaxPoint, SetLine.MinPoint, tPoint_Pillar) Then
+                If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(CenterMinPoint, CenterMaxPoint, SetLine.MinPoint, tPoint_Pillar) Then
                     Dim tLength As Double = Common.AutoCad.Geometry.GetLineLength2d(SetLine.MinPoint, tPoint_Pillar)
                     If tMin_Length = 0 Then
                         tMin_Index = Index
@@ -2219,7 +2219,7 @@ Friend Class cCmd_DrawingGirderAndWall
                         End If
                     End If
                 Else
-                    If SolCADGeometry.gfIsIntersectBoxLine(CenterMinPoint, CenterMaxPoint, SetLine.MaxPoint, tPoint_Pillar) Then
+                    If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(CenterMinPoint, CenterMaxPoint, SetLine.MaxPoint, tPoint_Pillar) Then
                         Dim tLength As Double = Common.AutoCad.Geometry.GetLineLength2d(SetLine.MaxPoint, tPoint_Pillar)
                         If tMax_Length = 0 Then
                             tMax_Index = Index
@@ -2252,7 +2252,7 @@ Friend Class cCmd_DrawingGirderAndWall
             tPillar = PillarList(tMin_Index)
 
             ' 교점을 구한다.
-            Dim tResults As List(Of Point3d) = SolCADGeometry.gfGetIntersectsBoxLine(tPillar.MinPoint, tPillar.MaxPoint, SetLine.MinPoint, tMin_Point)
+            Dim tResults As List(Of Point3d) = RalriLia.RalriLiaGeometry.gfGetIntersectsBoxLine(tPillar.MinPoint, tPillar.MaxPoint, SetLine.MinPoint, tMin_Point)
 
             ' 속해있는 교점이 없거나 같으면 Pass
             If tResults.Count > 0 Then
@@ -2284,7 +2284,7 @@ Friend Class cCmd_DrawingGirderAndWall
             ' Same face search for the other side, measured from SetLine.MaxPoint.
             tPillar = PillarList(tMax_Index)
 
-            Dim Results As List(Of Point3d) = SolCADGeometry.gfGetIntersectsBoxLine(tPillar.MinPoint, tPillar.MaxPoint, SetLine.MaxPoint, tMax_Point)
+            Dim Results As List(Of Point3d) = RalriLia.RalriLiaGeometry.gfGetIntersectsBoxLine(tPillar.MinPoint, tPillar.MaxPoint, SetLine.MaxPoint, tMax_Point)
 
             If Results.Count > 0 Then
                 Dim tGoalD As Point3d = Nothing
@@ -2414,8 +2414,8 @@ Friend Class cCmd_DrawingGirderAndWall
             tOkAngle = (360 + (ShortLine.Angle - 90)) Mod 360
         End If
 
-        Dim tPoint1 As Point3d = SolCADGeometry.gfGetMovePoint(ShortLine.MinPoint, tOkAngle, tHalfDis)
-        Dim tPoint2 As Point3d = SolCADGeometry.gfGetMovePoint(ShortLine.MaxPoint, tOkAngle, tHalfDis)
+        Dim tPoint1 As Point3d = RalriLia.RalriLiaGeometry.gfGetMovePoint(ShortLine.MinPoint, tOkAngle, tHalfDis)
+        Dim tPoint2 As Point3d = RalriLia.RalriLiaGeometry.gfGetMovePoint(ShortLine.MaxPoint, tOkAngle, tHalfDis)
 
         Return New _Line(tPoint1, tPoint2)
 
@@ -2596,7 +2596,7 @@ Friend Class cCmd_DrawingGirderAndWall
 
                 Dim tDis As Double = Radius - tLength
 
-                Return SolCADGeometry.gfGetLineOnDistancePoint(PrePoint, tPoint, tDis)
+                Return RalriLia.RalriLiaGeometry.gfGetLineOnDistancePoint(PrePoint, tPoint, tDis)
             End If
 
             tLength += tLen
@@ -2634,7 +2634,7 @@ Friend Class cCmd_DrawingGirderAndWall
 
                 Dim tDis As Double = Radius - tLength
 
-                PrePoint = SolCADGeometry.gfGetLineOnDistancePoint(PrePoint, tPoint, tDis)
+                PrePoint = RalriLia.RalriLiaGeometry.gfGetLineOnDistancePoint(PrePoint, tPoint, tDis)
 
                 Exit For
             End If
@@ -2655,7 +2655,7 @@ Friend Class cCmd_DrawingGirderAndWall
 
                 Dim tDis As Double = GoLength - tLength
 
-                Return SolCADGeometry.gfGetLineOnDistancePoint(PrePoint, tPoint, tDis)
+                Return RalriLia.RalriLiaGeometry.gfGetLineOnDistancePoint(PrePoint, tPoint, tDis)
             End If
 
             tLength += tLen
@@ -2688,7 +2688,7 @@ Friend Class cCmd_DrawingGirderAndWall
 
                 Dim tDis As Double = Radius - tLength
 
-                PrePoint = SolCADGeometry.gfGetLineOnDistancePoint(PrePoint, tPoint, tDis)
+                PrePoint = RalriLia.RalriLiaGeometry.gfGetLineOnDistancePoint(PrePoint, tPoint, tDis)
 
                 Exit For
             End If
@@ -2709,7 +2709,7 @@ Friend Class cCmd_DrawingGirderAndWall
 
                 Dim tDis As Double = GoLength - tLength
 
-                Return SolCADGeometry.gfGetLineOnDistancePoint(PrePoint, tPoint, tDis)
+                Return RalriLia.RalriLiaGeometry.gfGetLineOnDistancePoint(PrePoint, tPoint, tDis)
             End If
 
             tLength += tLen
@@ -2738,7 +2738,7 @@ Friend Class cCmd_DrawingGirderAndWall
     Public Sub Run_ByRectangle_DrawWall(CommandClassName As String)
         Dim Editor As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
         Dim Database As Database = Editor.Document.Database
-        Dim tDescription As String = SolCADGlobal.gQACommands.GetCommandText(CommandClassName)
+        Dim tDescription As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
         Admin.AutoCad.Editor.WriteMessage(Editor, tDescription)
 
         Dim tSolAreaList() As Admin.AutoCad.SolAreaBox = Admin.AutoCad.SolAreaBox.GetWorkAreasUseFlexHeight
@@ -2824,7 +2824,7 @@ Friend Class cCmd_DrawingGirderAndWall
     Public Sub Run_ByThickness_DrawWall(CommandClassName As String)
         Dim Editor As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
         Dim Database As Database = Editor.Document.Database
-        Dim tDescription As String = SolCADGlobal.gQACommands.GetCommandText(CommandClassName)
+        Dim tDescription As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
         Admin.AutoCad.Editor.WriteMessage(Editor, tDescription)
 
         Dim Trans As Transaction = Database.TransactionManager.StartTransaction
@@ -2918,7 +2918,7 @@ Friend Class cCmd_DrawingGirderAndWall
     Public Sub Run_ByThickness_Finish(CommandClassName As String)
         Dim Editor As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
         Dim Database As Database = Editor.Document.Database
-        Dim tDescription As String = SolCADGlobal.gQACommands.GetCommandText(CommandClassName)
+        Dim tDescription As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
         Admin.AutoCad.Editor.WriteMessage(Editor, tDescription)
 
         Dim Trans As Transaction = Database.TransactionManager.StartTransaction
@@ -3137,7 +3137,7 @@ Friend Class cCmd_DrawingGirderAndWall
                     Dim tArc As CircularArc3d = Polyline.GetArcSegmentAt(Index)
                     Dim dDistance As Double = Common.AutoCad.Geometry.GetArcLengthByRadian(tArc.Radius, tArc.EndAngle)
                     Dim dArea As Double = dDistance
-                    Dim tCenterPoint As Point3d = SolCADGeometry.gfGetArcOnCenter(tArc.StartAngle, tArc.EndAngle, tArc.Radius, tArc.Center)
+                    Dim tCenterPoint As Point3d = RalriLia.RalriLiaGeometry.gfGetArcOnCenter(tArc.StartAngle, tArc.EndAngle, tArc.Radius, tArc.Center)
 
                     Dim tItem As New _Item(True, tLayerName, tColorIndex, dDistance, tThickness, dArea, tCenterPoint, Common.AutoCad.Version.CircularArc_StartPoint(tArc), Common.AutoCad.Version.CircularArc_EndPoint(tArc))
 
@@ -3295,8 +3295,8 @@ Friend Class cCmd_DrawingGirderAndWall
 
         Public Sub New(ByRef Line As Line)
             With Line
-                MinPoint = SolCADGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
-                MaxPoint = SolCADGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
+                MinPoint = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
+                MaxPoint = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
                 Length = Common.AutoCad.Geometry.GetLineLength2d(MinPoint, MaxPoint)
                 Angle = Common.AutoCad.Geometry.GetAngle(MinPoint, MaxPoint)
             End With
@@ -3304,16 +3304,16 @@ Friend Class cCmd_DrawingGirderAndWall
 
         Public Sub New(ByRef Polyline As Polyline)
             With Polyline
-                MinPoint = SolCADGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
-                MaxPoint = SolCADGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
+                MinPoint = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
+                MaxPoint = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
                 Length = Common.AutoCad.Geometry.GetLineLength2d(MinPoint, MaxPoint)
                 Angle = Common.AutoCad.Geometry.GetAngle(MinPoint, MaxPoint)
             End With
         End Sub
 
         Public Sub New(Point1 As Point3d, Point2 As Point3d)
-            MinPoint = SolCADGeometry.gfPoint3dMinRound4(Point1, Point2)
-            MaxPoint = SolCADGeometry.gfPoint3dMaxRound4(Point1, Point2)
+            MinPoint = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(Point1, Point2)
+            MaxPoint = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(Point1, Point2)
             Length = Common.AutoCad.Geometry.GetLineLength2d(MinPoint, MaxPoint)
             Angle = Common.AutoCad.Geometry.GetAngle(MinPoint, MaxPoint)
         End Sub
@@ -3401,7 +3401,7 @@ Friend Class cCmd_DrawingGirderAndWall
             ' drawn in either direction then gets the same SortPoint1 and SortPoint2, so
             ' SetOverLap can match it.
             If Common.AutoCad.Geometry.EqualValue(StartPoint.X, EndPoint.X) Then
-                If SolCADGeometry.gfThanBigValue(StartPoint.Y, EndPoint.Y) Then
+                If RalriLia.RalriLiaGeometry.gfThanBigValue(StartPoint.Y, EndPoint.Y) Then
                     _SortPoint1 = StartPoint
                     _SortPoint2 = EndPoint
                 Else
@@ -3409,7 +3409,7 @@ Friend Class cCmd_DrawingGirderAndWall
                     _SortPoint2 = StartPoint
                 End If
             Else
-                If SolCADGeometry.gfThanBigValue(StartPoint.X, EndPoint.X) Then
+                If RalriLia.RalriLiaGeometry.gfThanBigValue(StartPoint.X, EndPoint.X) Then
                     _SortPoint1 = StartPoint
                     _SortPoint2 = EndPoint
                 Else
@@ -3437,20 +3437,20 @@ Friend Class cCmd_DrawingGirderAndWall
             If CompareLayer <> 0 Then Return CompareLayer
 
             ' 2. Y값 낮은것이 우선
-            If SolCADGeometry.gfThanSmallValue(a.CenterPoint.Y, b.CenterPoint.Y) Then
+            If RalriLia.RalriLiaGeometry.gfThanSmallValue(a.CenterPoint.Y, b.CenterPoint.Y) Then
                 Return -1
             End If
 
-            If SolCADGeometry.gfThanBigValue(a.CenterPoint.Y, b.CenterPoint.Y) Then
+            If RalriLia.RalriLiaGeometry.gfThanBigValue(a.CenterPoint.Y, b.CenterPoint.Y) Then
                 Return +1
             End If
 
             ' 3. X값 높은것이 우선
-            If SolCADGeometry.gfThanBigValue(a.CenterPoint.X, b.CenterPoint.X) Then
+            If RalriLia.RalriLiaGeometry.gfThanBigValue(a.CenterPoint.X, b.CenterPoint.X) Then
                 Return -1
             End If
 
-            If SolCADGeometry.gfThanSmallValue(a.CenterPoint.X, b.CenterPoint.X) Then
+            If RalriLia.RalriLiaGeometry.gfThanSmallValue(a.CenterPoint.X, b.CenterPoint.X) Then
                 Return +1
             End If
 
@@ -3546,7 +3546,7 @@ Friend Class cCmd_DrawingGirderAndWall
                     _Height = tArc.Thickness
                     _Area = tArc.Length
 
-                    _CenterPoint = SolCADGeometry.gfGetArcOnCenter(tArc)
+                    _CenterPoint = RalriLia.RalriLiaGeometry.gfGetArcOnCenter(tArc)
 
                     _SegmentList.Add(New _Segment(tArc.StartPoint, tArc.EndPoint, _CenterPoint))
                 Case TypeOf Entity Is Polyline
@@ -3556,8 +3556,8 @@ Friend Class cCmd_DrawingGirderAndWall
 
                     If tPolyline.Closed Then
                         ' 중앙 폴리선
-                        If SolCADGeometry.gfIsRectangle(tPolyline) Then
-                            _Width = SolCADGeometry.gfGetMostLongSegmentLength(tPolyline)
+                        If RalriLia.RalriLiaGeometry.gfIsRectangle(tPolyline) Then
+                            _Width = RalriLia.RalriLiaGeometry.gfGetMostLongSegmentLength(tPolyline)
                         Else
                             ' -1 marks a closed polyline that is not a rectangle, so the drawing
                             ' loops skip it.
@@ -3581,7 +3581,7 @@ Friend Class cCmd_DrawingGirderAndWall
                                 _SegmentList.Add(New _Segment(tLine.StartPoint, tLine.EndPoint, tSegmentCenter))
                             Case SegmentType.Arc
                                 Dim tArc As CircularArc3d = tPolyline.GetArcSegmentAt(Index)
-                                Dim tSegmentCenter As Point3d = SolCADGeometry.gfGetArcOnCenter(tArc.StartAngle, tArc.EndAngle, tArc.Radius, tArc.Center)
+                                Dim tSegmentCenter As Point3d = RalriLia.RalriLiaGeometry.gfGetArcOnCenter(tArc.StartAngle, tArc.EndAngle, tArc.Radius, tArc.Center)
 
                                 _SegmentList.Add(New _Segment(Common.AutoCad.Version.CircularArc_StartPoint(tArc), Common.AutoCad.Version.CircularArc_EndPoint(tArc), tSegmentCenter))
                         End Select

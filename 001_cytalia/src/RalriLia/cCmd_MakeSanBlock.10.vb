@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 Imports SlimDX
 Imports cytalia.Sol.SolGlobal
-Imports cytalia.Sol.SolGeneral
+Imports cytalia.Prinevik.PrinevikGeneral
 Imports cytalia.Sol.SolCAD_Frame2d
 Imports cytalia.Sol.SolCAD_InOut
 Imports cytalia.Sol.Consts

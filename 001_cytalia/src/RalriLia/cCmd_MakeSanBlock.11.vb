@@ -122,7 +122,7 @@ Partial Friend Class cCmd_MakeSanBlock
                             End If
                             _StruckItem.VarList(i).SetVar(_Var)
 
-                            Dim _Len As Integer = Sol.SolGeneral.gfLenH(_Var.Formula)
+                            Dim _Len As Integer = Prinevik.PrinevikGeneral.gfLenH(_Var.Formula)
                             If _Len > _FormulaWidth Then
                                 _FormulaWidth = _Len
                             End If
@@ -331,7 +331,7 @@ Partial Friend Class cCmd_MakeSanBlock
                             End If
                             _StruckItem.VarList(i).SetVar(_Var)
 
-                            Dim _Len As Integer = Sol.SolGeneral.gfLenH(_Var.Formula)
+                            Dim _Len As Integer = Prinevik.PrinevikGeneral.gfLenH(_Var.Formula)
                             If _Len > _FormulaWidth Then
                                 _FormulaWidth = _Len
                             End If
@@ -569,10 +569,10 @@ Partial Friend Class cCmd_MakeSanBlock
                     _StruckItem.FormulaList(x) = _Formula
 
 
-                    Dim _lPart As Integer = Sol.SolGeneral.gfLenH(_Formula.Part)
-                    Dim _lName As Integer = Sol.SolGeneral.gfLenH(_Formula.Name)
-                    Dim _lFormulaValue As Integer = Sol.SolGeneral.gfLenH(_Formula.FormulaValue)
-                    Dim _lFormulaCalcValue As Integer = Sol.SolGeneral.gfLenH(_Formula.FormulaCalcValue)
+                    Dim _lPart As Integer = Prinevik.PrinevikGeneral.gfLenH(_Formula.Part)
+                    Dim _lName As Integer = Prinevik.PrinevikGeneral.gfLenH(_Formula.Name)
+                    Dim _lFormulaValue As Integer = Prinevik.PrinevikGeneral.gfLenH(_Formula.FormulaValue)
+                    Dim _lFormulaCalcValue As Integer = Prinevik.PrinevikGeneral.gfLenH(_Formula.FormulaCalcValue)
                     If _lPart > _PartWidth Then _PartWidth = _lPart
                     If _lName > _NameWidth Then _NameWidth = _lName
                     If _lFormulaValue > _FormulaValueWidth Then _FormulaValueWidth = _lFormulaValue

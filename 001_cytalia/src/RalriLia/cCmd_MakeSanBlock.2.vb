@@ -38,13 +38,13 @@ Partial Friend Class cCmd_MakeSanBlock
                 Dim psr As Autodesk.AutoCAD.EditorInput.SelectionSet = Nothing
                 Select Case WorkKindOption
                     Case gENUM_MAKESANBLOCK.Pillar_Girder_Slab_Wall
-                        psr = gfGetSolSymbolUserSelection(ed, {SolCADGlobal.gENUM_SOLSYMBOL_TYPE.Pillar, SolCADGlobal.gENUM_SOLSYMBOL_TYPE.Girder, SolCADGlobal.gENUM_SOLSYMBOL_TYPE.Slab, SolCADGlobal.gENUM_SOLSYMBOL_TYPE.Wall}, query)
+                        psr = gfGetSolSymbolUserSelection(ed, {RalriLia.RalriLiaGlobal.gENUM_SOLSYMBOL_TYPE.Pillar, RalriLia.RalriLiaGlobal.gENUM_SOLSYMBOL_TYPE.Girder, RalriLia.RalriLiaGlobal.gENUM_SOLSYMBOL_TYPE.Slab, RalriLia.RalriLiaGlobal.gENUM_SOLSYMBOL_TYPE.Wall}, query)
                     Case gENUM_MAKESANBLOCK.Wall
-                        psr = gfGetSolSymbolUserSelection(ed, {SolCADGlobal.gENUM_SOLSYMBOL_TYPE.Wall}, query)
+                        psr = gfGetSolSymbolUserSelection(ed, {RalriLia.RalriLiaGlobal.gENUM_SOLSYMBOL_TYPE.Wall}, query)
                     Case gENUM_MAKESANBLOCK.Girder_Slab
-                        psr = gfGetSolSymbolUserSelection(ed, {SolCADGlobal.gENUM_SOLSYMBOL_TYPE.Girder, SolCADGlobal.gENUM_SOLSYMBOL_TYPE.Slab}, query)
+                        psr = gfGetSolSymbolUserSelection(ed, {RalriLia.RalriLiaGlobal.gENUM_SOLSYMBOL_TYPE.Girder, RalriLia.RalriLiaGlobal.gENUM_SOLSYMBOL_TYPE.Slab}, query)
                     Case gENUM_MAKESANBLOCK.Pillar_Wall
-                        psr = gfGetSolSymbolUserSelection(ed, {SolCADGlobal.gENUM_SOLSYMBOL_TYPE.Pillar, SolCADGlobal.gENUM_SOLSYMBOL_TYPE.Wall}, query)
+                        psr = gfGetSolSymbolUserSelection(ed, {RalriLia.RalriLiaGlobal.gENUM_SOLSYMBOL_TYPE.Pillar, RalriLia.RalriLiaGlobal.gENUM_SOLSYMBOL_TYPE.Wall}, query)
                 End Select
                 If psr Is Nothing Then
                     Return False
@@ -55,7 +55,7 @@ Partial Friend Class cCmd_MakeSanBlock
                 ' default.
                 _SanBlockQtyDecPoint = GetSetting("SOLNETAPI", "Config", "SanBlock_DecPoint", "3")
 
-                Dim filePath As String = mSolCADAutoCAD.gfGetVarDicFile()
+                Dim filePath As String = RalriLia.mRalriLiaAutoCAD.gfGetVarDicFile()
                 If filePath.Length = 0 Then Return False
 
                 '-  100505 수식용 파일이 구버전이면 업그레이드 한다.

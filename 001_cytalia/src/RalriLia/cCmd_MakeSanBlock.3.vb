@@ -391,8 +391,8 @@ Partial Friend Class cCmd_MakeSanBlock
                 ConstantWidth = .ConstantWidth
                 ' Both end points are passed through the Round4 helpers before the angle is taken.
                 ' Angle and extents therefore come from the helper results, not the raw vertices.
-                MinPoint = RalriLiaGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
-                MaxPoint = RalriLiaGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
+                MinPoint = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
+                MaxPoint = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
                 Angle = Common.AutoCad.Geometry.GetAngle(MinPoint, MaxPoint)
                 InsertPoint = GetPercentOnPoint(0.493)
                 Length = Admin.AutoCad.Unit.GetLength(.Length)
@@ -468,8 +468,8 @@ Partial Friend Class cCmd_MakeSanBlock
             With Polyline
                 StructType = _ENUM_STRUCTTYPE.Wall
                 ConstantWidth = .ConstantWidth
-                MinPoint = RalriLiaGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
-                MaxPoint = RalriLiaGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
+                MinPoint = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
+                MaxPoint = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
                 Angle = Common.AutoCad.Geometry.GetAngle(MinPoint, MaxPoint)
                 InsertPoint = GetPercentOnPoint(0.493)
                 Length = Admin.AutoCad.Unit.GetLength(.Length)

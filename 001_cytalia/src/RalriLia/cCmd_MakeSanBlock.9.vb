@@ -3,7 +3,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports cytalia.RalriLia.cCmd_MakeSanBlock
-Imports cytalia.Sol.SolGeneral
+Imports cytalia.Prinevik.PrinevikGeneral
 
 Namespace RalriLia
 	Partial Class cCmd_MakeSanBlock

@@ -36,7 +36,7 @@ Partial Friend Class cCmd_MakeSanBlock
         End If
         _Entry_TextHeight = sReadFileValue
     End Sub
-    Public Function Run(IsPart As Boolean, sOption As SolCADGlobal.gENUM_MAKESANBLOCK) As Boolean
+    Public Function Run(IsPart As Boolean, sOption As RalriLia.RalriLiaGlobal.gENUM_MAKESANBLOCK) As Boolean
         Dim sCmdTitle As String = ""
         Select Case sOption
             Case gENUM_MAKESANBLOCK.Pillar_Girder_Slab_Wall
@@ -95,7 +95,7 @@ Partial Friend Class cCmd_MakeSanBlock
             _SanBlockQtyDecPoint = GetSetting("SOLNETAPI", "Config", "SanBlock_DecPoint", "3")
 
             '변수DB 데이터 읽어오기
-            Dim sVarDicFile As String = mSolCADAutoCAD.gfGetVarDicFile()
+            Dim sVarDicFile As String = RalriLia.mRalriLiaAutoCAD.gfGetVarDicFile()
             If sVarDicFile.Length = 0 Then Return False
 
             ' On failure the recordsets are closed in reverse order of opening and the database
@@ -213,7 +213,7 @@ Partial Friend Class cCmd_MakeSanBlock
 
                     ' Entry text width uses gfLenH, while add-var widths below use the plain
                     ' character count.
-                    Dim elementW As Double = gSanBlockElementFontWidth * Sol.SolGeneral.gfLenH(sText)
+                    Dim elementW As Double = gSanBlockElementFontWidth * Prinevik.PrinevikGeneral.gfLenH(sText)
 
                     '엔트리 박스 오른쪽상단 끝점 2D
                     Dim ep As New Point2d(ip.X + margin, ip.Y - margin)

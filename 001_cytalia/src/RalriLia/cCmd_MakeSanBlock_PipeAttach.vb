@@ -126,7 +126,7 @@ Class cCmd_MakeSanBlock_PipeAttach
                 ProgressMeter1.Stop()
                 ProgressMeter1.Dispose()
 
-                sDicFile = mSolCADAutoCAD.gfGetSanDicFile
+                sDicFile = RalriLia.mRalriLiaAutoCAD.gfGetSanDicFile
                 ' An empty path ends the command without writing anything.
                 If sDicFile.Length = 0 Then Exit Sub
                 Try
@@ -153,7 +153,7 @@ Class cCmd_MakeSanBlock_PipeAttach
                     Exit Sub
                 End Try
 
-                sMainDBFile = mSolCADAutoCAD.gfGetWorkFile
+                sMainDBFile = RalriLia.mRalriLiaAutoCAD.gfGetWorkFile
                 If sMainDBFile.Length = 0 Then Exit Sub
                 Try
                     ' The work file is checked before opening, so a file of the wrong kind is
@@ -455,7 +455,7 @@ Class cCmd_MakeSanBlock_PipeAttach
 
                 ' Block-only mode keeps pipe texts alone, in either write option.
                 If _IsBlockOnly Then
-                    If SolCADGeneral.gfIsPipeText(Entry) Then
+                    If RalriLia.RalriLiaGeneral.gfIsPipeText(Entry) Then
                         Item = New _Block()
                         IsPipeText = True
                     End If
@@ -463,7 +463,7 @@ Class cCmd_MakeSanBlock_PipeAttach
                         Continue For
                     End If
                 Else
-                    If SolCADGeneral.gfIsPipeText(Entry) Then
+                    If RalriLia.RalriLiaGeneral.gfIsPipeText(Entry) Then
                         Item = New _Block()
                         IsPipeText = True
                     Else
@@ -554,9 +554,9 @@ Class cCmd_MakeSanBlock_PipeAttach
                                 ' Column width is (gfLenH of the text plus one margin character)
                                 ' times the default character width. If gfLenH returns 8 and the
                                 ' width is 9, the column is 81 units.
-                                Dim Name As Double = (cytalia.Sol.SolGeneral.gfLenH(FormulaString.Name) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
-                                Dim [String] As Double = (cytalia.Sol.SolGeneral.gfLenH(FormulaString.FormulaString) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
-                                Dim Value As Double = (cytalia.Sol.SolGeneral.gfLenH(FormulaString.FormulaValue) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                                Dim Name As Double = (Prinevik.PrinevikGeneral.gfLenH(FormulaString.Name) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                                Dim [String] As Double = (Prinevik.PrinevikGeneral.gfLenH(FormulaString.FormulaString) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                                Dim Value As Double = (Prinevik.PrinevikGeneral.gfLenH(FormulaString.FormulaValue) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
 
                                 ' Each width keeps the maximum over all rows of the symbol, so the
                                 ' columns line up in the box.
@@ -612,9 +612,9 @@ Class cCmd_MakeSanBlock_PipeAttach
                                 End With
                                 .FormulaList.Add(FormulaString)
 
-                                Dim Name As Double = (cytalia.Sol.SolGeneral.gfLenH(FormulaString.Name) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
-                                Dim [String] As Double = (cytalia.Sol.SolGeneral.gfLenH(FormulaString.FormulaString) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
-                                Dim Value As Double = (cytalia.Sol.SolGeneral.gfLenH(FormulaString.FormulaValue) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                                Dim Name As Double = (Prinevik.PrinevikGeneral.gfLenH(FormulaString.Name) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                                Dim [String] As Double = (Prinevik.PrinevikGeneral.gfLenH(FormulaString.FormulaString) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                                Dim Value As Double = (Prinevik.PrinevikGeneral.gfLenH(FormulaString.FormulaValue) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
 
                                 If .WidthFormulaName < Name Then
                                     .WidthFormulaName = Name
@@ -694,7 +694,7 @@ Class cCmd_MakeSanBlock_PipeAttach
                 ' A line matches when it crosses the 2x2-unit square around the text position and
                 ' its layer tail equals the symbol's last four characters. The first such line in
                 ' selection order wins.
-                If SolCADGeometry.gfIsIntersectBoxLine(TopPoint, BottomPoint, Line.Points(0), Line.Points(1)) AndAlso Line.LayerTail = FindLayerNumberString Then
+                If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(TopPoint, BottomPoint, Line.Points(0), Line.Points(1)) AndAlso Line.LayerTail = FindLayerNumberString Then
                     Return Line
                 End If
             Next
@@ -718,7 +718,7 @@ Class cCmd_MakeSanBlock_PipeAttach
                 ' Drops the leading character of the layer name, so "-1234" becomes "1234".
                 LayerTail = oLine.Layer.Remove(0, 1)
 
-                InsertPoint = SolCADGeometry.gfGetPointLineOnPercent(oLine.StartPoint, oLine.EndPoint, 0.493)
+                InsertPoint = RalriLia.RalriLiaGeometry.gfGetPointLineOnPercent(oLine.StartPoint, oLine.EndPoint, 0.493)
                 ' Line quantities scale by the line length as converted by Unit.GetLength.
                 BaseValue = cytalia.Admin.AutoCad.Unit.GetLength(oLine.Length)
 

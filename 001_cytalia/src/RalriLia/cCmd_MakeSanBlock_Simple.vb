@@ -157,9 +157,9 @@ Class cCmd_MakeSanBlock_Simple
 
             ' Val returns 0 for a missing or non-numeric value, and 0 falls back to a height of
             ' 10.
-            Dim FontHeight As Double = Val(Admin.AutoCad.ExtDict.GetFileValue("RALRILIA_FONTHEIGHT"))
+            Dim FontHeight As Double = Val(Admin.AutoCad.ExtDict.GetFileValue("SOLCAD_FONTHEIGHT"))
             If FontHeight = 0 Then FontHeight = 10
-            Dim ElementFontHeight As Double = Val(Admin.AutoCad.ExtDict.GetFileValue("RALRILIA_ELEMENT_FONTHEIGHT"))
+            Dim ElementFontHeight As Double = Val(Admin.AutoCad.ExtDict.GetFileValue("SOLCAD_ELEMENT_FONTHEIGHT"))
             Dim SolTextStyleId As Autodesk.AutoCAD.DatabaseServices.ObjectId = Admin.AutoCad.SolTextStyle.CreateStyleSolArial(Trans, CadDB.TextStyleTableId)
             Dim NordaToTextDefaultWidth As Double = Admin.AutoCad.SolTextStyle.GetWidth(FontHeight, SolTextStyleId)
 
@@ -173,7 +173,7 @@ Class cCmd_MakeSanBlock_Simple
             End If
 
             ' PolyLine Plan으로 산출박스 찾기
-            Dim WorkAreas As List(Of Admin.AutoCad.SolAreaBox) = Admin.AutoCad.SolAreaBox.GetSanAreaBoxList(Trans).Where(Function(Box) RalriLiaGeometry.gfIsIntersectBoxBox(UserSelectWorkArea.MinPoint, UserSelectWorkArea.MaxPoint, Box.MinPoint, Box.MaxPoint)).ToList
+            Dim WorkAreas As List(Of Admin.AutoCad.SolAreaBox) = Admin.AutoCad.SolAreaBox.GetSanAreaBoxList(Trans).Where(Function(Box) RalriLia.RalriLiaGeometry.gfIsIntersectBoxBox(UserSelectWorkArea.MinPoint, UserSelectWorkArea.MaxPoint, Box.MinPoint, Box.MaxPoint)).ToList
             If WorkAreas.Count = 0 Then
                 Editor.WriteMessage(vbLf & dPrompt & " - 산출공종 영역/명칭이 없습니다")
                 Exit Sub
@@ -269,7 +269,7 @@ Class cCmd_MakeSanBlock_Simple
 
             ' When the property is missing it is created with the value 2 and saved into the
             ' dictionary file, so later runs read it back.
-            If Sol.SolGeneral.gfIsThere(_VarDB.Properties, "FormulaEntryEditOption") Then
+            If Prinevik.PrinevikGeneral.gfIsThere(_VarDB.Properties, "FormulaEntryEditOption") Then
                 _FormulaEntryEditOption = CInt(_VarDB.Properties("FormulaEntryEditOption").Value)
             Else
                 _FormulaEntryEditOption = 2
@@ -698,7 +698,7 @@ Class cCmd_MakeSanBlock_Simple
                 ' Only boxes whose top-left corner rounds into the ±1 square around a current
                 ' symbol are erased. Boxes for symbols outside the user's area are left alone,
                 ' because SelectAll below covers the whole drawing.
-                If Not RalriLiaGeometry.gfIsContainBoxPoint_Round(Min1, Max1, BoxItem.Point) Then Continue For     ' 포인트가 영역 내 없을 시 
+                If Not RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(Min1, Max1, BoxItem.Point) Then Continue For     ' 포인트가 영역 내 없을 시 
                 ' Two symbols within 2 units of each other can find the same box. The sets keep a
                 ' box or text from being erased twice.
                 If DicDeleteBox.Contains(BoxItem.ObjectId) Then Continue For
@@ -719,7 +719,7 @@ Class cCmd_MakeSanBlock_Simple
 
                     ' Any !솔박스 or -Sol-BIM text whose position lies inside the old frame is erased
                     ' with it.
-                    If Not RalriLiaGeometry.gfIsContainBoxPoint(Min2, Max2, BoxText.Position) Then Continue For      ' 포인트가 영역 내 없을 시 
+                    If Not RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(Min2, Max2, BoxText.Position) Then Continue For      ' 포인트가 영역 내 없을 시 
                     DicDeleteText.Add(BoxText.ObjectId)
 
                     CType(Trans.GetObject(BoxText.ObjectId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.Entity).Erase()
@@ -1018,9 +1018,9 @@ Class cCmd_MakeSanBlock_Simple
             ' A line counts if either end lies in the block's extents or the line crosses them.
             For Each LineItem As _Line In SortCandidates(_Grid_Line.GetCandidates(MinPoint, MaxPoint))
                 ' 블럭 영역 내에 선분을 포함하거나 한쪽은 포함되나 영역 밖 선분을 포함
-                If (RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, LineItem.StartPoint)) OrElse
-                   (RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, LineItem.EndPoint)) OrElse
-                   (RalriLiaGeometry.gfIsIntersectBoxLine(MinPoint, MaxPoint, LineItem.StartPoint, LineItem.EndPoint)) Then
+                If (RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, LineItem.StartPoint)) OrElse
+                   (RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, LineItem.EndPoint)) OrElse
+                   (RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(MinPoint, MaxPoint, LineItem.StartPoint, LineItem.EndPoint)) Then
                     BLINEcnt += 1
                     BLLINEcnt += 1
                     BLINE &= "+" & LineItem.BaseValue
@@ -1048,8 +1048,8 @@ Class cCmd_MakeSanBlock_Simple
             ' Candidates come from the block-extents grid using the polyline's bounding rectangle.
             ' The tests below decide the actual crossing.
             For Each Block As _Block In SortCandidates(_Grid_BlockBox.GetCandidates(Item.BasePolyline.GetRectangleMinPoint, Item.BasePolyline.GetRectangleMaxPoint))
-                If RalriLiaGeometry.gfIsContainBoxPoint_Round(Block.MinPoint, Block.MaxPoint, Item.StartPoint) Then Continue For
-                If RalriLiaGeometry.gfIsContainBoxPoint_Round(Block.MinPoint, Block.MaxPoint, Item.EndPoint) Then Continue For
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(Block.MinPoint, Block.MaxPoint, Item.StartPoint) Then Continue For
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(Block.MinPoint, Block.MaxPoint, Item.EndPoint) Then Continue For
 
                 If Item.BasePolyline.IsIntersectBox(Block.MinPoint, Block.MaxPoint) Then
                     LDic.Add(Block)
@@ -1227,7 +1227,7 @@ Class cCmd_MakeSanBlock_Simple
 
         ' Point 영역 내 item 찾기
         For Each Item As _Item In SortCandidates(Grid.GetCandidates(Min1, Max1))
-            If RalriLiaGeometry.gfIsContainBoxPoint_Round(Min1, Max1, Item.InsertPoint) Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(Min1, Max1, Item.InsertPoint) Then
                 If _IsMachine Then
                     Return Item
                 Else
@@ -1251,7 +1251,7 @@ Class cCmd_MakeSanBlock_Simple
         ' Point 영역 내 item 찾기
         For Each Item As _Line In SortCandidates(_Grid_Line.GetCandidates(Min1, Max1))
 
-            If RalriLiaGeometry.gfIsIntersectBoxLine(Min1, Max1, Item.StartPoint, Item.EndPoint) Then
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(Min1, Max1, Item.StartPoint, Item.EndPoint) Then
                 If _IsMachine Then
                     Return Item
                 Else
@@ -1542,10 +1542,10 @@ Class cCmd_MakeSanBlock_Simple
 
                 ' Column widths track the longest text in each column over the rows kept, measured
                 ' by gfLenH.
-                Dim MTextX As Integer = Sol.SolGeneral.gfLenH(Formula.Part)
-                Dim MTextY As Integer = Sol.SolGeneral.gfLenH(Formula.Name)
-                Dim MTextZ As Integer = Sol.SolGeneral.gfLenH(Formula.FormulaValue)
-                Dim MTextZZ As Integer = Sol.SolGeneral.gfLenH(Formula.FormulaCalcValue)
+                Dim MTextX As Integer = Prinevik.PrinevikGeneral.gfLenH(Formula.Part)
+                Dim MTextY As Integer = Prinevik.PrinevikGeneral.gfLenH(Formula.Name)
+                Dim MTextZ As Integer = Prinevik.PrinevikGeneral.gfLenH(Formula.FormulaValue)
+                Dim MTextZZ As Integer = Prinevik.PrinevikGeneral.gfLenH(Formula.FormulaCalcValue)
                 If MTextX > PartLen Then
                     PartLen = MTextX
                 End If
@@ -1744,7 +1744,7 @@ Class cCmd_MakeSanBlock_Simple
 
         ' start point ===================================================
         For Each blockSelNode As _Block In SortCandidates(_Grid_BlockBox.GetCandidates(StartPoint))
-            If RalriLiaGeometry.gfIsContainBoxPoint_Round(blockSelNode.MinPoint, blockSelNode.MaxPoint, StartPoint) Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(blockSelNode.MinPoint, blockSelNode.MaxPoint, StartPoint) Then
                 ' Accumulates into the item. This is correct only because items are new on every
                 ' run and SetBEntry is called once per item.
                 Item.BEntryL += blockSelNode.Entry
@@ -1758,7 +1758,7 @@ Class cCmd_MakeSanBlock_Simple
 
         ' end point ===================================================
         For Each blockSelNode As _Block In SortCandidates(_Grid_BlockBox.GetCandidates(EndPoint))
-            If RalriLiaGeometry.gfIsContainBoxPoint_Round(blockSelNode.MinPoint, blockSelNode.MaxPoint, EndPoint) Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(blockSelNode.MinPoint, blockSelNode.MaxPoint, EndPoint) Then
                 Item.BEntryR += blockSelNode.Entry
                 If Not IsE Then
                     IsE = True
@@ -1948,7 +1948,7 @@ Class cCmd_MakeSanBlock_Simple
             ItemKind = _ItemKind.Line
             With Line
                 ObjectId = Line.ObjectId
-                InsertPoint = RalriLiaGeometry.gfGetPointLineOnPercent(.StartPoint, .EndPoint, 0.493)
+                InsertPoint = RalriLia.RalriLiaGeometry.gfGetPointLineOnPercent(.StartPoint, .EndPoint, 0.493)
                 ' Length is converted by the unit factor and rounded to the item setting. For
                 ' example, 12345 with a factor of 1000 at 3 places gives "12.345".
                 BaseValue = Math.Round(Line.Length / Common.AutoCad.Unit.Length, ItemDecPoint, MidpointRounding.AwayFromZero).ToString '  Length
@@ -1979,7 +1979,7 @@ Class cCmd_MakeSanBlock_Simple
             BasePolyline = New cPolyline(Arc)
             With Arc
                 ObjectId = Arc.ObjectId
-                InsertPoint = RalriLiaGeometry.gfGetPointArcOnPercent(Arc, 0.493)
+                InsertPoint = RalriLia.RalriLiaGeometry.gfGetPointArcOnPercent(Arc, 0.493)
                 BaseValue = Admin.AutoCad.Unit.GetLength(.Length).ToString
                 LayerTail = .Layer.Remove(0, 1)
 
@@ -2042,10 +2042,10 @@ Class cCmd_MakeSanBlock_Simple
                     .Rotation = 0
                     Dim ThisLength As Double = .GeometricExtents.MaxPoint.X - .GeometricExtents.MinPoint.X
                     .Rotation = SaveRotation
-                    InsertPoint = RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, ThisLength)
+                    InsertPoint = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, ThisLength)
                 Else
                     Dim ThisLength As Double = .GeometricExtents.MaxPoint.X - .GeometricExtents.MinPoint.X
-                    InsertPoint = RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, ThisLength)
+                    InsertPoint = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, ThisLength)
                 End If
 
                 BaseValue = .TextString.Replace(" ", "").ToUpper
@@ -2068,10 +2068,10 @@ Class cCmd_MakeSanBlock_Simple
                     .Rotation = 0
                     Dim ThisLength As Double = .GeometricExtents.MaxPoint.X - .GeometricExtents.MinPoint.X
                     .Rotation = SaveRotation
-                    InsertPoint = RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, ThisLength)
+                    InsertPoint = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, ThisLength)
                 Else
                     Dim ThisLength As Double = .GeometricExtents.MaxPoint.X - .GeometricExtents.MinPoint.X
-                    InsertPoint = RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, ThisLength)
+                    InsertPoint = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, ThisLength)
                 End If
                 ' A pipe text counts as one unit.
                 BaseValue = "1"

@@ -235,7 +235,7 @@ Friend Class cCmd_MakeSanBlock_SimpleOld
             _VarRS.Index = "목록키화면순서"
             _ForRS.Index = "목록키화면순서"
             ' A missing option is created with default 2 and saved into the database file.
-            If (Sol.SolGeneral.gfIsThere(_VarDB.Properties, "FormulaEntryEditOption") = True) Then
+            If (Prinevik.PrinevikGeneral.gfIsThere(_VarDB.Properties, "FormulaEntryEditOption") = True) Then
                 _FormulaEntryEditOption = _VarDB.Properties("FormulaEntryEditOption").Value
             Else
                 _FormulaEntryEditOption = 2
@@ -1050,10 +1050,10 @@ Friend Class cCmd_MakeSanBlock_SimpleOld
                 FormulaItem.FormulaCalcValue = Math.Round(Sol.SolGlobal.gCalc.Evaluate(CalcFormula), _SanBlockQtyDecPoint, MidpointRounding.AwayFromZero)
 Point1:
                 SanBlock.List.FormulaList.Item(fi) = FormulaItem
-                Dim lenSanPart As Integer = Sol.SolGeneral.gfLenH(FormulaItem.Part)
-                Dim lenSanName As Integer = Sol.SolGeneral.gfLenH(FormulaItem.Name)
-                Dim lenSanFormulaValue As Integer = Sol.SolGeneral.gfLenH(FormulaItem.FormulaValue)
-                Dim lenSanFormulaCalcValue As Integer = Sol.SolGeneral.gfLenH(FormulaItem.FormulaCalcValue)
+                Dim lenSanPart As Integer = Prinevik.PrinevikGeneral.gfLenH(FormulaItem.Part)
+                Dim lenSanName As Integer = Prinevik.PrinevikGeneral.gfLenH(FormulaItem.Name)
+                Dim lenSanFormulaValue As Integer = Prinevik.PrinevikGeneral.gfLenH(FormulaItem.FormulaValue)
+                Dim lenSanFormulaCalcValue As Integer = Prinevik.PrinevikGeneral.gfLenH(FormulaItem.FormulaCalcValue)
                 If lenSanPart > SanPartTextCharWidth Then SanPartTextCharWidth = lenSanPart
                 If lenSanName > NameTextCharWidth Then NameTextCharWidth = lenSanName
                 If lenSanFormulaValue > FormulaValueTextCharWidth Then FormulaValueTextCharWidth = lenSanFormulaValue

@@ -126,7 +126,7 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
                 Mp.Dispose()
 
                 '//솔사전
-                Dim SanDicFile As String = mSolCADAutoCAD.gfGetSanDicFile()
+                Dim SanDicFile As String = RalriLia.mRalriLiaAutoCAD.gfGetSanDicFile()
                 ' An empty path ends the command silently and uncommitted.
                 If SanDicFile.Length = 0 Then Exit Sub
                 Try
@@ -152,7 +152,7 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
                 End Try
 
                 '//공사파일
-                Dim MainWorkFile As String = mSolCADAutoCAD.gfGetWorkFile()
+                Dim MainWorkFile As String = RalriLia.mRalriLiaAutoCAD.gfGetWorkFile()
                 If MainWorkFile.Length = 0 Then Exit Sub
                 Try
                     ' The work file is checked before opening. Other files end the command with a
@@ -581,9 +581,9 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
                                             ' one margin character, times the default character
                                             ' width. For example, a length of 10 with a width of 8
                                             ' gives 88.
-                                            Dim LenOfFormulaName As Double = (Sol.SolGeneral.gfLenH(OFormula.Name) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
-                                            Dim LenOfFormulaString As Double = (Sol.SolGeneral.gfLenH(OFormula.FormulaString) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
-                                            Dim LenOfFormulaValue As Double = (Sol.SolGeneral.gfLenH(OFormula.FormulaValue) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                                            Dim LenOfFormulaName As Double = (Prinevik.PrinevikGeneral.gfLenH(OFormula.Name) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                                            Dim LenOfFormulaString As Double = (Prinevik.PrinevikGeneral.gfLenH(OFormula.FormulaString) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                                            Dim LenOfFormulaValue As Double = (Prinevik.PrinevikGeneral.gfLenH(OFormula.FormulaValue) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
 
                                             ' Widths only grow, so after the loop each holds the
                                             ' widest row of its column.
@@ -630,9 +630,9 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
 
                                             OSymbol.FormulaList.Add(OFormula)
 
-                                            Dim LenOfFormulaName As Double = (Sol.SolGeneral.gfLenH(OFormula.Name) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
-                                            Dim LenOfFormulaString As Double = (Sol.SolGeneral.gfLenH(OFormula.FormulaString) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
-                                            Dim LenOfFormulaValue As Double = (Sol.SolGeneral.gfLenH(OFormula.FormulaValue) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                                            Dim LenOfFormulaName As Double = (Prinevik.PrinevikGeneral.gfLenH(OFormula.Name) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                                            Dim LenOfFormulaString As Double = (Prinevik.PrinevikGeneral.gfLenH(OFormula.FormulaString) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                                            Dim LenOfFormulaValue As Double = (Prinevik.PrinevikGeneral.gfLenH(OFormula.FormulaValue) + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
 
                                             If OSymbol.WidthFormulaName < LenOfFormulaName Then OSymbol.WidthFormulaName = LenOfFormulaName
                                             If OSymbol.WidthFormulaString < LenOfFormulaString Then OSymbol.WidthFormulaString = LenOfFormulaString
@@ -693,7 +693,7 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
             ' Each list returns its first match, so list order decides between several elements
             ' with the same number near one point.
             For Each OEntity As _Item In ItemList
-                If SolCADGeometry.gfIsContainBoxPoint_Round(FindPoint_Min, FindPoint_Max, OEntity.InsertPoint) = True Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(FindPoint_Min, FindPoint_Max, OEntity.InsertPoint) = True Then
                     If OEntity.LayerTail = FindLayerNumberString Then
                         Return OEntity
                     End If
@@ -714,7 +714,7 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
             For Each OEntity As _Line In _ItemList_Line
                 ' A line matches when it crosses the box around the symbol, not only when it
                 ' touches the point.
-                If SolCADGeometry.gfIsIntersectBoxLine(FindPoint_Min, FindPoint_Max, OEntity.Points(0), OEntity.Points(1)) = True Then
+                If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(FindPoint_Min, FindPoint_Max, OEntity.Points(0), OEntity.Points(1)) = True Then
                     If OEntity.LayerTail = FindLayerNumberString Then
                         Return OEntity
                     End If

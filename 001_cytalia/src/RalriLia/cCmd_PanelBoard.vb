@@ -32,7 +32,7 @@ Namespace RalriLia
                 Dim PanelNumber As String = Admin.AutoCad.ExtDict.GetEntityValue_Entry(_Trans, PanelBoardBlockRef)
                 Dim START_POINT As AcGe.Point3d = PanelBoardBlockRef.Position
 
-                Dim FontHeight As Double = Val(Admin.AutoCad.ExtDict.GetFileValue("RALRILIA_ELEMENT_FONTHEIGHT"))
+                Dim FontHeight As Double = Val(Admin.AutoCad.ExtDict.GetFileValue("SOLCAD_ELEMENT_FONTHEIGHT"))
                 ' Val returns 0 for an empty or non-numeric setting, so 50 is used then.
                 If FontHeight = 0 Then FontHeight = 50
                 _FontHeight = FontHeight

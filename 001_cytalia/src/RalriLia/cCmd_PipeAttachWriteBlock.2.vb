@@ -501,7 +501,7 @@ Namespace RalriLia
                                             Dim Point As New _Point(rectCenter)
                                             ' GroupNumber holds the rounded perimeter, so
                                             ' rectangles of one size share a layer.
-                                            Point.GroupNumber = SolCADGeometry.gfRound4(pl.Length)
+                                            Point.GroupNumber = RalriLia.RalriLiaGeometry.gfRound4(pl.Length)
                                             RectCenterList.Add(Point)
                                         End If
                                     End If
@@ -643,7 +643,7 @@ Namespace RalriLia
                                         Dim rectCenter As AcGePoint3d = Common.AutoCad.Geometry.GetCenter2d(Entity.GeometricExtents.MinPoint, Entity.GeometricExtents.MaxPoint)
                                         If IsAblePointRadius150(TempPointList, rectCenter) Then
                                             Dim Point As New _Point(rectCenter)
-                                            Point.GroupNumber = SolCADGeometry.gfRound4(pl.Length)
+                                            Point.GroupNumber = RalriLia.RalriLiaGeometry.gfRound4(pl.Length)
                                             RectCenterList.Add(Point)
                                             TempPointList.Add(rectCenter)
                                         End If
@@ -1259,7 +1259,7 @@ Namespace RalriLia
         ''' gives a different key.
         ''' </summary>
         Private Function GetStringOldReducerLine(ByVal Line As AcDb.Line) As String
-            Dim MinMaxPoints As AcGePoint3d() = SolCADGeometry.gfGetMinMaxPoints(Line.StartPoint, Line.EndPoint)
+            Dim MinMaxPoints As AcGePoint3d() = RalriLia.RalriLiaGeometry.gfGetMinMaxPoints(Line.StartPoint, Line.EndPoint)
             Return MinMaxPoints(0).X & "|" & MinMaxPoints(0).Y & "|" & MinMaxPoints(1).X & "|" & MinMaxPoints(1).Y
         End Function
         ''' <summary>
@@ -1527,7 +1527,7 @@ Namespace RalriLia
                             ' A line shorter than _ReducerMaxLength is not cut. The whole block is
                             ' then given up, and the remaining pairs are not tried.
                             If VerticalLine.Line.Length < _ReducerMaxLength Then Return False
-                            Dim newPoint As AcGePoint3d = SolCADGeometry.gfGetLineOnDistancePoint(Block.Position, VerticalLine.DestPoint, _ReducerLength)
+                            Dim newPoint As AcGePoint3d = RalriLia.RalriLiaGeometry.gfGetLineOnDistancePoint(Block.Position, VerticalLine.DestPoint, _ReducerLength)
                             Dim stringOldReducerLine As String = GetStringOldReducerLine(Block.Position, newPoint)
                             ' Continue For moves on to the next pair, so a run that already has
                             ' its segment does not stop the other pairs from being checked.
@@ -1548,7 +1548,7 @@ Namespace RalriLia
                             Return True
                         ElseIf HorizantalLine.LayerInt < VerticalLine.LayerInt Then
                             If HorizantalLine.Line.Length < _ReducerMaxLength Then Return False
-                            Dim newPoint As AcGePoint3d = SolCADGeometry.gfGetLineOnDistancePoint(Block.Position, HorizantalLine.DestPoint, _ReducerLength)
+                            Dim newPoint As AcGePoint3d = RalriLia.RalriLiaGeometry.gfGetLineOnDistancePoint(Block.Position, HorizantalLine.DestPoint, _ReducerLength)
                             Dim stringOldReducerLine As String = GetStringOldReducerLine(Block.Position, newPoint)
                             If _OldReducerDict.ContainsKey(stringOldReducerLine) Then Continue For
                             _OldReducerDict.Add(stringOldReducerLine, True)
@@ -1588,7 +1588,7 @@ Namespace RalriLia
             ' The line to be cut must be at least _ReducerMaxLength long. Otherwise the block gets
             ' no segment.
             If BlockLine.Line.Length < _ReducerMaxLength Then Return False
-            Dim newPoint As AcGePoint3d = SolCADGeometry.gfGetLineOnDistancePoint(Block.Position, BlockLine.DestPoint, _ReducerLength)
+            Dim newPoint As AcGePoint3d = RalriLia.RalriLiaGeometry.gfGetLineOnDistancePoint(Block.Position, BlockLine.DestPoint, _ReducerLength)
             Dim stringOldReducerLine As String = GetStringOldReducerLine(Block.Position, newPoint)
             If _OldReducerDict.ContainsKey(stringOldReducerLine) Then Return False
 
@@ -1646,7 +1646,7 @@ Namespace RalriLia
                     Layer = BA.Line.Layer
                 End If
 
-                Dim newPoint As AcGePoint3d = SolCADGeometry.gfGetLineOnDistancePoint(Block.Position, BA.DestPoint, _ReducerLength)
+                Dim newPoint As AcGePoint3d = RalriLia.RalriLiaGeometry.gfGetLineOnDistancePoint(Block.Position, BA.DestPoint, _ReducerLength)
                 Dim stringOldReducerLine As String = GetStringOldReducerLine(Block.Position, newPoint)
                 ' A segment already drawn at this spot, in this run or an earlier one on this
                 ' instance, is skipped, so repeating the command does not stack segments.

@@ -26,7 +26,7 @@ Namespace RalriLia
 
             '-------------------------------------------------------------------------------------------------------------------------------------------------------
             Dim _Ed = Application.DocumentManager.MdiActiveDocument.Editor
-            Dim _CommandName As String = SolCADGlobal.gQACommands.GetCommandText(CommandClassName)
+            Dim _CommandName As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
             Admin.AutoCad.Editor.WriteMessage(_Ed, _CommandName)
 
             Dim _SolSelect = New SolSelect()

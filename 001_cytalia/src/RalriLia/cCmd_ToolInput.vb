@@ -136,7 +136,7 @@ Namespace RalriLia
                     If _EntryDict.Count > 1 Then _Entry = _DIFFERENCEVALUE
                     If _EntityDict.Count > 1 Then _EntityClassName = _DIFFERENCEVALUE
                     '-------------------------------------------------------------------------------------------------------------------------------------------------------
-                    Dim _Form = New Sol.frmInputLayerEntry()
+                    Dim _Form = New Prinevik.frmInputLayerEntry()
 
                     ' The count includes objects on locked layers, even though those objects are
                     ' skipped later.

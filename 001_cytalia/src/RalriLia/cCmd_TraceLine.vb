@@ -635,7 +635,7 @@ Friend Class cCmd_TraceLine
                         ' The test takes a 2 by 2 unit square around the text insertion point and
                         ' the box's top-left corner. For a text at (1000, 500) the square runs
                         ' from (999, 499) to (1001, 501).
-                        If SolCADGeometry.gfIsContainBoxPoint(_Text.PositionMinPoint, _Text.PositionMaxPoint, SymbolBox.Position) Then
+                        If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(_Text.PositionMinPoint, _Text.PositionMaxPoint, SymbolBox.Position) Then
                             SelectedIndex = i
                             SymbolBoxList.RemoveAt(i)
                             Exit For
@@ -797,7 +797,7 @@ Friend Class cCmd_TraceLine
                     ' Overlap is tested with the texts' geometric extents, not their insertion
                     ' points. Both members of an overlapping pair are flagged at their insertion
                     ' points.
-                    If SolCADGeometry.gfIsIntersectBoxBox(Entry1.MinPoint, Entry1.MaxPoint, Entry2.MinPoint, Entry2.MaxPoint) Then
+                    If RalriLia.RalriLiaGeometry.gfIsIntersectBoxBox(Entry1.MinPoint, Entry1.MaxPoint, Entry2.MinPoint, Entry2.MaxPoint) Then
                         If Not BoxDistinctList.ContainsKey(Entry1.Position) Then
                             BoxDistinctList.Add(Entry1.Position, Nothing)
                         End If
@@ -812,7 +812,7 @@ Friend Class cCmd_TraceLine
                 Dim SymbolText1 As _SymbolText = SymbolTextList(i)
                 For j As Integer = i + 1 To iCount
                     Dim SymbolText2 As _SymbolText = SymbolTextList(j)
-                    If SolCADGeometry.gfIsIntersectBoxBox(SymbolText1.MinPoint, SymbolText1.MaxPoint, SymbolText2.MinPoint, SymbolText2.MaxPoint) Then
+                    If RalriLia.RalriLiaGeometry.gfIsIntersectBoxBox(SymbolText1.MinPoint, SymbolText1.MaxPoint, SymbolText2.MinPoint, SymbolText2.MaxPoint) Then
                         If Not BoxDistinctList.ContainsKey(SymbolText1.Position) Then
                             BoxDistinctList.Add(SymbolText1.Position, Nothing)
                         End If
@@ -827,7 +827,7 @@ Friend Class cCmd_TraceLine
                 Dim SymbolText1 As _SymbolText = SymbolTextList_SumBox(i)
                 For j As Integer = i + 1 To iCount
                     Dim SymbolText2 As _SymbolText = SymbolTextList_SumBox(j)
-                    If SolCADGeometry.gfIsIntersectBoxBox(SymbolText1.MinPoint, SymbolText1.MaxPoint, SymbolText2.MinPoint, SymbolText2.MaxPoint) Then
+                    If RalriLia.RalriLiaGeometry.gfIsIntersectBoxBox(SymbolText1.MinPoint, SymbolText1.MaxPoint, SymbolText2.MinPoint, SymbolText2.MaxPoint) Then
                         If Not BoxDistinctList.ContainsKey(SymbolText1.Position) Then
                             BoxDistinctList.Add(SymbolText1.Position, Nothing)
                         End If
@@ -845,7 +845,7 @@ Friend Class cCmd_TraceLine
                 Dim SymbolBox1 As _SymbolBox = SymbolBoxList(i)
                 For j As Integer = i + 1 To iCount
                     Dim SymbolBox2 As _SymbolBox = SymbolBoxList(j)
-                    If SolCADGeometry.gfIsIntersectBoxBox(SymbolBox1.MinPoint, SymbolBox1.MaxPoint, SymbolBox2.MinPoint, SymbolBox2.MaxPoint) Then
+                    If RalriLia.RalriLiaGeometry.gfIsIntersectBoxBox(SymbolBox1.MinPoint, SymbolBox1.MaxPoint, SymbolBox2.MinPoint, SymbolBox2.MaxPoint) Then
                         If Not BoxDistinctList.ContainsKey(SymbolBox1.Position) Then
                             BoxDistinctList.Add(SymbolBox1.Position, Nothing)
                         End If

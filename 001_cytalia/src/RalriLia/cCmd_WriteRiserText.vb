@@ -2,9 +2,9 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.ApplicationServices
-Imports cytalia.RalriLia.SolCADGeometry
+Imports cytalia.RalriLia.RalriLiaGeometry
 Imports cytalia.Sol.SolGlobal
-Imports cytalia.Sol.SolGeneral
+Imports cytalia.Prinevik.PrinevikGeneral
 
 Namespace RalriLia
 ''' <summary>

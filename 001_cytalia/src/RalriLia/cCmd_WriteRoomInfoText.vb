@@ -769,7 +769,7 @@ Class cCmd_WriteRoomInfoText
 
             ' Width is estimated from gfLenH of the name and value plus one unit of gap. The
             ' widest row sets the offset used for centring.
-            LineUnitTextWidth = TextUnitWidth * (SolGeneral.gfLenH(Item.Name) + SolGeneral.gfLenH(Item.Value) + 1)
+            LineUnitTextWidth = TextUnitWidth * (Prinevik.PrinevikGeneral.gfLenH(Item.Name) + Prinevik.PrinevikGeneral.gfLenH(Item.Value) + 1)
 
             If LineUnitTextWidth > LineMaxUnitTextWidth Then
                 LineMaxUnitTextWidth = LineUnitTextWidth
@@ -815,7 +815,7 @@ Class cCmd_WriteRoomInfoText
             Dim NextPosition As Double
             ' The value starts one unit width after the name, matching the gap counted in the row
             ' width above.
-            NextPosition = InfoPositionX + (TextUnitWidth * (SolGeneral.gfLenH(Item.Name) + 1))
+            NextPosition = InfoPositionX + (TextUnitWidth * (Prinevik.PrinevikGeneral.gfLenH(Item.Name) + 1))
 
             Dim ValueText As DBText
             ValueText = New DBText

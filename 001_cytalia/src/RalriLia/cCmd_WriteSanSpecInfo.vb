@@ -36,12 +36,12 @@ Friend Class cCmd_WriteSanSpecInfo
             Dim lnUnit As Double
             Dim lnQty As Double
 
-            lnRemark = Sol.SolGeneral.gfLenH(ItemWidth.Remark) * Me.UnitWidth
-            lnCode = Sol.SolGeneral.gfLenH(ItemWidth.Code) * Me.UnitWidth
-            lnName = Sol.SolGeneral.gfLenH(ItemWidth.Name) * Me.UnitWidth
-            lnSize = Sol.SolGeneral.gfLenH(ItemWidth.Size) * Me.UnitWidth
-            lnUnit = Sol.SolGeneral.gfLenH(ItemWidth.Unit) * Me.UnitWidth
-            lnQty = Sol.SolGeneral.gfLenH(ItemWidth.Qty) * Me.UnitWidth
+            lnRemark = Prinevik.PrinevikGeneral.gfLenH(ItemWidth.Remark) * Me.UnitWidth
+            lnCode = Prinevik.PrinevikGeneral.gfLenH(ItemWidth.Code) * Me.UnitWidth
+            lnName = Prinevik.PrinevikGeneral.gfLenH(ItemWidth.Name) * Me.UnitWidth
+            lnSize = Prinevik.PrinevikGeneral.gfLenH(ItemWidth.Size) * Me.UnitWidth
+            lnUnit = Prinevik.PrinevikGeneral.gfLenH(ItemWidth.Unit) * Me.UnitWidth
+            lnQty = Prinevik.PrinevikGeneral.gfLenH(ItemWidth.Qty) * Me.UnitWidth
 
             If Me.Remark < lnRemark Then
                 Me.Remark = lnRemark

@@ -35,7 +35,7 @@ Class cCmd_WriteSymbolCount
         Select Case Index
 
             Case 0
-                Dim WriteTextHeight1 As String = ExtDict.GetFileValue("RALRILIA_ENTRY_FONTHEIGHT")
+                Dim WriteTextHeight1 As String = ExtDict.GetFileValue("SOLCAD_ENTRY_FONTHEIGHT")
                 ' Nothing compares as 0 for an Integer, so this tests for an empty setting; the
                 ' Double 200.0 becomes the string "200".
                 If WriteTextHeight1.Length = Nothing Then WriteTextHeight1 = 200.0
@@ -49,7 +49,7 @@ Class cCmd_WriteSymbolCount
                 RunKind("!솔부호", "!솔규격", EntryTextHeight, SymbolTextHeight, "부호표 만들기")
 
             Case 1
-                Dim WriteTextHeight As String = ExtDict.GetFileValue("RALRILIA_ENTRY_FONTHEIGHT")
+                Dim WriteTextHeight As String = ExtDict.GetFileValue("SOLCAD_ENTRY_FONTHEIGHT")
                 If WriteTextHeight.Length = Nothing Then WriteTextHeight = 200.0
                 Dim TmpSymbolTextHeight As Double = Val(WriteTextHeight)
 

@@ -134,10 +134,10 @@ Namespace RalriLia
                                 ' A text counts when its insertion point lies within 0.0001 of
                                 ' either end of any trace line. Exit For stops a text touching
                                 ' several trace lines from being added more than once.
-                                If SolCADGeometry.gfIsContainBoxPoint(oTraceLine.MinPoint1, oTraceLine.MaxPoint1, p) Then
+                                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(oTraceLine.MinPoint1, oTraceLine.MaxPoint1, p) Then
                                     oSymbolTextList.Add(New _SymbolText(oText))
                                     Exit For
-                                ElseIf SolCADGeometry.gfIsContainBoxPoint(oTraceLine.MinPoint2, oTraceLine.MaxPoint2, p) Then
+                                ElseIf RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(oTraceLine.MinPoint2, oTraceLine.MaxPoint2, p) Then
                                     oSymbolTextList.Add(New _SymbolText(oText))
                                     Exit For
                                 End If
@@ -373,7 +373,7 @@ Namespace RalriLia
         End Function
 #Region " Internal Func. "
         Private Function IsBlockOnSymbolText(ByRef Block As _Block, ByRef SymbolText As _SymbolText) As Boolean
-            If SolCADGeometry.gfIsContainBoxPoint(SymbolText.MinPoint, SymbolText.MaxPoint, Block.Position) Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(SymbolText.MinPoint, SymbolText.MaxPoint, Block.Position) Then
                 Return True
             Else
                 Return False
@@ -381,7 +381,7 @@ Namespace RalriLia
         End Function
 
         Private Function IsLineOnSymbolText(ByRef Line As _Line, ByRef SymbolText As _SymbolText) As Boolean
-            If SolCADGeometry.gfIsIntersectBoxLine(SymbolText.MinPoint, SymbolText.MaxPoint, Line.StartPoint, Line.EndPoint) Then
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(SymbolText.MinPoint, SymbolText.MaxPoint, Line.StartPoint, Line.EndPoint) Then
                 Return True
             Else
                 Return False
@@ -389,7 +389,7 @@ Namespace RalriLia
         End Function
 
         Private Function IsTextOnSymbolText(ByRef Text As _Text, ByRef SymbolText As _SymbolText) As Boolean
-            If SolCADGeometry.gfIsContainBoxPoint(SymbolText.MinPoint, SymbolText.MaxPoint, Text.Position) Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(SymbolText.MinPoint, SymbolText.MaxPoint, Text.Position) Then
                 Return True
             Else
                 Return False

@@ -13,7 +13,7 @@ Namespace RalriLia
 Friend Class cCmd_WriteSymbolText
     Private _Entry_TextHeight As Double
     Public Sub New()
-        Dim strValue As String = ExtDict.GetFileValue("RALRILIA_ENTRY_FONTHEIGHT")
+        Dim strValue As String = ExtDict.GetFileValue("SOLCAD_ENTRY_FONTHEIGHT")
         ' An empty stored value falls back to 200.
         If strValue.Length = 0 Then strValue = 200
         ' The string is converted to Double implicitly, so a stored value that is not numeric
@@ -410,7 +410,7 @@ Friend Class cCmd_WriteSymbolText
             ' keeps another member at the same spot from erasing it a second time.
             For i As Integer = EraseList.Count - 1 To 0 Step -1
                 Dim DBText As DBText = EraseList(i)
-                If RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, DBText.Position) = True Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, DBText.Position) = True Then
                     ' The id is recorded so it can be passed to ReclaimMemory after the commit.
                     Erased.Add(DBText.ObjectId)
                     ' Erase needs write access to the text.

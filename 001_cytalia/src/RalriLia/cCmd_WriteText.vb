@@ -1440,7 +1440,7 @@ Class cCmd_WriteText
             Dim TextLengthMax As Double = 0
 
             For Each Text As String In TextList
-                Dim TextLength As Double = cytalia.Sol.SolGeneral.gfLenH(Text) * TextWidth
+                Dim TextLength As Double = Prinevik.PrinevikGeneral.gfLenH(Text) * TextWidth
                 If TextLength > TextLengthMax Then TextLengthMax = TextLength
             Next
 
@@ -1719,10 +1719,10 @@ Class cCmd_WriteText
             With Line
 
                 '영역 point
-                MinPoint = SolCADGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
-                MaxPoint = SolCADGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
+                MinPoint = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
+                MaxPoint = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
                 ' 0.493 is the fraction along the line. _Polyline and _Arc use the same fraction.
-                InsertPoint = SolCADGeometry.gfGetPointLineOnPercent(.StartPoint, .EndPoint, 0.493)
+                InsertPoint = RalriLia.RalriLiaGeometry.gfGetPointLineOnPercent(.StartPoint, .EndPoint, 0.493)
                 Rotation = Common.AutoCad.Geometry.GetRadianFromDegree(Common.AutoCad.Geometry.GetAngleCAD(MinPoint, MaxPoint))
 
                 ' The first character of the layer name is dropped: layer "-1234" gives EntryText
@@ -1760,7 +1760,7 @@ Class cCmd_WriteText
                 Dim MinPoint As New Point3d(Text.Position.X - 1.0, Text.Position.Y - 1.0, Text.Position.Z)
                 Dim MaxPoint As New Point3d(Text.Position.X + 1.0, Text.Position.Y + 1.0, Text.Position.Z)
 
-                If SolCADGeometry.gfIsIntersectBoxLine(MinPoint, MaxPoint, Me.MinPoint, Me.MaxPoint) _
+                If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(MinPoint, MaxPoint, Me.MinPoint, Me.MaxPoint) _
                 AndAlso TextHash.ContainsKey(Text.ObjectId) = False Then
 
                     EraseIds.Add(Text.ObjectId)
@@ -1812,8 +1812,8 @@ Class cCmd_WriteText
                     ' not the extent of the whole polyline.
                     Dim PercentBothPoints As Point3d() = BasePolyline.GetPercentBothPoint(0.493)
 
-                    Dim TwoPoint1 As Point3d = SolCADGeometry.gfPoint3dMinRound4(PercentBothPoints(0), PercentBothPoints(1))
-                    Dim TwoPoint2 As Point3d = SolCADGeometry.gfPoint3dMaxRound4(PercentBothPoints(0), PercentBothPoints(1))
+                    Dim TwoPoint1 As Point3d = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(PercentBothPoints(0), PercentBothPoints(1))
+                    Dim TwoPoint2 As Point3d = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(PercentBothPoints(0), PercentBothPoints(1))
 
                     Rotation = Common.AutoCad.Geometry.GetRadianFromDegree(Common.AutoCad.Geometry.GetAngleCAD(TwoPoint1, TwoPoint2))
 
@@ -1909,13 +1909,13 @@ Class cCmd_WriteText
 
                     .Rotation = Rotation
 
-                    InsertPoint = SolCADGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, TextLength)
+                    InsertPoint = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, TextLength)
 
                 Else
 
                     Dim TextLength As Double = .GeometricExtents.MaxPoint.X - .GeometricExtents.MinPoint.X
 
-                    InsertPoint = SolCADGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, TextLength)
+                    InsertPoint = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, TextLength)
 
                 End If
 
@@ -1945,7 +1945,7 @@ Class cCmd_WriteText
                 Dim MinPoint As New Point3d(Text.Position.X - 1.0, Text.Position.Y - 1.0, Text.Position.Z)
                 Dim MaxPoint As New Point3d(Text.Position.X + 1.0, Text.Position.Y + 1.0, Text.Position.Z)
 
-                If SolCADGeometry.gfIsContainBoxBox_Round(MinPoint, MaxPoint, Me.MinPoint, Me.MaxPoint) _
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxBox_Round(MinPoint, MaxPoint, Me.MinPoint, Me.MaxPoint) _
                 AndAlso TextHash.ContainsKey(Text.ObjectId) = False Then
 
                     EraseIds.Add(Text.ObjectId)
@@ -2010,7 +2010,7 @@ Class cCmd_WriteText
                 Dim MinPoint As New Point3d(Text.Position.X - 1.0, Text.Position.Y - 1.0, Text.Position.Z)
                 Dim MaxPoint As New Point3d(Text.Position.X + 1.0, Text.Position.Y + 1.0, Text.Position.Z)
 
-                If SolCADGeometry.gfIsContainBoxBox_Round(MinPoint, MaxPoint, Me.MinPoint, Me.MaxPoint) _
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxBox_Round(MinPoint, MaxPoint, Me.MinPoint, Me.MaxPoint) _
                 AndAlso TextHash.ContainsKey(Text.ObjectId) = False Then
 
                     EraseIds.Add(Text.ObjectId)
@@ -2077,7 +2077,7 @@ Class cCmd_WriteText
                 Dim MinPoint As New Point3d(Text.Position.X - 1.0, Text.Position.Y - 1.0, Text.Position.Z)
                 Dim MaxPoint As New Point3d(Text.Position.X + 1.0, Text.Position.Y + 1.0, Text.Position.Z)
 
-                If SolCADGeometry.gfIsContainBoxBox_Round(MinPoint, MaxPoint, Me.MinPoint, Me.MaxPoint) _
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxBox_Round(MinPoint, MaxPoint, Me.MinPoint, Me.MaxPoint) _
                 AndAlso TextHash.ContainsKey(Text.ObjectId) = False Then
 
                     EraseIds.Add(Text.ObjectId)
@@ -2195,7 +2195,7 @@ Class cCmd_WriteText
             With Arc
 
                 '영역 point
-                InsertPoint = SolCADGeometry.gfGetPointArcOnPercent(Arc, 0.493)
+                InsertPoint = RalriLia.RalriLiaGeometry.gfGetPointArcOnPercent(Arc, 0.493)
                 MinPoint = New Point3d(.StartPoint.X - 1.0, .StartPoint.Y - 1.0, .StartPoint.Z)
                 MaxPoint = New Point3d(.StartPoint.X + 1.0, .StartPoint.Y + 1.0, .StartPoint.Z)
 
@@ -2223,7 +2223,7 @@ Class cCmd_WriteText
                 Dim MinPoint As New Point3d(Text.Position.X - 1.0, Text.Position.Y - 1.0, Text.Position.Z)
                 Dim MaxPoint As New Point3d(Text.Position.X + 1.0, Text.Position.Y + 1.0, Text.Position.Z)
 
-                If SolCADGeometry.gfIsContainBoxBox_Round(MinPoint, MaxPoint, Me.MinPoint, Me.MaxPoint) _
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxBox_Round(MinPoint, MaxPoint, Me.MinPoint, Me.MaxPoint) _
                 AndAlso TextHash.ContainsKey(Text.ObjectId) = False Then
 
                     EraseIds.Add(Text.ObjectId)
@@ -2290,7 +2290,7 @@ Class cCmd_WriteText
                 Dim MinPoint As New Point3d(Text.Position.X - 1.0, Text.Position.Y - 1.0, Text.Position.Z)
                 Dim MaxPoint As New Point3d(Text.Position.X + 1.0, Text.Position.Y + 1.0, Text.Position.Z)
 
-                If SolCADGeometry.gfIsContainBoxBox_Round(MinPoint, MaxPoint, Me.MinPoint, Me.MaxPoint) _
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxBox_Round(MinPoint, MaxPoint, Me.MinPoint, Me.MaxPoint) _
                 AndAlso TextHash.ContainsKey(Text.ObjectId) = False Then
 
                     EraseIds.Add(Text.ObjectId)
@@ -2355,7 +2355,7 @@ Class cCmd_WriteText
                 Dim MinPoint As New Point3d(Text.Position.X - 1.0, Text.Position.Y - 1.0, Text.Position.Z)
                 Dim MaxPoint As New Point3d(Text.Position.X + 1.0, Text.Position.Y + 1.0, Text.Position.Z)
 
-                If SolCADGeometry.gfIsContainBoxBox_Round(MinPoint, MaxPoint, Me.MinPoint, Me.MaxPoint) _
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxBox_Round(MinPoint, MaxPoint, Me.MinPoint, Me.MaxPoint) _
                 AndAlso TextHash.ContainsKey(Text.ObjectId) = False Then
 
                     EraseIds.Add(Text.ObjectId)

@@ -98,11 +98,11 @@ Partial Class cCmd_WriteTextLineOnRectCenter
 
         For Each LLD In LengthDataList
             ' The widest total length sets where the formula column starts.
-            LengthTextBoxWidth = TextWidth * SolGeneral.gfLenH(LLD.Length)
+            LengthTextBoxWidth = TextWidth * Prinevik.PrinevikGeneral.gfLenH(LLD.Length)
             If EntryBoxWidth < LengthTextBoxWidth Then EntryBoxWidth = LengthTextBoxWidth
 
             ' The widest entry sets the width of the first column.
-            LengthTextBoxWidth = TextWidth * SolGeneral.gfLenH(LLD.Entry)
+            LengthTextBoxWidth = TextWidth * Prinevik.PrinevikGeneral.gfLenH(LLD.Entry)
             If LayerBoxWidth < LengthTextBoxWidth Then LayerBoxWidth = LengthTextBoxWidth
         Next
         If EntryBoxWidth < LengthTextBoxWidth Then EntryBoxWidth = LengthTextBoxWidth

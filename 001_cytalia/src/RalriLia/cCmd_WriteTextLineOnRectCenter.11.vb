@@ -56,7 +56,7 @@ Namespace RalriLia
                     LayerProperty.Add(LayerName, t.ExtensionVars)
                 End If
 
-                If t.CalcType = _LineCalcType.Line Then
+                If t.CalcType = CalcType.Line Then
 
                     '대각선이 아니라면
 
@@ -203,11 +203,11 @@ Namespace RalriLia
             Dim TempWidth As Double = 0D
             ' Each column width is the largest over all rows, so the columns line up.
             For Each t As _LayerLengthText In LinesLayerTexts
-                TempWidth = SPLWidth * SolGeneral.gfLenH(CStr(t.Length))
+                TempWidth = SPLWidth * Prinevik.PrinevikGeneral.gfLenH(CStr(t.Length))
                 If LWidth < TempWidth Then
                     LWidth = TempWidth
                 End If
-                TempWidth = SPLWidth * SolGeneral.gfLenH(t.Entry)
+                TempWidth = SPLWidth * Prinevik.PrinevikGeneral.gfLenH(t.Entry)
                 If EWidth < TempWidth Then
                     EWidth = TempWidth
                 End If

@@ -2,7 +2,7 @@ Imports Autodesk.AutoCAD.ApplicationServices.Core
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
-Imports cytalia.Sol.SolGeneral
+Imports cytalia.Prinevik.PrinevikGeneral
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Admin.AutoCad.Formula
 Imports cytalia.Admin.AutoCad.Layer

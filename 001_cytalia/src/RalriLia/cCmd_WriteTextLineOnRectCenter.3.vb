@@ -118,7 +118,7 @@ Namespace RalriLia
                 Dim w = SolTextStyle.GetWidth(_TextHeight, tso)
 
                 ' Horizontal extent of the Area text, scaled by the character width.
-                Dim r = w * Sol.SolGeneral.gfLenH(lt.Area)
+                Dim r = w * Prinevik.PrinevikGeneral.gfLenH(lt.Area)
 
                 ' Both layers are created before any text refers to them.
                 cytalia.Admin.AutoCad.Layer.CreateLayer(Trans, CadDB, lyt, "!솔규격")
@@ -178,7 +178,7 @@ Namespace RalriLia
         ''' </summary>
         Public Sub WallAutoDraw(ByVal CommandClassName As String, ByVal IsWriteLength As Boolean)
 
-            Dim CommandName = SolCADGlobal.gQACommands.GetCommandText(CommandClassName)
+            Dim CommandName = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
             Dim CadEditor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
 
             cytalia.Admin.AutoCad.Editor.WriteMessage(CadEditor, CommandName)
@@ -234,7 +234,7 @@ Namespace RalriLia
         ''' </summary>
         Public Sub PillarAutoDraw(ByVal CommandClassName As String, ByVal IsWriteLength As Boolean)
 
-            Dim CommandName = SolCADGlobal.gQACommands.GetCommandText(CommandClassName)
+            Dim CommandName = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
             Dim CadEditor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
 
             cytalia.Admin.AutoCad.Editor.WriteMessage(CadEditor, CommandName)
@@ -285,7 +285,7 @@ Namespace RalriLia
         ''' </summary>
         Public Sub GirderAutoDraw(ByVal CommandClassName As String, ByVal IsWriteLength As Boolean)
 
-            Dim CommandName = SolCADGlobal.gQACommands.GetCommandText(CommandClassName)
+            Dim CommandName = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
             Dim CadEditor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
 
             cytalia.Admin.AutoCad.Editor.WriteMessage(CadEditor, CommandName)
@@ -401,10 +401,10 @@ Namespace RalriLia
 
                 If String.IsNullOrEmpty(LayerBox.Entry) = False Then        '엔트리가 있는 경우 문자열 빈칸도 있을 수 있기 때문에..
 
-                    Dim r1 = w * Sol.SolGeneral.gfLenH(LayerBox.Entry)
+                    Dim r1 = w * Prinevik.PrinevikGeneral.gfLenH(LayerBox.Entry)
                     ' When the length is not written, r2 is 0 and only the entry plus one gap is
                     ' centred, which moves the entry w/2 left of centre.
-                    Dim r2 = If(IsWriteLength = True, w * Sol.SolGeneral.gfLenH(LayerBox.AreaOrLength), 0)
+                    Dim r2 = If(IsWriteLength = True, w * Prinevik.PrinevikGeneral.gfLenH(LayerBox.AreaOrLength), 0)
 
                     '글 가운데 배치
                     Dim tPoint1 As New Point3d(x2 - (r1 + r2 + w) / 2, y, 0)
@@ -513,9 +513,9 @@ Namespace RalriLia
                     ' when box 1 was skipped for zero size.
                     Dim mx = mapTop.Left + mapTop.Width * 0.5
 
-                    Dim r1 = w * Sol.SolGeneral.gfLenH(LayerBox.Entry)
+                    Dim r1 = w * Prinevik.PrinevikGeneral.gfLenH(LayerBox.Entry)
                     ' When the area is not written, r2 is 0, as in Type2.
-                    Dim r2 = If(IsWriteArea = True, w * Sol.SolGeneral.gfLenH(LayerBox.AreaOrLength), 0)
+                    Dim r2 = If(IsWriteArea = True, w * Prinevik.PrinevikGeneral.gfLenH(LayerBox.AreaOrLength), 0)
 
                     '글 가운데 배치
                     Dim tPoint1 As New Point3d(mx - (r1 + r2 + w) / 2, y, 0)

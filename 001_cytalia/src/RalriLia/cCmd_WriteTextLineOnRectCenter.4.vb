@@ -113,12 +113,12 @@ Namespace RalriLia
                     ' whole on the midpoint. Entry 10, value 6 and gap 2 make 18, so the row
                     ' starts 9 left of the midpoint and the value starts 12 to the right of that
                     ' start.
-                    Dim _EntryStrLen = Sol.SolGeneral.gfLenH(_LayerBox.Entry)
+                    Dim _EntryStrLen = Prinevik.PrinevikGeneral.gfLenH(_LayerBox.Entry)
                     EntryTextWidth = SolFontWidth * _EntryStrLen
                     '---------------------------------------------------------------------------
                     Dim _EntensionTextWidth As Double
                     If IsWriteLength = True Then
-                        Dim _EntensionTextLen = Sol.SolGeneral.gfLenH(_LayerBox.AreaOrLength)
+                        Dim _EntensionTextLen = Prinevik.PrinevikGeneral.gfLenH(_LayerBox.AreaOrLength)
                         _EntensionTextWidth = SolFontWidth * _EntensionTextLen
                     Else
                         _EntensionTextWidth = 0
@@ -206,7 +206,7 @@ Namespace RalriLia
                     ' The label is centred in the window's HoriOrLong by VertOrShort rectangle,
                     ' lowered half a text height. A window 1200 wide and 1000 high, with text 400
                     ' wide and 250 high, puts it at the anchor plus 400, 375.
-                    Dim EntryTextLen = Sol.SolGeneral.gfLenH(_Window.Entry) ' 창호 블럭 이름 길이
+                    Dim EntryTextLen = Prinevik.PrinevikGeneral.gfLenH(_Window.Entry) ' 창호 블럭 이름 길이
                     Dim EntryTextWidth = EntryTextLen * SolFontWidth ' 창호 블럭 이름 추가 길이
                     '---------------------------------------------------------------------------
                     Dim WindowField = New Point3d(StandardPoint.X + (_Window.HoriOrLong / 2.0) - (EntryTextWidth / 2.0), StandardPoint.Y + (_Window.VertOrShort / 2.0) - (_TextHeight / 2.0), StandardPoint.Z)
@@ -235,7 +235,7 @@ Namespace RalriLia
         End Function
 
         Public Sub SlabAutoDraw(ByVal CommandClassName As String, ByVal IsWriteLength As Boolean)
-            Dim CommandName = SolCADGlobal.gQACommands.GetCommandText(CommandClassName)
+            Dim CommandName = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
             Dim _Editor As Editor = Core.Application.DocumentManager.MdiActiveDocument.Editor
             Admin.AutoCad.Editor.WriteMessage(_Editor, CommandName)
             Dim CadDB As Database = _Editor.Document.Database
@@ -283,7 +283,7 @@ Namespace RalriLia
         End Sub
 
         Public Sub SlabDirectionAutoDraw(ByVal CommandClassName As String, ByVal IsWriteLength As Boolean)
-            Dim CommandName = SolCADGlobal.gQACommands.GetCommandText(CommandClassName)
+            Dim CommandName = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
             Dim _Editor As Editor = Core.Application.DocumentManager.MdiActiveDocument.Editor
             Admin.AutoCad.Editor.WriteMessage(_Editor, CommandName)
             Dim CadDB As Database = _Editor.Document.Database
@@ -330,7 +330,7 @@ Namespace RalriLia
         ''' 선 블럭이나 영역(Polyline/블럭/Hatch/Circle)에 [수량산출문 - 엔트리]를 작성한다. 
         ''' </summary>
         Public Sub WriteEntry(ByVal CommandClassName As String, ByVal IsWriteLength As Boolean)
-            Dim CommandName = SolCADGlobal.gQACommands.GetCommandText(CommandClassName)
+            Dim CommandName = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
             Dim _Editor As Editor = Core.Application.DocumentManager.MdiActiveDocument.Editor
 
             '-----------------------------------------------------------------------------------------
@@ -466,7 +466,7 @@ Namespace RalriLia
 
                         Dim EntryTextWidth As Double
                         '--------------------------------------------------------------------------------
-                        Dim _EntryStrLen = Sol.SolGeneral.gfLenH(_Item.Entry)
+                        Dim _EntryStrLen = Prinevik.PrinevikGeneral.gfLenH(_Item.Entry)
                         EntryTextWidth = SolFontWidth * _EntryStrLen
                         '---------------------------------------------------------------------------
                         Dim _EntensionTextWidth As Double
@@ -474,7 +474,7 @@ Namespace RalriLia
                         ' value whose text is then not written, so such an entry sits half that
                         ' width left of the centre.
                         If IsWriteLength = True Then
-                            Dim _EntensionTextLen = Sol.SolGeneral.gfLenH(_Item.EntiryValue)
+                            Dim _EntensionTextLen = Prinevik.PrinevikGeneral.gfLenH(_Item.EntiryValue)
                             _EntensionTextWidth = SolFontWidth * _EntensionTextLen
                         Else
                             _EntensionTextWidth = 0

@@ -13,7 +13,7 @@ Namespace RalriLia
         ''' picked point. UseSolProp chooses which writer is used.
         ''' </summary>
         Public Sub InteriorWall(ByVal CommandClassName As String, UseSolProp As Boolean)
-            Dim CommandDescription As String = SolCADGlobal.gQACommands.GetCommandText(CommandClassName)
+            Dim CommandDescription As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
 
             Dim CLS_ED As Editor = DocumentManager.MdiActiveDocument.Editor
             Dim Sels As SelectionSet = GetLineAndTextSolType2UserSelection(CLS_ED)
@@ -249,7 +249,7 @@ Namespace RalriLia
         ''' WriteBlockBySolProp at the picked point.
         ''' </summary>
         Public Sub BlockMakeUseSolProp(ByVal CommandClassName As String)
-            Dim CommandDescription As String = SolCADGlobal.gQACommands.GetCommandText(CommandClassName)
+            Dim CommandDescription As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
 
             Dim CLS_ED As Editor = DocumentManager.MdiActiveDocument.Editor
 
@@ -406,7 +406,7 @@ Namespace RalriLia
         ''' WriteLineLengthBySolProp with the picked point.
         ''' </summary>
         Public Sub LineLengthMakeUseSolProp(ByVal CommandClassName As String)
-            Dim CommandDescription As String = SolCADGlobal.gQACommands.GetCommandText(CommandClassName)
+            Dim CommandDescription As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
 
             Dim CLS_ED As Editor = DocumentManager.MdiActiveDocument.Editor
 

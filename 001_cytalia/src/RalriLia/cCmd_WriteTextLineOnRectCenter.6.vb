@@ -19,7 +19,7 @@ Namespace RalriLia
                     ' The value is rounded to DecPoint with AwayFromZero, so with DecPoint 2 a
                     ' value of 0.005 becomes 0.01 and is kept. A value that rounds to 0 is
                     ' dropped, like an empty one.
-                    Dim Value As Double = Math.Round(SolGlobal.gCalc.Evaluate(SolGeneral.gfRemoveForCalc(KeyValue.Value)), DecPoint, MidpointRounding.AwayFromZero)
+                    Dim Value As Double = Math.Round(SolGlobal.gCalc.Evaluate(Prinevik.PrinevikGeneral.gfRemoveForCalc(KeyValue.Value)), DecPoint, MidpointRounding.AwayFromZero)
                     If Value <> 0 Then
                         Dim LayerName As String = Admin.AutoCad.Layer.GetSolTypeLayerNameByNumber(i)
                         Dim Entry As String
@@ -255,15 +255,15 @@ Namespace RalriLia
 
                 Dim BoxCenter As Point3d = Pillar.Centroid
 
-                Dim LengthLength As Integer = SolGeneral.gfLenH(_WriteTextLength.Length)
-                Dim LengthArea As Integer = SolGeneral.gfLenH(_WriteTextArea.Length)
+                Dim LengthLength As Integer = Prinevik.PrinevikGeneral.gfLenH(_WriteTextLength.Length)
+                Dim LengthArea As Integer = Prinevik.PrinevikGeneral.gfLenH(_WriteTextArea.Length)
 
                 ' Column widths come from the longest of the two texts in each column times
                 ' TextWidth.
                 Dim BoxWidthEntry As Double = TextWidth * Math.Max(LengthLength, LengthArea)
 
-                LengthLength = SolGeneral.gfLenH(_WriteTextLength.LengthFormula)
-                LengthArea = SolGeneral.gfLenH(_WriteTextArea.LengthFormula)
+                LengthLength = Prinevik.PrinevikGeneral.gfLenH(_WriteTextLength.LengthFormula)
+                LengthArea = Prinevik.PrinevikGeneral.gfLenH(_WriteTextArea.LengthFormula)
 
                 Dim BoxWidthFormula As Double = TextWidth * Math.Max(LengthLength, LengthArea)
 

@@ -10,7 +10,7 @@ Imports cytalia.Common.AutoCad
 Imports cytalia.Common.AutoCad.Version
 Imports cytalia.Sol
 Imports cytalia.Sol.RalriLia
-Imports cytalia.Sol.SolGeneral
+Imports cytalia.Prinevik.PrinevikGeneral
 Namespace RalriLia
 Partial Friend Class cCmd_WriteTextLineOnRectCenter
     ''' <summary>

@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Admin
 Imports cytalia.Common.AutoCad.Version
-Imports cytalia.Sol.SolGeneral
+Imports cytalia.Prinevik.PrinevikGeneral
 Imports cytalia.Sol.SolGlobal
 
 Namespace RalriLia

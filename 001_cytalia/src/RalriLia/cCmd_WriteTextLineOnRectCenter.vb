@@ -7,7 +7,6 @@ Namespace RalriLia
     Partial Friend Class cCmd_WriteTextLineOnRectCenter
 
 
-        Private _TextHeight As Double
 
         Private Const _WallTextColorIndex As Integer = 2
         Private Const _WallTextLayerName As String = "-0002"
@@ -114,7 +113,7 @@ Namespace RalriLia
                             Dim TextPoint As Point3d = PointArray(i)
                             Dim TextString As String = LenthArray(i).ToString
 
-                            Dim TextWidth As Double = TextWidthPerLetter * Sol.SolGeneral.gfLenH(TextString)
+                            Dim TextWidth As Double = TextWidthPerLetter * Prinevik.PrinevikGeneral.gfLenH(TextString)
 
                             ' The text is centred on the point. If the per-letter width is 70 and
                             ' gfLenH returns 4, TextWidth is 280, so X moves left by 140; a height
@@ -393,7 +392,7 @@ Namespace RalriLia
 
                             If Not String.IsNullOrEmpty(Window.Entry) Then
 
-                                Dim TextWidth As Double = TextWidthPerLetter * Sol.SolGeneral.gfLenH(Window.Entry)
+                                Dim TextWidth As Double = TextWidthPerLetter * Prinevik.PrinevikGeneral.gfLenH(Window.Entry)
 
                                 ' The label is centred over the window and sits one text height
                                 ' above the insertion Y. With HoriOrLong 1200 and TextWidth 280, X

@@ -101,7 +101,7 @@ Namespace RalriLia
             ' so the numbers have no gaps.
             Dim tmpScreenOrder As Integer = 1
             Dim tmpCount As Integer = 0
-            SolGeneral.gsStatus(_OwnerForm, "엑셀 복사내용 붙이기...")
+            Prinevik.PrinevikGeneral.gsStatus(_OwnerForm, "엑셀 복사내용 붙이기...")
             Dim CodeLen As Integer = 255
 
             For i = 0 To Lines.Length - 1
@@ -111,13 +111,13 @@ Namespace RalriLia
                 ' Spaces are removed only from code and element. Name, size, unit and formula keep
                 ' theirs.
                 Code = Code.Replace(" ", "")
-                If Code.Length > CodeLen Then Code = SolGeneral.gfLeftH(Code, CodeLen)
+                If Code.Length > CodeLen Then Code = Prinevik.PrinevikGeneral.gfLeftH(Code, CodeLen)
                 ' Rows with an empty code are skipped entirely.
                 If Code.Length = 0 Then Continue For '// PASS(*)
 
                 Dim Element As String = cel(4) & ""
                 Element = Element.Replace(" ", "")
-                If Element.Length > CodeLen Then Element = SolGeneral.gfLeftH(Element, CodeLen)
+                If Element.Length > CodeLen Then Element = Prinevik.PrinevikGeneral.gfLeftH(Element, CodeLen)
                 If Element.Length = 0 Then Element = Code '// PASS(*)
 
                 Dim ColorIndex As String = cel(5) & ""
@@ -135,17 +135,17 @@ Namespace RalriLia
                 End If
 
                 Dim Name As String = cel(1) & ""
-                If Name.Length > CodeLen Then Name = SolGeneral.gfLeftH(Name, CodeLen)
+                If Name.Length > CodeLen Then Name = Prinevik.PrinevikGeneral.gfLeftH(Name, CodeLen)
 
                 Dim Size As String = cel(2) & ""
-                If Size.Length > CodeLen Then Size = SolGeneral.gfLeftH(Size, CodeLen)
+                If Size.Length > CodeLen Then Size = Prinevik.PrinevikGeneral.gfLeftH(Size, CodeLen)
 
                 Dim Unit As String = cel(3) & ""
-                If Unit.Length > CodeLen Then Unit = SolGeneral.gfLeftH(Unit, CodeLen)
+                If Unit.Length > CodeLen Then Unit = Prinevik.PrinevikGeneral.gfLeftH(Unit, CodeLen)
 
 
                 Dim Equ As String = cel(6) & ""
-                If Equ.Length > CodeLen Then Equ = SolGeneral.gfLeftH(Equ, CodeLen)
+                If Equ.Length > CodeLen Then Equ = Prinevik.PrinevikGeneral.gfLeftH(Equ, CodeLen)
 
                 Try
                     Dim RS As Microsoft.Office.Interop.Access.Dao.Recordset
@@ -168,7 +168,7 @@ Namespace RalriLia
                 Catch
                 End Try
             Next i
-            SolGeneral.gsStatus(_OwnerForm, "완료!(엑셀 복사내용 붙이기 " & tmpCount.ToString & " 개)")
+            Prinevik.PrinevikGeneral.gsStatus(_OwnerForm, "완료!(엑셀 복사내용 붙이기 " & tmpCount.ToString & " 개)")
         End Sub
         Private Function GetLines() As String()
             Dim sb As New System.Text.StringBuilder()

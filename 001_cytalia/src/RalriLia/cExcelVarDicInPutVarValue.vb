@@ -183,7 +183,7 @@ Friend Class cExcelVarDicInPutVarValue
 
                 sVarRS.Edit()
 
-                sVarRS.Fields("명칭").Value = Sol.SolGeneral.gfLeftH(iName, 255)
+                sVarRS.Fields("명칭").Value = Prinevik.PrinevikGeneral.gfLeftH(iName, 255)
                 sVarRS.Fields("산식").Value = iFormulaText
                 sVarRS.Update()
 

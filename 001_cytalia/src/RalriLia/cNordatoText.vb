@@ -391,7 +391,7 @@ Friend Class cNordatoText
     '이함수는 SolboxsCollection 원본이 변경됨.
     Private Function GetSolBox(ByRef SolBoxs As List(Of _SolBox), ByVal FindPoint As Autodesk.AutoCAD.Geometry.Point3d) As _SolBox
         For Each oSolbox As _SolBox In SolBoxs
-            If SolCADGeometry.gfIsContainBoxPoint_Round(oSolbox.InsertMinPoint, oSolbox.InsertMaxPoint, FindPoint) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(oSolbox.InsertMinPoint, oSolbox.InsertMaxPoint, FindPoint) = True Then
                 SolBoxs.Remove(oSolbox)
                 Return oSolbox
             End If
@@ -404,7 +404,7 @@ Friend Class cNordatoText
         Dim List_ColorPerNordatoText As New List(Of _NordaToText)
         For iPos As Integer = NordaToTexts.Count - 1 To 0 Step -1
             Dim oNordatoText As _NordaToText = NordaToTexts.Item(iPos)
-            If SolCADGeometry.gfIsContainBoxPoint_Round(SolBox.MinPoint, SolBox.MaxPoint, oNordatoText.Position) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(SolBox.MinPoint, SolBox.MaxPoint, oNordatoText.Position) = True Then
                 List_ColorPerNordatoText.Add(oNordatoText)
                 NordaToTexts.Remove(oNordatoText)
             End If
@@ -472,7 +472,7 @@ Friend Class cNordatoText
 
         For Each oSolbox As _SolBox In cand
             If _BoxConsumed.Contains(oSolbox) Then Continue For
-            If SolCADGeometry.gfIsContainBoxPoint_Round(oSolbox.InsertMinPoint, oSolbox.InsertMaxPoint, FindPoint) Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(oSolbox.InsertMinPoint, oSolbox.InsertMaxPoint, FindPoint) Then
                 ' Once a box is consumed, a second marker at the same corner finds nothing and is
                 ' skipped, so a box's texts are never counted twice.
                 _BoxConsumed.Add(oSolbox)   '반환 즉시 소비(중복 반환 방지)
@@ -498,7 +498,7 @@ Friend Class cNordatoText
             ' A text inside overlapping boxes is counted only once, for whichever box is looked up
             ' first.
             If _TextConsumed.Contains(oNordatoText) Then Continue For
-            If SolCADGeometry.gfIsContainBoxPoint_Round(SolBox.MinPoint, SolBox.MaxPoint, oNordatoText.Position) Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(SolBox.MinPoint, SolBox.MaxPoint, oNordatoText.Position) Then
                 List_ColorPerNordatoText.Add(oNordatoText)
                 _TextConsumed.Add(oNordatoText)
             End If

@@ -331,7 +331,7 @@ Public Class cQa431
 
             Try
                 ' Must come before the collection loop, since _Item.Add rounds with it.
-                _DecPoint = SolCADGlobal.gDecCurrent
+                _DecPoint = RalriLia.RalriLiaGlobal.gDecCurrent
 
                 'Collect Data - BEGIN
                 Dim ItemDict As New Dictionary(Of String, _Item)

@@ -16,7 +16,7 @@ Public Class cQa437
     ''' </summary>
     Public Overrides Sub Run()
         Dim ed As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim CmdName As String = SolCADGlobal.gQACommands.GetCommandText(MyClass.GetType.Name)
+        Dim CmdName As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(MyClass.GetType.Name)
 
         Admin.AutoCad.Editor.WriteMessage(ed, CmdName)
 
@@ -70,7 +70,7 @@ Public Class cQa437
         End If
 
         ' The dialog is shared with cQa438; the class name tells it which command opened it.
-        Application.ShowModelessDialog(New Sol.frmQA437(MyClass.GetType.Name, SolETypeHandleList))
+        Application.ShowModelessDialog(New Prinevik.frmQA437(MyClass.GetType.Name, SolETypeHandleList))
 
     End Sub
 

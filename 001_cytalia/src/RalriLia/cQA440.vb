@@ -17,7 +17,7 @@ Public Class cQa440
     Public Overrides Sub Run()
 
         Dim Editor As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim CmdName As String = SolCADGlobal.gQACommands.GetCommandText(MyClass.GetType.Name)
+        Dim CmdName As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(MyClass.GetType.Name)
 
         Admin.AutoCad.Editor.WriteMessage(Editor, CmdName)
 

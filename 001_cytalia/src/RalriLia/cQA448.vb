@@ -221,7 +221,7 @@ Namespace RalriLia
                     ' 길이 문자열
                     For Each Key As String In BlockNames
                         Dim Block As cBlock = Blocks(Key)(0)
-                        Sol.SolGeneral.gfLenH(Counts(Key))
+                        Prinevik.PrinevikGeneral.gfLenH(Counts(Key))
                     Next
 
                     ' 출력

@@ -5,7 +5,7 @@ Namespace RalriLia
 Public Class cQa152
     Inherits MelteLorCommand
     Public Overrides Sub Run()
-        Dim myFrm As New Sol.frmAutoCadNordaToCode
+        Dim myFrm As New Prinevik.frmAutoCadNordaToCode
         ' Modeless dialog: Run returns at once and the form stays open.
         Application.ShowModelessDialog(myFrm)
     End Sub

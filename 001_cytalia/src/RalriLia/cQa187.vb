@@ -4,7 +4,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Runtime
 
 Namespace RalriLia
-    Public Class cQa187 : Inherits cytalia.RalriLia.MelteLorCommand
+    Public Class cQa187 : Inherits cytalia.MelteLorCommand
         Public Sub New()
             '기본생성자
             MyBase.New()
@@ -15,7 +15,7 @@ Namespace RalriLia
         '''</summary>
         Public Overrides Sub Run()
             Dim Editor As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-            Dim CommandText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+            Dim CommandText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
             Admin.AutoCad.Editor.WriteMessage(Editor, CommandText) : 'Log
             Dim AcSSet As SelectionSet = GetUserSelection_SolType(Editor)
             If AcSSet Is Nothing Then Return ' 사용자 취소

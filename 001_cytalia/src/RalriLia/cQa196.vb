@@ -1,5 +1,5 @@
 Namespace RalriLia
-    Public Class cQa196 : Inherits cytalia.RalriLia.MelteLorCommand
+    Public Class cQa196 : Inherits cytalia.MelteLorCommand
         Public Sub New()
             '기본생성자
             MyBase.New()
@@ -10,7 +10,7 @@ Namespace RalriLia
         '''</summary>
         Public Overrides Sub Run()
             ' Shown modeless, so Run returns at once while the form stays open afterwards.
-            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(New Sol.frmQA196(Me.GetType.Name))
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(New Prinevik.frmQA196(Me.GetType.Name))
         End Sub
     End Class
 End Namespace

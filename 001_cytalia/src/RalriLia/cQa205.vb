@@ -1,5 +1,5 @@
 Namespace RalriLia
-    Public Class cQa205 : Inherits cytalia.RalriLia.MelteLorCommand
+    Public Class cQa205 : Inherits cytalia.MelteLorCommand
         Public Sub New()
             '기본생성자
             MyBase.New()
@@ -13,7 +13,7 @@ Namespace RalriLia
                 ' A modeless show returns at once, so the lock holds only while the form is built
                 ' and shown.
                 Admin.AutoCad.Global.QAFormWorkLock = True
-                Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(New Sol.frmQA205(Me.GetType.Name))
+                Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(New Prinevik.frmQA205(Me.GetType.Name))
             Catch ex As Exception
             Finally
                 Admin.AutoCad.Global.QAFormWorkLock = False

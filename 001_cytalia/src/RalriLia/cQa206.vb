@@ -1,5 +1,5 @@
 Namespace RalriLia
-    Public Class cQa206 : Inherits cytalia.RalriLia.MelteLorCommand
+    Public Class cQa206 : Inherits cytalia.MelteLorCommand
         Public Sub New()
             '기본생성자
             MyBase.New()

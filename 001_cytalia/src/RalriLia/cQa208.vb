@@ -1,5 +1,5 @@
 Namespace RalriLia
-    Public Class cQa208 : Inherits cytalia.RalriLia.MelteLorCommand
+    Public Class cQa208 : Inherits cytalia.MelteLorCommand
         Public Sub New()
             '기본생성자
             MyBase.New()
@@ -9,13 +9,13 @@ Namespace RalriLia
         ''' Run Overrides
         '''</summary>
         Public Overrides Sub Run()
-            Dim CLayer As New cytalia.cCmd_LayerOnOff
+            Dim CLayer As New cytalia.RalriLia.cCmd_LayerOnOff
             ' Layer 0 is switched on for the slab step; the returned flag decides whether it is
             ' switched off again.
             Dim blOnOk As Boolean = CLayer.OnOffLayer("0", True)
 
-            Dim CCommand As New cytalia.cCmd_DrawingSlab
-            CCommand.RunStepSelect(cytalia.cCmd_DrawingSlab.DRAWTYPEENUM.DefPointsLayer)
+            Dim CCommand As New cytalia.RalriLia.cCmd_DrawingSlab
+            CCommand.RunStepSelect(cytalia.RalriLia.cCmd_DrawingSlab.DRAWTYPEENUM.DefPointsLayer)
 
             If blOnOk = True Then '실행전에 없는 경우.
                 CLayer.OnOffLayer("0", False)

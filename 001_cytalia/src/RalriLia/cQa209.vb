@@ -1,5 +1,5 @@
 Namespace RalriLia
-    Public Class cQa209 : Inherits cytalia.RalriLia.MelteLorCommand
+    Public Class cQa209 : Inherits cytalia.MelteLorCommand
         Public Sub New()
             '기본생성자
             MyBase.New()
@@ -9,12 +9,12 @@ Namespace RalriLia
         ''' Run Overrides
         '''</summary>
         Public Overrides Sub Run()
-            Dim CLayer As New cytalia.cCmd_LayerOnOff
+            Dim CLayer As New cytalia.RalriLia.cCmd_LayerOnOff
             ' Layer 0 is switched on for the wall step; the returned flag decides whether it is
             ' switched off again.
             Dim blOnOk As Boolean = CLayer.OnOffLayer("0", True)
 
-            Dim CommandClass As New cytalia.cCmd_DrawingGirderAndWall
+            Dim CommandClass As New cytalia.RalriLia.cCmd_DrawingGirderAndWall
             CommandClass.Run_DefPoints()
 
             If blOnOk = True Then '실행전에 없는 경우.

@@ -17,7 +17,7 @@ Namespace RalriLia
     ''' <summary>
     ''' Only the symbol step runs here; cQa211 adds the block step on the same area.
     ''' </summary>
-    Public Class cQa210 : Inherits cytalia.RalriLia.MelteLorCommand
+    Public Class cQa210 : Inherits cytalia.MelteLorCommand
         Public Sub New()
             '기본생성자
             MyBase.New()
@@ -28,7 +28,7 @@ Namespace RalriLia
         '''</summary>
         Public Overrides Sub Run()
             Dim Editor As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-            Dim CommandText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+            Dim CommandText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
             Dim Database As Database = Editor.Document.Database
             Admin.AutoCad.Editor.WriteMessage(Editor, CommandText) : 'Log
 

@@ -7,7 +7,7 @@ Namespace RalriLia
     ''' <summary>
     ''' Runs two steps in fixed order on one work area.
     ''' </summary>
-    Public Class cQa211 : Inherits cytalia.RalriLia.MelteLorCommand
+    Public Class cQa211 : Inherits cytalia.MelteLorCommand
         Public Sub New()
             '기본생성자
             MyBase.New()
@@ -18,7 +18,7 @@ Namespace RalriLia
         '''</summary>
         Public Overrides Sub Run()
             Dim Editor As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-            Dim CommandText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+            Dim CommandText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
             Dim Database As Autodesk.AutoCAD.DatabaseServices.Database = Editor.Document.Database
             Admin.AutoCad.Editor.WriteMessage(Editor, CommandText) : 'Log
 

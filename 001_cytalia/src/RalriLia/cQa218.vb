@@ -9,7 +9,7 @@ Imports System.Collections.Generic
 Imports acApp = Autodesk.AutoCAD.ApplicationServices
 
 Namespace RalriLia
-    Public Class cQa218 : Inherits cytalia.RalriLia.MelteLorCommand
+    Public Class cQa218 : Inherits cytalia.MelteLorCommand
         Public Sub New()
             '기본생성자
             MyBase.New()
@@ -20,7 +20,7 @@ Namespace RalriLia
         '''</summary>
         Public Overrides Sub Run()
             Dim Editor As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-            Dim CommandText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+            Dim CommandText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
             Admin.AutoCad.Editor.WriteMessage(Editor, CommandText) : 'Log
 
             Dim acSSet As SelectionSet = GetSelectionBlock(Editor)

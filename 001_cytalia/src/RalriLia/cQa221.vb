@@ -1,5 +1,5 @@
 Namespace RalriLia
-    Public Class cQa221 : Inherits cytalia.RalriLia.MelteLorCommand
+    Public Class cQa221 : Inherits cytalia.MelteLorCommand
         Public Sub New()
             '기본생성자
             MyBase.New()
@@ -10,7 +10,7 @@ Namespace RalriLia
         '''</summary>
         Public Overrides Sub Run()
             ' Only forwards to ShowQAOldButton; no document or editor is used here.
-            CadMenu.RalviVanUserButton.ShowQAOldButton()
+            CadMenu.SolNetApiUserButton.ShowQAOldButton()
         End Sub
     End Class
 End Namespace

@@ -1,5 +1,5 @@
 Namespace RalriLia
-    Public Class cQa223 : Inherits cytalia.RalriLia.MelteLorCommand
+    Public Class cQa223 : Inherits cytalia.MelteLorCommand
         Public Sub New()
             '기본생성자
             MyBase.New()
@@ -10,7 +10,7 @@ Namespace RalriLia
         '''</summary>
         Public Overrides Sub Run()
             Dim Editor As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-            Dim CommandText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+            Dim CommandText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
             Admin.AutoCad.Editor.WriteMessage(Editor, CommandText) : 'Log
 
             Dim AreaBox As Admin.AutoCad.SolAreaBox = Admin.AutoCad.SolAreaBox.SelectWorkArea(Editor, CommandText)

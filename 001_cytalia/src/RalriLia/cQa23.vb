@@ -23,7 +23,7 @@ Public Class cQa23
     Dim _SymbolChange_Offset As Double
 
     Public Sub New()
-        Dim strValue As String = Admin.AutoCad.ExtDict.GetFileValue("RALRILIA_ENTRY_FONTHEIGHT")
+        Dim strValue As String = Admin.AutoCad.ExtDict.GetFileValue("SOLCAD_ENTRY_FONTHEIGHT")
         ' Missing file value falls back to height 200; the string is then converted to Double.
         If strValue.Length = 0 Then
             strValue = 200

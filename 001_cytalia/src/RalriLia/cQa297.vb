@@ -17,7 +17,7 @@ Public Class cQa297 : Inherits MelteLorCommand
     ''' </summary>
     Public Overrides Sub Run()
         Dim CadEditor = Application.DocumentManager.MdiActiveDocument.Editor
-        Dim CommandTitleString As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim CommandTitleString As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
         Editor.WriteMessage(CadEditor, CommandTitleString)
         Dim CadPoint As Autodesk.AutoCAD.EditorInput.PromptPointResult
         CadPoint = CadEditor.GetPoint(ControlChars.Lf + "박스의 좌상단 점을 지정하세요")

@@ -6,7 +6,7 @@ Imports cytalia.Admin.AutoCad
 Imports cytalia.Admin.AutoCad.Layer
 Imports cytalia.Common.Util.MathUtil
 Imports cytalia.Sol
-Imports cytalia.Sol.SolGeneral
+Imports cytalia.Prinevik.PrinevikGeneral
 Imports cytalia.RalriLia
 
 Namespace RalriLia
@@ -27,7 +27,7 @@ Public Class cQa298 : Inherits MelteLorCommand
     ''' </summary>
     Public Overrides Sub Run()
         Dim CadEditor = Application.DocumentManager.MdiActiveDocument.Editor
-        Dim CommandTitleString As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim CommandTitleString As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
 
         Admin.AutoCad.Editor.WriteMessage(CadEditor, CommandTitleString)
 

@@ -194,7 +194,7 @@ Public Class cQa30
 	Public Overrides Sub Run()
 
 		Dim Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-		Dim CmdName As String = SolCADGlobal.gQACommands.GetCommandText([GetType].Name)
+		Dim CmdName As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText([GetType].Name)
 		Admin.AutoCad.Editor.WriteMessage(Editor, CmdName)
 
 		Dim Trans = Editor.Document.Database.TransactionManager.StartTransaction()

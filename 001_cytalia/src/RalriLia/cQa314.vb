@@ -21,7 +21,7 @@ Public Class cQa314
 
     Public Overrides Sub Run()
         Dim Editor = Application.DocumentManager.MdiActiveDocument.Editor
-        Dim CommandText = SolCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim CommandText = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
 
         Editor.WriteMessage(CommandText)
 

@@ -10,7 +10,7 @@ Public Class cQa315
     Inherits MelteLorCommand
 
     Public Overrides Sub Run()
-        Dim CommandText = SolCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim CommandText = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
 
         Dim CF As New ClipboardFormula
 

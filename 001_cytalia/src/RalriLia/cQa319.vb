@@ -18,7 +18,7 @@ Public Class cQa319
 
     Public Overrides Sub Run()
         Dim Editor = Application.DocumentManager.MdiActiveDocument.Editor
-        Dim CommandText = SolCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim CommandText = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
 
         Editor.WriteMessage(CommandText)
 

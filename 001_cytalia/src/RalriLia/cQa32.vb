@@ -8,7 +8,7 @@ Public Class cQa32 : Inherits MelteLorCommand
 
     Public Overrides Sub Run()
         Dim EDITOR As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim strHeader As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+        Dim strHeader As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
         Dim DB As Autodesk.AutoCAD.DatabaseServices.Database = EDITOR.Document.Database
 
         EDITOR.WriteMessage(vbLf & strHeader)
@@ -30,7 +30,7 @@ Public Class cQa32R : Inherits MelteLorCommand
 
     Public Overrides Sub Run()
         Dim EDITOR As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim strHeader As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+        Dim strHeader As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
         Dim DB As Autodesk.AutoCAD.DatabaseServices.Database = EDITOR.Document.Database
 
         cytalia.Admin.AutoCad.Editor.WriteMessage(EDITOR, strHeader)

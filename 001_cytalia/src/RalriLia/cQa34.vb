@@ -47,7 +47,7 @@ Public Class cQa34 : Inherits MelteLorCommand
 			' Commit, so an early exit leaves the drawing unchanged.
 			If SS Is Nothing Then Exit Sub
 
-			Dim VarDicFile As String = mSolCADAutoCAD.gfGetVarDicFile()
+			Dim VarDicFile As String = RalriLia.mRalriLiaAutoCAD.gfGetVarDicFile()
 			If VarDicFile.Length = 0 Then Exit Sub
 			Try
 				If Sol.SolDatabase.gfUpgradeVarDicDB(VarDicFile) = False Then Exit Sub
@@ -216,7 +216,7 @@ Public Class cQa34 : Inherits MelteLorCommand
 					Dim P3s As Point3d = .Points(0)
 					For k As Integer = 1 To .Points.Length - 1
 						Dim P3e As Point3d = .Points(k)
-						If SolCADGeometry.gfIsIntersectBoxLine(InsertMinPoint, InsertMaxPoint, P3s, P3e) = True Then
+						If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(InsertMinPoint, InsertMaxPoint, P3s, P3e) = True Then
 							Return dw
 						Else
 							P3s = P3e
@@ -292,7 +292,7 @@ Public Class cQa34 : Inherits MelteLorCommand
 			Dim P3s As Point3d = Points(0)
 			For k As Integer = 1 To Points.Length - 1
 				Dim P3e As Point3d = Points(k)
-				If SolCADGeometry.gfIsIntersectBoxLine(InsertMinPoint, InsertMaxPoint, P3s, P3e) = True Then
+				If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(InsertMinPoint, InsertMaxPoint, P3s, P3e) = True Then
 					Return True
 				Else
 					P3s = P3e
@@ -312,7 +312,7 @@ Public Class cQa34 : Inherits MelteLorCommand
 						' a segment here and Index does not stay -1. Index is the segment's start
 						' vertex; IndexDistance is the distance along the wall from Points(0) to
 						' the label, used for sorting.
-						If SolCADGeometry.gfIsIntersectBoxLine(.InsertMinPoint, .InsertMaxPoint, P3s, P3e) = True Then
+						If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(.InsertMinPoint, .InsertMaxPoint, P3s, P3e) = True Then
 							.Index = k - 1
 							.IndexDistance = Distance + Common.AutoCad.Geometry.GetLineLength2d(P3s, .InsertPoint)
 							Exit For
@@ -415,7 +415,7 @@ Public Class cQa34 : Inherits MelteLorCommand
 			' Orients every wall so that the end chosen by gfPoint3dMinRound4 is Points(0).
 			' Distances along the wall, and so window order and shape, then do not depend on the
 			' direction the polyline was drawn.
-			Dim P1 As Point3d = SolCADGeometry.gfPoint3dMinRound4(Girder.Points(0), Girder.Points(Girder.Points.Length - 1))
+			Dim P1 As Point3d = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(Girder.Points(0), Girder.Points(Girder.Points.Length - 1))
 			If Common.AutoCad.Geometry.EqualPoint2d(P1, Girder.Points(0)) = False Then
 				Array.Reverse(Girder.Points)
 			End If
@@ -476,7 +476,7 @@ Public Class cQa34 : Inherits MelteLorCommand
 				Dim Lengthd As Double = Common.AutoCad.Geometry.GetLineLength2d(StartP3, EndP3)
 				If Distance + Lengthd >= Radius Then
 					Dim DistanceL As Double = Radius - Distance
-					Dim GirderP3 As Point3d = SolCADGeometry.gfGetLineOnDistancePoint(StartP3, EndP3, DistanceL)
+					Dim GirderP3 As Point3d = RalriLia.RalriLiaGeometry.gfGetLineOnDistancePoint(StartP3, EndP3, DistanceL)
 					PointList.Add(GirderP3)
 					Return Radius
 				Else
@@ -496,7 +496,7 @@ Public Class cQa34 : Inherits MelteLorCommand
 				Dim Lengthd As Double = Common.AutoCad.Geometry.GetLineLength2d(StartP3, EndP3)
 				If Distance + Lengthd >= Radius Then
 					Dim DistanceL As Double = Radius - Distance
-					Dim GirderP3 As Point3d = SolCADGeometry.gfGetLineOnDistancePoint(StartP3, EndP3, DistanceL)
+					Dim GirderP3 As Point3d = RalriLia.RalriLiaGeometry.gfGetLineOnDistancePoint(StartP3, EndP3, DistanceL)
 					PointList.Add(GirderP3)
 					Exit Sub
 				Else
@@ -518,7 +518,7 @@ Public Class cQa34 : Inherits MelteLorCommand
 				' Wall shorter than the window: the leftover Radius - Distance is added beyond the
 				' last vertex, along the direction of the last segment.
 				Dim AngleD As Double = Common.AutoCad.Geometry.GetAngle(Points(EndIndex - 1), Points(EndIndex))
-				Dim GirderP3 As Point3d = SolCADGeometry.gfGetMovePoint(Points(EndIndex), AngleD, Radius - Distance)
+				Dim GirderP3 As Point3d = RalriLia.RalriLiaGeometry.gfGetMovePoint(Points(EndIndex), AngleD, Radius - Distance)
 				PointList.Add(GirderP3)
 			End If
 		End Sub

@@ -39,7 +39,7 @@ Namespace RalriLia
                         ' The target lies two text heights away at rotation minus 90°, one line
                         ' below in the text's own direction. Example: height 250 at rotation 0
                         ' gives 500 straight down.
-                        Dim aClonePos As Point3d = SolCADGeometry.gfGetMovePointByRadianCAD(aPosition, aText.Rotation - Math.PI / 2, aSize * 2)
+                        Dim aClonePos As Point3d = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(aPosition, aText.Rotation - Math.PI / 2, aSize * 2)
                         ' The search box spans one text height on each side of the target.
                         Dim aMinPoint = New Point3d(aClonePos.X - aSize, aClonePos.Y - aSize, aClonePos.Z)
                         Dim aMaxPoint = New Point3d(aClonePos.X + aSize, aClonePos.Y + aSize, aClonePos.Z)

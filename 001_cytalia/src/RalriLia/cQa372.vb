@@ -106,7 +106,7 @@ Namespace RalriLia
         ''' </summary>
         Private Function GetAngleRight(ByVal Point1 As Point3d, ByVal Point2 As Point3d) As Double
             '각도는 첫번째 선이 x축을 기준으로 작거나 같고 맨 앞이 P1
-            If SolCADGeometry.gfIsRightLine(Point1, Point2) Then
+            If RalriLia.RalriLiaGeometry.gfIsRightLine(Point1, Point2) Then
                 Return Geometry.GetAngle(Point1, Point2)
             Else
                 Return Geometry.GetAngle(Point2, Point1)

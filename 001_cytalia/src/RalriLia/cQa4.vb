@@ -23,7 +23,7 @@ Namespace RalriLia
         ''' </summary>
         Public Overrides Sub Run()
             Dim Editor As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-            Dim CommandText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+            Dim CommandText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
 
             Admin.AutoCad.Editor.WriteMessage(Editor, CommandText)
 
@@ -44,7 +44,7 @@ Namespace RalriLia
                         ' codes are summed, so the total is a sum of rounded values. For example,
                         ' two texts of 0.0004 give 0 + 0 = 0, not 0.001, and 1.2345 becomes 1.235.
                         ' Prefixing String.Empty turns a Nothing TextString into "".
-                        Dim F As Decimal = Common.Util.MathUtil.Round(CDec(Sol.SolGeneral.gfTextCalc(Sol.SolGeneral.gfSanMaxCon((String.Empty & DBText.TextString).Trim, Sol.SolGlobal.gMainSanLineMax(0), False), False)), 3, MidpointRounding.AwayFromZero)
+                        Dim F As Decimal = Common.Util.MathUtil.Round(CDec(Prinevik.PrinevikGeneral.gfTextCalc(Prinevik.PrinevikGeneral.gfSanMaxCon((String.Empty & DBText.TextString).Trim, Sol.SolGlobal.gMainSanLineMax(0), False), False)), 3, MidpointRounding.AwayFromZero)
                         Dim Code As String = CodeKeyValue.Value
                         ' Texts with a blank CODE are skipped. Keys are not trimmed, so "A1" and
                         ' "A1 " total separately.
@@ -255,7 +255,7 @@ Namespace RalriLia
 
         Public Overrides Sub Run()
             Dim Editor As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-            Dim CommandText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+            Dim CommandText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
 
             Admin.AutoCad.Editor.WriteMessage(Editor, CommandText)
 
@@ -424,7 +424,7 @@ Namespace RalriLia
         ''' </summary>
         Public Overrides Sub Run()
             Dim Editor As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-            Dim CommandText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+            Dim CommandText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
             Admin.AutoCad.Editor.WriteMessage(Editor, CommandText)
             ' 오토캐드 Editor에서 객체 선택 함수 호출 
             Dim SelSet As Autodesk.AutoCAD.EditorInput.SelectionSet = GetSelectionPolyline(Editor)

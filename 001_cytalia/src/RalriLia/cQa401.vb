@@ -95,25 +95,25 @@ Public Class cQa401
 
                 ' Tracks the widest text of each column across all rows, so column positions can
                 ' only be fixed once this loop has finished.
-                tmpDouble = TextWidth * SolGeneral.gfLenH(ConstKind)
+                tmpDouble = TextWidth * Prinevik.PrinevikGeneral.gfLenH(ConstKind)
                 If MaxLenConstKind < tmpDouble Then MaxLenConstKind = tmpDouble
 
-                tmpDouble = TextWidth * SolGeneral.gfLenH(Code)
+                tmpDouble = TextWidth * Prinevik.PrinevikGeneral.gfLenH(Code)
                 If MaxLenCode < tmpDouble Then MaxLenCode = tmpDouble
 
-                tmpDouble = TextWidth * SolGeneral.gfLenH(Name)
+                tmpDouble = TextWidth * Prinevik.PrinevikGeneral.gfLenH(Name)
                 If MaxLenName < tmpDouble Then MaxLenName = tmpDouble
 
-                tmpDouble = TextWidth * SolGeneral.gfLenH(Size)
+                tmpDouble = TextWidth * Prinevik.PrinevikGeneral.gfLenH(Size)
                 If MaxLenSize < tmpDouble Then MaxLenSize = tmpDouble
 
-                tmpDouble = TextWidth * SolGeneral.gfLenH(Unit)
+                tmpDouble = TextWidth * Prinevik.PrinevikGeneral.gfLenH(Unit)
                 If MaxLenUnit < tmpDouble Then MaxLenUnit = tmpDouble
 
-                tmpDouble = TextWidth * SolGeneral.gfLenH(CStr(Sum))
+                tmpDouble = TextWidth * Prinevik.PrinevikGeneral.gfLenH(CStr(Sum))
                 If MaxLenQty < tmpDouble Then MaxLenQty = tmpDouble
 
-                tmpDouble = TextWidth * SolGeneral.gfLenH(Formula)
+                tmpDouble = TextWidth * Prinevik.PrinevikGeneral.gfLenH(Formula)
                 If MaxLenFormula < tmpDouble Then MaxLenFormula = tmpDouble
             Next
 

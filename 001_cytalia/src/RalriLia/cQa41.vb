@@ -19,7 +19,7 @@ Public Class cQa41 : Inherits MelteLorCommand
 
     Public Overrides Sub Run()
         Dim Editor As Editor = Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim sCmdName = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+        Dim sCmdName = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
 
         Admin.AutoCad.Editor.WriteMessage(Editor, $"{sCmdName}")
 
@@ -38,7 +38,7 @@ Public Class cQa41 : Inherits MelteLorCommand
             ' or list is created.
             setText = pfGetText(Editor, "-???????????-*") : If setText Is Nothing Then Exit Sub
 
-            Dim sSanDicFile As String = mSolCADAutoCAD.gfGetSanDicFile()
+            Dim sSanDicFile As String = RalriLia.mRalriLiaAutoCAD.gfGetSanDicFile()
 
             Try
                 ' If this returns False the command stops before anything is written.

@@ -22,7 +22,7 @@ Public Class cQa415
     End Sub
     Public Overrides Sub Run()
         Dim _Editor As Editor = acadApp.DocumentManager.MdiActiveDocument.Editor
-        Dim _CmdText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+        Dim _CmdText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
         Admin.AutoCad.Editor.WriteMessage(_Editor, _CmdText)
         Dim oPP As PromptPointResult = _Editor.GetPoint(vbLf & "문자 삽입점을 지정하세요")
         ' Any status other than OK, including a cancelled pick, ends the command before the dialog

@@ -23,7 +23,7 @@ Public Class cQa416
     End Sub
     Public Overrides Sub Run()
         Dim _Editor As Editor = acadApp.DocumentManager.MdiActiveDocument.Editor
-        Dim _CmdText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+        Dim _CmdText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
         Admin.AutoCad.Editor.WriteMessage(_Editor, _CmdText)
         Dim oSel As SelectionSet = Common.AutoCad.Selection.GetSelection(_Editor)
         ' Nothing selected ends the command before any transaction is started.

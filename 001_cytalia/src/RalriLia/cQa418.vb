@@ -27,7 +27,7 @@ Public Class cQa418
     Private Const _Msg_WorkNothing = "작성할 내용이 없습니다"
     Public Overrides Sub Run()
         Dim _Editor As Editor = acadApp.DocumentManager.MdiActiveDocument.Editor
-        Dim _CmdText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+        Dim _CmdText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
         Admin.AutoCad.Editor.WriteMessage(_Editor, _CmdText)
         ' The project has to be open before totalling; a failed file check or open ends the
         ' command.
@@ -65,18 +65,18 @@ Public Class cQa418
     ''' file prompt.
     ''' </summary>
     Private Function GetSubDicFile(ProjectFile As String) As String
-        Dim Result As String = mSolCADAutoCAD.gfGetMainSubMDBFile()
+        Dim Result As String = RalriLia.mRalriLiaAutoCAD.gfGetMainSubMDBFile()
         If Result.Length = 0 Then '최초로 설정하는 것
             Dim db As DAO.Database = Common.Database.MDB.DaoDBEngine.OpenDatabase(ProjectFile)
             ' MKindDic must contain at least one '|', otherwise index 1 throws.
             Result = SolGlobal.gDicPath & "\" & CType(db.Properties("MKindDic").Value, String).Split("|")(1)
-            If Not IO.File.Exists(Result) Then Result = SolGeneral.gfGetOpenFile(SolGeneral.gOpenFileKind.MainSub)
+            If Not IO.File.Exists(Result) Then Result = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.MainSub)
         Else
             If Not IO.File.Exists(Result) Then
                 Dim db As DAO.Database = Common.Database.MDB.DaoDBEngine.OpenDatabase(ProjectFile)
                 Result = SolGlobal.gDicPath & "\" & CType(db.Properties("MKindDic").Value, String).Split("|")(1)
                 db.Close()
-                If Not IO.File.Exists(Result) Then Result = SolGeneral.gfGetOpenFile(SolGeneral.gOpenFileKind.MainSub)
+                If Not IO.File.Exists(Result) Then Result = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.MainSub)
             End If
         End If
         Return Result

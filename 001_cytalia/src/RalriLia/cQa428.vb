@@ -10,7 +10,7 @@ Namespace RalriLia
     ''' Totals material, labour and expense amounts for coded quantity texts and draws a two-row
     ''' summary table at a picked point.
     ''' </summary>
-    Public Class cQa428 : Inherits SolCAD.MelteLorCommand
+    Public Class cQa428 : Inherits cytalia.MelteLorCommand
 
         Private _SolProject As Sol.SolProject
         Private Const _Msg_WorkNothing As String = "작성할 내용이 없습니다"
@@ -95,11 +95,11 @@ Namespace RalriLia
                 Next
 
                 Dim pSumWonAll As Decimal = pCat1Sum + pCat2Sum + pCat3Sum
-                Dim pWageView As String = Sol.SolGeneral.gfNumberView(pWageQty.ToString)
-                Dim pCat1SumView As String = Sol.SolGeneral.gfNumberView(pCat1Sum.ToString)
-                Dim pCat2SumView As String = Sol.SolGeneral.gfNumberView(pCat2Sum.ToString)
-                Dim pCat3SumView As String = Sol.SolGeneral.gfNumberView(pCat3Sum.ToString)
-                Dim pSumAllView As String = Sol.SolGeneral.gfNumberView(pSumWonAll.ToString)
+                Dim pWageView As String = Prinevik.PrinevikGeneral.gfNumberView(pWageQty.ToString)
+                Dim pCat1SumView As String = Prinevik.PrinevikGeneral.gfNumberView(pCat1Sum.ToString)
+                Dim pCat2SumView As String = Prinevik.PrinevikGeneral.gfNumberView(pCat2Sum.ToString)
+                Dim pCat3SumView As String = Prinevik.PrinevikGeneral.gfNumberView(pCat3Sum.ToString)
+                Dim pSumAllView As String = Prinevik.PrinevikGeneral.gfNumberView(pSumWonAll.ToString)
                 Dim PointOpt As PromptPointOptions
                 Dim PointRes As PromptPointResult
 
@@ -113,16 +113,16 @@ Namespace RalriLia
                 Dim pTextArialWidth As Double = Admin.AutoCad.SolTextStyle.GetWidth(pTextHeight, pTextArial)
                 Dim pStPoint As Point3d = PointRes.Value
                 Dim pGapCnt As Integer = 2
-                Dim pHLenTitle As Integer = Sol.SolGeneral.gfLenH(pWageHeader)
-                Dim pHLen1Header As Integer = Sol.SolGeneral.gfLenH(pHeader1)
-                Dim pHLen2Header As Integer = Sol.SolGeneral.gfLenH(pHeader2)
-                Dim pHLen3Header As Integer = Sol.SolGeneral.gfLenH(pHeader3)
-                Dim pHlenWon As Integer = Sol.SolGeneral.gfLenH(pWonHeader)
-                Dim pWageHLen As Integer = Sol.SolGeneral.gfLenH(pWageView)
-                Dim pHLen1Qty As Integer = Sol.SolGeneral.gfLenH(pCat1SumView)
-                Dim pHLen2Qty As Integer = Sol.SolGeneral.gfLenH(pCat2SumView)
-                Dim pHLen3Qty As Integer = Sol.SolGeneral.gfLenH(pCat3SumView)
-                Dim pHLenSumAll As Integer = Sol.SolGeneral.gfLenH(pSumAllView)
+                Dim pHLenTitle As Integer = Prinevik.PrinevikGeneral.gfLenH(pWageHeader)
+                Dim pHLen1Header As Integer = Prinevik.PrinevikGeneral.gfLenH(pHeader1)
+                Dim pHLen2Header As Integer = Prinevik.PrinevikGeneral.gfLenH(pHeader2)
+                Dim pHLen3Header As Integer = Prinevik.PrinevikGeneral.gfLenH(pHeader3)
+                Dim pHlenWon As Integer = Prinevik.PrinevikGeneral.gfLenH(pWonHeader)
+                Dim pWageHLen As Integer = Prinevik.PrinevikGeneral.gfLenH(pWageView)
+                Dim pHLen1Qty As Integer = Prinevik.PrinevikGeneral.gfLenH(pCat1SumView)
+                Dim pHLen2Qty As Integer = Prinevik.PrinevikGeneral.gfLenH(pCat2SumView)
+                Dim pHLen3Qty As Integer = Prinevik.PrinevikGeneral.gfLenH(pCat3SumView)
+                Dim pHLenSumAll As Integer = Prinevik.PrinevikGeneral.gfLenH(pSumAllView)
 
                 ' A column is as wide as the longer of its header and its value. The last column
                 ' needs no widening because nothing follows it.
@@ -241,7 +241,7 @@ Namespace RalriLia
         End Sub
 
         Private Function GetSubDicFile(ByVal ProjectFile As String) As String
-            Dim pSubFullFile As String = mSolCADAutoCAD.gfGetMainSubMDBFile
+            Dim pSubFullFile As String = RalriLia.mRalriLiaAutoCAD.gfGetMainSubMDBFile
 
             ' An empty configured path and a configured but missing file both fall back to the
             ' project's MKindDic property.
@@ -256,7 +256,7 @@ Namespace RalriLia
 
                 ' If that file is missing, the user is asked to pick it.
                 If IO.File.Exists(pSubFullFile) = False Then
-                    pSubFullFile = Sol.SolGeneral.gfGetOpenFile(Sol.SolGeneral.gOpenFileKind.MainSub)
+                    pSubFullFile = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.MainSub)
                 End If
             ElseIf System.IO.File.Exists(pSubFullFile) = False Then
                 Dim pPrj As Microsoft.Office.Interop.Access.Dao.Database = Common.Database.MDB.DaoDBEngine.OpenDatabase(ProjectFile)
@@ -266,7 +266,7 @@ Namespace RalriLia
                 pPrj.Close()
 
                 If IO.File.Exists(pSubFullFile) = False Then
-                    pSubFullFile = Sol.SolGeneral.gfGetOpenFile(Sol.SolGeneral.gOpenFileKind.MainSub)
+                    pSubFullFile = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.MainSub)
                 End If
             End If
 
@@ -309,7 +309,7 @@ Namespace RalriLia
     ''' <summary>
     ''' Copies selected texts into one Excel column, starting at a cell the user chooses.
     ''' </summary>
-    Public Class cQa429 : Inherits SolCAD.MelteLorCommand
+    Public Class cQa429 : Inherits cytalia.MelteLorCommand
 
         Public Sub New()
             MyBase.New()
@@ -436,7 +436,7 @@ Namespace RalriLia
     ''' <summary>
     ''' Overwrites selected texts with clipboard lines.
     ''' </summary>
-    Public Class cQa430 : Inherits SolCAD.MelteLorCommand
+    Public Class cQa430 : Inherits cytalia.MelteLorCommand
 
         Public Sub New()
             MyBase.New()

@@ -14,7 +14,7 @@ Public Class cQa441
     Inherits MelteLorCommand
 
     Public Overrides Sub Run()
-        Dim mComand As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim mComand As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
         Dim mEditor As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
         Admin.AutoCad.Editor.WriteMessage(mEditor, mComand)
         ' 색인 블록 : Ex)= 5001 : 2

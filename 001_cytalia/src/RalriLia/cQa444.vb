@@ -12,7 +12,7 @@ Public Class cQa444
     Public Overrides Sub Run()
         Dim mDocumentManager As DocumentManager = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager
         Dim mEditor As Autodesk.AutoCAD.EditorInput.Editor = mDocumentManager.MdiActiveDocument.Editor
-        Dim mCommand As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim mCommand As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
         Dim mSolWDCopy As Admin.AutoCad.Util.SolWDCopy = New Admin.AutoCad.Util.SolWDCopy
         '# 포인트 복사
         mSolWDCopy.CopyAtPoint(mCommand)

@@ -17,7 +17,7 @@ Public Class cQa447
     Private Const _PatternText As String = "문자"
 
     Public Overrides Sub Run()
-        Dim mCommand As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType().Name)
+        Dim mCommand As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
         Dim mEditor As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
         Admin.AutoCad.Editor.WriteMessage(mEditor, mCommand)
         Dim mSelectionSet As SelectionSet = Me.GetUserSelection(mEditor, "문자 선택: ")

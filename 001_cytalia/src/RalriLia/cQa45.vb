@@ -31,7 +31,7 @@ Public Class cQa45
         _Inform_ColorIndex = 6
     End Sub
     Public Overrides Sub Run()
-        Dim QaCmdText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+        Dim QaCmdText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
         Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
         Dim Database As Database = Editor.Document.Database
         Dim Trans As Transaction = Database.TransactionManager.StartTransaction
@@ -96,7 +96,7 @@ Public Class cQa45
                 For i As Integer = 0 To SegmentPoint.Length - 1
                     IsnertExtAt = SegmentPoint(i)
                     Dim StrText As String = "L" & idx.ToString & ":" & SegmentLengthAry(i).ToString
-                    Dim TextLength As Double = TextWidth * Sol.SolGeneral.gfLenH(StrText)
+                    Dim TextLength As Double = TextWidth * Prinevik.PrinevikGeneral.gfLenH(StrText)
                     ' Centres the label on the edge midpoint. It moves left by half its estimated
                     ' length (TextWidth times gfLenH of the string) and down by half the height.
                     ' With height 50 and an estimated length of 300, the text starts 150 left of
@@ -193,9 +193,9 @@ Public Class cQa45
                 Dim v1idx As Integer = (j + 1) Mod VertCount
                 Dim Vertex1 As Point3d = SlabPoints(j)
                 Dim Vertex2 As Point3d = SlabPoints(v1idx)
-                If SolCADGeometry.gfIsIntersectBoxLine(TextBoundPoint1, TextBoundPoint2, Vertex1, Vertex2) OrElse
-                             SolCADGeometry.gfIsContainBoxPoint(TextBoundPoint1, TextBoundPoint2, Vertex1) OrElse
-                             SolCADGeometry.gfIsContainBoxPoint(TextBoundPoint1, TextBoundPoint2, Vertex2) Then
+                If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(TextBoundPoint1, TextBoundPoint2, Vertex1, Vertex2) OrElse
+                             RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(TextBoundPoint1, TextBoundPoint2, Vertex1) OrElse
+                             RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(TextBoundPoint1, TextBoundPoint2, Vertex2) Then
                     SelectedTexts.Add(InformText)
                     InformTextList.RemoveAt(i)
                     Exit For

@@ -15,7 +15,7 @@ Public Class cQa46
     End Sub
 
     Public Overrides Sub Run()
-        Dim QaCmdText As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+        Dim QaCmdText As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
         Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
         Dim Database As Database = Editor.Document.Database
         Dim Trans As Transaction = Database.TransactionManager.StartTransaction

@@ -9,7 +9,7 @@ Namespace RalriLia
 ''' text cannot be selected.
 ''' </summary>
 Public Class cQa47
-    Inherits cytalia.Admin.MelteLorCommand
+    Inherits cytalia.MelteLorCommand
 
     Private _Inform_TextHeight As Double
     Private _Inform_LayerName As String

@@ -7,7 +7,7 @@ Imports cytalia.RalriLia.SanInfo
 
 Namespace RalriLia
 Public Class cQa48
-    Inherits cytalia.Admin.MelteLorCommand
+    Inherits cytalia.MelteLorCommand
 
     Public Sub New()
 

@@ -1,6 +1,6 @@
 Namespace RalriLia
 Public Class cQa49
-    Inherits cytalia.Admin.MelteLorCommand
+    Inherits cytalia.MelteLorCommand
 
     Public Sub New()
 

@@ -6,7 +6,7 @@ Imports cytalia.RalriLia.SanInfo
 
 Namespace RalriLia
 Public Class cQa52
-    Inherits cytalia.Admin.MelteLorCommand
+    Inherits cytalia.MelteLorCommand
 
     Public Sub New()
 

@@ -1,7 +1,7 @@
 Namespace RalriLia
 Public Class cQa57
 
-    Inherits cytalia.Admin.MelteLorCommand
+    Inherits cytalia.MelteLorCommand
 
     Public Sub New()
 

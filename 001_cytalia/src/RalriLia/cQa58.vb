@@ -1,6 +1,6 @@
 Namespace RalriLia
 Public Class cQa58
-    Inherits cytalia.Admin.MelteLorCommand
+    Inherits cytalia.MelteLorCommand
 
     Public Sub New()
 

@@ -86,18 +86,18 @@ Namespace RalriLia
         ''' </summary>
         Private Function GetSubDicFile(ProjectFile As String) As String
 
-            Dim tSubDicFile As String = mSolCADAutoCAD.gfGetMainSubMDBFile()
+            Dim tSubDicFile As String = RalriLia.mRalriLiaAutoCAD.gfGetMainSubMDBFile()
             If tSubDicFile.Length = 0 Then
                 Dim tDB As Dao.Database = Common.Database.MDB.DaoDBEngine.OpenDatabase(ProjectFile)
                 tSubDicFile = Sol.SolGlobal.gDicPath & "\" & CStr(tDB.Properties("MKindDic").Value).Split("|")(1)
                 tDB.Close()
-                If System.IO.File.Exists(tSubDicFile) = False Then tSubDicFile = Sol.SolGeneral.gfGetOpenFile(Sol.SolGeneral.gOpenFileKind.MainSub)
+                If System.IO.File.Exists(tSubDicFile) = False Then tSubDicFile = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.MainSub)
             Else
                 If System.IO.File.Exists(tSubDicFile) = False Then
                     Dim tDB As Dao.Database = Common.Database.MDB.DaoDBEngine.OpenDatabase(ProjectFile)
                     tSubDicFile = Sol.SolGlobal.gDicPath & "\" & CStr(tDB.Properties("MKindDic").Value).Split("|")(1)
                     tDB.Close()
-                    If System.IO.File.Exists(tSubDicFile) = False Then tSubDicFile = Sol.SolGeneral.gfGetOpenFile(Sol.SolGeneral.gOpenFileKind.MainSub)
+                    If System.IO.File.Exists(tSubDicFile) = False Then tSubDicFile = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.MainSub)
                 End If
             End If
             Return tSubDicFile

@@ -1,6 +1,6 @@
 Namespace RalriLia
 Public Class cQa62
-    Inherits cytalia.Admin.MelteLorCommand
+    Inherits cytalia.MelteLorCommand
 
     Public Sub New()
 

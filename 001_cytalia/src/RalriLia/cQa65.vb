@@ -10,7 +10,7 @@ Namespace RalriLia
 ''' number, the placeholder 명칭 and 0.
 ''' </summary>
 Public Class cQa65
-    Inherits cytalia.Admin.MelteLorCommand
+    Inherits cytalia.MelteLorCommand
 
     Public Sub New()
 

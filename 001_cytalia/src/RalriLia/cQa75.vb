@@ -58,8 +58,8 @@ Namespace RalriLia
             ''' does not count.
             ''' </summary>
             Function IsContain(MinPoint As Point3d, MaxPoint As Point3d) As Boolean
-                Return (RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, StartPoint) OrElse
-                    RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, EndPoint))
+                Return (RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, StartPoint) OrElse
+                    RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, EndPoint))
             End Function
         End Class
 
@@ -88,7 +88,7 @@ Namespace RalriLia
                 If _ItemList Is Nothing Then Exit Sub
 
                 Dim i As Integer = 0
-                _FontHeight = Val(Admin.AutoCad.ExtDict.GetFileValue("RALRILIA_ELEMENT_FONTHEIGHT"))
+                _FontHeight = Val(Admin.AutoCad.ExtDict.GetFileValue("SOLCAD_ELEMENT_FONTHEIGHT"))
                 ' A missing or non-numeric setting reads as 0, so the height falls back to 50.
                 If _FontHeight = 0 Then _FontHeight = 50
 

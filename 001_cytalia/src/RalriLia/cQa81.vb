@@ -33,7 +33,7 @@ Public Class cQa81
 
         If _ColorPerCodeFormulaList Is Nothing Then Return
 
-        Dim sMainDB As String = mSolCADAutoCAD.gfGetWorkFile()
+        Dim sMainDB As String = RalriLia.mRalriLiaAutoCAD.gfGetWorkFile()
         If sMainDB.Length = 0 Then Return
 
         If Sol.SolDatabase.gfIsOldSolDB(sMainDB) = False Then

@@ -100,7 +100,7 @@ Public Class cQam
                 Dim SourceListKey As Integer = _ListRS.Fields("키").Value
                 ' Names rejected by gfIsFault_VarDic_ListName are skipped after the source has
                 ' been found.
-                If cytalia.Sol.SolGeneral.gfIsFault_VarDic_ListName(TextValue) = True Then Continue For
+                If Prinevik.PrinevikGeneral.gfIsFault_VarDic_ListName(TextValue) = True Then Continue For
                 ' Each copy goes to the end of the display order. With 12 lists, the first copy
                 ' gets 13 and the next gets 14.
                 If pfCopyList(SourceListKey, TextValue, ListMaxCount + 1) = True Then

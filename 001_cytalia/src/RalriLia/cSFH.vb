@@ -10,7 +10,7 @@ Namespace RalriLia
     Public Overrides Sub Run()
 
       Dim ED As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-      Dim sJob As String = SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+      Dim sJob As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
       Admin.AutoCad.Editor.WriteMessage(ED, sJob)
 
       'Select entities

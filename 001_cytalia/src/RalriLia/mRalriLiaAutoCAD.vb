@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports System.Collections.Generic
 imports cytalia.Sol.SolGlobal
-imports cytalia.Sol.SolGeneral
+imports cytalia.Prinevik.PrinevikGeneral
 imports cytalia.Admin.SanDictionary
 imports cytalia.Admin.VarDictionary
 imports cytalia.Admin.LayerDictionary
@@ -129,19 +129,19 @@ Module mRalriLiaAutoCAD
     ''' together.
     ''' </summary>
     Public Function gfSetSanDicMDBFile(sMdbFile As String) As Boolean
-        Return ExtDict.SetFileValue("RALRILIA_MDBFILE_ENTRYDIC", sMdbFile)
+        Return ExtDict.SetFileValue("SOLCAD_MDBFILE_ENTRYDIC", sMdbFile)
     End Function
     Public Function gfGetSanDicMDBFile() As String
-        Return ExtDict.GetFileValue("RALRILIA_MDBFILE_ENTRYDIC")
+        Return ExtDict.GetFileValue("SOLCAD_MDBFILE_ENTRYDIC")
     End Function
     Public Function gfSetVarDicMDBFile(sMdbFile As String) As Boolean
-        Return ExtDict.SetFileValue("RALRILIA_MDBFILE_VARDIC", sMdbFile)
+        Return ExtDict.SetFileValue("SOLCAD_MDBFILE_VARDIC", sMdbFile)
     End Function
     Public Function gfSetMainMDBFile(sMdbFile As String) As Boolean
-        Return ExtDict.SetFileValue("RALRILIA_FILE_MAIN", sMdbFile)
+        Return ExtDict.SetFileValue("SOLCAD_FILE_MAIN", sMdbFile)
     End Function
     Public Function gfGetMainMDBFile() As String
-        Return ExtDict.GetFileValue("RALRILIA_FILE_MAIN")
+        Return ExtDict.GetFileValue("SOLCAD_FILE_MAIN")
     End Function
     ''' <summary>
     ''' With IsNewSetFile False, an unset or missing file returns empty without any dialog. With
@@ -172,10 +172,10 @@ Module mRalriLiaAutoCAD
         Return VarDicMDBFile
     End Function
     Public Function gfSetMainSubMDBFile(sMdbFile As String) As Boolean
-        Return ExtDict.SetFileValue("RALRILIA_FILE_MAINSUB", sMdbFile)
+        Return ExtDict.SetFileValue("SOLCAD_FILE_MAINSUB", sMdbFile)
     End Function
     Public Function gfGetMainSubMDBFile() As String
-        Return ExtDict.GetFileValue("RALRILIA_FILE_MAINSUB")
+        Return ExtDict.GetFileValue("SOLCAD_FILE_MAINSUB")
     End Function
     ''' <summary>
     ''' Same rules as gfGetMainFile, for the RALRILIA_FILE_MAINSUB entry.
@@ -205,7 +205,7 @@ Module mRalriLiaAutoCAD
     End Function
     Public Function gfGetVarDicMDBFile() As String
         '讀取 AutoCAD Extension Dictionary Entry 先前設定的檔案名稱
-        Return ExtDict.GetFileValue("RALRILIA_MDBFILE_VARDIC")
+        Return ExtDict.GetFileValue("SOLCAD_MDBFILE_VARDIC")
     End Function
 
     ''' <summary>
@@ -259,7 +259,7 @@ Module mRalriLiaAutoCAD
     Public Function gfGetWorkFile() As String '取得目前作業中檔案名稱
         '讀取 AutoCAD Extension Dictionary Entry 先前設定的檔案名稱
         '未設定或檔案不存在時, 產生一個對話盒, 要求選擇檔案名稱
-        Dim nWorkFile As String = ExtDict.GetFileValue("RALRILIA_FILE_WORK")
+        Dim nWorkFile As String = ExtDict.GetFileValue("SOLCAD_FILE_WORK")
         If nWorkFile.Length = 0 Then
             nWorkFile = gfGetOpenFile(gOpenFileKind.Work)
             If nWorkFile.Length = 0 Then

@@ -7,7 +7,7 @@ Class Code
     ''' </summary>
     Public Shared Function IsCode(Code As String) As Boolean
         If String.IsNullOrWhiteSpace(Code) Then Return False
-        Return Code.Length = 11 AndAlso Code.Length = SolGeneral.gfLenH(Code)
+        Return Code.Length = 11 AndAlso Code.Length = Prinevik.PrinevikGeneral.gfLenH(Code)
     End Function
 End Class
 End Namespace

@@ -32,7 +32,7 @@ Partial Public Class frmAnalyze
     Public Sub New(ByVal Command As String, ByVal Sels As SelectionSet)
         InitializeComponent()
 
-        SolGeneral.SetImageSizeScale(Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Controls)
 
         MinimizeBox = False
 

@@ -320,7 +320,7 @@ Partial Public Class frmAnalyze
         ' error.
         Visible = False
         Try
-            Call (New SolCAD.WriteGrid).RunGridDataLayer(WorkName, lstKCNSNTL)
+            Call (New RalriLia.WriteGrid).RunGridDataLayer(WorkName, lstKCNSNTL)
             gsStatus(Me, WorkName & " 완료")
             Close()
         Catch ex As System.Exception

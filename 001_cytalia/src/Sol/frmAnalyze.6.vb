@@ -42,32 +42,12 @@ Partial Public Class frmAnalyze
         Public MaxPoint As Point3d
         Public Center As Point3d
         Private _Length As Double
-        Public ReadOnly Property Length As Double
-            Get
-                Return ConvertLength(_Length)
-            End Get
-        End Property
 
         Private _Area As Double
-        Public ReadOnly Property Area As Double
-            Get
-                Return ConvertArea(_Area)
-            End Get
-        End Property
         Public Text As String
         Private _Thickness As Double
-        Public ReadOnly Property Thickness As Double
-            Get
-                Return ConvertLength(_Thickness)
-            End Get
-        End Property
 
         Private _ConstantWidth As Double
-        Public ReadOnly Property ConstantWidth As Double
-            Get
-                Return ConvertLength(_ConstantWidth)
-            End Get
-        End Property
 
         Private _Entry As String
         Private _ExtensionDict As Dictionary(Of String, KeyValue)

@@ -11,7 +11,7 @@ Partial Friend Class frmConfig
         ' 이 호출은 디자이너에 필요합니다.
         InitializeComponent()
         ' Control 속성 reset by design
-        SolGeneral.SetImageSizeScale(Me.Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Me.Controls)
         Common.Windows.Form.EnsureVisible(Me)
         ' 초기 실행 코드는 다음 InitializeComponent() 호출 뒤에 추가하십시오.
         Me.Init()

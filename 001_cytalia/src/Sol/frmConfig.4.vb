@@ -4,7 +4,7 @@ Option Explicit On
 Imports cytalia.Admin
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Admin.Config
-Imports cytalia.SolGeneral
+Imports cytalia.Prinevik.PrinevikGeneral
 Imports System.Drawing.Printing
 Imports System.Security.Cryptography
 Imports System.IO
@@ -251,19 +251,19 @@ Partial Friend Class frmConfig
         Dim tName As Object = eventSender.Name
         Dim vFile As String
         If tName = btnWorkFile.Name Then
-            vFile = SolGeneral.gfGetOpenFile(SolGeneral.gOpenFileKind.Work)
+            vFile = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.Work)
             If vFile.Length Then txtWorkFile.Text = vFile
         ElseIf tName = btnMainFile.Name Then
-            vFile = SolGeneral.gfGetOpenFile(SolGeneral.gOpenFileKind.Main)
+            vFile = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.Main)
             If vFile.Length Then txtMainFile.Text = vFile
         ElseIf tName = btnMainSubFile.Name Then
-            vFile = SolGeneral.gfGetOpenFile(SolGeneral.gOpenFileKind.MainSub)
+            vFile = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.MainSub)
             If vFile.Length Then txtMainSubFile.Text = vFile
         ElseIf tName = btnVarDicFile.Name Then
-            vFile = SolGeneral.gfGetOpenFile(SolGeneral.gOpenFileKind.VarDic)
+            vFile = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.VarDic)
             If vFile.Length Then txtVarDicFile.Text = vFile
         ElseIf tName = btnSanDicFile.Name Then
-            vFile = SolGeneral.gfGetOpenFile(SolGeneral.gOpenFileKind.SanDic)
+            vFile = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.SanDic)
             If vFile.Length Then txtSanDicFile.Text = vFile
         End If
     End Sub

@@ -32,7 +32,7 @@ Public Class frmConfigDefaultFile
 
     Public Sub New()
         InitializeComponent()
-        SolGeneral.SetImageSizeScale(Me.Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Me.Controls)
         ' form화면 강제 조정 
         Common.Windows.Form.EnsureVisible(Me)
     End Sub
@@ -76,19 +76,19 @@ Public Class frmConfigDefaultFile
         Dim senderName = sender.Name
         Dim rtn As String
         If senderName = btnWorkFile.Name Then
-            rtn = SolGeneral.gfGetOpenFile(SolGeneral.gOpenFileKind.Work)
+            rtn = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.Work)
             If rtn.Length <> 0 Then txtWorkFile.Text = rtn
         ElseIf senderName = btnMainFile.Name Then
-            rtn = SolGeneral.gfGetOpenFile(SolGeneral.gOpenFileKind.Main)
+            rtn = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.Main)
             If rtn.Length <> 0 Then txtMainFile.Text = rtn
         ElseIf senderName = btnMainSubFile.Name Then
-            rtn = SolGeneral.gfGetOpenFile(SolGeneral.gOpenFileKind.MainSub)
+            rtn = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.MainSub)
             If rtn.Length <> 0 Then txtMainSubFile.Text = rtn
         ElseIf senderName = btnVarDicFile.Name Then
-            rtn = SolGeneral.gfGetOpenFile(SolGeneral.gOpenFileKind.VarDic)
+            rtn = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.VarDic)
             If rtn.Length <> 0 Then txtVarDicFile.Text = rtn
         ElseIf senderName = btnSanDicFile.Name Then
-            rtn = SolGeneral.gfGetOpenFile(SolGeneral.gOpenFileKind.SanDic)
+            rtn = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.SanDic)
             If rtn.Length <> 0 Then txtSanDicFile.Text = rtn
         End If
     End Sub

@@ -32,7 +32,7 @@ Public Class frmCreateSan
 
         '=======================================================================================================
         '=== 해상도 설정
-        SolGeneral.SetImageSizeScale(Me.Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Me.Controls)
 
         '=======================================================================================================
         '=== 화면을 벗어나면 정위치 시킨다.
@@ -234,7 +234,7 @@ Public Class frmCreateSan
 
         rs = Nothing
 
-        SolGeneral.gsStatus(Owner, "완료! (" & pCount.ToString & " 개)")
+        Prinevik.PrinevikGeneral.gsStatus(Owner, "완료! (" & pCount.ToString & " 개)")
 
     End Sub
 

@@ -24,8 +24,8 @@ Public Class frmFormulaEntryQuickEditor
         MyBase.New()
 
         Me.InitializeComponent()
-        SolGeneral.SetImageSizeScale(Me.Controls)      '디피아이에따른 이미지크기변환
-        SolGeneral.gsImageListSet(Me)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Me.Controls)      '디피아이에따른 이미지크기변환
+        Prinevik.PrinevikGeneral.gsImageListSet(Me)
 
         Call Me.psLoadFormSize()
 

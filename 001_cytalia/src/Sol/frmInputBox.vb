@@ -42,7 +42,7 @@ Public Class frmInputBox
     Public Sub New(FormType As ENUM_FORMTYPE)
         MyBase.New()
         InitializeComponent()
-        SolGeneral.SetImageSizeScale(Me.Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Me.Controls)
         ' FormType must be set before LoadOption, which branches on it.
         Me.FormType = FormType
 

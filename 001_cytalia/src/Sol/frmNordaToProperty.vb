@@ -35,7 +35,7 @@ Public Class frmNordaToProperty
     Public Sub New(ByVal Prop As SolEntityProp)
         InitializeComponent()
 
-        SolGeneral.SetImageSizeScale(Me.Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Me.Controls)
 
         LoadFormSizeFixedToolWindow(Me)
         EnsureVisible(Me)

@@ -9,7 +9,7 @@ Public Class frmOptionSelect
         ' 디자이너에서 이 호출이 필요합니다.
         InitializeComponent()
         '화면해상도에 따른 이미지 크기 변경
-        SolGeneral.SetImageSizeScale(Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Controls)
 
         LoadOption()
         Common.Windows.Form.EnsureVisible(Me)

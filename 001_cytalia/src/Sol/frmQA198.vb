@@ -1,5 +1,5 @@
 Imports System.Drawing
-Imports cytalia.SolGeneral
+Imports cytalia.Prinevik.PrinevikGeneral
 Imports Autodesk.AutoCAD.ApplicationServices.Core
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
@@ -143,7 +143,7 @@ Public Class frmQA198
                             ' ToEntity is True only for the whole-drawing choice, and OrElse then
                             ' skips the box test, so the Nothing buffer is never read. Otherwise
                             ' the item's box must lie inside the chosen area.
-                            If ToEntity OrElse SolCAD.SolCADGeometry.gfIsContainBoxBox(SolAreaBoxBuffer.MinPoint, SolAreaBoxBuffer.MaxPoint, Item.MinPoint, Item.MaxPoint) Then
+                            If ToEntity OrElse RalriLia.RalriLiaGeometry.gfIsContainBoxBox(SolAreaBoxBuffer.MinPoint, SolAreaBoxBuffer.MaxPoint, Item.MinPoint, Item.MaxPoint) Then
                                 Dim key As String = ""
                                 Select Case Item.EntityType
                                     Case _EntityType.Line
@@ -159,11 +159,11 @@ Public Class frmQA198
                                         End With
                                     Case _EntityType.Arc
                                         With DirectCast(Entity, Arc)
-                                            key = Item.EntityType & "|" & Item.EntityName & "|" & SolCAD.SolCADGeometry.gfRound4(.Radius) & "|" & SolCAD.SolCADGeometry.gfRound4(.TotalAngle)
+                                            key = Item.EntityType & "|" & Item.EntityName & "|" & RalriLia.RalriLiaGeometry.gfRound4(.Radius) & "|" & RalriLia.RalriLiaGeometry.gfRound4(.TotalAngle)
                                         End With
                                     Case _EntityType.Circle
                                         With DirectCast(Entity, Circle)
-                                            key = Item.EntityType & "|" & Item.EntityName & "|" & SolCAD.SolCADGeometry.gfRound4(.Radius)
+                                            key = Item.EntityType & "|" & Item.EntityName & "|" & RalriLia.RalriLiaGeometry.gfRound4(.Radius)
                                         End With
                                     Case _EntityType.Blockreference
                                         With DirectCast(Entity, BlockReference)

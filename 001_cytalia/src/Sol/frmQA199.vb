@@ -36,7 +36,7 @@ Namespace Sol
             _NoBlockIcon = True
 
             'Set Image Size according to Scaling Factor
-            SolGeneral.SetImageSizeScale(MyBase.Controls)
+            Prinevik.PrinevikGeneral.SetImageSizeScale(MyBase.Controls)
 
             AddHandler MyBase.CaseInit, AddressOf Me.CaseInit
             AddHandler MyBase.CaseLoadFormSize, AddressOf Me.CaseLoadFormSize
@@ -245,7 +245,7 @@ Namespace Sol
             LineList = Me.GetObjectIdList_AfterWork1_2_3_6(tscWorkArea.SelectedIndex, 1) 'before Run
             If LineList Is Nothing OrElse LineList.Count = 0 Then Exit Sub
             'function
-            Dim oConcatLine As New SolCAD.cCmd_ConcatLine()
+            Dim oConcatLine As New RalriLia.cCmd_ConcatLine()
             Call oConcatLine.ConcatBlockAndLines_AtLockDocument(LineList, True)
             '-----------------------------------
 
@@ -257,7 +257,7 @@ Namespace Sol
             LineList = Me.GetObjectIdList_AfterWork1_2_3_6(tscWorkArea.SelectedIndex, 2) 'before Run
             If LineList Is Nothing OrElse LineList.Count = 0 Then Exit Sub
             'function
-            Dim oBlockContact As New SolCAD.cCmd_BlockContact()
+            Dim oBlockContact As New RalriLia.cCmd_BlockContact()
             Call oBlockContact.OutlineToCenter_AtLockDocument(LineList, True, True)
             '-----------------------------------
 
@@ -269,7 +269,7 @@ Namespace Sol
             LineList = Me.GetObjectIdList_AfterWork1_2_3_6(tscWorkArea.SelectedIndex, 1) 'before Run
             If LineList Is Nothing OrElse LineList.Count = 0 Then Exit Sub
             'function
-            Dim oConcatLine As New SolCAD.cCmd_ConcatLine()
+            Dim oConcatLine As New RalriLia.cCmd_ConcatLine()
             Call oConcatLine.DrawHeadCapLine_AtLockDocument(LineList, True)
             '-----------------------------------
 
@@ -289,7 +289,7 @@ Namespace Sol
             ' An empty BlockList does not stop this step; only having no lines does.
             If LineList.Count = 0 Then Exit Sub
             'function
-            Dim oCmd_PipeAttachWriteBlock = New SolCAD.cCmd_PipeAttachWriteBlock()
+            Dim oCmd_PipeAttachWriteBlock = New RalriLia.cCmd_PipeAttachWriteBlock()
             Call oCmd_PipeAttachWriteBlock.WriteAtLineEndPoint_AtLockDocument(LineList, BlockList, True, True)
             '-----------------------------------
         End Sub
@@ -304,7 +304,7 @@ Namespace Sol
 
             If LineList.Count = 0 Then Exit Sub
             'function
-            Dim oCmd_SplitLineByPipeAttach = New SolCAD.cCmd_SplitLineByPipeAttach()
+            Dim oCmd_SplitLineByPipeAttach = New RalriLia.cCmd_SplitLineByPipeAttach()
             Call oCmd_SplitLineByPipeAttach.SplitLine_AtCallQATool(LineList, BlockList)
             '-----------------------------------
         End Sub
@@ -317,7 +317,7 @@ Namespace Sol
             LineList = Me.GetObjectIdList_AfterWork1_2_3_6(tscWorkArea.SelectedIndex, 5) 'before Run
             If LineList Is Nothing OrElse LineList.Count = 0 Then Exit Sub
             'function
-            Dim oConcatLine As New SolCAD.cCmd_ConcatLine()
+            Dim oConcatLine As New RalriLia.cCmd_ConcatLine()
             Call oConcatLine.ChangePipeAttachLayerInBlock_AtLockDocument(LineList, True)
             '-----------------------------------
 
@@ -380,7 +380,7 @@ Namespace Sol
                                 Catch ex As Exception
                                     Continue For
                                 End Try
-                                If Not SolCAD.SolCADGeometry.gfIsContainBoxBox(targetArea.MinPoint, targetArea.MaxPoint, ptMin, ptMax) Then Continue For
+                                If Not RalriLia.RalriLiaGeometry.gfIsContainBoxBox(targetArea.MinPoint, targetArea.MaxPoint, ptMin, ptMax) Then Continue For
                             End If
 
                             ObjectIdList.Add(oentity.ObjectId)
@@ -441,7 +441,7 @@ Namespace Sol
                                 Catch ex As Exception
                                     Continue For
                                 End Try
-                                If Not SolCAD.SolCADGeometry.gfIsContainBoxBox(targetArea.MinPoint, targetArea.MaxPoint, ptMin, ptMax) Then Continue For
+                                If Not RalriLia.RalriLiaGeometry.gfIsContainBoxBox(targetArea.MinPoint, targetArea.MaxPoint, ptMin, ptMax) Then Continue For
                             End If
                             LineList.Add(oentity.ObjectId)
                         Next
@@ -460,7 +460,7 @@ Namespace Sol
                                     Catch ex As Exception
                                         Continue For
                                     End Try
-                                    If Not SolCAD.SolCADGeometry.gfIsContainBoxBox(targetArea.MinPoint, targetArea.MaxPoint, ptMin, ptMax) Then Continue For
+                                    If Not RalriLia.RalriLiaGeometry.gfIsContainBoxBox(targetArea.MinPoint, targetArea.MaxPoint, ptMin, ptMax) Then Continue For
                                 End If
                                 BlockList.Add(oentity.ObjectId)
                             Next

@@ -18,7 +18,7 @@ Public Class frmQA206
     Public Sub New(ByVal CommandClassName As String)
         MyBase.New(CommandClassName)
 
-        SolGeneral.SetImageSizeScale(Me.Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Me.Controls)
 
         AddHandler MyBase.CaseInit, AddressOf Me.CaseInit
         AddHandler MyBase.CaseShown, AddressOf Me.CaseShown
@@ -158,7 +158,7 @@ Public Class frmQA206
         Dim iCount As Integer
         Dim iId As Integer
 
-        SolGeneral.gsStatus(Me, "로딩...")
+        Prinevik.PrinevikGeneral.gsStatus(Me, "로딩...")
 
         grdList.Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDNone
 
@@ -240,18 +240,18 @@ Public Class frmQA206
 
                 ' Reopened by ObjectId because the sorted list holds only ids and positions.
                 Dim oSlab As Autodesk.AutoCAD.DatabaseServices.Entity = trans.GetObject(oOAP.ObjectId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
-                Dim poly As SolCAD.cPolyline = Nothing
+                Dim poly As RalriLia.cPolyline = Nothing
 
                 Select Case True
                     Case TypeOf oSlab Is Autodesk.AutoCAD.DatabaseServices.Circle
                         Dim ocircle As Autodesk.AutoCAD.DatabaseServices.Circle = oSlab
-                        poly = New SolCAD.cPolyline(ocircle)
+                        poly = New RalriLia.cPolyline(ocircle)
                     Case TypeOf oSlab Is Autodesk.AutoCAD.DatabaseServices.Ellipse
                         Dim oellipse As Autodesk.AutoCAD.DatabaseServices.Ellipse = oSlab
-                        poly = New SolCAD.cPolyline(oellipse)
+                        poly = New RalriLia.cPolyline(oellipse)
                     Case TypeOf oSlab Is Autodesk.AutoCAD.DatabaseServices.Polyline
                         Dim opline As Autodesk.AutoCAD.DatabaseServices.Polyline = oSlab
-                        poly = New SolCAD.cPolyline(opline)
+                        poly = New RalriLia.cPolyline(opline)
                 End Select
 
                 ' The first label whose position lies inside wins.
@@ -284,7 +284,7 @@ Public Class frmQA206
             Next
 
             AutoResizeGrid()
-            SolGeneral.gsStatus(Me, iCount & "개 객체")
+            Prinevik.PrinevikGeneral.gsStatus(Me, iCount & "개 객체")
 
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -297,7 +297,7 @@ Public Class frmQA206
     End Sub
 
 
-    Private Function FindTextAtSlab(p As SolCAD.cPolyline, ByRef Texts() As Autodesk.AutoCAD.DatabaseServices.DBText) As String
+    Private Function FindTextAtSlab(p As RalriLia.cPolyline, ByRef Texts() As Autodesk.AutoCAD.DatabaseServices.DBText) As String
         For Each Text As Autodesk.AutoCAD.DatabaseServices.DBText In Texts
             If p.IsContain(Text.Position) Then
                 Return Text.TextString
@@ -319,8 +319,8 @@ Public Class frmQA206
             trans = db.TransactionManager.StartTransaction
 
             Try
-                SolGeneral.gsStatus(Me, "슬래브 구성...")
-                SolGeneral.gsProgress(Me, 0)
+                Prinevik.PrinevikGeneral.gsStatus(Me, "슬래브 구성...")
+                Prinevik.PrinevikGeneral.gsProgress(Me, 0)
                 grdList.Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDNone
 
                 Dim EraseIds As New Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection
@@ -346,7 +346,7 @@ Public Class frmQA206
                     ' Progress is redrawn only when the whole percent changes.
                     If vNew <> vCurrent Then
                         vCurrent = vNew
-                        SolGeneral.gsProgress(Me, vCurrent)
+                        Prinevik.PrinevikGeneral.gsProgress(Me, vCurrent)
                     End If
 
 
@@ -365,20 +365,20 @@ Public Class frmQA206
 
 
                     Dim oSlab As Autodesk.AutoCAD.DatabaseServices.Entity = trans.GetObject(snObjectId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
-                    Dim xPoly As SolCAD.cPolyline = Nothing
+                    Dim xPoly As RalriLia.cPolyline = Nothing
                     Dim SlabPt As Autodesk.AutoCAD.Geometry.Point3d
                     Select Case True
                         Case TypeOf oSlab Is Autodesk.AutoCAD.DatabaseServices.Circle
                             Dim ocircle As Autodesk.AutoCAD.DatabaseServices.Circle = oSlab
                             SlabPt = ocircle.Center
-                            xPoly = New SolCAD.cPolyline(ocircle)
+                            xPoly = New RalriLia.cPolyline(ocircle)
                         Case TypeOf oSlab Is Autodesk.AutoCAD.DatabaseServices.Ellipse
                             Dim oellipse As Autodesk.AutoCAD.DatabaseServices.Ellipse = oSlab
                             SlabPt = oellipse.Center
-                            xPoly = New SolCAD.cPolyline(oellipse)
+                            xPoly = New RalriLia.cPolyline(oellipse)
                         Case TypeOf oSlab Is Autodesk.AutoCAD.DatabaseServices.Polyline
                             Dim opline As Autodesk.AutoCAD.DatabaseServices.Polyline = oSlab
-                            xPoly = New SolCAD.cPolyline(opline)
+                            xPoly = New RalriLia.cPolyline(opline)
                             ' A polyline's label goes at its centroid. Circles and ellipses use
                             ' their center.
                             SlabPt = xPoly.GetCentroid
@@ -425,11 +425,11 @@ Public Class frmQA206
                 Common.AutoCad.Erase.ReclaimMemory(Editor, EraseIds)
                 Editor.UpdateScreen()
 
-                SolGeneral.gsProgress(Me, 100)
-                SolGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개)")
+                Prinevik.PrinevikGeneral.gsProgress(Me, 100)
+                Prinevik.PrinevikGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개)")
 
             Catch ex As Exception
-                SolGeneral.gsStatus(Me, "오류 - " & ex.Message)
+                Prinevik.PrinevikGeneral.gsStatus(Me, "오류 - " & ex.Message)
 
                 ' The transaction is disposed without Commit, so none of this run's changes reach
                 ' the drawing.

@@ -22,7 +22,7 @@ Public Class frmQA200
     Sub New(CommandClassName As String)
         MyBase.New(CommandClassName)
         _NoBlockIcon = True
-        SolGeneral.SetImageSizeScale(Me.Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Me.Controls)
     End Sub
     Private Sub CaseInit(s As Object, e As EventArgs) Handles Me.CaseInit
         _IsMutiEdit = False
@@ -160,7 +160,7 @@ Public Class frmQA200
     Private Sub AfterWork_PipeAutoSize()
         Dim eList As List(Of Autodesk.AutoCAD.DatabaseServices.ObjectId) = GetObjectIdListLine(tscWorkArea.SelectedIndex)
         If eList IsNot Nothing AndAlso eList.Count <> 0 Then
-            Dim oPipeSize As New SolCAD.cCmd_PipeSize
+            Dim oPipeSize As New RalriLia.cCmd_PipeSize
             oPipeSize.AutoSizeChange_AtLockDocument(eList, True)
         End If
     End Sub
@@ -171,7 +171,7 @@ Public Class frmQA200
         ' when both lists are non-empty.
         GetObjectIdListForLineAndSolE1Block(tscWorkArea.SelectedIndex, eList2, eList1)
         If eList2 IsNot Nothing AndAlso eList1 IsNot Nothing AndAlso eList2.Count <> 0 AndAlso eList1.Count <> 0 Then
-            Dim oPipeWrite As New SolCAD.cCmd_PipeAttachWriteBlock
+            Dim oPipeWrite As New RalriLia.cCmd_PipeAttachWriteBlock
             oPipeWrite.MakeReducer_AtLockDocument(eList2, eList1)
         End If
     End Sub
@@ -180,7 +180,7 @@ Public Class frmQA200
         Dim eList2 As List(Of Autodesk.AutoCAD.DatabaseServices.ObjectId) = Nothing
         GetObjectIdListForLineAndSolE1Block(tscWorkArea.SelectedIndex, eList2, eList1)
         If eList2 IsNot Nothing AndAlso eList1 IsNot Nothing AndAlso eList2.Count <> 0 AndAlso eList1.Count <> 0 Then
-            Dim oPipeWrite As New SolCAD.cCmd_PipeAttachWriteBlock
+            Dim oPipeWrite As New RalriLia.cCmd_PipeAttachWriteBlock
             oPipeWrite.MakeReducer_Cross_AtLockDocument(eList2, eList1)
         End If
     End Sub
@@ -189,7 +189,7 @@ Public Class frmQA200
         Dim eList2 As List(Of Autodesk.AutoCAD.DatabaseServices.ObjectId) = Nothing
         GetObjectIdListForLineAndSolE1Block(tscWorkArea.SelectedIndex, eList2, eList1)
         If eList2 IsNot Nothing AndAlso eList1 IsNot Nothing AndAlso eList2.Count <> 0 AndAlso eList1.Count <> 0 Then
-            Dim oPipeWrite As New SolCAD.cCmd_PipeAttachWriteBlock
+            Dim oPipeWrite As New RalriLia.cCmd_PipeAttachWriteBlock
             oPipeWrite.MakeReducer_FireEquipment_AtLockDocument(eList2, eList1)
         End If
     End Sub
@@ -197,7 +197,7 @@ Public Class frmQA200
     Private Sub AfterWork_SplitLine(Is6m As Boolean)
         Dim eList As List(Of Autodesk.AutoCAD.DatabaseServices.ObjectId) = GetObjectIdListLine(tscWorkArea.SelectedIndex)
         If eList IsNot Nothing AndAlso eList.Count <> 0 Then
-            Dim oPipeSize As New SolCAD.cCmd_SplitLine
+            Dim oPipeSize As New RalriLia.cCmd_SplitLine
             ' The length is passed as whole meters, 6 or 4.
             Dim nMeter As Integer = If(Is6m, 6, 4)
             oPipeSize.SplitMeter_AtLockDocument(eList, nMeter)
@@ -211,7 +211,7 @@ Public Class frmQA200
         ' match, both lists stay Nothing and nothing is inserted.
         GetObjectIdListForLineAndSolE1Block(tscWorkArea.SelectedIndex, eList2, eList1)
         If eList2 IsNot Nothing AndAlso eList2.Count <> 0 Then
-            Dim oPipeWrite As New SolCAD.cCmd_PipeAttachWriteBlock
+            Dim oPipeWrite As New RalriLia.cCmd_PipeAttachWriteBlock
             Call oPipeWrite.WriteAtLineEndPoint_AtLockDocument(eList2, eList1, True, True)
         End If
     End Sub
@@ -255,7 +255,7 @@ Public Class frmQA200
                                 bMax = oExt.MaxPoint
                             Catch ex As Exception : Continue For
                             End Try
-                            If SolCAD.SolCADGeometry.gfIsContainBoxBox(oAreaBox.MinPoint, oAreaBox.MaxPoint, bMin, bMax) = False Then Continue For
+                            If RalriLia.RalriLiaGeometry.gfIsContainBoxBox(oAreaBox.MinPoint, oAreaBox.MaxPoint, bMin, bMax) = False Then Continue For
                         End If
                         eList.Add(oLn.ObjectId)
                     Next
@@ -307,7 +307,7 @@ Public Class frmQA200
                                 bMax = oLn.GeometricExtents.MaxPoint
                             Catch ex As Exception : Continue For
                             End Try
-                            If SolCAD.SolCADGeometry.gfIsContainBoxBox(oAreaBox.MinPoint, oAreaBox.MaxPoint, bMin, bMax) = False Then Continue For
+                            If RalriLia.RalriLiaGeometry.gfIsContainBoxBox(oAreaBox.MinPoint, oAreaBox.MaxPoint, bMin, bMax) = False Then Continue For
                         End If
                         LineList.Add(oLn.ObjectId)
                     Next
@@ -325,7 +325,7 @@ Public Class frmQA200
                                     bMax = oExt.MaxPoint
                                 Catch ex As Exception : Continue For
                                 End Try
-                                If SolCAD.SolCADGeometry.gfIsContainBoxBox(oAreaBox.MinPoint, oAreaBox.MaxPoint, bMin, bMax) = False Then Continue For
+                                If RalriLia.RalriLiaGeometry.gfIsContainBoxBox(oAreaBox.MinPoint, oAreaBox.MaxPoint, bMin, bMax) = False Then Continue For
                             End If
                             BlockList.Add(oBt.ObjectId)
                         Next

@@ -27,7 +27,7 @@ Public Class frmQA204
     Public Sub New(ByVal CommandClassName As String)
         MyBase.New(CommandClassName)
 
-        SolGeneral.SetImageSizeScale(Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Controls)
 
         AddHandler MyBase.CaseInit, AddressOf CaseInit
         AddHandler MyBase.CaseShown, AddressOf CaseShown

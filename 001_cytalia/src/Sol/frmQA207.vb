@@ -27,7 +27,7 @@ Namespace Sol
         Sub New(ByVal CommandClassName As String)
             MyBase.New(CommandClassName)
 
-            SolGeneral.SetImageSizeScale(Me.Controls)
+            Prinevik.PrinevikGeneral.SetImageSizeScale(Me.Controls)
 
             AddHandler MyBase.CaseInit, AddressOf Me.CaseInit
             AddHandler MyBase.CaseShown, AddressOf Me.CaseShown
@@ -146,7 +146,7 @@ Namespace Sol
         Private Shadows Sub CaseLoadGrid(s As Object, e As EventArgs)
             Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
 
-            SolGeneral.gsStatus(Me, "로딩...")
+            Prinevik.PrinevikGeneral.gsStatus(Me, "로딩...")
 
             grdList.Redraw = RedrawSettings.False
 
@@ -274,7 +274,7 @@ Namespace Sol
 
                 AutoResizeGrid()
 
-                SolGeneral.gsStatus(Me, counter & "개 객체")
+                Prinevik.PrinevikGeneral.gsStatus(Me, counter & "개 객체")
 
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
@@ -304,8 +304,8 @@ Namespace Sol
                 Dim Tr As Transaction = Db.TransactionManager.StartTransaction
 
                 Try
-                    SolGeneral.gsStatus(Me, "옹벽 구성...")
-                    SolGeneral.gsProgress(Me, 0)
+                    Prinevik.PrinevikGeneral.gsStatus(Me, "옹벽 구성...")
+                    Prinevik.PrinevikGeneral.gsProgress(Me, 0)
 
                     grdList.Redraw = RedrawSettings.False
 
@@ -332,7 +332,7 @@ Namespace Sol
                         If pValue <> pIndex Then
                             pIndex = pValue
 
-                            SolGeneral.gsProgress(Me, pValue)
+                            Prinevik.PrinevikGeneral.gsProgress(Me, pValue)
                         End If
 
                         Dim oId As ObjectId = CType(grdList.RowData(i), _SelectItem).ObjectId
@@ -401,11 +401,11 @@ Namespace Sol
 
                     Editor.UpdateScreen()
 
-                    SolGeneral.gsProgress(Me, 100)
-                    SolGeneral.gsStatus(Me, "완료! (" & counter.ToString & " 개)")
+                    Prinevik.PrinevikGeneral.gsProgress(Me, 100)
+                    Prinevik.PrinevikGeneral.gsStatus(Me, "완료! (" & counter.ToString & " 개)")
 
                 Catch ex As Exception
-                    SolGeneral.gsStatus(Me, "오류 - " & ex.Message)
+                    Prinevik.PrinevikGeneral.gsStatus(Me, "오류 - " & ex.Message)
                     ' The transaction is disposed without commit, so none of this run's changes
                     ' are kept.
                     Me.Close()

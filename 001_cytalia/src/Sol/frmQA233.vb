@@ -10,7 +10,7 @@ Public Class frmQA233
     Sub New(ByVal CommandClassName As String)
         MyBase.New(CommandClassName)
 
-        SolGeneral.SetImageSizeScale(Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Controls)
 
         AddHandler MyBase.CaseInit, AddressOf CaseInit
         AddHandler MyBase.CaseLoadFormSize, AddressOf CaseLoadFormSize
@@ -133,7 +133,7 @@ Public Class frmQA233
 
                                 ' A block that fails the gfIsContainBoxBox test on its best-fit
                                 ' extents against the area box is left out of every group.
-                                If Not cytalia.RalriLia.RalriLiaGeometry.gfIsContainBoxBox(WorkSolAreaBox.MinPoint, WorkSolAreaBox.MaxPoint,
+                                If Not RalriLia.RalriLiaGeometry.gfIsContainBoxBox(WorkSolAreaBox.MinPoint, WorkSolAreaBox.MaxPoint,
                                                                                   BlockReferenceMinPoint, BlockReferenceMaxPoint) Then
                                     Continue For
                                 End If

@@ -76,7 +76,7 @@ Partial Public Class frmQAS
         MyBase.New()
         InitializeComponent()
         '리소스 로드
-        Call SolGeneral.gsResourceLoad()
+        Call Prinevik.PrinevikGeneral.gsResourceLoad()
 
         'Treeview 설정
         tvSanKind.ImageList = SolGlobal.gTreeviewImageList
@@ -87,8 +87,8 @@ Partial Public Class frmQAS
         tmrLateEnterCellPerList.Interval = 100
 
         '실행할 명령어 이름 
-        _CommandKey = SolCADGlobal.gQACommands.ConvertCommandNameStartWithC(CommandClassName)
-        _CommandName = SolCADGlobal.gQACommands.GetCommandText(_CommandKey)
+        _CommandKey = RalriLia.RalriLiaGlobal.gQACommands.ConvertCommandNameStartWithC(CommandClassName)
+        _CommandName = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(_CommandKey)
         _IsCellDown = True
         _IsSelectionEdit = True
 

@@ -10,7 +10,6 @@ Namespace Sol
 Partial Public Class frmQAS
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents grdList As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
 
     Private Sub SetImageListAll()
         _ImageList = New ImageList()

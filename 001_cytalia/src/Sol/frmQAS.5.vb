@@ -61,7 +61,7 @@ Partial Public Class frmQAS
                     ElseIf LayerKind = PelroVan.Global.LayerValueKindEnum.Length Then
                         ' The ellipse length is taken from a polyline built from the ellipse, not
                         ' from the ellipse itself.
-                        Dim objPolyline As New SolCAD.cPolyline(CType(Entity, AutoCAD.Ellipse))
+                        Dim objPolyline As New RalriLia.cPolyline(CType(Entity, AutoCAD.Ellipse))
                         Return Math.Round(objPolyline.BasePolyline.Length / Common.AutoCad.Unit.Length,
                             PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
                     End If

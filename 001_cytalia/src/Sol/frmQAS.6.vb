@@ -4,7 +4,7 @@ Imports C1.Win.C1FlexGrid.Classic
 Imports Microsoft.Office.Interop.Access
 Imports cytalia.Common.Windows
 Imports cytalia.Common.Database.MDB
-Imports cytalia.RalriLia.mSolCADAutoCAD
+Imports cytalia.RalriLia.mRalriLiaAutoCAD
 Imports cytalia.Admin.AutoCad
 Imports cytalia.PelroVan
 Imports cytalia.Admin
@@ -16,7 +16,7 @@ Imports cytalia.Admin.AutoCad.SolOleDraw
 
 Namespace Sol
 Partial Public Class frmQAS
-    Inherits Form
+    Inherits System.Windows.Forms.Form
 
     '산목 List GridCol용 변수
 

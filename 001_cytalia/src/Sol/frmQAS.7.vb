@@ -13,7 +13,6 @@ Partial Public Class frmQAS
     Inherits System.Windows.Forms.Form
 
     Public WithEvents txtGridPerList As System.Windows.Forms.TextBox
-    Public WithEvents tsImageName As System.Windows.Forms.ToolStripStatusLabel
 
 #Region "신규생성"
 

@@ -554,7 +554,7 @@ Public Class frmQAToolArchiBase
         If ListName.Length = 0 Then Return False
         ' 문자열 자르기
         ListName = gfLeftH(ListName, _DB.TableDefs("목록").Fields("명칭").Size)
-        If SolGeneral.gfIsFault_VarDic_ListName(ListName) Then
+        If Prinevik.PrinevikGeneral.gfIsFault_VarDic_ListName(ListName) Then
             MessageBox.Show("목록명칭에 사용할 수 없는 문자가 있는지 확인하세요." & vbCrLf & "제한문자(" & New String(gFAULT_VARDIC_LISTNAME) & ")", "제한문자 사용!")
             Return False
         End If
@@ -1278,7 +1278,7 @@ Public Class frmQAToolArchiBase
 
                 If Formula.Trim.Length = 0 Then
                     .Cell(CellPropertySettings.flexcpBackColor, i, FormulaCol) = gERR_COLOR_CALC
-                ElseIf Not SolCADGeneral.gfParenthesesOk(Formula) Then
+                ElseIf Not RalriLia.RalriLiaGeneral.gfParenthesesOk(Formula) Then
                     ' Unbalanced parentheses are marked yellow and not evaluated.
                     .Cell(CellPropertySettings.flexcpBackColor, i, FormulaCol) = Color.Yellow
 
@@ -1295,7 +1295,7 @@ Public Class frmQAToolArchiBase
             For i = .FixedRows To .Rows - 1
                 Dim Func As String = .TextMatrix(i, FuncCol)
                 If Func.StartsWith("=") Then
-                    If Not SolCADGeneral.gfParenthesesOk(Func) Then
+                    If Not RalriLia.RalriLiaGeneral.gfParenthesesOk(Func) Then
                         .Cell(CellPropertySettings.flexcpBackColor, i, FuncCol) = gERR_COLOR_PARENTHESES
                     End If
                     ' Checked after the parentheses test, so an unknown function name overrides
@@ -1362,7 +1362,7 @@ Public Class frmQAToolArchiBase
                     Exit Sub
                 End If
 
-                If SolGeneral.gfIsFault_VarDic_VarName(sValue) Then
+                If Prinevik.PrinevikGeneral.gfIsFault_VarDic_VarName(sValue) Then
                     vGrid.Text = gBeforeText
                     MessageBox.Show("변수에 사용할 수 없는 문자가 있는지 확인하세요." & vbCrLf & "제한문자(" & New String(gFAULT_VARDIC_VARNAME) & ")", "제한문자 사용!")
                     Exit Sub

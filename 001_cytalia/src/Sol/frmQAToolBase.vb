@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Imports cytalia.Common
 Imports cytalia.Common.Windows
 Imports cytalia.Admin.AutoCad
-Imports cytalia.RalriLia.SolCADGlobal
+Imports cytalia.RalriLia.RalriLiaGlobal
 Namespace Sol
 ''' <summary>
 ''' Base window for the QA tools. Derived tools supply their behaviour by handling the protected
@@ -294,14 +294,14 @@ Public Class frmQAToolBase
     ''' window open.
     ''' </summary>
     Private Function Run() As Boolean
-        If IsGoodDocument() = False Then SolGeneral.gsStatus(Me, _MSG_DIFFERENT_FILE) : Return False
+        If IsGoodDocument() = False Then Prinevik.PrinevikGeneral.gsStatus(Me, _MSG_DIFFERENT_FILE) : Return False
         Try
             mnuRun.Enabled = False : tsbRun.Enabled = False
             Dim BoolArgs As New BoolEventArgs(False)
             RaiseEvent CaseRun(Me, BoolArgs)
             Return BoolArgs.Bool
         Catch ex As Exception
-            SolGeneral.gsStatus(Me, ex.Message)
+            Prinevik.PrinevikGeneral.gsStatus(Me, ex.Message)
             Return False
         Finally
             mnuRun.Enabled = True : tsbRun.Enabled = True
@@ -386,7 +386,7 @@ Public Class frmQAToolBase
     ''' </summary>
     Protected Sub SetSelectItem()
         If _IsSelectAuto = False Then Exit Sub
-        If IsGoodDocument() = False Then SolGeneral.gsStatus(Me, _MSG_DIFFERENT_FILE) : Exit Sub
+        If IsGoodDocument() = False Then Prinevik.PrinevikGeneral.gsStatus(Me, _MSG_DIFFERENT_FILE) : Exit Sub
         If _IsGridLoaded = False Then Exit Sub
         If grdList.Rows = grdList.FixedRows Then Exit Sub
         If grdList.Row = _BeforeRow Then Exit Sub

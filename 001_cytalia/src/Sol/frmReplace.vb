@@ -41,7 +41,7 @@ Public Class frmReplace
         
         ' 이 호출은 디자이너에 필요합니다.
         InitializeComponent()
-        SolGeneral.SetImageSizeScale(Me.Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Me.Controls)
         Common.Windows.Form.EnsureVisible(Me)
 
     End Sub

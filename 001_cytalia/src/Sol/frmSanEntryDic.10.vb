@@ -66,7 +66,7 @@ Partial Public Class frmSanEntryDic
 
         nUpdated = 0
         nProgress_Old = -1
-        SolGeneral.gsProgress(Me, 0)
+        Prinevik.PrinevikGeneral.gsProgress(Me, 0)
         ' Repainting is suspended while many cells change and is restored after the loop.
         grdDic.Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDNone
         For v = 0 To aGridRow.Length - 1
@@ -74,7 +74,7 @@ Partial Public Class frmSanEntryDic
             ' give 33, 67 and 100.
             nProgress = CInt(((v + 1) / aGridRow.Length) * 100)
             If nProgress <> nProgress_Old Then
-                SolGeneral.gsProgress(Me, nProgress)
+                Prinevik.PrinevikGeneral.gsProgress(Me, nProgress)
                 nProgress_Old = nProgress
             End If
 
@@ -126,8 +126,8 @@ Partial Public Class frmSanEntryDic
                 nUpdated = nUpdated + 1
             End If
         Next v
-        SolGeneral.gsStatus(Me, "메인사전의 사전과 산목으로 갱신 완료! (" & nUpdated.ToString() & " 개)")
-        SolGeneral.gsProgress(Me, 100)
+        Prinevik.PrinevikGeneral.gsStatus(Me, "메인사전의 사전과 산목으로 갱신 완료! (" & nUpdated.ToString() & " 개)")
+        Prinevik.PrinevikGeneral.gsProgress(Me, 100)
         grdDic.Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDDirect
 
         If Not rsMain Is Nothing Then rsMain.Close()
@@ -212,14 +212,14 @@ Partial Public Class frmSanEntryDic
 
         nUpdated = 0
         nProgress_Old = -1
-        SolGeneral.gsProgress(Me, 0)
+        Prinevik.PrinevikGeneral.gsProgress(Me, 0)
         ' A failure stops the loop, but entries already updated stay written. bOK remains False,
         ' so the completion message is not shown.
         Try
             For b1 = 0 To nRecordCount - 1
                 nProgress = CInt(((b1 + 1) / nRecordCount) * 100)
                 If nProgress <> nProgress_Old Then
-                    SolGeneral.gsProgress(Me, nProgress)
+                    Prinevik.PrinevikGeneral.gsProgress(Me, nProgress)
                     nProgress_Old = nProgress
                 End If
 
@@ -269,7 +269,7 @@ Partial Public Class frmSanEntryDic
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         Finally
-            SolGeneral.gsProgress(Me, 100)
+            Prinevik.PrinevikGeneral.gsProgress(Me, 100)
             aItem = Nothing
         End Try
 
@@ -285,7 +285,7 @@ Partial Public Class frmSanEntryDic
         Me.Cursor = Cursors.Default
 
         If bOK = True Then
-            SolGeneral.gsStatus(Me, "메인사전의 사전과 산목으로 갱신 완료! (" & nUpdated.ToString() & " 개)")
+            Prinevik.PrinevikGeneral.gsStatus(Me, "메인사전의 사전과 산목으로 갱신 완료! (" & nUpdated.ToString() & " 개)")
         End If
     End Sub
 

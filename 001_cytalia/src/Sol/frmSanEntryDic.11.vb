@@ -1,6 +1,6 @@
 Imports C1.Win.C1FlexGrid.Classic
 Imports Microsoft.Office.Interop.Access.Dao
-Imports cytalia.RalriLia.mSolCADAutoCAD
+Imports cytalia.RalriLia.mRalriLiaAutoCAD
 
 Namespace Sol
 Partial Public Class frmSanEntryDic
@@ -106,7 +106,7 @@ Partial Public Class frmSanEntryDic
 
         End With
 
-        Call cytalia.Sol.SolGeneral.gsStatus(Me, "이동 완료!")
+        Call Prinevik.PrinevikGeneral.gsStatus(Me, "이동 완료!")
 
     End Sub
 
@@ -123,10 +123,10 @@ Partial Public Class frmSanEntryDic
             lblCurrSanDicFile.Text = _SANDICFILE_CAPTION & _DBName
             Call psColorIsCADMDBFile()
 
-            Call cytalia.Sol.SolGeneral.gsStatus(Me, "현재도면의 산출사전으로 등록 완료!")
+            Call Prinevik.PrinevikGeneral.gsStatus(Me, "현재도면의 산출사전으로 등록 완료!")
         Else
             Call psColorIsCADMDBFile()
-            Call cytalia.Sol.SolGeneral.gsStatus(Me, "현재도면의 산출사전으로 등록 실패!")
+            Call Prinevik.PrinevikGeneral.gsStatus(Me, "현재도면의 산출사전으로 등록 실패!")
         End If
     End Sub
 
@@ -276,7 +276,7 @@ Partial Public Class frmSanEntryDic
                 End If
             Next
 
-            Call cytalia.Sol.SolGeneral.gsStatus(Me, "바꾸기 완료! (" & sCount.ToString & " 개)")
+            Call Prinevik.PrinevikGeneral.gsStatus(Me, "바꾸기 완료! (" & sCount.ToString & " 개)")
 
         End With
     End Sub
@@ -332,7 +332,7 @@ Partial Public Class frmSanEntryDic
                 End If
             Next
 
-            Call cytalia.Sol.SolGeneral.gsStatus(Me, "바꾸기 완료! (" & sCount.ToString & " 개)")
+            Call Prinevik.PrinevikGeneral.gsStatus(Me, "바꾸기 완료! (" & sCount.ToString & " 개)")
 
         End With
     End Sub
@@ -397,7 +397,7 @@ Partial Public Class frmSanEntryDic
                 End If
             Next
 
-            Call cytalia.Sol.SolGeneral.gsStatus(Me, "바꾸기 완료! (" & sCount.ToString & " 개)")
+            Call Prinevik.PrinevikGeneral.gsStatus(Me, "바꾸기 완료! (" & sCount.ToString & " 개)")
 
         End With
     End Sub
@@ -429,7 +429,7 @@ Partial Public Class frmSanEntryDic
 
         End With
 
-        Call cytalia.Sol.SolGeneral.gsStatus(Me, "다른 이름으로 저장 완료!")
+        Call Prinevik.PrinevikGeneral.gsStatus(Me, "다른 이름으로 저장 완료!")
 
     End Sub
 
@@ -459,7 +459,7 @@ Partial Public Class frmSanEntryDic
         Dim iCount As Integer
 
         iCount = New cytalia.Sol.Cad.GridOutput(grdDic).Output(False)
-        Call cytalia.Sol.SolGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
+        Call Prinevik.PrinevikGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
     End Sub
 
     Private Sub mnuTool_GridOutput_LayerNoDuplication_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTool_GridOutput_LayerNoDuplication.Click
@@ -469,7 +469,7 @@ Partial Public Class frmSanEntryDic
         Dim iCount As Integer
 
         iCount = New cytalia.Sol.Cad.GridOutput(grdDic).Output(True)
-        Call cytalia.Sol.SolGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
+        Call Prinevik.PrinevikGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
     End Sub
 
     Private Sub mnuTool_GridOutput_Notepad_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTool_GridOutput_Notepad.Click
@@ -479,7 +479,7 @@ Partial Public Class frmSanEntryDic
         Dim iCount As Integer
 
         iCount = New cytalia.Sol.Cad.GridOutput(grdDic).Output_Notepad
-        Call cytalia.Sol.SolGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
+        Call Prinevik.PrinevikGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
     End Sub
 
     Private Sub mnuTool_GridOutput_Excel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTool_GridOutput_Excel.Click
@@ -489,7 +489,7 @@ Partial Public Class frmSanEntryDic
         Dim iCount As Integer
 
         iCount = New cytalia.Sol.Cad.GridOutput(grdDic).Output_Excel("산출사전_그리드")
-        Call cytalia.Sol.SolGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
+        Call Prinevik.PrinevikGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
     End Sub
 
     Private Sub mnuTool_AddVarDic_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTool_AddVarDic.Click
@@ -499,7 +499,7 @@ Partial Public Class frmSanEntryDic
         Dim iCount As Integer
 
         iCount = New cytalia.Sol.Cad.GridOutput(grdDic).Output_VarDic
-        Call cytalia.Sol.SolGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
+        Call Prinevik.PrinevikGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
     End Sub
 
     Private Sub mnuTool_AddVarDicByList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTool_AddVarDicByList.Click
@@ -511,7 +511,7 @@ Partial Public Class frmSanEntryDic
         ' This entry works on the selection in grdList, not grdDic, and passes the whole
         ' dictionary recordset along.
         iCount = New cytalia.Sol.Cad.GridOutput(grdList).Output_VarDicByList(_DicRS)
-        Call cytalia.Sol.SolGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
+        Call Prinevik.PrinevikGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
     End Sub
 
     Private Sub mnuTool_AddVarDicQuickSan_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTool_AddVarDicQuickSan.Click

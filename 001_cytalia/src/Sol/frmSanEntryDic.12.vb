@@ -111,7 +111,7 @@ Partial Public Class frmSanEntryDic
                 .Select(nLastRow, .Col, nStartRow, .Col)
                 pfLoadDic()
             End If
-            SolGeneral.gsStatus(Me, "목록 붙이기 완료! (" & nCount & " 개)")
+            Prinevik.PrinevikGeneral.gsStatus(Me, "목록 붙이기 완료! (" & nCount & " 개)")
         End With
     End Sub
 
@@ -195,7 +195,7 @@ Partial Public Class frmSanEntryDic
                     .Select(nLastRow, .Col, nStartRow, .Col)
                     pfLoadDic()
                 End If
-                SolGeneral.gsStatus(Me, "목록 붙이기 완료! (" & nCount & " 개)")
+                Prinevik.PrinevikGeneral.gsStatus(Me, "목록 붙이기 완료! (" & nCount & " 개)")
             End With
         End If
     End Sub
@@ -257,7 +257,7 @@ Partial Public Class frmSanEntryDic
                 .Select(nLastRow, .Col, nStartRow, .Col)
                 pfLoadDic()
             End If
-            SolGeneral.gsStatus(Me, "목록 붙이기 완료! (" & nCount & " 개)")
+            Prinevik.PrinevikGeneral.gsStatus(Me, "목록 붙이기 완료! (" & nCount & " 개)")
         End With
     End Sub
 

@@ -58,7 +58,7 @@ Partial Public Class frmSanEntryDic
         ' 이 호출은 디자이너에 필요합니다.
         InitializeComponent()
 
-        SolGeneral.SetImageSizeScale(Me.Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Me.Controls)
 
         psInitControl()
 

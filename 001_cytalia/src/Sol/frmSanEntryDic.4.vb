@@ -289,7 +289,7 @@ Partial Public Class frmSanEntryDic
         Dim sCADDBName As String
 
         ' A dictionary file linked to the open drawing takes precedence over the last file used.
-        sCADDBName = SolCAD.mSolCADAutoCAD.gfGetSanDicMDBFile
+        sCADDBName = RalriLia.mRalriLiaAutoCAD.gfGetSanDicMDBFile
 
         If sCADDBName.Length = 0 Then
             sDBName = GetSetting("SOLNETAPI", "산출사전", "FileName", "")
@@ -453,7 +453,7 @@ Partial Public Class frmSanEntryDic
     Private Sub mnuFile_OpenVarDic_Click(sender As Object, e As EventArgs) Handles mnuFile_OpenDic.Click
         Dim sFileName As String
 
-        sFileName = gfGetOpenFile(SolGeneral.gOpenFileKind.SanDic)
+        sFileName = gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.SanDic)
         ' An empty name means the dialog was cancelled.
         If sFileName.Length = 0 Then Exit Sub
         If Not pfOpenDB(sFileName) Then Exit Sub

@@ -5,7 +5,6 @@ Namespace Sol
 Partial Public Class frmSanEntryDic
     Inherits System.Windows.Forms.Form
 
-    Public Property ReplaceSource As String
 #Region "그리드"
 
     Private Sub grdList_AfterEdit(sender As Object, e As C1.Win.C1FlexGrid.RowColEventArgs) _

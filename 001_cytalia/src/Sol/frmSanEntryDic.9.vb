@@ -84,7 +84,7 @@ Partial Public Class frmSanEntryDic
 
             iSel = .SelectedRows
             iR = -1
-            SolGeneral.gsProgress(Me, 0)
+            Prinevik.PrinevikGeneral.gsProgress(Me, 0)
 
             ' Repainting is suspended for the loop and restored in Finally, even when a row
             ' throws.
@@ -97,7 +97,7 @@ Partial Public Class frmSanEntryDic
                     ' when this whole percent changes.
                     s = CInt((i + 1) / iSel * 100)
                     If s <> iR Then
-                        SolGeneral.gsProgress(Me, s)
+                        Prinevik.PrinevikGeneral.gsProgress(Me, s)
                         iR = s
                     End If
 
@@ -136,13 +136,13 @@ Partial Public Class frmSanEntryDic
                     End If
                 Next i
 
-                SolGeneral.gsStatus(Me, "공사의 산출로 갱신 완료! (" & cntChg.ToString & " 개)")
+                Prinevik.PrinevikGeneral.gsStatus(Me, "공사의 산출로 갱신 완료! (" & cntChg.ToString & " 개)")
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
             Finally
 
                 ' Progress is always left at 100, whether or not an error occurred.
-                SolGeneral.gsProgress(Me, 100)
+                Prinevik.PrinevikGeneral.gsProgress(Me, 100)
                 .Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDDirect
             End Try
         End With
@@ -251,13 +251,13 @@ Partial Public Class frmSanEntryDic
         Dim cntChg As Integer = 0
 
         iSel = -1
-        SolGeneral.gsProgress(Me, 0)
+        Prinevik.PrinevikGeneral.gsProgress(Me, 0)
 
         Try
             For i = 0 To iR - 1
                 s = CInt((i + 1) / iR * 100)
                 If s <> iSel Then
-                    SolGeneral.gsProgress(Me, s)
+                    Prinevik.PrinevikGeneral.gsProgress(Me, s)
                     iSel = s
                 End If
 
@@ -288,7 +288,7 @@ Partial Public Class frmSanEntryDic
             MessageBox.Show(ex.Message)
         Finally
 
-            SolGeneral.gsProgress(Me, 100)
+            Prinevik.PrinevikGeneral.gsProgress(Me, 100)
             vRes = Nothing
         End Try
 
@@ -309,7 +309,7 @@ Partial Public Class frmSanEntryDic
         Me.Cursor = Cursors.Default
 
         If bProgress Then
-            SolGeneral.gsStatus(Me, "공사의 산출로 갱신 완료! (" & cntChg.ToString & " 개)")
+            Prinevik.PrinevikGeneral.gsStatus(Me, "공사의 산출로 갱신 완료! (" & cntChg.ToString & " 개)")
         End If
     End Sub
 End Class

@@ -11,7 +11,7 @@ Public Class frmSelectList
     Public Sub New()
         InitializeComponent()
 
-        SolGeneral.SetImageSizeScale(Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Controls)
 
         Call psInitGrid()
 

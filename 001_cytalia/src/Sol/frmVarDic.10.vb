@@ -4,7 +4,7 @@ Option Explicit On
 Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1FlexGrid.Classic
 Imports cytalia.Common.Database
-Imports cytalia.RalriLia.mSolCADAutoCAD
+Imports cytalia.RalriLia.mRalriLiaAutoCAD
 
 Namespace Sol
 Partial Public Class frmVarDic

@@ -33,7 +33,7 @@ Partial Public Class frmVarDic
             ' The database file on disk is copied as is, and an existing target file is
             ' overwritten.
             File.Copy(_DBName, tFullFilename, True)
-            SolGeneral.gsStatus(Me, "다른 이름으로 저장 완료!")
+            Prinevik.PrinevikGeneral.gsStatus(Me, "다른 이름으로 저장 완료!")
         End If
     End Sub
 
@@ -98,7 +98,7 @@ Partial Public Class frmVarDic
                 grdVar.IsSelected(row) = True
             Next
         End If
-        SolGeneral.gsStatus(Me, s & " (" & tList.Count.ToString & " 개)")
+        Prinevik.PrinevikGeneral.gsStatus(Me, s & " (" & tList.Count.ToString & " 개)")
     End Sub
     Private Function FindAtFormula(ByVal VarName As String, ByVal FindCol As Integer) As Boolean
         With grdFormula
@@ -124,13 +124,13 @@ Partial Public Class frmVarDic
         End If
         If MessageBox.Show("변수사전 전체 작업입니다." & vbCrLf & vbCrLf & "실행하시겠습니까?", s, MessageBoxButtons.OKCancel) <> DialogResult.OK Then Exit Sub
 
-        SolGeneral.gsStatus(Me, "공용변수 갱신...")
+        Prinevik.PrinevikGeneral.gsStatus(Me, "공용변수 갱신...")
         psReTakeSharedVar()
         ' Both grids are reloaded because the variable and formula tables were rewritten
         ' underneath them.
         pfLoadVar()
         pfLoadFormula()
-        SolGeneral.gsStatus(Me, "완료!")
+        Prinevik.PrinevikGeneral.gsStatus(Me, "완료!")
     End Sub
     Private Sub psReTakeSharedVar()
         With _ListRS

@@ -180,7 +180,7 @@ Partial Public Class frmVarDic
                                       Handles mnuTool_ExcelOutPut.Click
 
         If mnuTool.Enabled Then
-            Dim ExcelOutput As New SolCAD.cExcelVarDicOutPut
+            Dim ExcelOutput As New RalriLia.cExcelVarDicOutPut
 
             gsStatus(Me, "엑셀 내보내기...")
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
@@ -197,7 +197,7 @@ Partial Public Class frmVarDic
                                                Handles mnuTool_ExcelOutPut_VarValue.Click
 
         If mnuTool.Enabled Then
-            Dim ExcelOutput As New SolCAD.cExcelVarDicOutPutVarValue
+            Dim ExcelOutput As New RalriLia.cExcelVarDicOutPutVarValue
 
             gsStatus(Me, "엑셀 내보내기(변수값)...")
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
@@ -225,7 +225,7 @@ Partial Public Class frmVarDic
             If ofd.ShowDialog(Me) <> DialogResult.Cancel Then
 
                 Dim SourceFile As String = ofd.FileName
-                Dim ExcelInput As New SolCAD.cExcelVarDicInPutVarValue
+                Dim ExcelInput As New RalriLia.cExcelVarDicInPutVarValue
 
                 gsStatus(Me, "엑셀 가져오기(변수값)...")
                 System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
@@ -266,7 +266,7 @@ Partial Public Class frmVarDic
                 If Not .TextMatrix(R, FuncCol).StartsWith("=REF") Then
                     If V.Trim.Length = 0 Then
                         .Cell(CellPropertySettings.flexcpBackColor, R, VarCol) = gERR_COLOR_CALC
-                    ElseIf Not SolCAD.SolCADGeneral.gfParenthesesOk(V) Then
+                    ElseIf Not RalriLia.RalriLiaGeneral.gfParenthesesOk(V) Then
                         .Cell(CellPropertySettings.flexcpBackColor, R, VarCol) = Color.Yellow
                     Else
                         gCalc.Evaluate(V)
@@ -280,7 +280,7 @@ Partial Public Class frmVarDic
             For R = .FixedRows To .Rows - 1
                 Dim V As String = .TextMatrix(R, FuncCol)
                 If V.StartsWith("=") Then '= 만 있는것도 포함함
-                    If Not SolCAD.SolCADGeneral.gfParenthesesOk(V) Then
+                    If Not RalriLia.RalriLiaGeneral.gfParenthesesOk(V) Then
                         .Cell(CellPropertySettings.flexcpBackColor, R, FuncCol) = gERR_COLOR_PARENTHESES
                     End If
                     ' Runs after the bracket test, so a text failing both ends up with the
@@ -315,11 +315,6 @@ Partial Public Class frmVarDic
         End If
 
     End Function
-
-    Private Structure _VARSTRU
-        Dim Name As String
-        Dim Formula As String
-    End Structure
 
     Private Sub psInvestigationFormula()
 
@@ -371,7 +366,7 @@ Partial Public Class frmVarDic
                     If vFormula.Trim.Length Then
                         ' Bracket errors take precedence; the variable check runs only on balanced
                         ' formulas.
-                        If Not SolCAD.SolCADGeneral.gfParenthesesOk(vFormula) Then
+                        If Not RalriLia.RalriLiaGeneral.gfParenthesesOk(vFormula) Then
                             .Cell(CellPropertySettings.flexcpBackColor, R, FCol) = gERR_COLOR_PARENTHESES
                         Else
                             Select Case pfReplaceFormulaCheck(vFormula, VarHash)

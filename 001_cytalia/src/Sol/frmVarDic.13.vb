@@ -5,7 +5,7 @@ Imports C1.Win.C1FlexGrid.Classic
 Imports cytalia.Common.Windows
 Imports cytalia.Draw.AutoCAD
 Imports cytalia.Sol.SolDatabase
-Imports cytalia.Sol.SolGeneral
+Imports cytalia.Prinevik.PrinevikGeneral
 Imports cytalia.Sol.SolGrid
 Imports SolGridEx
 Imports SolGridEx.SolGridEx

@@ -8,7 +8,7 @@ Imports System.Windows.Forms
 
 
 Imports cytalia.Sol.SolConst
-Imports cytalia.Sol.SolGeneral
+Imports cytalia.Prinevik.PrinevikGeneral
 Imports cytalia.Sol.SolGrid
 Imports cytalia.Sol.SolCommand
 Imports cytalia.Sol.SOLAutoCAD

@@ -25,7 +25,7 @@ Partial Public Class frmVarDic
         ' A stored path that no longer exists on disk makes the user pick the file again. An empty
         ' result means the pick was cancelled.
         If IO.File.Exists(MainSubFile) = False Then
-            MainSubFile = SolGeneral.gfGetOpenFile(SolGeneral.gOpenFileKind.MainSub)
+            MainSubFile = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.MainSub)
         End If
         If MainSubFile.Length = 0 Then Exit Sub
 
@@ -80,7 +80,7 @@ Partial Public Class frmVarDic
         Dim ss As cytalia.Sol.Database.SanSum = New cytalia.Sol.Database.SanSum(SanSumRS, SanDicRS)
 
         'AsNumeric 0:자동, 1:수동
-        If SolGeneral.gfIsThere(_DB.Properties, "FormulaEntryEditOption") = False Then
+        If Prinevik.PrinevikGeneral.gfIsThere(_DB.Properties, "FormulaEntryEditOption") = False Then
             ' When the property is missing it is created with 2, so a first run uses the combined
             ' "Name / Size" label.
             _DB.Properties.Append(_DB.CreateProperty("FormulaEntryEditOption", Microsoft.Office.Interop.Access.Dao.DataTypeEnum.dbInteger, 2))
@@ -88,7 +88,7 @@ Partial Public Class frmVarDic
         Dim AsNumeric As Integer
         AsNumeric = _DB.Properties("FormulaEntryEditOption").Value
 
-        SolGeneral.gsProgress(Me, 0)
+        Prinevik.PrinevikGeneral.gsProgress(Me, 0)
         Dim i, LastPercent, itemCount As Integer
         itemCount = 0 : LastPercent = -1
         For i = 0 To FormulaCnt - 1
@@ -96,7 +96,7 @@ Partial Public Class frmVarDic
             Dim pct As Integer = CInt(((i + 1) / FormulaCnt) * 100)
             ' The progress call is made only when the whole percentage changes.
             If LastPercent <> pct Then
-                SolGeneral.gsProgress(Me, pct)
+                Prinevik.PrinevikGeneral.gsProgress(Me, pct)
             End If
             LastPercent = pct
 
@@ -188,7 +188,7 @@ Partial Public Class frmVarDic
             FormulaRS.Close() : FormulaRS = Nothing
 
         Next i
-        SolGeneral.gsProgress(Me, 100)
+        Prinevik.PrinevikGeneral.gsProgress(Me, 100)
 
         ' The SanSum helper is disposed before the recordsets it was given are closed.
         ss.Dispose()
@@ -208,7 +208,7 @@ Partial Public Class frmVarDic
         End If
 
         ' The count is of parent entries expanded, not of the rows added.
-        SolGeneral.gsStatus(Me, String.Concat("산식 풀기 완료!(", itemCount.ToString, " 개)"))
+        Prinevik.PrinevikGeneral.gsStatus(Me, String.Concat("산식 풀기 완료!(", itemCount.ToString, " 개)"))
 
         pfLoadFormula()
     End Sub
@@ -293,13 +293,13 @@ Partial Public Class frmVarDic
         Dim ListKeys(,) As Object = dbRslt.GetRows(FormulaCnt)
         dbRslt.Close() : dbRslt = Nothing
 
-        SolGeneral.gsProgress(Me, 0)
+        Prinevik.PrinevikGeneral.gsProgress(Me, 0)
         Dim i, LastPercent, itemCount As Integer
         itemCount = 0 : LastPercent = -1
         For i = 0 To FormulaCnt - 1
             Dim pct As Integer = CInt(((i + 1) / FormulaCnt) * 100)
             If LastPercent <> pct Then
-                SolGeneral.gsProgress(Me, pct)
+                Prinevik.PrinevikGeneral.gsProgress(Me, pct)
             End If
             LastPercent = pct
 
@@ -359,10 +359,10 @@ Partial Public Class frmVarDic
             ItemList.Clear()
             ItemList = Nothing
         Next i
-        SolGeneral.gsProgress(Me, 100)
+        Prinevik.PrinevikGeneral.gsProgress(Me, 100)
 
 
-        SolGeneral.gsStatus(Me, String.Concat("산식 자제 삭제 완료!(", itemCount.ToString, " 개)"))
+        Prinevik.PrinevikGeneral.gsStatus(Me, String.Concat("산식 자제 삭제 완료!(", itemCount.ToString, " 개)"))
 
         pfLoadFormula()
     End Sub
@@ -385,7 +385,7 @@ Partial Public Class frmVarDic
         ' An empty stored path prompts for the work drawing. Cancelling the prompt ends the
         ' command.
         If AutoCadFile.Length = 0 Then
-            AutoCadFile = SolGeneral.gfGetOpenFile(SolGeneral.gOpenFileKind.Work)
+            AutoCadFile = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.Work)
             If AutoCadFile.Length = 0 Then Exit Sub
 
         End If

@@ -38,11 +38,11 @@ Partial Public Class frmVarDic
 
     Public Sub New()
         InitializeComponent()
-        SolGeneral.SetImageSizeScale(Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Controls)
         psInitControl()
         psInitErrorGraph()
-        SolGeneral.gsResourceLoad()
-        SolGeneral.gsImageListSet(Me)
+        Prinevik.PrinevikGeneral.gsResourceLoad()
+        Prinevik.PrinevikGeneral.gsImageListSet(Me)
         psInitClip()
         lblCurrVarFile.Tag = ""
         lblCurrVarFile.Text = "현재 도면의 변수사전: (없음)"

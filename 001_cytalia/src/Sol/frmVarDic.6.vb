@@ -1,6 +1,6 @@
 Imports Microsoft.Office.Interop.Access
 Imports SolDatabase.SolDatabase
-Imports SolGeneral.SolGeneral
+Imports cytalia.Prinevik.PrinevikGeneral
 Imports SolGlobal.SolGlobal
 Imports SolGrid.SolGrid
 Imports SolType.SolType

@@ -45,10 +45,10 @@ Partial Public Class frmVarDicShared
         InitializeComponent()
 
         ' InitializeComponent() 호출 뒤에 초기화 코드를 추가하세요.
-        SolGeneral.SetImageSizeScale(MyBase.Controls)
+        Prinevik.PrinevikGeneral.SetImageSizeScale(MyBase.Controls)
 
-        SolGeneral.gsResourceLoad()
-        SolGeneral.gsImageListSet(Me)
+        Prinevik.PrinevikGeneral.gsResourceLoad()
+        Prinevik.PrinevikGeneral.gsImageListSet(Me)
 
         psInitClip()
         psLoadFormSize()
@@ -109,9 +109,9 @@ Partial Public Class frmVarDicShared
         ' the file open.
         psCloseDB()
 
-        SolGeneral.gsStatus(Me, "저장/압축...")
+        Prinevik.PrinevikGeneral.gsStatus(Me, "저장/압축...")
         SolDatabase.gfAchiveNormalMDB(_DBName, "")
-        SolGeneral.gsStatus(Me, "완료!")
+        Prinevik.PrinevikGeneral.gsStatus(Me, "완료!")
 
     End Sub
 

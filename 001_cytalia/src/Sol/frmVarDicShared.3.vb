@@ -143,7 +143,7 @@ Partial Public Class frmVarDicShared
                 ' MColWidth is a custom DAO property kept on each field of "변수". If a field lacks
                 ' it, it is added to the table with the value 66. That change stays in the
                 ' database.
-                If Not SolGeneral.gfIsThere(MyTable.Fields(HidArray(i)).Properties, "MColWidth") Then
+                If Not Prinevik.PrinevikGeneral.gfIsThere(MyTable.Fields(HidArray(i)).Properties, "MColWidth") Then
                     _DB.TableDefs("변수").Fields(HidArray(i)).Properties.Append(MyTable.Fields(HidArray(i)).CreateProperty("MColWidth", Microsoft.Office.Interop.Access.Dao.DataTypeEnum.dbInteger, 66, System.Reflection.Missing.Value))
                 End If
                 ' The stored width is DPI-independent and is converted for the current screen on
@@ -287,7 +287,7 @@ Partial Public Class frmVarDicShared
             ' "ABC".
             strValue = .Text.Replace(" ", "").ToUpper() '모든 공백 제거
             'Last Stage 자르기
-            strValue = SolGeneral.gfLeftH(strValue, _DB.TableDefs("분류").Fields(sFieldName).Size)
+            strValue = Prinevik.PrinevikGeneral.gfLeftH(strValue, _DB.TableDefs("분류").Fields(sFieldName).Size)
 
             Dim KV As Integer = .get_TextMatrix(.Row, SolGrid.gfGridCol(grdClass, "키"))
             ' The grid cell is updated only after the record write succeeds. Otherwise the old
@@ -448,7 +448,7 @@ Partial Public Class frmVarDicShared
             strValue = .Text
             strValue = .Text.Replace(" ", "").ToUpper() '모든 공백 제거
             'Last Stage 자르기
-            strValue = SolGeneral.gfLeftH(strValue, _DB.TableDefs("목록").Fields(sFieldName).Size)
+            strValue = Prinevik.PrinevikGeneral.gfLeftH(strValue, _DB.TableDefs("목록").Fields(sFieldName).Size)
 
             ' The list name is checked after spaces are removed and it is truncated, so the stored
             ' value is what gets validated. A rejected name is reverted and not written.

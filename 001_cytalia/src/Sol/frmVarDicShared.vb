@@ -71,24 +71,6 @@ Partial Public Class frmVarDicShared
     Private _MnuEnabledBackup_PasteList As Boolean
     Private _MnuEnabledBackup_PasteVar As Boolean
 
-    Private Structure _CLIPSTRU
-        Dim Class_CName As String
-        Dim Class_GName As String
-        Dim Class_Explanation As String
-
-        Dim List1 As String
-        Dim List2 As String
-        Dim List3 As String
-
-        Dim Var1 As String '"変数名"
-        Dim Var2 As String '"型"
-        Dim Var3 As String '"単位"
-        Dim Var4 As String '"最小値"
-        Dim Var5 As String '"最大値"
-        Dim Var6 As String '"ステップ数"
-        Dim Var7 As String '"最頻度"
-        Dim Var8 As String '"変数説明"
-    End Structure
 
 End Class
 End Namespace

@@ -23,8 +23,8 @@ Public Class frmViewCodeList
     Public Sub New()
         MyBase.New()
         InitializeComponent()
-        SolGeneral.gsResourceLoad()
-        SolGeneral.SetImageSizeScale(Me.Controls)
+        Prinevik.PrinevikGeneral.gsResourceLoad()
+        Prinevik.PrinevikGeneral.SetImageSizeScale(Me.Controls)
         Call Init()
         Common.Windows.Form.EnsureVisible(Me)
     End Sub

@@ -35,7 +35,7 @@ Namespace Sol
             InitializeComponent()
 
             ' InitializeComponent() 호출 뒤에 초기화 코드를 추가하세요.
-            Call SolGeneral.SetImageSizeScale(MyBase.Controls)
+            Call Prinevik.PrinevikGeneral.SetImageSizeScale(MyBase.Controls)
 
             '최소화 버튼 숨기기
             MyBase.MinimizeBox = False
@@ -372,7 +372,7 @@ Namespace Sol
 
             ' The pickfirst selection is read before focus moves to the drawing.
             If entResult.Status <> PromptStatus.OK OrElse entResult.Value.Count = 0 Then
-                SolGeneral.gsStatus(Me, "도면에 선택된 객체가 없습니다")
+                Prinevik.PrinevikGeneral.gsStatus(Me, "도면에 선택된 객체가 없습니다")
                 MessageBox.Show("도면에 선택된 객체가 없습니다", commandDescription)
                 Exit Sub
             End If
@@ -544,7 +544,7 @@ Namespace Sol
                                 ' wins. Entity types not listed are skipped and not counted.
                                 Case TypeOf (ent) Is Polyline
                                     Dim polyline1 As Polyline = CType(ent, Polyline)
-                                    Dim cPolyline1 As New SolCAD.cPolyline(polyline1)
+                                    Dim cPolyline1 As New RalriLia.cPolyline(polyline1)
 
                                     ' A closed polyline is placed at its centroid and an open one
                                     ' at its centre-on point.
@@ -843,7 +843,7 @@ Namespace Sol
                             grdList.TextMatrix(row, 1) = newText
                         Next
 
-                        SolGeneral.gsStatus(Me, CommandDescription & " 완료! (" & count & " 개)")
+                        Prinevik.PrinevikGeneral.gsStatus(Me, CommandDescription & " 완료! (" & count & " 개)")
 
                         Exit Try
                     Catch ex As Exception

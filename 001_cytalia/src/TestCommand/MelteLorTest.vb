@@ -20,7 +20,7 @@ Namespace TestCommand
     Class Test2
         Inherits MelteLorCommand
         Public Overrides Sub Run()
-            Dim ss = New SolCAD.cCmd_PipeAttachWriteBlock()
+            Dim ss = New RalriLia.cCmd_PipeAttachWriteBlock()
             ss.WriteAtLineEndPoint(False)
         End Sub
     End Class

@@ -3,7 +3,7 @@ Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.RalriLia
-Imports cytalia.RalriLia.SolCADGeometry
+Imports cytalia.RalriLia.RalriLiaGeometry
 
 Namespace Admin.AutoCad
     Friend Class Geometry

@@ -16,7 +16,7 @@ Imports cytalia.AutoCadCommand
 Imports cytalia.Common.Windows.Text
 Imports cytalia.SolDirectX.SolDirectXGlobal
 Imports cytalia.RalriLia
-Imports cytalia.RalriLia.SolCADGlobal
+Imports cytalia.RalriLia.RalriLiaGlobal
 
 Namespace Admin.AutoCad
   ''' <summary>

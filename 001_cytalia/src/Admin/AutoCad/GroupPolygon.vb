@@ -126,7 +126,7 @@ Friend Class GroupPolygon
         ''' non-rectangular outline still counts as inside.
         ''' </summary>
         Public Function Contains(Point As Point3d) As Boolean
-            Return SolCADGeometry.gfIsContainBoxPoint(Me.MinPoint, Me.MaxPoint, Point)
+            Return RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(Me.MinPoint, Me.MaxPoint, Point)
         End Function
 
 
@@ -317,7 +317,7 @@ Friend Class GroupPolygon
             Dim SMinPoint As Point3d = Small.CPolyline.GetRectangleMinPoint
             Dim SMaxPoint As Point3d = Small.CPolyline.GetRectangleMaxPoint
 
-            If Not SolCADGeometry.gfIsContainBoxBox(BMinPoint, BMaxPoint, SMinPoint, SMaxPoint) Then Return False
+            If Not RalriLia.RalriLiaGeometry.gfIsContainBoxBox(BMinPoint, BMaxPoint, SMinPoint, SMaxPoint) Then Return False
 
             Return Big.CPolyline.IsContain(Small.CPolyline.GetBulgePointArray)
         End Function
@@ -533,7 +533,7 @@ Friend Class GroupPolygon
             Dim BMaxPoint As Point3d = Big.CPolyline.GetRectangleMaxPoint
             Dim SMinPoint As Point3d = Small.CPolyline.GetRectangleMinPoint
             Dim SMaxPoint As Point3d = Small.CPolyline.GetRectangleMaxPoint
-            If Not SolCADGeometry.gfIsContainBoxBox(BMinPoint, BMaxPoint, SMinPoint, SMaxPoint) Then Return False
+            If Not RalriLia.RalriLiaGeometry.gfIsContainBoxBox(BMinPoint, BMaxPoint, SMinPoint, SMaxPoint) Then Return False
 
             Return Big.CPolyline.IsContain(Small.CPolyline.GetBulgePointArray)
         End Function

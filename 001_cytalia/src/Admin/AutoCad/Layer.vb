@@ -522,7 +522,7 @@ Friend Class Layer
     ''' </summary>
     ''' <param name="CommandName">명령이름</param>
     Public Shared Sub IncreaseSolTypeLayer(CommandName As String)
-        Dim Description As String = SolCADGlobal.gQACommands.GetCommandText(CommandName)
+        Dim Description As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandName)
 
         Dim Editor As Editor = acApp.DocumentManager.MdiActiveDocument.Editor
         Editor.WriteMessage(Description)

@@ -9,16 +9,16 @@ Namespace Admin.AutoCad
 Friend Class LineEx
     Inherits Line
 
-    Private _CPolyline As SolCAD.cPolyline
+    Private _CPolyline As RalriLia.cPolyline
     Private _Entity As Autodesk.AutoCAD.DatabaseServices.Entity
     Private _Points() As Point3d
     Private _Length As Double
 
-    Public Property CPolyline As SolCAD.cPolyline
+    Public Property CPolyline As RalriLia.cPolyline
         Get
             Return _CPolyline
         End Get
-        Set(ByVal value As SolCAD.cPolyline)
+        Set(ByVal value As RalriLia.cPolyline)
             _CPolyline = value
         End Set
     End Property
@@ -59,7 +59,7 @@ Friend Class LineEx
 
     Public Sub New(ByVal Line As Autodesk.AutoCAD.DatabaseServices.Line)
         MyBase.New(Line)
-        CPolyline = New SolCAD.cPolyline(Line)
+        CPolyline = New RalriLia.cPolyline(Line)
         Me.Entity = Line
         _Length = Line.Length
         Points = {StartPoint, EndPoint}
@@ -71,7 +71,7 @@ Friend Class LineEx
     ''' </summary>
     Public Sub New(ByVal Polyline As Autodesk.AutoCAD.DatabaseServices.Polyline)
         MyBase.New(Polyline)
-        CPolyline = New SolCAD.cPolyline(Polyline)
+        CPolyline = New RalriLia.cPolyline(Polyline)
         Me.Entity = Polyline
         _Length = Polyline.Length
         Points = CPolyline.GetPointArray

@@ -492,7 +492,7 @@ Friend Class Rebar
 
         For R As Integer = RowStart To RowBound
             For C As Integer = 0 To ColumnBound
-                Dim LengthH As Integer = Sol.SolGeneral.gfLenH(Texts(R, C))
+                Dim LengthH As Integer = Prinevik.PrinevikGeneral.gfLenH(Texts(R, C))
                 If Step0(C) < LengthH Then
                     Step0(C) = LengthH
                 End If
@@ -1143,7 +1143,7 @@ Friend Class Rebar
     ''' that already has a text on screen at the same rounded point is skipped.
     ''' </summary>
     Public Shared Sub WriteTextSolE1(ByVal CommandClassName As String)
-        Dim CommandDescription As String = SolCAD.SolCADGlobal.gQACommands.GetCommandText(CommandClassName)
+        Dim CommandDescription As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
 
         Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
         Editor.WriteMessage(CommandDescription)
@@ -1182,7 +1182,7 @@ Friend Class Rebar
 
                 Dim TextStyleId As ObjectId = SolTextStyle.CreateStyleSolArial(Trans, Database.TextStyleTableId)
                 Dim TextWidth As Double = SolTextStyle.GetWidth(TextHeight, TextStyleId)
-                Dim TextLength As Double = Sol.SolGeneral.gfLenH(TextString)
+                Dim TextLength As Double = Prinevik.PrinevikGeneral.gfLenH(TextString)
 
                 Dim LayerTable As LayerTable = Trans.GetObject(Database.LayerTableId, OpenMode.ForWrite)
                 Admin.AutoCad.Layer.CreateLayer(Trans, Database, LayerTable, "-Sol-E1", 2)
@@ -1190,7 +1190,7 @@ Friend Class Rebar
                 Dim BlockTableRecord As BlockTableRecord = Trans.GetObject(Database.CurrentSpaceId, OpenMode.ForWrite)
                 Dim Count As Integer
                 For Each Polyline As Polyline In Polylines
-                    Dim cPolyline As New SolCAD.cPolyline(Polyline)
+                    Dim cPolyline As New RalriLia.cPolyline(Polyline)
 
                     Dim Point3d As Point3d = cPolyline.GetCentroid
                     Dim Point2d As Point2d = GetPoint2d(Point3d)

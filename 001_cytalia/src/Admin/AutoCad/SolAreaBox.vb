@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Common.AutoCad
 Imports cytalia.Common.AutoCad.Geometry
 Imports cytalia.RalriLia
-Imports cytalia.RalriLia.SolCADGeometry
+Imports cytalia.RalriLia.RalriLiaGeometry
 Namespace Admin.AutoCad
 Public Class SolAreaBox
 
@@ -122,7 +122,7 @@ Public Class SolAreaBox
 
         Try
 
-            Dim SelSet As SelectionSet = SolCAD.mAutoCADSelection.gfGetText(Editor, "!솔영역")
+            Dim SelSet As SelectionSet = RalriLia.mAutoCADSelection.gfGetText(Editor, "!솔영역")
 
             If SelSet Is Nothing Then
                 Return SanAreaBoxList
@@ -137,7 +137,7 @@ Public Class SolAreaBox
                                    Text.GeometricExtents.MaxPoint, String.Empty, Text.TextString))
             Next
 
-            SanBoxList = SolCAD.mAutoCADSelection.gfGetPolyline(Editor, "!솔영역", New Integer() {170, 70})
+            SanBoxList = RalriLia.mAutoCADSelection.gfGetPolyline(Editor, "!솔영역", New Integer() {170, 70})
 
             If SanBoxList Is Nothing Then
                 Return SanAreaBoxList
@@ -208,7 +208,7 @@ Public Class SolAreaBox
 
 
         Try
-            Dim SelSet As SelectionSet = SolCAD.mAutoCADSelection.gfGetText(Editor, "!솔영역")
+            Dim SelSet As SelectionSet = RalriLia.mAutoCADSelection.gfGetText(Editor, "!솔영역")
 
             If SelSet Is Nothing Then
                 Return DependentList
@@ -223,7 +223,7 @@ Public Class SolAreaBox
                                    Text.GeometricExtents.MaxPoint, String.Empty, Text.TextString))
             Next
 
-            SanBoxList = SolCAD.mAutoCADSelection.gfGetPolyline(Editor, "!솔영역", New Integer() {170, 70})
+            SanBoxList = RalriLia.mAutoCADSelection.gfGetPolyline(Editor, "!솔영역", New Integer() {170, 70})
 
             If SanBoxList Is Nothing Then
                 Return DependentList
@@ -268,7 +268,7 @@ Public Class SolAreaBox
         Dim TRx As Transaction = Db.TransactionManager.StartTransaction
         Try
 
-            Dim SanBoxList As SelectionSet = SolCAD.mAutoCADSelection.gfGetPolyline(Editor, "!솔영역", New Integer() {170, 70})
+            Dim SanBoxList As SelectionSet = RalriLia.mAutoCADSelection.gfGetPolyline(Editor, "!솔영역", New Integer() {170, 70})
 
             If SanBoxList Is Nothing Then
                 Return DependentList
@@ -381,7 +381,7 @@ Public Class SolAreaBox
         Dim dblArea As Double
         For iCnt As Integer = 0 To BoxList.Count - 1
             Dim TemBox As SolAreaBox = BoxList(iCnt)
-            If SolCADGeometry.gfIsContainBoxPoint(TemBox.MinPoint, TemBox.MaxPoint, CheckPoint) Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(TemBox.MinPoint, TemBox.MaxPoint, CheckPoint) Then
                 If nIndex = -1 Then
                     nIndex = iCnt
                     dblArea = TemBox.Area
@@ -412,7 +412,7 @@ Public Class SolAreaBox
         Dim dblArea As Double
         For iCnt As Integer = 0 To BoxList.Count - 1
             Dim TemBox As SolAreaBox = BoxList(iCnt)
-            If SolCADGeometry.gfIsContainBoxPoint(TemBox.MinPoint, TemBox.MaxPoint, CheckPoints) Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(TemBox.MinPoint, TemBox.MaxPoint, CheckPoints) Then
                 If nIndex = -1 Then
                     nIndex = iCnt
                     dblArea = TemBox.Area
@@ -498,14 +498,14 @@ Public Class SolAreaBox
         Dim nCnt As Integer = TextBoxList.Count - 1
         For iCnt As Integer = 0 To nCnt
             Dim gBox As SolAreaBox = TextBoxList(iCnt)
-            If SolCADGeometry.gfIsIntersectBoxLine(gBox.MinPoint, gBox.MaxPoint,
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(gBox.MinPoint, gBox.MaxPoint,
                                                    sPoint1, sPoint2) Then
                 Return iCnt
             Else
-                If SolCADGeometry.gfIsContainBoxPoint(gBox.MinPoint, gBox.MaxPoint,
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(gBox.MinPoint, gBox.MaxPoint,
                                                       sPoint1) Then
                     Return iCnt
-                ElseIf SolCADGeometry.gfIsContainBoxPoint(gBox.MinPoint, gBox.MaxPoint,
+                ElseIf RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(gBox.MinPoint, gBox.MaxPoint,
                                                           sPoint2) Then
                     Return iCnt
                 End If

@@ -1669,7 +1669,7 @@ Friend Class SolSelect
             If Not IsNotUseArea Then
                 Try
                     Dim ent As AcDb.Extents3d = Common.AutoCad.Geometry.GeometryExtentsBestFit(item)
-                    If Not SolCAD.SolCADGeometry.gfIsContainBoxBox(Area.MinPoint, Area.MaxPoint, ent.MinPoint, ent.MaxPoint) Then Continue For
+                    If Not RalriLia.RalriLiaGeometry.gfIsContainBoxBox(Area.MinPoint, Area.MaxPoint, ent.MinPoint, ent.MaxPoint) Then Continue For
                 Catch
                     Continue For
                 End Try
@@ -1699,7 +1699,7 @@ Friend Class SolSelect
             If Not IsNotUseArea Then
                 Try
                     Dim ent As AcDb.Extents3d = Common.AutoCad.Geometry.GeometryExtentsBestFit(txt)
-                    If Not SolCAD.SolCADGeometry.gfIsContainBoxBox(Area.MinPoint, Area.MaxPoint, ent.MinPoint, ent.MaxPoint) Then Continue For
+                    If Not RalriLia.RalriLiaGeometry.gfIsContainBoxBox(Area.MinPoint, Area.MaxPoint, ent.MinPoint, ent.MaxPoint) Then Continue For
                 Catch
                     Continue For
                 End Try

@@ -6,7 +6,7 @@ Imports Autodesk.AutoCAD.Geometry
 
 Imports System
 Imports System.Runtime.InteropServices
-Imports cytalia.Sol.SolGeneral
+Imports cytalia.Prinevik.PrinevikGeneral
 
 Namespace Admin.AutoCad
 Partial Class TextBoxGrid

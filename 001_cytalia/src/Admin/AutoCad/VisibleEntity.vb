@@ -1555,7 +1555,7 @@ Namespace Admin.AutoCad
             End Sub
 
             Public Overrides Function IsLinkPoint(ByVal Point As Point3d) As Boolean
-                Return SolCADGeometry.gfIsPointOnCurveByGetClosestPointTo(_BasePolyline, Point, 0.0001)
+                Return RalriLia.RalriLiaGeometry.gfIsPointOnCurveByGetClosestPointTo(_BasePolyline, Point, 0.0001)
             End Function
         End Class
 
@@ -1571,7 +1571,7 @@ Namespace Admin.AutoCad
             End Sub
 
             Public Overrides Function IsLinkPoint(ByVal Point As Point3d) As Boolean
-                Return SolCADGeometry.gfIsPointOnCurveByGetClosestPointTo(_BaseLine, Point, 0.0001)
+                Return RalriLia.RalriLiaGeometry.gfIsPointOnCurveByGetClosestPointTo(_BaseLine, Point, 0.0001)
             End Function
         End Class
 
@@ -1587,7 +1587,7 @@ Namespace Admin.AutoCad
             End Sub
 
             Public Overrides Function IsLinkPoint(ByVal Point As Point3d) As Boolean
-                Return SolCADGeometry.gfIsPointOnCurveByGetClosestPointTo(_BaseArc, Point, 0.0001)
+                Return RalriLia.RalriLiaGeometry.gfIsPointOnCurveByGetClosestPointTo(_BaseArc, Point, 0.0001)
             End Function
         End Class
 
@@ -1629,7 +1629,7 @@ Namespace Admin.AutoCad
             End Sub
 
             Public Overrides Function IsLinkPoint(ByVal Point As Point3d) As Boolean
-                Return SolCADGeometry.gfIsContainCircle(_Center, _Radius, Point)
+                Return RalriLia.RalriLiaGeometry.gfIsContainCircle(_Center, _Radius, Point)
             End Function
         End Class
 
@@ -1667,7 +1667,7 @@ Namespace Admin.AutoCad
             End Sub
 
             Public Overrides Function IsLinkPoint(ByVal Point As Point3d) As Boolean
-                Return SolCADGeometry.gfIsContainBoxPoint(_MinPoint, _MaxPoint, Point)
+                Return RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(_MinPoint, _MaxPoint, Point)
             End Function
         End Class
 
@@ -1690,7 +1690,7 @@ Namespace Admin.AutoCad
             End Sub
 
             Public Overrides Function IsLinkPoint(ByVal Point As Point3d) As Boolean
-                Return SolCADGeometry.gfIsContainBoxPoint(_MinPoint, _MaxPoint, Point)
+                Return RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(_MinPoint, _MaxPoint, Point)
             End Function
         End Class
 
@@ -1724,10 +1724,10 @@ Namespace Admin.AutoCad
                         .Rotation = 0.0
                         Dim BaseWidth As Double = .GeometricExtents.MaxPoint.X - .GeometricExtents.MinPoint.X
                         .Rotation = BaseRotation
-                        MidXY = SolCADGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, BaseWidth)
+                        MidXY = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, BaseWidth)
                     Else
                         Dim BaseWidth As Double = .GeometricExtents.MaxPoint.X - .GeometricExtents.MinPoint.X
-                        MidXY = SolCADGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, BaseWidth)
+                        MidXY = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, BaseWidth)
                     End If
                     Const EquiErr As Double = 0.0001
                     ' Z keeps MidXY.Z here, while _Block forces Z to 0.
@@ -1737,7 +1737,7 @@ Namespace Admin.AutoCad
             End Sub
 
             Public Overrides Function IsLinkPoint(ByVal Point As Point3d) As Boolean
-                Return SolCADGeometry.gfIsContainBoxPoint(_MinPoint, _MaxPoint, Point)
+                Return RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(_MinPoint, _MaxPoint, Point)
             End Function
         End Class
 

@@ -207,12 +207,12 @@ Namespace Admin.AutoCad
         ''' crossing two outlines appears twice, each time on that outline's layer. Blank texts are
         ''' skipped.
         ''' </summary>
-        Public Shared Function GetIntersectWindowTextList(Trans As Transaction, CPolylineList As List(Of SolCAD.cPolyline), WindowTextList As List(Of DBText)) As List(Of WindowText)
+        Public Shared Function GetIntersectWindowTextList(Trans As Transaction, CPolylineList As List(Of RalriLia.cPolyline), WindowTextList As List(Of DBText)) As List(Of WindowText)
             Dim IntersectWindowTextList As New List(Of WindowText)
             For Each Text As DBText In WindowTextList
                 If String.IsNullOrWhiteSpace(Text.TextString) = False Then
                     Dim TextBoxPoints() As Point3d = Geometry.GetTextBoxPoints(Text)
-                    For Each CPolyline As SolCAD.cPolyline In CPolylineList
+                    For Each CPolyline As RalriLia.cPolyline In CPolylineList
                         Dim Point3dCollection As New Point3dCollection()
                         CPolyline.BasePolyline.IntersectWith(Text, Intersect.OnBothOperands, Text.GetPlane, Point3dCollection, Nothing, Nothing)
                         If Point3dCollection.Count > 0 Then
@@ -230,7 +230,7 @@ Namespace Admin.AutoCad
             Next
             Return IntersectWindowTextList
         End Function
-        Public Shared Function GetIntersectWindowTextList(Trans As Transaction, CPolyline As SolCAD.cPolyline, WindowTextList As List(Of WindowText)) As List(Of WindowText)
+        Public Shared Function GetIntersectWindowTextList(Trans As Transaction, CPolyline As RalriLia.cPolyline, WindowTextList As List(Of WindowText)) As List(Of WindowText)
             Dim IntersectWindowTextList As New List(Of WindowText)
             ' A missing outline yields an empty list rather than an error.
             If CPolyline Is Nothing Then

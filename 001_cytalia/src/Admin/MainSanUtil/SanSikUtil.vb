@@ -110,7 +110,7 @@ Namespace Admin.MainSanUtil
                 Dim Pum As SolItemSet = SanDict(ItemCode)
                 ' The formula is all the terms for one item joined by "+", so repeated occurrences
                 ' add up.
-                Dim Qty As Decimal = SolGeneral.gfTextCalc(FormulaDict(ItemCode).ToString, False)
+                Dim Qty As Decimal = Prinevik.PrinevikGeneral.gfTextCalc(FormulaDict(ItemCode).ToString, False)
 
                 ' Rounded to 3 decimals away from zero, so 2.0005 becomes 2.001.
                 Pum.Qty = Math.Round(Qty, 3, MidpointRounding.AwayFromZero)

@@ -26,7 +26,7 @@ Friend Class CertFileTrick
     Private Shared Function GetSolProgramName(ProgramKind As Lander.ProgramKind) As String
 
         Select Case ProgramKind
-            Case ProgramKind.SolNet
+            Case ProgramKind.SolNe
                 Return "솔내역2012인증서"
             Case ProgramKind.SolSan
                 Return "솔산출2012인증서"

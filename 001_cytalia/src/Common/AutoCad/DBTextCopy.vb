@@ -204,7 +204,7 @@ Namespace Common.AutoCad
 
             For i As Integer = 0 To IX
                 For j As Integer = 0 To IY
-                    Dim L As Integer = SolGeneral.gfLenH(HText(i, j))
+                    Dim L As Integer = Prinevik.PrinevikGeneral.gfLenH(HText(i, j))
                     If LenX(i) < L Then LenX(i) = L
                 Next
                 ' Each column but the last gets one extra space as separator, e.g. a widest cell
@@ -220,7 +220,7 @@ Namespace Common.AutoCad
                     Dim HT As String = HText(i, j)
                     ' Every cell, the last column included, is padded with spaces up to its column
                     ' width.
-                    SB.Append(HT + StrDup(TL - SolGeneral.gfLenH(HT), " "))
+                    SB.Append(HT + StrDup(TL - Prinevik.PrinevikGeneral.gfLenH(HT), " "))
                 Next
                 If j <> IY Then
                     SB.Append(vbCrLf)

@@ -39,7 +39,7 @@ Namespace Prinevik.Cad
                 Dim AutoCAD_Editor = .Editor() : Dim ThisDrawing = AutoCAD_Editor.Document.Database
                 Dim objTransaction = ThisDrawing.TransactionManager.StartTransaction() : Dim OutputCount As Integer = 0
                 Try
-                    Dim Pipe = PrinevikDatabase.gfConfigSeps()
+                    Dim Pipe = Sol.SolDatabase.gfConfigSeps()
                     ' Without configured separators nothing is written; the transaction is still
                     ' disposed in Finally.
                     If Pipe Is Nothing Then Return 0
@@ -53,10 +53,10 @@ Namespace Prinevik.Cad
                     ' corner sits 800 left of and 450 above VIEWCTR.
                     Dim ViewScale As Double = SCREENSIZE.X / SCREENSIZE.Y * VIEWSIZE
                     Dim RectangleLeftTop = New Autodesk.AutoCAD.Geometry.Point2d(VIEWCTR.X - ViewScale / 2.0, VIEWCTR.Y + VIEWSIZE / 2.0)
-                    Dim ExportPoint = New Autodesk.AutoCAD.Geometry.Point3d(RectangleLeftTop.X, RectangleLeftTop.Y, 0) : Dim TextStylePrinevikArialId = cytalia.Admin.AutoCad.PrinevikTextStyle.CreateStylePrinevikArial(objTransaction, ThisDrawing.TextStyleTableId)
+                    Dim ExportPoint = New Autodesk.AutoCAD.Geometry.Point3d(RectangleLeftTop.X, RectangleLeftTop.Y, 0) : Dim TextStylePrinevikArialId = cytalia.Admin.AutoCad.SolTextStyle.CreateStyleSolArial(objTransaction, ThisDrawing.TextStyleTableId)
                     Dim LayerTable = CType(objTransaction.GetObject(ThisDrawing.LayerTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.LayerTable)
                     Dim Btr = CType(objTransaction.GetObject(ThisDrawing.CurrentSpaceId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.BlockTableRecord)
-                    Dim VerticalInterval As Double = 200 : Dim ColProperty As Integer = PrinevikGrid.gfGridCol(_Grid, "속성") : Dim ColCode As Integer = PrinevikGrid.gfGridCol(_Grid, "자재코드") : Dim ColClass As Integer = PrinevikGrid.gfGridCol(_Grid, "명칭") : Dim ColSize As Integer = PrinevikGrid.gfGridCol(_Grid, "규격") : Dim ColUnit As Integer = PrinevikGrid.gfGridCol(_Grid, "단위") : Dim ColSan As Integer = PrinevikGrid.gfGridCol(_Grid, "산식") : Dim ColElement As Integer = PrinevikGrid.gfGridCol(_Grid, "요소")
+                    Dim VerticalInterval As Double = 200 : Dim ColProperty As Integer = Sol.SolGrid.gfGridCol(_Grid, "속성") : Dim ColCode As Integer = Sol.SolGrid.gfGridCol(_Grid, "자재코드") : Dim ColClass As Integer = Sol.SolGrid.gfGridCol(_Grid, "명칭") : Dim ColSize As Integer = Sol.SolGrid.gfGridCol(_Grid, "규격") : Dim ColUnit As Integer = Sol.SolGrid.gfGridCol(_Grid, "단위") : Dim ColSan As Integer = Sol.SolGrid.gfGridCol(_Grid, "산식") : Dim ColElement As Integer = Sol.SolGrid.gfGridCol(_Grid, "요소")
                     ' The first label sits one interval below the top-left corner of the visible
                     ' view.
                     Dim ItemStartX As Double = ExportPoint.X : Dim ItemStartY As Double = ExportPoint.Y - VerticalInterval : Dim ItemStartZ As Double = ExportPoint.Z
@@ -143,7 +143,7 @@ Namespace Prinevik.Cad
                 ' Bound 6 gives seven entries, one per name in ColNumberList.
                 Dim ColNumbers(LeftColCount) As Integer
                 For c As Integer = 0 To LeftColCount
-                    ColNumbers(c) = PrinevikGrid.gfGridCol(_Grid, ColNumberList(c))
+                    ColNumbers(c) = Sol.SolGrid.gfGridCol(_Grid, ColNumberList(c))
                 Next
                 ' Widths in encoded bytes, in the order of ColNumberList. A row is 155 bytes of
                 ' fields plus 6 separating spaces.
@@ -173,7 +173,7 @@ Namespace Prinevik.Cad
                     Next
                 Next
             End With
-            Dim TmpPath As String = PrinevikGlobal.gTmpPath & "\Notepad_tmp.txt"
+            Dim TmpPath As String = Sol.SolGlobal.gTmpPath & "\Notepad_tmp.txt"
             ' The file is replaced on every run.
             If IO.File.Exists(TmpPath) = True Then IO.File.Delete(TmpPath)
             ' Written in the same Korean encoding the widths were measured in, so Notepad shows
@@ -326,7 +326,7 @@ Namespace Prinevik.Cad
                 Dim ColNumberList() As String = {"자재코드", "명칭", "규격", "단위", "요소", "색상", "산식"}
                 Dim ColNumbers(LeftColCount) As Integer
                 For c As Integer = 0 To LeftColCount
-                    ColNumbers(c) = PrinevikGrid.gfGridCol(_Grid, ColNumberList(c))
+                    ColNumbers(c) = Sol.SolGrid.gfGridCol(_Grid, ColNumberList(c))
                 Next
                 For r As Integer = 0 To EndRow
                     Dim ceel As Integer = .SelectedRow(r)
@@ -447,14 +447,14 @@ Namespace Prinevik.Cad
         Public Function Output_VarDic() As Integer
             ' Adds each selected code that is not yet in the list as a new entry with one formula
             ' row. Returns the number of entries added.
-            Dim FileName As String = cytalia.PrinevikCAD.mPrinevikCADAutoCAD.gfGetVarDicFile()
+            Dim FileName As String = RalriLia.mRalriLiaAutoCAD.gfGetVarDicFile()
             ' No dictionary file chosen means nothing is opened and 0 is returned.
             If FileName.Length = 0 Then Return 0
             Dim db As Microsoft.Office.Interop.Access.Dao.Database = Nothing : Dim VariantClassRS As Microsoft.Office.Interop.Access.Dao.Recordset = Nothing
             Dim VariantUnitsRS As Microsoft.Office.Interop.Access.Dao.Recordset = Nothing : Dim VariantExpressionRS As Microsoft.Office.Interop.Access.Dao.Recordset = Nothing
             Try
                 ' The database is upgraded before any table is opened.
-                If PrinevikDatabase.gfUpgradeVarDicDB(FileName) = False Then Return 0
+                If Sol.SolDatabase.gfUpgradeVarDicDB(FileName) = False Then Return 0
                 db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(FileName)
                 VariantClassRS = db.OpenRecordset("분류") : VariantUnitsRS = db.OpenRecordset("목록") : VariantExpressionRS = db.OpenRecordset("산식")
             Catch ex As System.Exception
@@ -467,7 +467,7 @@ Namespace Prinevik.Cad
             ' A new class is added on every call, named 새분류 or 새분류 with a number, even when no
             ' entry ends up in it. A database without the option property gets it with value 2.
             Dim AddClassKey As Integer = GetAddClass(VariantClassRS, "") : If PrinevikGeneral.gfIsThere(db.Properties, "FormulaEntryEditOption") = False Then db.Properties.Append(db.CreateProperty("FormulaEntryEditOption", Microsoft.Office.Interop.Access.Dao.DataTypeEnum.dbInteger, 2))
-            Dim FormulaEntryEditOption As Integer = db.Properties("FormulaEntryEditOption").Value : Dim ColCode As Integer = PrinevikGrid.gfGridCol(_Grid, "자재코드") : Dim ColClass As Integer = PrinevikGrid.gfGridCol(_Grid, "명칭") : Dim ColSize As Integer = PrinevikGrid.gfGridCol(_Grid, "규격") : Dim ColUnit As Integer = PrinevikGrid.gfGridCol(_Grid, "단위") : Dim ColElement As Integer = PrinevikGrid.gfGridCol(_Grid, "요소") : Dim ColSan As Integer = PrinevikGrid.gfGridCol(_Grid, "산식")
+            Dim FormulaEntryEditOption As Integer = db.Properties("FormulaEntryEditOption").Value : Dim ColCode As Integer = Sol.SolGrid.gfGridCol(_Grid, "자재코드") : Dim ColClass As Integer = Sol.SolGrid.gfGridCol(_Grid, "명칭") : Dim ColSize As Integer = Sol.SolGrid.gfGridCol(_Grid, "규격") : Dim ColUnit As Integer = Sol.SolGrid.gfGridCol(_Grid, "단위") : Dim ColElement As Integer = Sol.SolGrid.gfGridCol(_Grid, "요소") : Dim ColSan As Integer = Sol.SolGrid.gfGridCol(_Grid, "산식")
             ' Seek needs a table-type recordset with an active index; entries are looked up by
             ' code in the 명칭 index.
             Dim UnitScreenSeq As Integer = 0 : VariantUnitsRS.Index = "명칭"
@@ -521,12 +521,12 @@ Namespace Prinevik.Cad
         ''' Anycad 변수사전으로 출력한다.
         ''' </summary>
         Public Function Output_VarDicByList(ByRef SanDicRS As Microsoft.Office.Interop.Access.Dao.Recordset) As Integer
-            Dim FileName As String = cytalia.PrinevikCAD.mPrinevikCADAutoCAD.gfGetVarDicFile()
+            Dim FileName As String = RalriLia.mRalriLiaAutoCAD.gfGetVarDicFile()
             If FileName.Length = 0 Then Return 0
             Dim db As Microsoft.Office.Interop.Access.Dao.Database = Nothing : Dim VariantClassRS As Microsoft.Office.Interop.Access.Dao.Recordset = Nothing
             Dim VariantUnitsRS As Microsoft.Office.Interop.Access.Dao.Recordset = Nothing : Dim VariantExpressionRS As Microsoft.Office.Interop.Access.Dao.Recordset = Nothing
             Try
-                If PrinevikDatabase.gfUpgradeVarDicDB(FileName) = False Then Return 0
+                If Sol.SolDatabase.gfUpgradeVarDicDB(FileName) = False Then Return 0
                 db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(FileName)
                 VariantClassRS = db.OpenRecordset("분류") : VariantUnitsRS = db.OpenRecordset("목록") : VariantExpressionRS = db.OpenRecordset("산식")
             Catch ex As System.Exception
@@ -538,7 +538,7 @@ Namespace Prinevik.Cad
             End Try
             VariantUnitsRS.Index = "명칭"
             If PrinevikGeneral.gfIsThere(db.Properties, "FormulaEntryEditOption") = False Then db.Properties.Append(db.CreateProperty("FormulaEntryEditOption", Microsoft.Office.Interop.Access.Dao.DataTypeEnum.dbInteger, 2))
-            Dim FormulaEntryEditOption As Integer = db.Properties("FormulaEntryEditOption").Value : Dim ColClass As Integer = PrinevikGrid.gfGridCol(_Grid, "명칭") : Dim ColKey As Integer = PrinevikGrid.gfGridCol(_Grid, "키")
+            Dim FormulaEntryEditOption As Integer = db.Properties("FormulaEntryEditOption").Value : Dim ColClass As Integer = Sol.SolGrid.gfGridCol(_Grid, "명칭") : Dim ColKey As Integer = Sol.SolGrid.gfGridCol(_Grid, "키")
             Dim UnitScreenSeq As Integer = 0
             With _Grid
 

@@ -655,9 +655,9 @@ Namespace RalriLia.Cmd
 
                     ' A text matches when its box crosses any straight segment between consecutive
                     ' vertices, or contains either end vertex.
-                    If RalriLiaGeometry.gfIsIntersectBoxLine(TextMinPoint, TextMaxPoint, LineMinPoint, LineMaxPoint) OrElse
-                       RalriLiaGeometry.gfIsContainBoxPoint(TextMinPoint, TextMaxPoint, LineMinPoint) OrElse
-                       RalriLiaGeometry.gfIsContainBoxPoint(TextMinPoint, TextMaxPoint, LineMaxPoint) Then
+                    If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(TextMinPoint, TextMaxPoint, LineMinPoint, LineMaxPoint) OrElse
+                       RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(TextMinPoint, TextMaxPoint, LineMinPoint) OrElse
+                       RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(TextMinPoint, TextMaxPoint, LineMaxPoint) Then
                         ReturnList.Add(DuctText)
                         DuctTextList.RemoveAt(DuctTextIndex)
                         Exit For

@@ -51,7 +51,7 @@ Partial Friend Class WriteSolBoxPack
             '------------------------------------------------------
             '솔박스 높이를  세로수치길이(Text.Length) x 2012년기준 6 값 산출
             '↓2023-06-07 / 요소별 입력사항 - 사각창 추가 (이번 전체 수정 작업 시작 시 1번 이후로 2번째 수정)
-            Dim TextAreaHeight As Double = SolCADGlobal.gSanBlockElementFontWidth * Sol.SolGeneral.gfLenH(Text)
+            Dim TextAreaHeight As Double = RalriLia.RalriLiaGlobal.gSanBlockElementFontWidth * Prinevik.PrinevikGeneral.gfLenH(Text)
             '------------------------------------------------------
             '↑2022-08-18 / 부재 속성 입력 시 솔박스 문자 출력 폭 수정
             '------------------------------------------------------
@@ -103,7 +103,7 @@ Partial Friend Class WriteSolBoxPack
                     For Each AddVar As _Var In StructItem.AddVarList
                         ' Width is taken before the blank check, so a blank variable still widens
                         ' the column and still uses a row.
-                        Dim VarFormulaW As Double = SolCADGlobal.gSanBlockFontWidth * (AddVar.Var + ":" + AddVar.Formula).Length
+                        Dim VarFormulaW As Double = RalriLia.RalriLiaGlobal.gSanBlockFontWidth * (AddVar.Var + ":" + AddVar.Formula).Length
 
                         If VarMaxW < VarFormulaW Then
                             VarMaxW = VarFormulaW
@@ -146,11 +146,11 @@ Partial Friend Class WriteSolBoxPack
                     ' With input text shown, TextX - StartP.X equals _TextHeightElement. E.g.
                     ' element height 3, font width 2, VarMaxW 20 and text width 12 give 3 + 2 + 20
                     ' = 25.
-                    _ComposeInputMaxW = TextX - StartP.X + SolCADGlobal.gSanBlockElementFontWidth + If(VarMaxW > TextAreaHeight, VarMaxW, TextAreaHeight)
+                    _ComposeInputMaxW = TextX - StartP.X + RalriLia.RalriLiaGlobal.gSanBlockElementFontWidth + If(VarMaxW > TextAreaHeight, VarMaxW, TextAreaHeight)
                 Else
                     ' If neither the input text nor the add vars were drawn, TextX is still
                     ' InsertPoint.X, so TextX - StartP.X is -SolBoxMargin.
-                    _ComposeInputMaxW = TextX - StartP.X + SolCADGlobal.gSanBlockElementFontWidth + VarMaxW
+                    _ComposeInputMaxW = TextX - StartP.X + RalriLia.RalriLiaGlobal.gSanBlockElementFontWidth + VarMaxW
                 End If
             End If
 

@@ -14,7 +14,7 @@ Partial Friend Class WriteSolBoxPack
 
         For Each Idx In _PillarIndexList
             Dim Pillar As _Pillar = _ItemList(Idx)
-            If RalriLiaGeometry.gfIsContainBoxPoint_Round(Pillar.MinPoint, Pillar.MaxPoint, Obj.MinPoint) Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(Pillar.MinPoint, Pillar.MaxPoint, Obj.MinPoint) Then
                 tIsFind = True
                 ' Distance from the end point to the pillar's StructLineCrossPoint, converted and
                 ' rounded like the other lengths. The first pillar in list order whose box holds
@@ -34,7 +34,7 @@ Partial Friend Class WriteSolBoxPack
         tIsFind = False
         For Each Idx In _PillarIndexList
             Dim Pillar As _Pillar = _ItemList(Idx)
-            If RalriLiaGeometry.gfIsContainBoxPoint_Round(Pillar.MinPoint, Pillar.MaxPoint, Obj.MaxPoint) Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(Pillar.MinPoint, Pillar.MaxPoint, Obj.MaxPoint) Then
                 tIsFind = True
                 Obj.RefOutRight = Math.Round(Common.AutoCad.Geometry.GetLineLength2d(Obj.MaxPoint, Pillar.StructLineCrossPoint) / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
 
@@ -61,7 +61,7 @@ Partial Friend Class WriteSolBoxPack
         Dim tIsFind As Boolean = False
         For Each Idx In _PillarIndexList
             Dim Pillar As _Pillar = _ItemList(Idx)
-            If RalriLiaGeometry.gfIsContainBoxPoint_Round(Pillar.MinPoint, Pillar.MaxPoint, Obj.MinPoint) Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(Pillar.MinPoint, Pillar.MaxPoint, Obj.MinPoint) Then
                 tIsFind = True
                 Obj.RefOutLeft = Math.Round(Common.AutoCad.Geometry.GetLineLength2d(Obj.MinPoint, Pillar.StructLineCrossPoint) / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
 
@@ -79,7 +79,7 @@ Partial Friend Class WriteSolBoxPack
         tIsFind = False
         For Each Idx In _PillarIndexList
             Dim Pillar As _Pillar = _ItemList(Idx)
-            If RalriLiaGeometry.gfIsContainBoxPoint_Round(Pillar.MinPoint, Pillar.MaxPoint, Obj.MaxPoint) Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(Pillar.MinPoint, Pillar.MaxPoint, Obj.MaxPoint) Then
                 tIsFind = True
                 Obj.RefOutRight = Math.Round(Common.AutoCad.Geometry.GetLineLength2d(Obj.MaxPoint, Pillar.StructLineCrossPoint) / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
 
@@ -115,11 +115,11 @@ Partial Friend Class WriteSolBoxPack
             Dim tGirder As _Girder = _ItemList(Idx)
             If tGirder.ObjectId.Equals(Obj.ObjectId) = True Then Continue For
 
-            If RalriLiaGeometry.gfIsIntersectBoxLine(tPointLeftMin, tPointLeftMax, tGirder.MinPoint, tGirder.MaxPoint) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(tPointLeftMin, tPointLeftMax, tGirder.MinPoint, tGirder.MaxPoint) = True Then
                 ' Only a neighbour that runs through this end counts. Its line must cross the 2 by
                 ' 2 box while neither of its own end points lies inside, so a girder that merely
                 ' ends at the same spot is ignored.
-                If RalriLiaGeometry.gfIsContainBoxPoint(tPointLeftMin, tPointLeftMax, tGirder.MinPoint) = False AndAlso RalriLiaGeometry.gfIsContainBoxPoint(tPointLeftMin, tPointLeftMax, tGirder.MaxPoint) = False Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tPointLeftMin, tPointLeftMax, tGirder.MinPoint) = False AndAlso RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tPointLeftMin, tPointLeftMax, tGirder.MaxPoint) = False Then
                     Dim tTempGirder As _Girder = _ItemList(Idx)
                     ' Picks the neighbour closest to square with this girder, since tGirderAngle
                     ' is already turned 90 degrees. For an angle of 0, a neighbour at 90 or 270
@@ -156,8 +156,8 @@ Partial Friend Class WriteSolBoxPack
             Dim tGirder As _Girder = _ItemList(Idx)
             If tGirder.ObjectId.Equals(Obj.ObjectId) = True Then Continue For
 
-            If RalriLiaGeometry.gfIsIntersectBoxLine(tPointRightMin, tPointRightMax, tGirder.MinPoint, tGirder.MaxPoint) = True Then
-                If RalriLiaGeometry.gfIsContainBoxPoint(tPointRightMin, tPointRightMax, tGirder.MinPoint) = False AndAlso RalriLiaGeometry.gfIsContainBoxPoint(tPointRightMin, tPointRightMax, tGirder.MaxPoint) = False Then
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(tPointRightMin, tPointRightMax, tGirder.MinPoint, tGirder.MaxPoint) = True Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tPointRightMin, tPointRightMax, tGirder.MinPoint) = False AndAlso RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tPointRightMin, tPointRightMax, tGirder.MaxPoint) = False Then
                     Dim tTempGirder As _Girder = _ItemList(Idx)
                     Dim tDifferenceAngle As Double = Math.Abs(tGirderAngle - tTempGirder.Angle) Mod 180.0
                     If tDifferenceAngle < InRightAngle Then
@@ -189,8 +189,8 @@ Partial Friend Class WriteSolBoxPack
         For Each Idx In _WallIndexList
             Dim tWall As _Wall = _ItemList(Idx)
             If tWall.ObjectId.Equals(Obj.ObjectId) = True Then Continue For
-            If RalriLiaGeometry.gfIsIntersectBoxLine(tPointLeftMin, tPointLeftMax, tWall.MinPoint, tWall.MaxPoint) = True Then
-                If RalriLiaGeometry.gfIsContainBoxPoint(tPointLeftMin, tPointLeftMax, tWall.MinPoint) = False AndAlso RalriLiaGeometry.gfIsContainBoxPoint(tPointLeftMin, tPointLeftMax, tWall.MaxPoint) = False Then
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(tPointLeftMin, tPointLeftMax, tWall.MinPoint, tWall.MaxPoint) = True Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tPointLeftMin, tPointLeftMax, tWall.MinPoint) = False AndAlso RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tPointLeftMin, tPointLeftMax, tWall.MaxPoint) = False Then
                     Dim tTempWall As _Wall = _ItemList(Idx)
                     Dim tDifferenceAngle As Double = Math.Abs(tGirderAngle - tTempWall.Angle) Mod 180.0
                     If tDifferenceAngle < InLeftAngle Then
@@ -215,8 +215,8 @@ Partial Friend Class WriteSolBoxPack
         For Each Idx In _WallIndexList
             Dim tWall As _Wall = _ItemList(Idx)
             If tWall.ObjectId.Equals(Obj.ObjectId) = True Then Continue For
-            If RalriLiaGeometry.gfIsIntersectBoxLine(tPointRightMin, tPointRightMax, tWall.MinPoint, tWall.MaxPoint) = True Then
-                If RalriLiaGeometry.gfIsContainBoxPoint(tPointRightMin, tPointRightMax, tWall.MinPoint) = False AndAlso RalriLiaGeometry.gfIsContainBoxPoint(tPointRightMin, tPointRightMax, tWall.MaxPoint) = False Then
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(tPointRightMin, tPointRightMax, tWall.MinPoint, tWall.MaxPoint) = True Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tPointRightMin, tPointRightMax, tWall.MinPoint) = False AndAlso RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tPointRightMin, tPointRightMax, tWall.MaxPoint) = False Then
                     Dim tTempWall As _Wall = _ItemList(Idx)
                     Dim tDifferenceAngle As Double = Math.Abs(tGirderAngle - tTempWall.Angle) Mod 180.0
                     If tDifferenceAngle < InRightAngle Then
@@ -305,7 +305,7 @@ Partial Friend Class WriteSolBoxPack
         For Each tText As _SolE1Text In _SolE1TextList
             ' Pillars match on the rounded box test, slabs on IsContain, and walls and girders on
             ' IsOnPoint.
-            If RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, tText.Position) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, tText.Position) = True Then
                 tPillar.TextE1 = tText.Text.ToUpper
                 Exit For
             End If
@@ -346,7 +346,7 @@ Partial Friend Class WriteSolBoxPack
         Dim MaxPoint As Point3d = tPillar.MaxPoint
 
         For Each tText As _SolWDText In _SolWDTextList
-            If RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, tText.Position) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(MinPoint, MaxPoint, tText.Position) = True Then
                 tPillar.TextWD = tText.Text
                 Exit For
             End If
@@ -386,7 +386,7 @@ Partial Friend Class WriteSolBoxPack
             If tWall.ObjectId.Equals(Obj.ObjectId) = True Then Continue For
             ' Unlike IN_Calc_Wall there is no end-point or angle filter, so a wall that only ends
             ' here also counts.
-            If RalriLiaGeometry.gfIsIntersectBoxLine(tPointLeftMin, tPointLeftMax, tWall.MinPoint, tWall.MaxPoint) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(tPointLeftMin, tPointLeftMax, tWall.MinPoint, tWall.MaxPoint) = True Then
                 ' A miss leaves WallContactLeft and its half length as they were. They must start
                 ' at -1 for HD_Calc to read no contact, since HD_Calc treats any value above -1,
                 ' including index 0, as a contact.
@@ -402,7 +402,7 @@ Partial Friend Class WriteSolBoxPack
         For Each Idx In _WallIndexList
             Dim tWall As _Wall = _ItemList(Idx)
             If tWall.ObjectId.Equals(Obj.ObjectId) = True Then Continue For
-            If RalriLiaGeometry.gfIsIntersectBoxLine(tPointLeftMin, tPointLeftMax, tWall.MinPoint, tWall.MaxPoint) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(tPointLeftMin, tPointLeftMax, tWall.MinPoint, tWall.MaxPoint) = True Then
                 Obj.WallContactRight = Idx
                 Obj.WallContactRightHalfLength = Math.Round(CType(_ItemList(Idx), _Wall).ConstantWidth / 2.0 / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
                 Exit For
@@ -421,7 +421,7 @@ Partial Friend Class WriteSolBoxPack
         For Each Idx In _GirderIndexList
             Dim tGirder As _Girder = _ItemList(Idx)
             If tGirder.ObjectId.Equals(Obj.ObjectId) = True Then Continue For
-            If RalriLiaGeometry.gfIsIntersectBoxLine(tPointLeftMin, tPointLeftMax, tGirder.MinPoint, tGirder.MaxPoint) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(tPointLeftMin, tPointLeftMax, tGirder.MinPoint, tGirder.MaxPoint) = True Then
                 Obj.GirderContactLeft = Idx
                 Obj.GirderContactLeftHalfLength = Math.Round(CType(_ItemList(Idx), _Girder).ConstantWidth / 2.0 / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
                 Exit For
@@ -433,7 +433,7 @@ Partial Friend Class WriteSolBoxPack
         For Each Idx In _GirderIndexList
             Dim tGirder As _Girder = _ItemList(Idx)
             If tGirder.ObjectId.Equals(Obj.ObjectId) = True Then Continue For
-            If RalriLiaGeometry.gfIsIntersectBoxLine(tPointLeftMin, tPointLeftMax, tGirder.MinPoint, tGirder.MaxPoint) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(tPointLeftMin, tPointLeftMax, tGirder.MinPoint, tGirder.MaxPoint) = True Then
                 Obj.GirderContactRight = Idx
                 Obj.GirderContactRightHalfLength = Math.Round(CType(_ItemList(Idx), _Girder).ConstantWidth / 2.0 / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
                 Exit For
@@ -446,7 +446,7 @@ Partial Friend Class WriteSolBoxPack
     ''' </summary>
     Private Function IsContainBlock(ByVal Point As Point3d) As Boolean
         For Each tBlock As _Block In _Block_SolE1_List
-            If RalriLiaGeometry.gfIsContainBoxPoint(tBlock.MinPoint, tBlock.MaxPoint, Point) = True Then Return True
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tBlock.MinPoint, tBlock.MaxPoint, Point) = True Then Return True
         Next
         Return False
     End Function
@@ -462,7 +462,7 @@ Partial Friend Class WriteSolBoxPack
         Dim Point As Point3d = Obj.MinPoint
         For Each Idx In _PillarIndexList
             Dim tPillar As _Pillar = _ItemList(Idx)
-            If RalriLiaGeometry.gfIsContainBoxPoint_Round(tPillar.MinPoint, tPillar.MaxPoint, Point) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(tPillar.MinPoint, tPillar.MaxPoint, Point) = True Then
                 ' An end inside an E1 block is treated as having no pillar, and the search stops
                 ' instead of trying later pillars.
                 If IsContainBlock(Point) = True Then
@@ -479,7 +479,7 @@ Partial Friend Class WriteSolBoxPack
         Point = Obj.MaxPoint
         For Each Idx In _PillarIndexList
             Dim tPillar As _Pillar = _ItemList(Idx)
-            If RalriLiaGeometry.gfIsContainBoxPoint_Round(tPillar.MinPoint, tPillar.MaxPoint, Point) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(tPillar.MinPoint, tPillar.MaxPoint, Point) = True Then
                 If IsContainBlock(Point) = True Then
                     Obj.PillarRight = -1
                     Exit For
@@ -532,7 +532,7 @@ Partial Friend Class WriteSolBoxPack
         Dim Point As Point3d = Obj.MinPoint
         For Each Idx In _PillarIndexList
             Dim tPillar As _Pillar = _ItemList(Idx)
-            If RalriLiaGeometry.gfIsContainBoxPoint_Round(tPillar.MinPoint, tPillar.MaxPoint, Point) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(tPillar.MinPoint, tPillar.MaxPoint, Point) = True Then
                 If IsContainBlock(Point) = True Then
                     Obj.PillarLeft = -1
                     Exit For
@@ -547,7 +547,7 @@ Partial Friend Class WriteSolBoxPack
         Point = Obj.MaxPoint
         For Each Idx In _PillarIndexList
             Dim tPillar As _Pillar = _ItemList(Idx)
-            If RalriLiaGeometry.gfIsContainBoxPoint_Round(tPillar.MinPoint, tPillar.MaxPoint, Point) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(tPillar.MinPoint, tPillar.MaxPoint, Point) = True Then
                 If IsContainBlock(Point) = True Then
                     Obj.PillarRight = -1
                     Exit For

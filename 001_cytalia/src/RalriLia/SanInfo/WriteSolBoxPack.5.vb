@@ -825,7 +825,7 @@ nextstep:
 
         For i As Integer = 0 To _TextList.Count - 1
             sTextT = _TextList(i)
-            If SolCADGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, sTextT.Position) = True Then
+            If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(MinPoint, MaxPoint, sTextT.Position) = True Then
                 tempValue += 1
                 ReDim Preserve returnIntegerList(tempValue)
                 returnIntegerList(tempValue) = i

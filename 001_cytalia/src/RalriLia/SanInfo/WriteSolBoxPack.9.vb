@@ -4,7 +4,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 
-Imports SolCADGlobal
+Imports cytalia.RalriLia.RalriLiaGlobal
 
 Imports Autodesk.AutoCAD.Colors
 Imports Ac = Autodesk.AutoCAD.Internal
@@ -379,8 +379,8 @@ Partial Class WriteSolBoxPack
                 StructType = _ENUM_STRUCTTYPE.Girder
                 ConstantWidth = .ConstantWidth
 
-                MinPoint = SolCADGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
-                MaxPoint = SolCADGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
+                MinPoint = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
+                MaxPoint = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
                 Angle = cytalia.Common.AutoCad.Geometry.GetAngle(MinPoint, MaxPoint)
 
 
@@ -473,8 +473,8 @@ Partial Class WriteSolBoxPack
                 StructType = _ENUM_STRUCTTYPE.Wall
 
                 ConstantWidth = .ConstantWidth
-                MinPoint = SolCADGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
-                MaxPoint = SolCADGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
+                MinPoint = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
+                MaxPoint = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
                 Angle = cytalia.Common.AutoCad.Geometry.GetAngle(MinPoint, MaxPoint)
 
                 InsertPoint = Me.GetPercentOnPoint(0.493)

@@ -38,7 +38,6 @@ Namespace RalriLia.SanInfo
         Private _Trans As Transaction
         Private _CadDB As Autodesk.AutoCAD.DatabaseServices.Database
 
-        Private _ItemIndexList As List(Of Integer)
         Private _PillarIndexList As List(Of Integer)
         Private _GirderIndexList As List(Of Integer)
         Private _SlabIndexList As List(Of Integer)
@@ -60,7 +59,6 @@ Namespace RalriLia.SanInfo
 
         Private _SizeTextObjectIds() As ObjectId
         Private _WorkSymbolDict As Dictionary(Of ObjectId, Integer)
-        Private _VarMaster As _VarMasterClass
         Private _IsPart As Boolean
         Private _NordaToTextHeight As Double
         Private _ElementTextHeight As Double
@@ -85,20 +83,20 @@ Namespace RalriLia.SanInfo
         ''' Returns True only after every area is processed and the transaction is committed. A
         ''' missing file, a failed open or any exception during processing returns False.
         ''' </summary>
-        Public Function Run(Editor As Editor, WorkAreas() As SolAreaBox, CommandDescription As String, IsPart As Boolean, WorkKindOption As SolCADGlobal.gENUM_MAKESANBLOCK) As Boolean
+        Public Function Run(Editor As Editor, WorkAreas() As SolAreaBox, CommandDescription As String, IsPart As Boolean, WorkKindOption As RalriLia.RalriLiaGlobal.gENUM_MAKESANBLOCK) As Boolean
             _Editor = Editor
             _IsPart = IsPart
 
             Dim WorkName As String = ""
             Dim WorkName_Part As String = If(_IsPart, " (부위문자 사용)", "")
             Select Case WorkKindOption
-                Case SolCADGlobal.gENUM_MAKESANBLOCK.Pillar_Girder_Slab_Wall
+                Case RalriLia.RalriLiaGlobal.gENUM_MAKESANBLOCK.Pillar_Girder_Slab_Wall
                     WorkName = "구조통합부재(기둥/보/슬래브) 산출텍스트 뿌리기" & WorkName_Part
-                Case SolCADGlobal.gENUM_MAKESANBLOCK.Wall
+                Case RalriLia.RalriLiaGlobal.gENUM_MAKESANBLOCK.Wall
                     WorkName = "구조수직부재(옹벽) 산출텍스트 뿌리기" & WorkName_Part
-                Case SolCADGlobal.gENUM_MAKESANBLOCK.Girder_Slab
+                Case RalriLia.RalriLiaGlobal.gENUM_MAKESANBLOCK.Girder_Slab
                     WorkName = "구조수평부재(보/슬래브) 산출텍스트 뿌리기" & WorkName_Part
-                Case SolCADGlobal.gENUM_MAKESANBLOCK.Pillar_Wall
+                Case RalriLia.RalriLiaGlobal.gENUM_MAKESANBLOCK.Pillar_Wall
                     WorkName = "구조수직부재(기둥/옹벽) 산출텍스트 뿌리기" & WorkName_Part
             End Select
             Dim Sub_SapName As String = ""
@@ -110,7 +108,7 @@ Namespace RalriLia.SanInfo
             Else
                 Sub_SapName = CommandDescription & " - " & WorkName
             End If
-            Dim MasterDBFileName As String = mSolCADAutoCAD.gfGetVarDicFile()
+            Dim MasterDBFileName As String = RalriLia.mRalriLiaAutoCAD.gfGetVarDicFile()
             If (MasterDBFileName.Length = 0) Then Return False
             Try
                 If (SolDatabase.gfUpgradeVarDicDB(MasterDBFileName) = False) Then
@@ -148,7 +146,7 @@ Namespace RalriLia.SanInfo
                 Return False
             End Try
 
-            Dim SanDicFileName As String = mSolCADAutoCAD.gfGetSanDicFile()
+            Dim SanDicFileName As String = RalriLia.mRalriLiaAutoCAD.gfGetSanDicFile()
             ' An empty dictionary path returns False here without opening the dictionary.
             If (SanDicFileName.Length = 0) Then Return False
             Try
@@ -234,11 +232,11 @@ Namespace RalriLia.SanInfo
                 If (_TextHeightEntry = 0) Then _TextHeightEntry = 200
                 _SolTextStyleId = SolTextStyle.CreateStyleSolArial(_Trans, _CadDB.TextStyleTableId)
                 ' These widths go into shared globals and are set before any area is processed.
-                SolCADGlobal.gSanBlockFontWidth = SolTextStyle.GetWidth(_TextHeightNordaTo, _SolTextStyleId)
-                SolCADGlobal.gSanBlockElementFontWidth = SolTextStyle.GetWidth(_TextHeightElement, _SolTextStyleId)
+                RalriLia.RalriLiaGlobal.gSanBlockFontWidth = SolTextStyle.GetWidth(_TextHeightNordaTo, _SolTextStyleId)
+                RalriLia.RalriLiaGlobal.gSanBlockElementFontWidth = SolTextStyle.GetWidth(_TextHeightElement, _SolTextStyleId)
                 ' The box margin is two and a half font widths, so a width of 8 gives a margin of
                 ' 20.
-                Dim SolBoxMargin As Double = SolCADGlobal.gSanBlockFontWidth * 2.5
+                Dim SolBoxMargin As Double = RalriLia.RalriLiaGlobal.gSanBlockFontWidth * 2.5
                 For Each area In WorkAreas
                     pm.MeterProgress()
                     Dim WorkSymbolList As New List(Of DBText)

@@ -98,7 +98,7 @@ Namespace RalriLia.SanInfo
                 ' When the property is missing, it is created with value 2 and stored in the
                 ' variable file. The first run therefore writes to that file, and later runs read
                 ' the stored option.
-                If Not Sol.SolGeneral.gfIsThere(_VarDB.Properties, "FormulaEntryEditOption") Then
+                If Not Prinevik.PrinevikGeneral.gfIsThere(_VarDB.Properties, "FormulaEntryEditOption") Then
                     _FormulaEntryEditOption = 2
                     _VarDB.Properties.Append(_VarDB.CreateProperty("FormulaEntryEditOption", Microsoft.Office.Interop.Access.Dao.DataTypeEnum.dbInteger, _FormulaEntryEditOption))
                 Else
@@ -617,8 +617,8 @@ Namespace RalriLia.SanInfo
                 Next
                 For Each Item2 As _Line In _ItemList_Line
                     ' A line counts when either end lies in the block box or the line crosses it.
-                    If SolCADGeometry.gfIsContainBoxPoint(stPoint, endPoint, Item2.StartPoint) OrElse SolCADGeometry.gfIsContainBoxPoint(stPoint, endPoint, Item2.EndPoint) OrElse
-                     SolCADGeometry.gfIsIntersectBoxLine(stPoint, endPoint, Item2.StartPoint, Item2.EndPoint) Then
+                    If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(stPoint, endPoint, Item2.StartPoint) OrElse RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(stPoint, endPoint, Item2.EndPoint) OrElse
+                     RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(stPoint, endPoint, Item2.StartPoint, Item2.EndPoint) Then
                         iPLine += 1
                         iPLLine += 1
                         pLine += "+" & Item2.BaseValue
@@ -641,8 +641,8 @@ Namespace RalriLia.SanInfo
             Dim lstItem As New List(Of _Block)
             For Each cPolyline As _Polyline In _ItemList_Polyline
                 For Each cBlock As _Block In _ItemList_Block
-                    If SolCADGeometry.gfIsContainBoxPoint_Round(cBlock.MinPoint, cBlock.MaxPoint, cPolyline.StartPoint) Then Continue For
-                    If SolCADGeometry.gfIsContainBoxPoint_Round(cBlock.MinPoint, cBlock.MaxPoint, cPolyline.EndPoint) Then Continue For
+                    If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(cBlock.MinPoint, cBlock.MaxPoint, cPolyline.StartPoint) Then Continue For
+                    If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(cBlock.MinPoint, cBlock.MaxPoint, cPolyline.EndPoint) Then Continue For
                     If cPolyline.BasePolyline.IsIntersectBox(cBlock.MinPoint, cBlock.MaxPoint) = False Then Continue For
 
                     lstItem.Add(cBlock)
@@ -690,7 +690,7 @@ Namespace RalriLia.SanInfo
                 Dim SymColor As Integer = Symbol.ColorIndex
                 Dim item As _Item = Nothing
 
-                If SolCADGeneral.gfIsPipeText(Sym) Then
+                If RalriLia.RalriLiaGeneral.gfIsPipeText(Sym) Then
                     _ListRS.Seek("=", Sym)
                     If _ListRS.NoMatch Then
                         ' A pipe label with no exact 목록 row falls back to the row named by its
@@ -787,7 +787,7 @@ Namespace RalriLia.SanInfo
             Dim pntEnd As Point3d = New Point3d(FindPoint.X + 1, FindPoint.Y + 1, FindPoint.Z)
 
             For Each Item As _Item In ItemList
-                If SolCADGeometry.gfIsContainBoxPoint_Round(pntBegin, pntEnd, Item.InsertPoint) Then
+                If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(pntBegin, pntEnd, Item.InsertPoint) Then
                     If _IsMachine Then Return Item
                     If Item.LayerTail = FindLayerNumberString Then Return Item
                 End If
@@ -805,7 +805,7 @@ Namespace RalriLia.SanInfo
             Dim pntEnd As Point3d = New Point3d(FindPoint.X + 1, FindPoint.Y + 1, FindPoint.Z)
 
             For Each Item As _Line In _ItemList_Line
-                If SolCADGeometry.gfIsIntersectBoxLine(pntBegin, pntEnd, Item.StartPoint, Item.EndPoint) Then
+                If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(pntBegin, pntEnd, Item.StartPoint, Item.EndPoint) Then
                     If _IsMachine Then Return Item
                     If Item.LayerTail = FindLayerNumberString Then Return Item
                 End If
@@ -1032,7 +1032,7 @@ Namespace RalriLia.SanInfo
                             t = SanBlock.List.ListName & "^" & cFormula.Part
                         End If
 
-                        Dim r2 As String = SolCADGeneral.gfReplaceFormula(cFormula.Formula, VarDictionary)
+                        Dim r2 As String = RalriLia.RalriLiaGeneral.gfReplaceFormula(cFormula.Formula, VarDictionary)
 
                         ' A label whose entry value is "-" negates the whole expression: "2.5*3"
                         ' becomes "-(2.5*3)" and the result becomes -7.5. An empty expression
@@ -1054,10 +1054,10 @@ Namespace RalriLia.SanInfo
                     ' Each width is the longest text seen so far plus one margin character, times
                     ' the character width. Rows later excluded as zero still count. Example: a
                     ' longest name of 12 characters at a character width of 6 gives 78.
-                    Dim eLenPart As Integer = Sol.SolGeneral.gfLenH(cFormula.Part)
-                    Dim eLenName As Integer = Sol.SolGeneral.gfLenH(cFormula.Name)
-                    Dim eLenFormulaValue As Integer = Sol.SolGeneral.gfLenH(cFormula.FormulaValue)
-                    Dim eLenFormulaCalcValue As Integer = Sol.SolGeneral.gfLenH(cFormula.FormulaCalcValue)
+                    Dim eLenPart As Integer = Prinevik.PrinevikGeneral.gfLenH(cFormula.Part)
+                    Dim eLenName As Integer = Prinevik.PrinevikGeneral.gfLenH(cFormula.Name)
+                    Dim eLenFormulaValue As Integer = Prinevik.PrinevikGeneral.gfLenH(cFormula.FormulaValue)
+                    Dim eLenFormulaCalcValue As Integer = Prinevik.PrinevikGeneral.gfLenH(cFormula.FormulaCalcValue)
 
                     If eLenPart > PartDecimalCount Then PartDecimalCount = eLenPart
                     If eLenName > NameDecimalCount Then NameDecimalCount = eLenName

@@ -218,7 +218,7 @@ Namespace RalriLia.SanInfo
                 With Line
                     MyBase.ObjectId = Line.ObjectId
                     ' 0.493 puts the point 49.3 percent along the line, not exactly at its middle.
-                    MyBase.InsertPoint = SolCADGeometry.gfGetPointLineOnPercent(.StartPoint, .EndPoint, 0.493)
+                    MyBase.InsertPoint = RalriLia.RalriLiaGeometry.gfGetPointLineOnPercent(.StartPoint, .EndPoint, 0.493)
                     ' The string is the rounded number in default formatting, so trailing zeros
                     ' are dropped. A Length of 12340 with a unit length of 1000 gives "12.34",
                     ' even with ItemDecPoint 3.
@@ -254,7 +254,7 @@ Namespace RalriLia.SanInfo
                     ' or this throws InvalidCastException.
                     Dim t As _Block = Item
 
-                    If SolCADGeometry.gfIsContainBoxPoint_Round(t.MinPoint, t.MaxPoint, Me.StartPoint) Then
+                    If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(t.MinPoint, t.MaxPoint, Me.StartPoint) Then
                         MyBase.BEntryL += t.Entry
                         If spFind = False Then
                             sollEntry = AreaBox.GetEntryDouble(t.ObjectId)
@@ -262,7 +262,7 @@ Namespace RalriLia.SanInfo
                         End If
                     End If
 
-                    If SolCADGeometry.gfIsContainBoxPoint_Round(t.MinPoint, t.MaxPoint, Me.EndPoint) Then
+                    If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(t.MinPoint, t.MaxPoint, Me.EndPoint) Then
                         MyBase.BEntryR += t.Entry
                         If epFind = False Then
                             eollEntry = AreaBox.GetEntryDouble(t.ObjectId)
@@ -298,7 +298,7 @@ Namespace RalriLia.SanInfo
                     Me.BasePolyline = New cPolyline(Arc)
 
                     MyBase.ObjectId = Arc.ObjectId
-                    MyBase.InsertPoint = SolCADGeometry.gfGetPointArcOnPercent(Arc, 0.493)
+                    MyBase.InsertPoint = RalriLia.RalriLiaGeometry.gfGetPointArcOnPercent(Arc, 0.493)
                     ' Arc BASE goes through Unit.GetLength instead of rounding to ItemDecPoint, so
                     ' the SanBlock_ItemDecPoint setting does not apply to arcs.
                     MyBase.BaseValue = Unit.GetLength(.Length).ToString
@@ -319,7 +319,7 @@ Namespace RalriLia.SanInfo
                 For Each Item As _Item In BlockList
                     Dim t As _Block = Item
 
-                    If SolCADGeometry.gfIsContainBoxPoint_Round(t.MinPoint, t.MaxPoint, Me.StartPoint) Then
+                    If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(t.MinPoint, t.MaxPoint, Me.StartPoint) Then
                         MyBase.BEntryL += t.Entry
                         If spFind = False Then
                             sollEntry = AreaBox.GetEntryDouble(t.ObjectId)
@@ -327,7 +327,7 @@ Namespace RalriLia.SanInfo
                         End If
                     End If
 
-                    If SolCADGeometry.gfIsContainBoxPoint_Round(t.MinPoint, t.MaxPoint, Me.EndPoint) Then
+                    If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(t.MinPoint, t.MaxPoint, Me.EndPoint) Then
                         MyBase.BEntryR += t.Entry
                         If epFind = False Then
                             eollEntry = AreaBox.GetEntryDouble(t.ObjectId)
@@ -391,7 +391,7 @@ Namespace RalriLia.SanInfo
                 For Each Item As _Item In BlockList
                     Dim t As _Block = Item
 
-                    If SolCADGeometry.gfIsContainBoxPoint_Round(t.MinPoint, t.MaxPoint, Me.StartPoint) Then
+                    If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(t.MinPoint, t.MaxPoint, Me.StartPoint) Then
                         MyBase.BEntryL += t.Entry
                         If spFind = False Then
                             sollEntry = AreaBox.GetEntryDouble(t.ObjectId)
@@ -399,7 +399,7 @@ Namespace RalriLia.SanInfo
                         End If
                     End If
 
-                    If SolCADGeometry.gfIsContainBoxPoint_Round(t.MinPoint, t.MaxPoint, Me.EndPoint) Then
+                    If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint_Round(t.MinPoint, t.MaxPoint, Me.EndPoint) Then
                         MyBase.BEntryR += t.Entry
                         If epFind = False Then
                             eollEntry = AreaBox.GetEntryDouble(t.ObjectId)
@@ -445,10 +445,10 @@ Namespace RalriLia.SanInfo
                         ' t, the unrotated width, is the distance passed with the text's rotation
                         ' to gfGetMovePointByRadianCAD. FindItem then matches labels within 1 unit
                         ' of the resulting point.
-                        MyBase.InsertPoint = SolCADGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, t)
+                        MyBase.InsertPoint = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, t)
                     Else
                         Dim t As Double = .GeometricExtents.MaxPoint.X - .GeometricExtents.MinPoint.X
-                        MyBase.InsertPoint = SolCADGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, t)
+                        MyBase.InsertPoint = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, t)
                     End If
                     MyBase.BaseValue = .TextString.Replace(" ", "").ToUpper
                     MyBase.LayerTail = .Layer.Remove(0, 1)
@@ -480,10 +480,10 @@ Namespace RalriLia.SanInfo
 
                         .Rotation = oldRotation
 
-                        MyBase.InsertPoint = SolCADGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, t)
+                        MyBase.InsertPoint = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, t)
                     Else
                         Dim t As Double = .GeometricExtents.MaxPoint.X - .GeometricExtents.MinPoint.X
-                        MyBase.InsertPoint = SolCADGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, t)
+                        MyBase.InsertPoint = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, t)
                     End If
                     MyBase.BaseValue = "1"
                     MyBase.Entry = 0

@@ -253,9 +253,9 @@ Namespace RalriLia.SanInfo
 
                 Me.Kind = _ItemKindLine
                 With Line
-                    Me.MinPoint = SolCADGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
-                    Me.MaxPoint = SolCADGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
-                    Me.InsertPoint = SolCADGeometry.gfGetPointLineOnPercent(.StartPoint, .EndPoint, 0.493)
+                    Me.MinPoint = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
+                    Me.MaxPoint = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
+                    Me.InsertPoint = RalriLia.RalriLiaGeometry.gfGetPointLineOnPercent(.StartPoint, .EndPoint, 0.493)
                     Me.Rotation = cytalia.Common.AutoCad.Geometry.GetRadianFromDegree(cytalia.Common.AutoCad.Geometry.GetAngleCAD(Me.MinPoint, Me.MaxPoint))
                     ' Text uses three decimals and Value uses one, both rounded away from zero.
                     ' For example, a length of 12345 with Unit.Length of 1000 gives Text
@@ -283,8 +283,8 @@ Namespace RalriLia.SanInfo
                     With Polyline
                         Me.InsertPoint = BasePolyline.GetPercentOnPoint(0.493)
                         Dim Pnts() As Point3d = BasePolyline.GetPercentBothPoint(0.493)
-                        Dim MinPoint As Point3d = SolCADGeometry.gfPoint3dMinRound4(Pnts(0), Pnts(1))
-                        Dim MaxPoint As Point3d = SolCADGeometry.gfPoint3dMaxRound4(Pnts(0), Pnts(1))
+                        Dim MinPoint As Point3d = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(Pnts(0), Pnts(1))
+                        Dim MaxPoint As Point3d = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(Pnts(0), Pnts(1))
                         Me.Rotation = cytalia.Common.AutoCad.Geometry.GetRadianFromDegree(cytalia.Common.AutoCad.Geometry.GetAngleCAD(MinPoint, MaxPoint))
                         Me.EntryText = _ItemKindPolyline & .Layer.Remove(0, 1)
                         Me.LayerEntry = "L" & .Layer.Remove(0, 1)
@@ -318,10 +318,10 @@ Namespace RalriLia.SanInfo
                         .Rotation = Me.Rotation
                         ' The label starts one text width along the text's own direction, which
                         ' places it just past the end of the text.
-                        Me.InsertPoint = SolCADGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, TextWidth)
+                        Me.InsertPoint = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, TextWidth)
                     Else
                         Dim TextWidth As Double = .GeometricExtents.MaxPoint.X - .GeometricExtents.MinPoint.X
-                        Me.InsertPoint = SolCADGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, TextWidth)
+                        Me.InsertPoint = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, TextWidth)
                     End If
 
                     Me.MinPoint = New Point3d(Me.InsertPoint.X - 1, Me.InsertPoint.Y - 1, Me.InsertPoint.Z)
@@ -405,7 +405,7 @@ Namespace RalriLia.SanInfo
 
                 Me.Kind = _ItemKindArc
                 With Arc
-                    Me.InsertPoint = SolCADGeometry.gfGetPointArcOnPercent(Arc, 0.493)
+                    Me.InsertPoint = RalriLia.RalriLiaGeometry.gfGetPointArcOnPercent(Arc, 0.493)
                     ' Unlike the other kinds, the ±1 box for an arc is built around the arc's
                     ' start point rather than around the label position.
                     Me.MinPoint = New Point3d(.StartPoint.X - 1, .StartPoint.Y - 1, .StartPoint.Z)

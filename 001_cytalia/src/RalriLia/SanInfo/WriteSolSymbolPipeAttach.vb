@@ -516,7 +516,7 @@ Friend Class WriteSolSymbolPipeAttach
 
             ' Val yields 0 for a missing or non-numeric setting, and comparing a Double with
             ' Nothing tests for 0, so any such value falls back to a height of 200.
-            _EntryTextHeight = Val(Admin.AutoCad.ExtDict.GetFileValue("RALRILIA_ENTRY_FONTHEIGHT"))
+            _EntryTextHeight = Val(Admin.AutoCad.ExtDict.GetFileValue("SOLCAD_ENTRY_FONTHEIGHT"))
             If _EntryTextHeight = Nothing Then _EntryTextHeight = 200 '기본 200으로
 
             '이동되는 대상에 대한 최초 레이어 컬러

@@ -108,7 +108,7 @@ Namespace Sol.Calc
                             Dim RealFunc As String = Func.Remove(0, 1).Replace(" ", String.Empty)
                             ' Unbalanced parentheses make the variable 0. It is marked calculated
                             ' and still written back.
-                            If Not SolCAD.SolCADGeneral.gfParenthesesOk(RealFunc) Then
+                            If Not RalriLia.RalriLiaGeneral.gfParenthesesOk(RealFunc) Then
                                 Dim HashKey As String = ListName & ":" & VarName
                                 Dim _VarItem As New _VarItem(VarName, String.Empty, String.Empty, "0", True, True, Var)
                                 ' VarNum always equals the index of the item just added to
@@ -226,7 +226,7 @@ Namespace Sol.Calc
                                 _VarHash.Add(HashKey, VarNum)
                             Else
                                 Dim RealFunc As String = Func.Remove(0, 1).Replace(" ", String.Empty)
-                                If Not SolCAD.SolCADGeneral.gfParenthesesOk(RealFunc) Then
+                                If Not RalriLia.RalriLiaGeneral.gfParenthesesOk(RealFunc) Then
                                     Dim HashKey As String = ListName & ":" & VarName
                                     Dim _VarItem As New _VarItem(VarName, String.Empty, String.Empty, "0", True, True, Var)
                                     VarNum += 1

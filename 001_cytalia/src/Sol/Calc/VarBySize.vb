@@ -132,7 +132,7 @@ Class VarBySize
     ''' is kept, so "a" and "A" are different variables.
     ''' </summary>
     Private Function IsVar(Var As String) As Boolean
-        If SolGeneral.gfLenH(Var) <> 1 Then
+        If Prinevik.PrinevikGeneral.gfLenH(Var) <> 1 Then
             Return False
         End If
         Dim I As Integer = Asc(Var)

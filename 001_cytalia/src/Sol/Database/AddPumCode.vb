@@ -89,17 +89,17 @@ Class AddPumCode
                                         Case 1
                                             Std = "" & BuildingMainSanRS.Fields("규격").Value &
                                                 " / " & BuildingMainSanRS.Fields("단위").Value
-                                            Std = SolGeneral.gfLeftH(Std, 255)
+                                            Std = Prinevik.PrinevikGeneral.gfLeftH(Std, 255)
                                         Case 2
                                             Std = BuildingMainSanRS.Fields("명칭").Value &
                                                 " / " & BuildingMainSanRS.Fields("규격").Value &
                                                 " / " & BuildingMainSanRS.Fields("단위").Value
-                                            Std = SolGeneral.gfLeftH(Std, 255)
+                                            Std = Prinevik.PrinevikGeneral.gfLeftH(Std, 255)
                                         Case 3
                                             BuiXP = "" & BuildingMainSanRS.Fields("명칭").Value
                                             Std = "" & BuildingMainSanRS.Fields("규격").Value &
                                                 " / " & BuildingMainSanRS.Fields("단위").Value
-                                            Std = SolGeneral.gfLeftH(Std, 255)
+                                            Std = Prinevik.PrinevikGeneral.gfLeftH(Std, 255)
                                     End Select
                                 End If
                                 .AddNew()

@@ -176,12 +176,12 @@ Partial Class CopySolSan
     Private Sub psReadConfig()
         ' A missing property is appended to the source database, so reading the config also writes
         ' to the original file.
-        If Not SolGeneral.gfIsThere(_gMainDB.Properties, _PROP_SANDEC) Then
+        If Not Prinevik.PrinevikGeneral.gfIsThere(_gMainDB.Properties, _PROP_SANDEC) Then
             _gMainDB.Properties.Append(_gMainDB.CreateProperty(_PROP_SANDEC, Access.Dao.DataTypeEnum.dbText, "0.000"))
         End If
         _SanDecimal = MathUtil.RoundPoint(CStr(_gMainDB.Properties.Item(_PROP_SANDEC).Value))
 
-        If Not SolGeneral.gfIsThere(_gMainDB.Properties, "MSanLineMax") Then
+        If Not Prinevik.PrinevikGeneral.gfIsThere(_gMainDB.Properties, "MSanLineMax") Then
             _gMainDB.Properties.Append(_gMainDB.CreateProperty("MSanLineMax", Access.Dao.DataTypeEnum.dbText, "10000|10000"))
         End If
         ' The stored value needs a '|' or overSan(1) is out of range. Val gives 0 for a
@@ -281,8 +281,8 @@ Partial Class CopySolSan
             Dim Code As String = in_CodeFormula.Code
             ' The formula is normalised and capped at gMainSanLineMax(0). It is then evaluated and
             ' rounded to _SanDecimal places, and that result is stored as the quantity.
-            Dim newSan As String = SolGeneral.gfSanMaxCon(SolGeneral.gfSanReSet(in_CodeFormula.Formula), SolGlobal.gMainSanLineMax(0), False)
-            Dim SanVal As Double = cytalia.Common.MathF.Round(CDec(SolGlobal.gCalc.Evaluate(SolGeneral.gfRemoveForCalc(newSan))), _SanDecimal, cytalia.Common.MathF.RoundMode.Normal)
+            Dim newSan As String = Prinevik.PrinevikGeneral.gfSanMaxCon(Prinevik.PrinevikGeneral.gfSanReSet(in_CodeFormula.Formula), SolGlobal.gMainSanLineMax(0), False)
+            Dim SanVal As Double = cytalia.Common.MathF.Round(CDec(SolGlobal.gCalc.Evaluate(Prinevik.PrinevikGeneral.gfRemoveForCalc(newSan))), _SanDecimal, cytalia.Common.MathF.RoundMode.Normal)
 
             ' The index is set again on every pass because the '4' and '5' branches below leave
             ' _gSanRS on sIndex1.
@@ -399,13 +399,13 @@ NEXT_CODE:
                              Format(TimeOfDay, "HHmmss")
 
         ' The source and the copy carry the same ID.
-        If SolGeneral.gfIsThere(_gMainDB.Properties, _PROP_BLOCKID) = True Then
+        If Prinevik.PrinevikGeneral.gfIsThere(_gMainDB.Properties, _PROP_BLOCKID) = True Then
             _gMainDB.Properties.Item(_PROP_BLOCKID).Value = asID
         Else
             _gMainDB.Properties.Append(_gMainDB.CreateProperty(_PROP_BLOCKID, Access.Dao.DataTypeEnum.dbText, asID))
         End If
 
-        If SolGeneral.gfIsThere(_MainDB.Properties, _PROP_BLOCKID) = True Then
+        If Prinevik.PrinevikGeneral.gfIsThere(_MainDB.Properties, _PROP_BLOCKID) = True Then
             _MainDB.Properties.Item(_PROP_BLOCKID).Value = asID
         Else
             _MainDB.Properties.Append(_MainDB.CreateProperty(_PROP_BLOCKID, Access.Dao.DataTypeEnum.dbText, asID))
@@ -416,7 +416,7 @@ NEXT_CODE:
 
     Private Sub psSetCopyInfo(ByVal sInformText As String)
 
-        If SolGeneral.gfIsThere(_MainDB.Properties, _PROP_BLOCKINFORM) = True Then
+        If Prinevik.PrinevikGeneral.gfIsThere(_MainDB.Properties, _PROP_BLOCKINFORM) = True Then
             _MainDB.Properties.Item(_PROP_BLOCKINFORM).Value = sInformText
         Else
             _MainDB.Properties.Append(_MainDB.CreateProperty(_PROP_BLOCKINFORM, Access.Dao.DataTypeEnum.dbText, sInformText))
@@ -429,7 +429,7 @@ NEXT_CODE:
         Dim LocalDB As Access.Dao.Database = MDB.DaoDBEngine.OpenDatabase(_CopyFile)
 
         ' The log table is dropped and rebuilt so the copy always starts with an empty one.
-        If SolGeneral.gfIsThere(LocalDB.TableDefs, _NAME_LOGTABLE) = True Then
+        If Prinevik.PrinevikGeneral.gfIsThere(LocalDB.TableDefs, _NAME_LOGTABLE) = True Then
             LocalDB.TableDefs.Delete(_NAME_LOGTABLE)
         End If
 

@@ -32,8 +32,8 @@ Namespace Sol.Database
             '선택한 파일을 대상
             If MDB.NoRecord(_RS) Then Exit Sub
 
-            SolGeneral.gsStatus(_Form, "선택파일의 명칭/규격/단위 일치...")
-            SolGeneral.gsProgress(_Form, 0)
+            Prinevik.PrinevikGeneral.gsStatus(_Form, "선택파일의 명칭/규격/단위 일치...")
+            Prinevik.PrinevikGeneral.gsProgress(_Form, 0)
 
             Dim isOldFormat As Boolean
 
@@ -41,7 +41,7 @@ Namespace Sol.Database
             Dim RSIlDB As Recordset = Nothing
             ' Without the 내역 table, 산출 is used directly, so 내역 and 산출 are not opened and stay
             ' Nothing.
-            If SolGeneral.gfIsThere(_WDB.TableDefs, "내역") = True Then
+            If Prinevik.PrinevikGeneral.gfIsThere(_WDB.TableDefs, "내역") = True Then
                 RSSanDB = _WDB.OpenRecordset("내역")
                 RSSanDB.Index = "sIndex3"
                 RSIlDB = _WDB.OpenRecordset("산출")
@@ -98,7 +98,7 @@ Namespace Sol.Database
                 temp_RateI = Convert.ToInt32(curCount / MaxCount * 100)
                 If temp_RateI <> tempRateI Then
                     tempRateI = temp_RateI
-                    SolGeneral.gsProgress(_Form, temp_RateI)
+                    Prinevik.PrinevikGeneral.gsProgress(_Form, temp_RateI)
                 End If
 
                 Dim vSanCode As string = _RS.Fields("자재코드").Value
@@ -196,8 +196,8 @@ Namespace Sol.Database
             Loop
 
 
-            SolGeneral.gsProgress(_Form, 100)
-            SolGeneral.gsStatus(_Form, "완료!")
+            Prinevik.PrinevikGeneral.gsProgress(_Form, 100)
+            Prinevik.PrinevikGeneral.gsStatus(_Form, "완료!")
 
             'Array에 담긴 객체를 Nothing으로 초기화하여 Dispose 대신 사용 
             vDBs = Nothing

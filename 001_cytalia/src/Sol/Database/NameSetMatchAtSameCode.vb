@@ -24,8 +24,8 @@ Namespace Sol.Database
             If MDB.NoRecord(_RS) Then Exit Sub
 
 
-            SolGeneral.gsStatus(_Form, "같은코드의 명칭/규격/단위 일치...")
-            SolGeneral.gsProgress(_Form, 0)
+            Prinevik.PrinevikGeneral.gsStatus(_Form, "같은코드의 명칭/규격/단위 일치...")
+            Prinevik.PrinevikGeneral.gsProgress(_Form, 0)
 
             ' This index puts same-code rows next to each other; without it one code could be
             ' split into groups that keep different values.
@@ -46,7 +46,7 @@ Namespace Sol.Database
             temp_RateI = Convert.ToInt32(curCount / MaxCount * 100)
             If temp_RateI <> tempRateI Then
                 tempRateI = temp_RateI
-                SolGeneral.gsProgress(_Form, temp_RateI)
+                Prinevik.PrinevikGeneral.gsProgress(_Form, temp_RateI)
             End If
 
             _RS.MoveFirst()
@@ -61,7 +61,7 @@ Namespace Sol.Database
                 temp_RateI = Convert.ToInt32(curCount / MaxCount * 100)
                 If temp_RateI <> tempRateI Then
                     tempRateI = temp_RateI
-                    SolGeneral.gsProgress(_Form, temp_RateI)
+                    Prinevik.PrinevikGeneral.gsProgress(_Form, temp_RateI)
                 End If
                 '
                 Dim vSanCode As string = _RS.Fields("자재코드").Value
@@ -82,8 +82,8 @@ Namespace Sol.Database
                 _RS.MoveNext()
             Loop
 
-            SolGeneral.gsProgress(_Form, 100)
-            SolGeneral.gsStatus(_Form, "완료!")
+            Prinevik.PrinevikGeneral.gsProgress(_Form, 100)
+            Prinevik.PrinevikGeneral.gsStatus(_Form, "완료!")
 
         End Sub
 

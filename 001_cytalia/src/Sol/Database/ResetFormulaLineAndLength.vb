@@ -25,14 +25,14 @@ Namespace Sol.Database
 
             ' The decimal format is kept on the main database and the line limit on the given DB;
             ' each is created with its default when missing, so the reads below find it.
-            If Not SolGeneral.gfIsThere(SolGlobal.gMainDB.Properties, PropName_SanDecFormat) Then
+            If Not Prinevik.PrinevikGeneral.gfIsThere(SolGlobal.gMainDB.Properties, PropName_SanDecFormat) Then
                 SolGlobal.gMainDB.Properties.Append(
                 SolGlobal.gMainDB.CreateProperty(PropName_SanDecFormat, DAO.DataTypeEnum.dbText,
                                                     PropName_SanDecFormatDefault))
             End If
             _SanDecFormat = MathUtil.RoundPoint(CStr(SolGlobal.gMainDB.Properties(PropName_SanDecFormat).Value))
             
-            If Not SolGeneral.gfIsThere(DB.Properties, PropName_SanLineMax) Then
+            If Not Prinevik.PrinevikGeneral.gfIsThere(DB.Properties, PropName_SanLineMax) Then
                 DB.Properties.Append(
                 DB.CreateProperty(PropName_SanLineMax, DAO.DataTypeEnum.dbText, PropName_SanLineMaxDefault))
             End If

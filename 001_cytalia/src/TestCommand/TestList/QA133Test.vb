@@ -41,7 +41,7 @@ Namespace TestCommand.TestList
             ' The timer starts before SanSymbol, so its time is part of every lap. If it returns
             ' False, the run gives an empty time.
             LapTime.Start()
-            Dim oCommand As New SolCAD.cCmd_WriteText
+            Dim oCommand As New RalriLia.cCmd_WriteText
             Dim ResultCount As Integer
             If oCommand.SanSymbol(WorkArea, "") = False Then Return String.Empty
 

@@ -15,7 +15,7 @@ Friend Class Pillar
 
 #Region "Property"
     '물리 속성
-    Public ReadOnly Property CPolyline As SolCAD.cPolyline
+    Public ReadOnly Property CPolyline As RalriLia.cPolyline
     Public ReadOnly Property Area As Decimal
     Public ReadOnly Property Length As Decimal
     Public ReadOnly Property Lengths As Decimal()
@@ -47,7 +47,7 @@ Friend Class Pillar
     Private ExtensionVars As Dictionary(Of String, ExtDict.KeyValue)
     Sub New(Trans As Autodesk.AutoCAD.DatabaseServices.Transaction, Polyline As Autodesk.AutoCAD.DatabaseServices.Polyline, DecPoint As Integer)
         ItemType = PillarType.Polyline
-        CPolyline = New SolCAD.cPolyline(Polyline)
+        CPolyline = New RalriLia.cPolyline(Polyline)
         ' Area is scaled by Unit.Area, not by Unit.Length squared, then rounded like the lengths.
         Area = Math.Round(Polyline.Area / Common.AutoCad.Unit.Area, DecPoint, MidpointRounding.AwayFromZero)
         Length = Math.Round(Polyline.Length / Common.AutoCad.Unit.Length, DecPoint, MidpointRounding.AwayFromZero)
@@ -62,7 +62,7 @@ Friend Class Pillar
 
     Sub New(Trans As Autodesk.AutoCAD.DatabaseServices.Transaction, Circle As Autodesk.AutoCAD.DatabaseServices.Circle, DecPoint As Integer)
         ItemType = PillarType.Circle
-        CPolyline = New SolCAD.cPolyline(Circle)
+        CPolyline = New RalriLia.cPolyline(Circle)
         Area = Math.Round(Circle.Area / Common.AutoCad.Unit.Area, DecPoint, MidpointRounding.AwayFromZero)
         Length = Math.Round(Circle.Circumference / Common.AutoCad.Unit.Length, DecPoint, MidpointRounding.AwayFromZero)
         ' A circle has a single segment, its whole circumference.
@@ -288,7 +288,7 @@ Friend Class Pillar
         Dim BigMaxPoint As Autodesk.AutoCAD.Geometry.Point3d = Big.CPolyline.GetRectangleMaxPoint
         Dim SmallMinPoint As Autodesk.AutoCAD.Geometry.Point3d = Small.CPolyline.GetRectangleMinPoint
         Dim SmallMaxPoint As Autodesk.AutoCAD.Geometry.Point3d = Small.CPolyline.GetRectangleMaxPoint
-        If SolCAD.SolCADGeometry.gfIsContainBoxBox(BigMinPoint, BigMaxPoint, SmallMinPoint, SmallMaxPoint) = False Then Return False
+        If RalriLia.RalriLiaGeometry.gfIsContainBoxBox(BigMinPoint, BigMaxPoint, SmallMinPoint, SmallMaxPoint) = False Then Return False
         Return Big.CPolyline.IsContain(Small.CPolyline.GetBulgePointArray)
     End Function
 

@@ -357,7 +357,7 @@ Friend Class Slab
         Dim SmallRectangleMinPoint As Point3d = Small.CPolyline.GetRectangleMinPoint
         Dim SmallRectangleMaxPoint As Point3d = Small.CPolyline.GetRectangleMaxPoint
 
-        If Not SolCADGeometry.gfIsContainBoxBox(BigRectangleMinPoint, BigRectangleMaxPoint _
+        If Not RalriLia.RalriLiaGeometry.gfIsContainBoxBox(BigRectangleMinPoint, BigRectangleMaxPoint _
                                               , SmallRectangleMinPoint, SmallRectangleMaxPoint) Then
             Return False
         End If

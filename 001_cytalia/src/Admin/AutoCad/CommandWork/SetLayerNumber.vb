@@ -149,7 +149,7 @@ Class SetLayerNumber
             ' Cheap extents test first. If reading the extents throws, the block is treated as not
             ' crossing.
             Try
-                If Not SolCADGeometry.gfIsIntersectBoxBox(CBlock.MinPoint, CBlock.MaxPoint, cPoly.BasePolyline.GeometricExtents.MinPoint, cPoly.BasePolyline.GeometricExtents.MaxPoint) Then
+                If Not RalriLia.RalriLiaGeometry.gfIsIntersectBoxBox(CBlock.MinPoint, CBlock.MaxPoint, cPoly.BasePolyline.GeometricExtents.MinPoint, cPoly.BasePolyline.GeometricExtents.MaxPoint) Then
                     Return 0
                 End If
             Catch

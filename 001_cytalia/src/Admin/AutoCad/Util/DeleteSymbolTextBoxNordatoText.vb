@@ -1,7 +1,7 @@
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.DatabaseServices
-Imports cytalia.RalriLia.SolCADGeometry
+Imports cytalia.RalriLia.RalriLiaGeometry
 Namespace Admin.AutoCad.Util
     ''' <summary>
     ''' Erases marker boxes found at symbol texts, the entities inside them and, optionally, the

@@ -21,7 +21,7 @@ Namespace Admin.AutoCad.Util
         Public Sub CopyAtPoint(CommandDescription As String)
             Dim ED As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
             Dim CommandName As String =
-                    SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+                    RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
             Editor.WriteMessage(ED, CommandName)
 
             Dim OID_Source As ObjectId
@@ -108,7 +108,7 @@ Namespace Admin.AutoCad.Util
         Public Sub CopyAtSelection(CommandDescription As String, IsMove As Boolean)
             Dim ED As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
             Dim CommandName As String =
-                    SolCADGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+                    RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
             Editor.WriteMessage(ED, CommandName)
 
             Dim DB As Database = ED.Document.Database

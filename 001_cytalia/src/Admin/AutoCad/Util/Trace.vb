@@ -141,7 +141,7 @@ Namespace Admin.AutoCad.Util
                 ElseIf Common.AutoCad.Geometry.EqualPoint2d(_CurrentLine.Point2, ItemLine.Point1, _Tolerance) OrElse Common.AutoCad.Geometry.EqualPoint2d(_CurrentLine.Point2, ItemLine.Point2, _Tolerance) Then
                     Point2Used = True
                 Else
-                    Dim Point = Round(SolCAD.SolCADGeometry.gfGetIntersectLineLine(_CurrentLine.Point1, _CurrentLine.Point2, ItemLine.Point1, ItemLine.Point2))
+                    Dim Point = Round(RalriLia.RalriLiaGeometry.gfGetIntersectLineLine(_CurrentLine.Point1, _CurrentLine.Point2, ItemLine.Point1, ItemLine.Point2))
                     If Common.AutoCad.Geometry.EqualPoint2d(Point, _CurrentLine.Point1, _Tolerance) Then
                         Point1Used = True
                     ElseIf Common.AutoCad.Geometry.EqualPoint2d(Point, _CurrentLine.Point2, _Tolerance) Then
@@ -247,7 +247,7 @@ Namespace Admin.AutoCad.Util
                 Else
                     ' The crossing point is rounded like the end points, so it only counts when it
                     ' lands on an end of the current line within the 0.01 tolerance.
-                    Point = Round(SolCAD.SolCADGeometry.gfGetIntersectLineLine(CurrentLine.Point1, CurrentLine.Point2, ItemLine.Point1, ItemLine.Point2))
+                    Point = Round(RalriLia.RalriLiaGeometry.gfGetIntersectLineLine(CurrentLine.Point1, CurrentLine.Point2, ItemLine.Point1, ItemLine.Point2))
                     If Common.AutoCad.Geometry.EqualPoint2d(Point, CurrentLine.Point1, _Tolerance) Then
                         CurrentLine.Point1Used = True
                     ElseIf Common.AutoCad.Geometry.EqualPoint2d(Point, CurrentLine.Point2, _Tolerance) Then

@@ -1,0 +1,212 @@
+' Stand-in for the AutoCAD .NET API (not AutoCAD itself): Runtime namespace (command attributes, flags, extension application, exception, wrappers, RX classes, progress meter).
+Namespace Autodesk.AutoCAD.Runtime
+
+    <Flags>
+    Public Enum CommandFlags
+        Modal = 0
+        Transparent = 1
+        UsePickSet = 2
+        Redraw = 4
+        NoPerspective = 8
+        NoMultiple = 16
+        NoTileMode = 32
+        NoPaperSpace = 64
+        NoOem = 256
+        Undefined = 512
+        InProgress = 1024
+        Defun = 2048
+        NoNewStack = 65536
+        NoInternalLock = 131072
+        DocReadLock = 524288
+        DocExclusiveLock = 1048576
+        Session = 2097152
+        Interruptible = 4194304
+        NoHistory = 8388608
+        NoUndoMarker = 16777216
+        NoBlockEditor = 33554432
+        NoActionRecording = 67108864
+        ActionMacro = 134217728
+        NoInferConstraint = 1073741824
+    End Enum
+
+    <AttributeUsage(AttributeTargets.Method, AllowMultiple:=True)>
+    Public NotInheritable Class CommandMethodAttribute
+        Inherits Attribute
+        Public ReadOnly Property GlobalName As String
+        Public ReadOnly Property GroupName As String
+        Public ReadOnly Property LocalizedNameId As String
+        Public ReadOnly Property Flags As CommandFlags
+        Public Sub New(globalName As String)
+            Me.New(Nothing, globalName, Nothing, CommandFlags.Modal)
+        End Sub
+        Public Sub New(globalName As String, flags As CommandFlags)
+            Me.New(Nothing, globalName, Nothing, flags)
+        End Sub
+        Public Sub New(groupName As String, globalName As String, flags As CommandFlags)
+            Me.New(groupName, globalName, Nothing, flags)
+        End Sub
+        Public Sub New(groupName As String, globalName As String, localizedNameId As String, flags As CommandFlags)
+            Me.GroupName = groupName : Me.GlobalName = globalName : Me.LocalizedNameId = localizedNameId : Me.Flags = flags
+        End Sub
+    End Class
+
+    Public Interface IExtensionApplication
+        Sub Initialize()
+        Sub Terminate()
+    End Interface
+
+    Public Enum ErrorStatus
+        OK = 0
+        NotImplementedYet = 1
+        NotApplicable = 2
+        InvalidInput = 3
+        OutOfMemory = 5
+        InvalidIndex = 6
+        KeyNotFound = 7
+        DuplicateKey = 8
+        InvalidKey = 9
+        NullObjectId = 10
+        NullEntityPointer = 11
+        InvalidDxfCode = 16
+        InvalidExtents = 19
+        DegenerateGeometry = 25
+        WrongDatabase = 29
+        NotOpenForRead = 74
+        NotOpenForWrite = 75
+        WasErased = 85
+        WasOpenForWrite = 80
+        NoInputFiles = 117
+        InvalidPlane = 130
+        InvalidSymbolTableName = 137
+        DuplicateRecordName = 139
+        NotInDatabase = 165
+        FileNotFound = 196
+        NoDatabase = 257
+        LockViolation = 298
+        NotInitializedYet = 300
+        NotThatKindOfClass = 324
+        InvalidContext = 2500
+        NonCoplanarGeometry = 2501
+        UserBreak = 3000
+    End Enum
+
+    Public Class Exception
+        Inherits System.Exception
+        Public ReadOnly Property ErrorStatus As ErrorStatus
+        Public Sub New()
+            Me.New(ErrorStatus.OK, "")
+        End Sub
+        Public Sub New(message As String)
+            MyBase.New(message)
+        End Sub
+        Public Sub New(message As String, innerException As System.Exception)
+            MyBase.New(message, innerException)
+        End Sub
+        Public Sub New(status As ErrorStatus)
+            Me.New(status, "e" & status.ToString())
+        End Sub
+        Public Sub New(status As ErrorStatus, message As String)
+            MyBase.New(message)
+            ErrorStatus = status
+        End Sub
+    End Class
+
+    Public MustInherit Class DisposableWrapper
+        Implements IDisposable
+        Public ReadOnly Property IsDisposed As Boolean
+        Public Property AutoDelete As Boolean = True
+        Public ReadOnly Property UnmanagedObject As IntPtr
+            Get
+                Return IntPtr.Zero
+            End Get
+        End Property
+        Protected Overridable Sub DeleteUnmanagedObject()
+        End Sub
+        Public Overridable Sub Dispose() Implements IDisposable.Dispose
+            If Not _IsDisposed Then _IsDisposed = True : DeleteUnmanagedObject()
+        End Sub
+    End Class
+
+    Public MustInherit Class RXObject
+        Inherits DisposableWrapper
+        Public Shared Function GetClass(type As Type) As RXClass
+            Return RXClass.For(type)
+        End Function
+        Public Function GetRXClass() As RXClass
+            Return RXClass.For(Me.GetType())
+        End Function
+    End Class
+
+    ''' <summary>Run-time class of a stand-in type: Name (class name) and DxfName (drawing type name).</summary>
+    Public Class RXClass
+        Inherits RXObject
+        Private Shared ReadOnly _cache As New Dictionary(Of Type, RXClass)
+        Private Shared ReadOnly _dxf As New Dictionary(Of String, String)(StringComparer.Ordinal) From {
+            {"Polyline", "LWPOLYLINE"}, {"Polyline2d", "POLYLINE"}, {"Polyline3d", "POLYLINE"}, {"DBText", "TEXT"}, {"BlockReference", "INSERT"},
+            {"DBPoint", "POINT"}, {"AttributeReference", "ATTRIB"}, {"AttributeDefinition", "ATTDEF"}, {"BlockTableRecord", "BLOCK_RECORD"},
+            {"LayerTableRecord", "LAYER"}, {"TextStyleTableRecord", "STYLE"}, {"LinetypeTableRecord", "LTYPE"}, {"DimStyleTableRecord", "DIMSTYLE"},
+            {"ViewTableRecord", "VIEW"}, {"UcsTableRecord", "UCS"}, {"RegAppTableRecord", "APPID"}, {"DBDictionary", "DICTIONARY"},
+            {"RotatedDimension", "DIMENSION"}, {"AlignedDimension", "DIMENSION"}, {"Solid3d", "3DSOLID"}, {"Face", "3DFACE"}, {"Table", "ACAD_TABLE"},
+            {"MLeader", "MULTILEADER"}, {"RasterImage", "IMAGE"}, {"Xrecord", "XRECORD"}}
+        Private ReadOnly _type As Type
+        Private Sub New(t As Type)
+            _type = t
+        End Sub
+        Friend Shared Function [For](t As Type) As RXClass
+            SyncLock _cache
+                Dim c As RXClass = Nothing
+                If Not _cache.TryGetValue(t, c) Then c = New RXClass(t) : _cache(t) = c
+                Return c
+            End SyncLock
+        End Function
+        Public ReadOnly Property Name As String
+            Get
+                Return "AcDb" & _type.Name
+            End Get
+        End Property
+        Public ReadOnly Property DxfName As String
+            Get
+                Dim d As String = Nothing
+                Return If(_dxf.TryGetValue(_type.Name, d), d, _type.Name.ToUpperInvariant())
+            End Get
+        End Property
+        Public ReadOnly Property MyParent As RXClass
+            Get
+                Return If(_type.BaseType Is Nothing, Nothing, [For](_type.BaseType))
+            End Get
+        End Property
+        Friend ReadOnly Property ManagedType As Type
+            Get
+                Return _type
+            End Get
+        End Property
+        Public Function IsDerivedFrom(other As RXClass) As Boolean
+            Return other IsNot Nothing AndAlso other._type.IsAssignableFrom(_type)
+        End Function
+        Public Overrides Function ToString() As String
+            Return Name
+        End Function
+    End Class
+
+    ''' <summary>Progress meter of a long job: shows nothing, keeps its count.</summary>
+    Public Class ProgressMeter
+        Inherits DisposableWrapper
+        Public Property Limit As Integer
+        Public Property Position As Integer
+        Public Sub Start()
+            Position = 0
+        End Sub
+        Public Sub Start(displayString As String)
+            Position = 0
+        End Sub
+        Public Sub SetLimit(max As Integer)
+            Limit = max
+        End Sub
+        Public Sub MeterProgress()
+            Position += 1
+        End Sub
+        Public Sub [Stop]()
+        End Sub
+    End Class
+
+End Namespace
