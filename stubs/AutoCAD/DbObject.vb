@@ -93,7 +93,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return TypeOf o Is ObjectId AndAlso CType(o, ObjectId).Obj Is Obj
         End Function
         Public Overrides Function GetHashCode() As Integer
-            Return If(Obj Is Nothing, 0, Runtime.CompilerServices.RuntimeHelpers.GetHashCode(Obj))
+            Return If(Obj Is Nothing, 0, System.Runtime.CompilerServices.RuntimeHelpers.GetHashCode(Obj))
         End Function
         Public Overrides Function ToString() As String
             Return "(" & Handle.Value.ToString() & ")"
@@ -176,6 +176,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
         Public Sub UpgradeOpen()
             _write = True
+            KeepForUndo()
+        End Sub
+        ''' <summary>The running transaction keeps the state before a change, to put it back on Abort.</summary>
+        Friend Sub KeepForUndo()
+            If _db IsNot Nothing AndAlso _db.TransactionManager.TopTransaction IsNot Nothing Then _db.TransactionManager.TopTransaction.Keep(Me)
         End Sub
         Public Sub DowngradeOpen()
             _write = False
@@ -184,6 +189,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             [Erase](True)
         End Sub
         Public Overridable Sub [Erase](erasing As Boolean)
+            KeepForUndo()
             _erased = erasing
         End Sub
 
@@ -257,7 +263,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
         ''' <summary>Reads own fields (call MyBase first).</summary>
         Friend Overridable Sub ReadFields(f As DwgFiler)
-            If f.Has("xdict") Then _extDict = f.Id("xdict")
+            If f.Has("xdict") OrElse f.HandleMap Is Nothing Then _extDict = f.Id("xdict")   ' (no HandleMap: undo of a transaction)
             _xdata.Clear()
             For Each kv In f.Fields
                 Dim code As Integer
@@ -275,7 +281,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         ''' <summary>Called when a new object owned by this one is removed again (transaction aborted).</summary>
         Friend Overridable Sub RemoveOwned(id As ObjectId)
         End Sub
-        ''' <summary>Ids this object refers to that a deep clone must translate (IdMapping).</summary>
+        ''' <summary>Objects this one owns (copied along by deep cloning; call MyBase and add).</summary>
+        Friend Overridable Function OwnedIds() As List(Of ObjectId)
+            Return If(_extDict.IsNull, New List(Of ObjectId), New List(Of ObjectId) From {_extDict})
+        End Function
+        ''' <summary>Translates the ids this object refers to after a deep clone (call MyBase).</summary>
         Friend Overridable Sub MapIds(map As Func(Of ObjectId, ObjectId))
             If Not _extDict.IsNull Then _extDict = map(_extDict)
         End Sub
@@ -293,6 +303,33 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
+    End Class
+
+    Public Enum SubentityType
+        Null = 0
+        Face = 1
+        Edge = 2
+        Vertex = 3
+    End Enum
+
+    Public Structure SubentityId
+        Public Sub New(type As SubentityType, index As IntPtr)
+            Me.Type = type : Me.IndexPtr = index
+        End Sub
+        Public ReadOnly Property Type As SubentityType
+        Public ReadOnly Property IndexPtr As IntPtr
+    End Structure
+
+    ''' <summary>A path of nested objects (outermost first) and a part of the last one.</summary>
+    Public Class FullSubentityPath
+        Private ReadOnly _ids As ObjectId()
+        Public Sub New(objectIds As ObjectId(), subentId As SubentityId)
+            _ids = objectIds : Me.SubentId = subentId
+        End Sub
+        Public ReadOnly Property SubentId As SubentityId
+        Public Function GetObjectIds() As ObjectId()
+            Return CType(_ids.Clone(), ObjectId())
+        End Function
     End Class
 
     Public Class DBObjectCollection

@@ -88,8 +88,6 @@ Namespace Autodesk.AutoCAD.EditorInput
     Public Class PromptStringOptions
         Inherits PromptEditorOptions
         Public Property AllowSpaces As Boolean
-        Public Property DefaultValue As String = ""
-        Public Property UseDefaultValue As Boolean
         Public Sub New(message As String)
             MyBase.New(message)
         End Sub
@@ -101,8 +99,17 @@ Namespace Autodesk.AutoCAD.EditorInput
         Public Property AllowNegative As Boolean = True
         Public Property LowerLimit As Integer = Integer.MinValue
         Public Property UpperLimit As Integer = Integer.MaxValue
+        Friend HasDefault As Boolean
+        Private _default As Integer
+        ''' <summary>The value an Enter gives; it is shown as &lt;value&gt; in the prompt.</summary>
         Public Property DefaultValue As Integer
-        Public Property UseDefaultValue As Boolean
+            Get
+                Return _default
+            End Get
+            Set(value As Integer)
+                _default = value : HasDefault = True
+            End Set
+        End Property
         Public Sub New(message As String)
             MyBase.New(message)
         End Sub

@@ -32,6 +32,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return s
         End Function
 
+        Friend Function Copy() As Seg
+            Return CType(MemberwiseClone(), Seg)
+        End Function
         Friend ReadOnly Property Length As Double
             Get
                 If IsArc Then Return R * Math.Abs(Sw)

@@ -136,6 +136,9 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Function DistanceTo(p As Point2d) As Double
             Return (p - Me).Length
         End Function
+        Public Function GetDistanceTo(p As Point2d) As Double
+            Return (p - Me).Length
+        End Function
         Public Function GetVectorTo(p As Point2d) As Vector2d
             Return p - Me
         End Function

@@ -35,7 +35,7 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        Public ReadOnly Property ActiveSheet As Worksheet
+        Friend ReadOnly Property ActiveSheet As Worksheet
             Get
                 Return If(ActiveWorkbook Is Nothing, Nothing, ActiveWorkbook.ActiveSheet)
             End Get
@@ -93,7 +93,6 @@ Namespace Microsoft.Office.Interop.Excel
     End Class
 
     Public Class Workbooks
-        Implements IEnumerable
         Friend ReadOnly Items As New List(Of Workbook)
         Private ReadOnly _App As ApplicationClass
 
@@ -107,6 +106,7 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
+        ''' <summary>For a host or a test reading a run's output (Excel's own member; the plug-in only counts and adds).</summary>
         Default Public ReadOnly Property Item(Index As Integer) As Workbook
             Get
                 Return Items(Index - 1)
@@ -149,10 +149,6 @@ Namespace Microsoft.Office.Interop.Excel
             _App.ActiveWorkbook = WB
             Return WB
         End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Items.GetEnumerator()
-        End Function
     End Class
 
     Public Class Workbook
@@ -174,12 +170,6 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property ActiveSheet As Worksheet
 
         Public ReadOnly Property Parent As ApplicationClass
-            Get
-                Return _App
-            End Get
-        End Property
-
-        Public ReadOnly Property Application As ApplicationClass
             Get
                 Return _App
             End Get
@@ -266,6 +256,7 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property FreezePanes As Boolean
         Public Property View As Integer = 1
         Public Property Zoom As Object = 100
+        Public Property Visible As Boolean = True
     End Class
 
     Public Class VBProject

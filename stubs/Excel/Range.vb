@@ -14,7 +14,7 @@ Namespace Microsoft.Office.Interop.Excel
             R1 = Math.Min(Row1, Row2) : R2 = Math.Max(Row1, Row2) : C1 = Math.Min(Col1, Col2) : C2 = Math.Max(Col1, Col2)
         End Sub
 
-        Public ReadOnly Property Worksheet As Worksheet
+        Friend ReadOnly Property Worksheet As Worksheet
             Get
                 Return _WS
             End Get
@@ -241,10 +241,6 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
 
         Public Sub [Select]()
-            _WS.Selection = Me
-        End Sub
-
-        Public Sub Activate()
             _WS.Selection = Me
         End Sub
 

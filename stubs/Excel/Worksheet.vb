@@ -32,7 +32,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property Application As ApplicationClass
             Get
-                Return _WB.Application
+                Return _WB.Parent
             End Get
         End Property
 
@@ -120,7 +120,6 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property FooterMargin As Double
         Public Property PrintHeadings As Boolean
         Public Property PrintGridlines As Boolean
-        Public Property PrintComments As Integer = -4142
         Public Property CenterHorizontally As Boolean
         Public Property CenterVertically As Boolean
         Public Property Draft As Boolean

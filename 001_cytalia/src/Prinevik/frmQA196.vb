@@ -7,6 +7,7 @@ Imports cytalia.Admin.AutoCad
 Imports cytalia.Common
 Imports cytalia.RalriLia.RalriLiaGeometry
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace Prinevik
 Public Class frmQA196

@@ -11,6 +11,8 @@ Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports cytalia.Common.Windows
 Imports cytalia.PrinevikCAD
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 
 

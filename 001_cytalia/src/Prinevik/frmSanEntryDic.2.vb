@@ -5,6 +5,7 @@ Imports Microsoft.Office.Interop.Access.Dao
 Imports cytalia.Admin
 Imports cytalia.Common
 Imports cytalia.Common.Database
+Imports Recordset = Microsoft.Office.Interop.Access.Dao.Recordset
 
 Namespace Sol
 Partial Public Class frmSanEntryDic

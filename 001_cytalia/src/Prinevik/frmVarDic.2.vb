@@ -27,20 +27,20 @@ Partial Public Class frmVarDic
                 ';-- 머리글 개수가 DB필드개수 + 1 개
                 .Rows = 1
                 .FixedRows = 1
-                .set_RowHeight(0, Sol.SolGlobal.gROWHEIGHTHEAD)                ';-- Header 행 높이
+                .RowHeight(0) = Sol.SolGlobal.gROWHEIGHTHEAD                ';-- Header 행 높이
 
                 .RowHeightMin = Sol.SolGlobal.gROWHEIGHTMIN                   ';-- 행 최소사이즈
-                .set_ColWidth(0, Sol.SolGlobal.gCOLWIDTH)                     ';-- 선택열 넓이
-                .set_ColAlignment(0, C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter) ';-- 선택열 정렬
+                .ColWidth(0) = Sol.SolGlobal.gCOLWIDTH                     ';-- 선택열 넓이
+                .ColAlignment(0) = C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter ';-- 선택열 정렬
 
                 ';-- 열 데이터 형식
-                .set_ColDataType(1, GetType(Integer))
-                .set_ColDataType(2, GetType(Integer))
-                .set_ColDataType(3, GetType(String))
-                .set_ColDataType(4, GetType(String))
-                .set_ColDataType(5, GetType(String))
-                .set_ColDataType(6, GetType(String))
-                .set_ColDataType(7, GetType(Integer))
+                .ColDataType(1) = GetType(Integer)
+                .ColDataType(2) = GetType(Integer)
+                .ColDataType(3) = GetType(String)
+                .ColDataType(4) = GetType(String)
+                .ColDataType(5) = GetType(String)
+                .ColDataType(6) = GetType(String)
+                .ColDataType(7) = GetType(Integer)
 
                 ';-- 산식 Grid 에 속성 부여
                 Dim liCol As Integer
@@ -62,10 +62,10 @@ Partial Public Class frmVarDic
                 For liCol = 0 To lsField.Length - 1
 
                     ';-- Header Text setting
-                    .set_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, liCol + FIXED_COL, lsField(liCol))
+                    .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, liCol + FIXED_COL) = lsField(liCol)
                     ' The edit handlers read row 0 text as the database field name, so the header
                     ' must match the field name exactly.
-                    .set_TextMatrix(0, liCol + FIXED_COL, lsField(liCol))
+                    .TextMatrix(0, liCol + FIXED_COL) = lsField(liCol)
 
                     '-- Col Width Set
                     If (Not PrinevikGeneral.gfIsThere(loTDF.Fields(lsField(liCol)).Properties, "MColWidth")) Then
@@ -73,14 +73,14 @@ Partial Public Class frmVarDic
                                 loTDF.Fields(lsField(liCol)).CreateProperty("MColWidth",
                                     Microsoft.Office.Interop.Access.Dao.DataTypeEnum.dbInteger, 66))
                     End If
-                    .set_ColWidth(liCol + FIXED_COL, cytalia.Common.Windows.Dpi.ConvertDpi(loTDF.Fields(lsField(liCol)).Properties("MColWidth").Value))
+                    .ColWidth(liCol + FIXED_COL) = cytalia.Common.Windows.Dpi.ConvertDpi(loTDF.Fields(lsField(liCol)).Properties("MColWidth").Value)
 
                     ';-- Col Show and Hide
-                    .set_ColHidden(liCol + FIXED_COL, lsShow(liCol))
-                    .set_FixedAlignment(liCol + FIXED_COL, C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter)
-                    .set_ColAlignment(liCol + FIXED_COL, loAlign(liCol)) ';-- 열 정렬
+                    .ColHidden(liCol + FIXED_COL) = lsShow(liCol)
+                    .FixedAlignment(liCol + FIXED_COL) = C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter
+                    .ColAlignment(liCol + FIXED_COL) = loAlign(liCol) ';-- 열 정렬
 
-                    .set_ColFormat(liCol + FIXED_COL, lsMoneyFormat(liCol)) ';-- 포맷설정
+                    .ColFormat(liCol + FIXED_COL) = lsMoneyFormat(liCol) ';-- 포맷설정
 
                 Next liCol
             End With
@@ -250,7 +250,7 @@ Partial Public Class frmVarDic
 
                     liSeq += 1
                     ' There is no handler here, so a non-numeric key cell throws to the caller.
-                    Dim lnKey As Integer = CDbl(.get_TextMatrix(liRow, liKey))
+                    Dim lnKey As Integer = CDbl(.TextMatrix(liRow, liKey))
 
                     sRS.Seek("=", lnKey)
 
@@ -316,7 +316,7 @@ Partial Public Class frmVarDic
             End If
 
             Dim liCol As Integer = .Col
-            Dim lsFieldName As String = .get_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, liCol)
+            Dim lsFieldName As String = .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, liCol)
 
 
             ';-- 수정..
@@ -332,13 +332,13 @@ Partial Public Class frmVarDic
 
             ' liRow holds the 키 column index and is used here as the column argument. 키 is hidden
             ' but still holds the record key.
-            Dim liKey As Integer = grdClass.get_TextMatrix(grdClass.Row, liRow)              ';-- 현재 행 키
+            Dim liKey As Integer = grdClass.TextMatrix(grdClass.Row, liRow)              ';-- 현재 행 키
 
 
             If (pfRecordEdit(_ClassRS, liKey, lsFieldName, lsValue)) Then
                 ' The converted value is written back because the cell still shows the raw typed
                 ' text.
-                .set_TextMatrix(.Row, liCol, lsValue)       ';-- 넣어준다... 내가.. TextBox 에서 값 받아서.. 변환했으므로
+                .TextMatrix(.Row, liCol) = lsValue       ';-- 넣어준다... 내가.. TextBox 에서 값 받아서.. 변환했으므로
                 ' The cursor moves according to the key that ended the edit, kept in _EditVKey.
                 Sol.SolGrid.gsGridCellDown(grdClass, _EditVKey)
             Else
@@ -362,7 +362,7 @@ Partial Public Class frmVarDic
         If _EditCancel Then e.Cancel = True : Exit Sub
         Dim lsName As String
         With grdClass
-            lsName = .get_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, e.Col)
+            lsName = .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, e.Col)
             '' 분류키 이면 수정 불가,,, 여기서는 삭제 못한다.
             If lsName = "분류키" OrElse lsName = "키" OrElse lsName = "화면순서" Then e.Cancel = True : Exit Sub
             Sol.SolGlobal.gBeforeText = .Text
@@ -476,7 +476,7 @@ Partial Public Class frmVarDic
             ';-- 텍스트 드래그 선택(반전) 됐을때는 copy+paste 가 동시에 일어나므로 이경우 무시
             If .EditSelLength <> 0 Then Exit Sub
             ';-- .Cell(ES).Text 는 전체 문자열을 반환하므로 선택구간 문자열이 아님.. .TextMatrix() 도 마찬가지
-            Dim loFld As Microsoft.Office.Interop.Access.Dao.Field = _DB.TableDefs("분류").Fields(.get_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, e.Col))
+            Dim loFld As Microsoft.Office.Interop.Access.Dao.Field = _DB.TableDefs("분류").Fields(.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, e.Col))
             ' The field is found by header text. A result of 0 from gfFieldEditRule rejects the
             ' keystroke.
             If Sol.SolDatabase.gfFieldEditRule(loFld, Asc(e.KeyChar), .EditText) = 0 Then e.Handled = True : Exit Sub
@@ -504,7 +504,7 @@ Partial Public Class frmVarDic
     End Sub
 
     Private Sub grdClass_StartEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles grdClass.StartEdit
-        Dim lsName As String = grdClass.get_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, e.Col)
+        Dim lsName As String = grdClass.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, e.Col)
         '' 분류키 이면 수정 불가,,, 여기서는 삭제 못한다.
         If lsName = "분류키" OrElse lsName = "키" OrElse lsName = "화면순서" Then e.Cancel = True : Exit Sub
 
@@ -527,7 +527,7 @@ Partial Public Class frmVarDic
 
             Dim liCol As Integer = .Col
 
-            Dim lsFieldName As String = .get_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, liCol)
+            Dim lsFieldName As String = .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, liCol)
 
 
             ';-- 수정..
@@ -551,11 +551,11 @@ Partial Public Class frmVarDic
             ';-- 키 를 찾아서 컬럼번호 반환
             Dim liRow As Integer = Sol.SolGrid.gfGridCol(grdList, "키")
 
-            Dim liKey As Integer = grdList.get_TextMatrix(grdList.Row, liRow)                  ';-- 현재 행 키
+            Dim liKey As Integer = grdList.TextMatrix(grdList.Row, liRow)                  ';-- 현재 행 키
 
 
             If (pfRecordEdit(_ListRS, liKey, lsFieldName, lsValue)) Then
-                .set_TextMatrix(.Row, liCol, lsValue)       ';-- 넣어준다... 내가.. TextBox 에서 값 받아서.. 변환했으므로
+                .TextMatrix(.Row, liCol) = lsValue       ';-- 넣어준다... 내가.. TextBox 에서 값 받아서.. 변환했으므로
                 Sol.SolGrid.gsGridCellDown(grdList, _EditVKey)
             Else
                 .Text = Sol.SolGlobal.gBeforeText
@@ -580,7 +580,7 @@ Partial Public Class frmVarDic
         Dim lsName As String
         With grdList
 
-            lsName = .get_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, e.Col)
+            lsName = .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, 0, e.Col)
 
             ';-- 목록키 이면 수정 불가,,, 여기서는 삭제 못한다.
             If lsName = "목록키" OrElse lsName = "키" OrElse lsName = "화면순서" Then e.Cancel = True : Exit Sub

@@ -4,7 +4,7 @@ Namespace Sol
 Partial Public Class frmVarDicShared
 	Inherits System.Windows.Forms.Form
 
-	Private _DB As Database
+	Private _DB As Microsoft.Office.Interop.Access.Dao.Database
 	Private _ClassRS As Recordset
 	Private _ListRS As Recordset
 	Private _VarRS As Recordset

@@ -57,7 +57,7 @@ Namespace RalriLia
                             ' Only 0 to 9999 is accepted. Any other number leaves the layer
                             ' unchanged.
                             If intReslt > -1 AndAlso intReslt < 10000 Then
-                                SolLayerChange(CStr(intReslt))
+                                AutoCadCommand.SolCADNumCommand.SolLayerChange(CStr(intReslt))
                                 ' Refreshes the layer name shown in the next prompt.
                                 CurrentLayerName = Admin.AutoCad.Layer.GetSolTypeLayerNameByNumber((intReslt))
                             Else

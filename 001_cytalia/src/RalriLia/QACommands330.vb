@@ -4,6 +4,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports cytalia.Common.Util
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 
 Namespace RalriLia

@@ -15,6 +15,7 @@ Imports cytalia.Admin.AutoCad.ObjectManager
 Imports cytalia.Common.AutoCad
 Imports cytalia.Common.AutoCad.Widget
 Imports cytalia.RalriLia.DiagramModule
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 Namespace RalriLia
 Partial Friend Class cCmd_AreaBoxNordatoText

@@ -7,6 +7,7 @@ Imports cytalia.Common.AutoCad
 Imports Microsoft.Office.Interop.Access
 Imports cytalia.RalriLia._CMD_
 Imports cytalia.RalriLia.Common
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 Namespace RalriLia
 Partial Friend Class cCmd_AreaNordatoTextItem

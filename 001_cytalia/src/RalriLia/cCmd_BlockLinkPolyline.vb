@@ -614,7 +614,7 @@ Friend Class cCmd_BlockLinkPolyline
             Return False
         End Try
         Dim CenterPoint As Point3d = Common.AutoCad.Geometry.GetCenter2d(StartPoint, EndPoint)
-        Dim ChangeMatrix As Matrix3d = Matrix3d.Rotation(PI, UCS.CoordinateSystem3d.Zaxis, CenterPoint)
+        Dim ChangeMatrix As Matrix3d = Matrix3d.Rotation(Math.PI, UCS.CoordinateSystem3d.Zaxis, CenterPoint)
         Poly.TransformBy(ChangeMatrix)
         Return True
     End Function

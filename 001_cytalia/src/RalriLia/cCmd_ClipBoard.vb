@@ -7,6 +7,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Common
 Imports cytalia.Common.AutoCad
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
 Friend Class cCmd_ClipBoard

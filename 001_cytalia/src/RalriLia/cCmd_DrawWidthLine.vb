@@ -8,6 +8,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports Microsoft.Office.Interop.Access.Dao
 Imports Microsoft.VisualBasic.FileIO
 Imports cytalia.Admin
+Imports Recordset = Microsoft.Office.Interop.Access.Dao.Recordset
 
 Namespace RalriLia
 Friend Class cCmd_DrawWidthLine

@@ -10,6 +10,7 @@ Imports cytalia.Common.Database
 Imports Dao = Microsoft.Office.Interop.Access.Dao
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace RalriLia
 Friend Class cCmd_MakeSanBlock_SimpleOld1

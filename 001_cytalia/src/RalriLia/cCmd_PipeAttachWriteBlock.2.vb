@@ -1,3 +1,9 @@
+Imports AcAp = Autodesk.AutoCAD.ApplicationServices
+Imports AcDb = Autodesk.AutoCAD.DatabaseServices
+Imports AcEd = Autodesk.AutoCAD.EditorInput
+Imports AcDbCircle = Autodesk.AutoCAD.DatabaseServices.Circle
+Imports AcGePoint3d = Autodesk.AutoCAD.Geometry.Point3d
+Imports AcGeVector3d = Autodesk.AutoCAD.Geometry.Vector3d
 Namespace RalriLia
 
 

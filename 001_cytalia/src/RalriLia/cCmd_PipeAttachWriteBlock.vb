@@ -1,3 +1,5 @@
+Imports AcDbLine = Autodesk.AutoCAD.DatabaseServices.Line
+Imports AcGePoint3d = Autodesk.AutoCAD.Geometry.Point3d
 Namespace RalriLia
 
 Partial Friend Class cCmd_PipeAttachWriteBlock

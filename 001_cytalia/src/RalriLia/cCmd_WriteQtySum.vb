@@ -8,6 +8,7 @@ Imports cytalia.Common.AutoCad
 Imports cytalia.Sol.SolDatabase
 Imports cytalia.Sol
 Imports Microsoft.Office.Interop.Access
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 Namespace RalriLia
     ''' <summary>

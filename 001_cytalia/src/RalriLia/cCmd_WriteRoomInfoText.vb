@@ -9,6 +9,8 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports cytalia.Sol
 Imports cytalia.Admin
 Imports cytalia.Admin.AutoCad
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 
 Namespace RalriLia

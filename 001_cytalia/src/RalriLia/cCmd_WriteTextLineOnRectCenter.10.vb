@@ -12,6 +12,7 @@ Imports yaong.data.Strings
 Imports cytalia.Common.AutoCad
 Imports cytalia.Common.AutoCad.DataStruct
 Imports cytalia.Sol
+Imports Point2D = yaong.Drawing.Point2D
 
 Namespace RalriLia
 Partial Class cCmd_WriteTextLineOnRectCenter

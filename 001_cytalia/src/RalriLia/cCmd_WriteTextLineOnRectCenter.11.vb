@@ -6,6 +6,7 @@ Imports Autodesk.AutoCAD.Runtime
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports cytalia.Sol
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 Namespace RalriLia
     Partial Friend Class cCmd_WriteTextLineOnRectCenter

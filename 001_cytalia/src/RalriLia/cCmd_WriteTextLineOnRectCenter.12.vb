@@ -4,6 +4,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Sol
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 Namespace RalriLia
 Partial Class cCmd_WriteTextLineOnRectCenter

@@ -10,6 +10,7 @@ Imports cytalia.Admin.AutoCad.AutoDraw
 Imports cytalia.Admin.Structure
 Imports cytalia.Common.AutoCad
 Imports cytalia.Sol
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 Namespace RalriLia
 	Partial Friend Class cCmd_WriteTextLineOnRectCenter

@@ -5,6 +5,8 @@ Imports cytalia.Admin.AutoCad
 Imports cytalia.Admin.Structure
 Imports cytalia.Common.Util
 Imports cytalia.Sol
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace RalriLia
 Partial Friend Class cCmd_WriteTextLineOnRectCenter

@@ -6,6 +6,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports DAO = Microsoft.Office.Interop.Access.Dao
 Imports cytalia.Sol
 Imports cytalia.Admin.AutoCad
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 Namespace RalriLia
 ''' <summary>

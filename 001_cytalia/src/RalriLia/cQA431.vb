@@ -401,7 +401,7 @@ Public Class cQa431
                     Dim LayerTable = CType(Trans.GetObject(Database.LayerTableId, OpenMode.ForWrite), LayerTable)
 
                     ' Must exist before TextWriter assigns it to each text.
-                    Version.CreateLayer(Trans, Database, LayerTable, _LayerName)
+                    Admin.AutoCad.Layer.CreateLayer(Trans, Database, LayerTable, _LayerName)
 
                     Dim TextHeight As Double = GetTextHeight()
                     Dim TextStyleSolArial = SolTextStyle.CreateStyleSolArial(Trans, Database.TextStyleTableId)

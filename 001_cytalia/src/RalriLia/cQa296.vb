@@ -9,6 +9,8 @@ Imports cytalia.Common.AutoCad.Unit
 Imports cytalia.Common.Util
 
 Imports cytalia.Sol
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace RalriLia
 Public Class cQa296

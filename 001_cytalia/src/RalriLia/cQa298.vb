@@ -8,6 +8,8 @@ Imports cytalia.Common.Util.MathUtil
 Imports cytalia.Sol
 Imports cytalia.Prinevik.PrinevikGeneral
 Imports cytalia.RalriLia
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace RalriLia
 ''' <summary>

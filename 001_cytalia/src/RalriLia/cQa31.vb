@@ -5,6 +5,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports System.Text.RegularExpressions
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace RalriLia
 ''' <summary>

@@ -7,6 +7,7 @@ Imports cytalia.Admin.AutoCad
 Imports cytalia.Admin.AutoCad.Editor
 Imports cytalia.Admin.Structure
 Imports cytalia.Sol
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 
 Namespace RalriLia

@@ -10,6 +10,7 @@ imports cytalia.Admin.SanDictionary
 imports cytalia.Admin.VarDictionary
 imports cytalia.Admin.LayerDictionary
 imports cytalia.Admin.AutoCad
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 
 Namespace RalriLia

@@ -3,6 +3,7 @@ Imports C1.Win.C1FlexGrid.Classic
 Imports Microsoft.Office.Interop.Access.Dao
 Imports System.Windows.Forms
 Imports cytalia.Admin
+Imports Recordset = Microsoft.Office.Interop.Access.Dao.Recordset
 
 Namespace Sol
 Module SolGrid

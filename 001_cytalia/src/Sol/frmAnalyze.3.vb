@@ -10,6 +10,7 @@ Imports cytalia.Common.AutoCad
 Imports cytalia.Admin
 Imports cytalia.Admin.AutoCad
 Imports DAO = Microsoft.Office.Interop.Access.Dao
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 Namespace Sol
 Partial Public Class frmAnalyze

@@ -11,6 +11,7 @@ Imports cytalia.Common.AutoCad
 Imports cytalia.Common.AutoCad.Util
 Imports cytalia.Common.AutoCad.Geometry
 Imports C1.Win.C1FlexGrid
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace Sol
 Partial Public Class frmAnalyze

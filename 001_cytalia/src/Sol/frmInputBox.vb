@@ -9,7 +9,7 @@ Public Class frmInputBox
     ''' Stays "" unless OK is pressed.
     ''' </summary>
     Public ReturnText As String
-    Public DB As Database
+    Public DB As Microsoft.Office.Interop.Access.Dao.Database
 
     Public Enum ENUM_FORMHEIGHT
         Normal = 130
@@ -54,7 +54,7 @@ Public Class frmInputBox
         Common.Windows.Form.EnsureVisible(Me)
     End Sub
 
-    Public Sub New(FormType As ENUM_FORMTYPE, ByRef DB As Database)
+    Public Sub New(FormType As ENUM_FORMTYPE, ByRef DB As Microsoft.Office.Interop.Access.Dao.Database)
         ' Me.New has already loaded txtVarListParam from settings, so the first fill uses the
         ' saved variable names. Without a DB the combo stays empty.
         Me.New(FormType)

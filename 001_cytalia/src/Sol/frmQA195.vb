@@ -11,6 +11,8 @@ Imports cytalia.Common
 Imports cytalia.Common.AutoCad
 Imports cytalia.RalriLia
 Imports cytalia.Admin.AutoCad
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace Sol
 

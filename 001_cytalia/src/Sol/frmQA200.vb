@@ -24,23 +24,23 @@ Public Class frmQA200
         _NoBlockIcon = True
         Prinevik.PrinevikGeneral.SetImageSizeScale(Me.Controls)
     End Sub
-    Private Sub CaseInit(s As Object, e As EventArgs) Handles Me.CaseInit
+    Private Sub CaseInit(s As Object, e As EventArgs) Handles MyBase.CaseInit
         _IsMutiEdit = False
         _IsCellDown = False
         _IsSelectAuto = False
         Me.mnuWorkAfterOption.Visible = False
         Me.mnuOption.Visible = False
     End Sub
-    Private Sub CaseLoadFormSize(s As Object, e As EventArgs) Handles Me.CaseLoadFormSize
+    Private Sub CaseLoadFormSize(s As Object, e As EventArgs) Handles MyBase.CaseLoadFormSize
         Me.psLoadFormSize(Me)
         Common.Windows.Form.EnsureVisible(Me)
     End Sub
-    Private Sub CaseSaveFormSize(s As Object, e As EventArgs) Handles Me.CaseSaveFormSize
+    Private Sub CaseSaveFormSize(s As Object, e As EventArgs) Handles MyBase.CaseSaveFormSize
         Me.psSaveFormSize(Me)
     End Sub
-    Private Sub CaseLoadOption(s As Object, e As EventArgs) Handles Me.CaseLoadOption
+    Private Sub CaseLoadOption(s As Object, e As EventArgs) Handles MyBase.CaseLoadOption
     End Sub
-    Private Sub CaseSaveOption(s As Object, e As EventArgs) Handles Me.CaseSaveOption
+    Private Sub CaseSaveOption(s As Object, e As EventArgs) Handles MyBase.CaseSaveOption
         ' Values go to the per-user VB settings store under SOLNETAPI\<form name>. A renamed form
         ' therefore starts again from the defaults in CaseInitGrid.
         SaveSetting("SOLNETAPI", Me.Name, _REG_KEY_PIPEAUTOSIZE, CStr(CBool(grdList.TextMatrix(1, 1))))
@@ -51,7 +51,7 @@ Public Class frmQA200
         SaveSetting("SOLNETAPI", Me.Name, _REG_KEY_SPLITLINE4, CStr(CBool(grdList.TextMatrix(6, 1))))
         SaveSetting("SOLNETAPI", Me.Name, _REG_KEY_PIPEAUTOINSERT, CStr(CBool(grdList.TextMatrix(7, 1))))
     End Sub
-    Private Sub CaseInitGrid(s As Object, e As EventArgs) Handles Me.CaseInitGrid
+    Private Sub CaseInitGrid(s As Object, e As EventArgs) Handles MyBase.CaseInitGrid
         Me.grdList.Redraw = RedrawSettings.flexRDNone
         Me.grdList.ExplorerBar = 0
         Me.grdList.ExtendLastCol = True
@@ -112,7 +112,7 @@ Public Class frmQA200
     ''' read by fixed index, so row N here must be the same step as row N in CaseInitGrid and
     ''' CaseSaveOption.
     ''' </summary>
-    Private Sub CaseRun(s As Object, e As BoolEventArgs) Handles Me.CaseRun
+    Private Sub CaseRun(s As Object, e As BoolEventArgs) Handles MyBase.CaseRun
         Dim oEditor As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
         ' The progress marks are 0, 16, 32, 48, 64, 84 and 99, then 100 in Finally. Each mark is
         ' set before its step, whether or not the step is checked.

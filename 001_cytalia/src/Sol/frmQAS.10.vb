@@ -11,6 +11,7 @@ Imports cytalia.Common.AutoCad
 Imports cytalia.Common.AutoCad.Functions
 Imports cytalia.Common.AutoCad.Geometry
 Imports cytalia.Common.AutoCad.PubVars
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 
 Namespace Sol

@@ -13,6 +13,7 @@ Imports cytalia.Sol.Calc
 Imports cytalia.Sol.Prop
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports cytalia.Admin.AutoCad.SolOleDraw
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace Sol
 Partial Public Class frmQAS

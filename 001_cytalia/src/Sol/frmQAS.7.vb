@@ -7,6 +7,8 @@ Imports cytalia.Admin
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Admin.Structure
 Imports cytalia.Common
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace Sol
 Partial Public Class frmQAS

@@ -14,12 +14,13 @@ Imports cytalia.Common.Database.DaoProc
 Imports cytalia.Common.StructureCommon
 Imports cytalia.PelroVan
 Imports cytalia.Sol.SolDatabase
+Imports Recordset = Microsoft.Office.Interop.Access.Dao.Recordset
 
 Namespace Sol
 Partial Public Class frmQAS
     Inherits System.Windows.Forms.Form
 
-    Private Sub psMainCodeChange(ByVal Grid As C1FlexGridClassic, ByVal SourceRS As Recordset, ByVal TargetRS As Recordset, ByVal OldItemCode As String, ByVal NewItemCode As String, ByVal Path As String, ByVal Prop As Char)
+    Private Sub psMainCodeChange(ByVal Grid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, ByVal SourceRS As Recordset, ByVal TargetRS As Recordset, ByVal OldItemCode As String, ByVal NewItemCode As String, ByVal Path As String, ByVal Prop As Char)
         Dim KeepRow As Integer, IsMain As Boolean, sKeepSan As String, KeepQty As Decimal, KeepDispSeq As Integer
         sKeepSan = String.Empty
         With Grid

@@ -5,6 +5,7 @@ Imports cytalia.Common
 Imports cytalia.Common.Windows
 Imports cytalia.Admin.AutoCad
 Imports cytalia.RalriLia.RalriLiaGlobal
+Imports Form = System.Windows.Forms.Form
 Namespace Sol
 ''' <summary>
 ''' Base window for the QA tools. Derived tools supply their behaviour by handling the protected

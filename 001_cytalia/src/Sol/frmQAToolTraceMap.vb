@@ -6,6 +6,8 @@ Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports cytalia.RalriLia
 Imports System.Math
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace Sol
 Public Class frmQAToolTraceMap

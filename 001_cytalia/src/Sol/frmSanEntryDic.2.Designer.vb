@@ -6,13 +6,11 @@ Partial Class frmSanEntryDic
     Public WithEvents mnuFile As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents mnuFile_Sep1 As System.Windows.Forms.ToolStripSeparator
     Public WithEvents mnuFile_Exit As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents mnuEdit As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents mnuEdit_NewList As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents mnuEdit_NewItem_San As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents mnuEdit_Sep1 As System.Windows.Forms.ToolStripSeparator
     Public WithEvents mnuEdit_Del As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents spc As System.Windows.Forms.SplitContainer
-    Public WithEvents grdDic As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Public WithEvents ss As System.Windows.Forms.StatusStrip
     Public WithEvents tsSep As System.Windows.Forms.ToolStripStatusLabel
     Public WithEvents tsStatus As System.Windows.Forms.ToolStripStatusLabel
@@ -22,7 +20,6 @@ Partial Class frmSanEntryDic
     Public WithEvents mnuFile_NewDic As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents mnuFile_OpenDic As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents mnuFile_Sep2 As System.Windows.Forms.ToolStripSeparator
-    Public WithEvents grdList As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Public WithEvents mnuEdit_Sep2 As System.Windows.Forms.ToolStripSeparator
     Public WithEvents cmsList As System.Windows.Forms.ContextMenuStrip
     Public WithEvents cmsList_NewList As System.Windows.Forms.ToolStripMenuItem
@@ -32,7 +29,6 @@ Partial Class frmSanEntryDic
     Public WithEvents cmsDic_NewItem_San As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents cmsDic_Sep1 As System.Windows.Forms.ToolStripSeparator
     Public WithEvents cmsDic_Del As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents mnuTool As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents mnuTool_PickupSanFromMain As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents mnuEdit_NewItem_List As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents mnuEdit_NewItem_Item As System.Windows.Forms.ToolStripMenuItem

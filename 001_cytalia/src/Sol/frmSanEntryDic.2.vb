@@ -9,7 +9,6 @@ Partial Public Class frmSanEntryDic
     Inherits System.Windows.Forms.Form
 
     Public WithEvents cmsList_Sep2 As ToolStripSeparator
-    Public WithEvents grdClass As C1FlexGridClassic
     Public WithEvents cmsClass As ContextMenuStrip
     Public WithEvents cmsClass_NewClass As ToolStripMenuItem
     Public WithEvents cmsClass_Sep1 As ToolStripSeparator
@@ -48,7 +47,6 @@ Partial Public Class frmSanEntryDic
     Private _IsSorted_List As Boolean = True
     Public _IsSorted_Dic As Boolean = True
 
-    Private _Opened As Boolean = False
 
     '클립보드
 

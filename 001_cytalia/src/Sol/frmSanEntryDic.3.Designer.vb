@@ -39,11 +39,9 @@ Public Partial Class frmSanEntryDic
     Friend WithEvents mnuTool_Sep4 As ToolStripSeparator
     Friend WithEvents mnuTool_NameSetMe As ToolStripMenuItem
     Friend WithEvents mnuTool_NameSetProject As ToolStripMenuItem
-    Friend WithEvents mnuTool_NameSetProject_SanByItem As ToolStripMenuItem
     Public WithEvents mnuEdit_NewItem_San_Creator As ToolStripMenuItem
     Friend WithEvents mnuTool_Sep5 As ToolStripSeparator
     Friend WithEvents mnuTool_ExcelPaste As ToolStripMenuItem
     Friend WithEvents mnuEdit_Copy As ToolStripMenuItem
-    Friend WithEvents mnuEdit_Paste As ToolStripMenuItem
 End Class
 End Namespace

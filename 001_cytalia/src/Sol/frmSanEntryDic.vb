@@ -28,9 +28,7 @@ Partial Public Class frmSanEntryDic
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents cmsList_Copy As ToolStripMenuItem
-    Friend WithEvents cmsList_Paste As ToolStripMenuItem
     Friend WithEvents cmsDic_Copy As ToolStripMenuItem
-    Friend WithEvents cmsDic_Paste As ToolStripMenuItem
     Friend WithEvents mnuEdit_SizePaserFormulaWrite As ToolStripMenuItem
     Friend WithEvents cmsDic_SizePaserFormulaWrite As ToolStripMenuItem
     Friend WithEvents spc1 As SplitContainer
@@ -55,11 +53,6 @@ Partial Public Class frmSanEntryDic
     ''' Database and Recordset objects are not closed by it, so whatever opens them must also close
     ''' them.
     ''' </summary>
-    Private _DB As Database
-    Private _ClassRS As Recordset
-    Private _ListRS As Recordset
-    Public _DicRS As Recordset
-    Private _DBName As String
 
 
     Private _EditCancel As Boolean
@@ -103,24 +96,23 @@ Partial Public Class frmSanEntryDic
     Private _IsVarDBBindName As Boolean
     Private _VarDBOpened As Boolean
 
-    Private _SubDB As Database
+    Private _SubDB As Microsoft.Office.Interop.Access.Dao.Database
     Private _SubRS As Recordset
     Private _SubListRS As Recordset
     Private _SubSanRS As Recordset
-    Private _WorkDB As Database
+    Private _WorkDB As Microsoft.Office.Interop.Access.Dao.Database
     Private _WorkMainRS As Recordset
     Private _WorkMainSanRS As Recordset
     Private _WorkListRS As Recordset
     Private _WorkSanRS As Recordset
     Private _WorkDicRS As Recordset
-    Private _VarDB As Database
+    Private _VarDB As Microsoft.Office.Interop.Access.Dao.Database
     Private _VarFormulaRS As Recordset
     ''' <summary>
     ''' This is an Integer option value. Any code that reads it must agree on the numbers it uses.
     ''' </summary>
     Private _Var_FormulaEntry_EditOption As Integer
 
-    Private _Clip As _CLIPSTRU
 
 
 End Class

@@ -11,7 +11,7 @@ Imports cytalia.Common.AutoCAD
 
 Namespace Sol
 Partial Public Class frmVarDic
-    Inherits Form
+    Inherits System.Windows.Forms.Form
 
 #Region "메뉴 - 파일"
     Private Sub mnuFile_SaveAs_Click(sender As System.Object, e As System.EventArgs) Handles mnuFile_SaveAs.Click

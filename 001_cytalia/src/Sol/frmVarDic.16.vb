@@ -101,7 +101,7 @@ Namespace Sol
         End Structure
 
         Private Structure _DBSETSTRU
-            Public DB As Database
+            Public DB As Microsoft.Office.Interop.Access.Dao.Database
             Public ListRS As Recordset
             Public VarRS As Recordset
         End Structure

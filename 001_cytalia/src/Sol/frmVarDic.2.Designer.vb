@@ -6,13 +6,11 @@ Partial Class frmVarDic
     Public WithEvents mnuFile As ToolStripMenuItem
     Public WithEvents mnuFile_Sep1 As ToolStripSeparator
     Public WithEvents mnuFile_Exit As ToolStripMenuItem
-    Public WithEvents mnuEdit As ToolStripMenuItem
     Public WithEvents mnuEdit_NewList As ToolStripMenuItem
     Public WithEvents mnuEdit_NewVar As ToolStripMenuItem
     Public WithEvents mnuEdit_Sep1 As ToolStripSeparator
     Public WithEvents mnuEdit_Del As ToolStripMenuItem
     Public WithEvents spc As SplitContainer
-    Public WithEvents grdVar As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Public WithEvents ss As StatusStrip
     Public WithEvents tsSep As ToolStripStatusLabel
     Public WithEvents tsStatus As ToolStripStatusLabel
@@ -23,7 +21,6 @@ Partial Class frmVarDic
     Public WithEvents mnuFile_NewDic As ToolStripMenuItem
     Public WithEvents mnuFile_OpenDic As ToolStripMenuItem
     Public WithEvents mnuFile_Sep2 As ToolStripSeparator
-    Public WithEvents grdList As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Public WithEvents mnuEdit_Sep3 As ToolStripSeparator
     Public WithEvents lblVarFile As Label
     Public WithEvents cmsList As ContextMenuStrip

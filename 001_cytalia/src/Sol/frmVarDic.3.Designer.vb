@@ -2,9 +2,7 @@ Namespace Sol
 Partial Class frmVarDic
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents grdFormula As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Public WithEvents mnuEdit_NewFormula As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents cmsFormula As System.Windows.Forms.ContextMenuStrip
     Public WithEvents cmsFormula_NewFormula As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents cmsFormula_Sep1 As System.Windows.Forms.ToolStripSeparator
     Public WithEvents cmsFormula_Sep2 As System.Windows.Forms.ToolStripSeparator
@@ -22,7 +20,6 @@ Partial Class frmVarDic
     Friend WithEvents cmsList_Paste As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents cmsList_Sep2 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents spc1 As System.Windows.Forms.SplitContainer
-    Public WithEvents grdClass As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Public WithEvents cmsClass As System.Windows.Forms.ContextMenuStrip
     Public WithEvents cmsClass_NewClass As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents cmsClass_Sep1 As System.Windows.Forms.ToolStripSeparator

@@ -13,15 +13,11 @@ Partial Public Class frmVarDic
     Private _CheckReplaceChar() As Char = CType("()+-*/[]", Char())
 
 #Region "DECLAREs"
-    Private _AppPath As String = gAppPath
 
     Private _Loaded As Boolean = False
     Private _IsSorted_Class As Boolean = True
-    Private _IsSorted_List As Boolean = True
-    Private _IsSorted_Var As Boolean = True
     Private _IsSorted_Formula As Boolean = True
 
-    Private _Opened As Boolean = False
     Private Const _BOOKMARK_LISTNAME As String = "BOOKMARK_LISTNAME"
     Private Const _BOOKMARK_CLASSNAME As String = "BOOKMARK_CLASSNAME"
     ''' <summary>
@@ -30,7 +26,6 @@ Partial Public Class frmVarDic
     ''' </summary>
     Private _IsSharedVarOpened As _OPENENUM = _OPENENUM.NONE
 
-    Private _IsSanDicOpened As _OPENENUM = _OPENENUM.NONE
 
 #End Region
 

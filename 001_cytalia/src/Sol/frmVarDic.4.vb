@@ -4,7 +4,7 @@ Imports Microsoft.Office.Interop.Access.Dao
 Imports cytalia.Common.Windows
 Namespace Sol
 Partial Public Class frmVarDic
-    Inherits Form
+    Inherits System.Windows.Forms.Form
 
 #Region "NAME FIND"
 

@@ -60,17 +60,11 @@ Partial Public Class frmVarDic
     ''' DAO recordsets are tied to the database they were opened from and stop working once it is
     ''' closed. Close any recordset opened from _DB before closing _DB itself.
     ''' </summary>
-    Private _DB As Microsoft.Office.Interop.Access.Dao.Database
-    Private _ClassRS As Microsoft.Office.Interop.Access.Dao.Recordset
-    Private _ListRS As Microsoft.Office.Interop.Access.Dao.Recordset
-    Private _VarRS As Microsoft.Office.Interop.Access.Dao.Recordset
-    Private _FormulaRS As Microsoft.Office.Interop.Access.Dao.Recordset
 
     ''' <summary>
     ''' At class level, Dim declares a Private field, so these fields match the Private declarations
     ''' above in access.
     ''' </summary>
-    Dim _DBName As String
 
     ''' <summary>
     ''' Both flags start False.
@@ -106,7 +100,6 @@ Partial Public Class frmVarDic
     Dim _SanDicDB As Microsoft.Office.Interop.Access.Dao.Database
     Dim _SanDicRS As Microsoft.Office.Interop.Access.Dao.Recordset
 
-    Dim _Clip As _CLIPSTRU
 
     ''' <summary>
     ''' Every backup flag starts False. Restoring one before it has been saved will disable that
@@ -134,6 +127,5 @@ Partial Public Class frmVarDic
     ''' is assigned with New, so calling Add or reading Count before then throws
     ''' NullReferenceException.
     ''' </summary>
-    Private pPartList, pEntryList As List(Of String)
 End Class
 End Namespace

@@ -11,7 +11,6 @@ Partial Class frmVarDicShared
     Public WithEvents mnuEdit_Sep1 As System.Windows.Forms.ToolStripSeparator
     Public WithEvents mnuEdit_Del As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents spc As System.Windows.Forms.SplitContainer
-    Public WithEvents grdVar As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Public WithEvents ss As System.Windows.Forms.StatusStrip
     Public WithEvents tsSep As System.Windows.Forms.ToolStripStatusLabel
     Public WithEvents tsStatus As System.Windows.Forms.ToolStripStatusLabel
@@ -19,7 +18,6 @@ Partial Class frmVarDicShared
     Public WithEvents tsCell As System.Windows.Forms.ToolStripStatusLabel
     Public WithEvents tsBlock As System.Windows.Forms.ToolStripStatusLabel
     Public WithEvents tsSu As System.Windows.Forms.ToolStripStatusLabel
-    Public WithEvents grdList As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Public WithEvents cmsList As System.Windows.Forms.ContextMenuStrip
     Public WithEvents cmsList_NewList As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents cmsList_Sep1 As System.Windows.Forms.ToolStripSeparator

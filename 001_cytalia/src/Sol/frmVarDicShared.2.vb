@@ -9,16 +9,13 @@ Partial Public Class frmVarDicShared
     Public WithEvents cmsClass_NewClass As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents cmsClass_Sep1 As System.Windows.Forms.ToolStripSeparator
     Public WithEvents cmsClass_Del As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents grdClass As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Public WithEvents mnuEdit_Find As ToolStripMenuItem
 
-    Private _AppPath As String = SolGlobal.gAppPath
 
     Private _Loaded As Boolean = False
     Private _IsSorted_Class As Boolean = True
     Private _IsSorted_List As Boolean = True
     Private _IsSorted_Var As Boolean = True
-    Private _Opened As Boolean = False
 
     Public Property ReplaceSource() As String
         Get

@@ -19,18 +19,18 @@ Partial Public Class frmVarDicShared
             ' Setting Rows to 1 drops every data row and keeps only the header row.
             .Rows = 1
             .FixedRows = 1
-            .set_RowHeight(0, gROWHEIGHTHEAD)
+            .RowHeight(0) = gROWHEIGHTHEAD
             .RowHeightMin = gROWHEIGHTMIN
             .ExtendLastCol = True
             'Set the ColDataType property.
-            .set_ColDataType(0, GetType(Integer))
-            .set_ColDataType(1, GetType(String))
-            .set_ColDataType(2, GetType(Integer))
+            .ColDataType(0) = GetType(Integer)
+            .ColDataType(1) = GetType(String)
+            .ColDataType(2) = GetType(Integer)
             'Set defaults properties.
-            .set_ColWidth(1, 1)
-            .set_TextMatrix(0, 0, "키")
-            .set_TextMatrix(0, 1, "분류")
-            .set_TextMatrix(0, 2, "화면순서")
+            .ColWidth(1) = 1
+            .TextMatrix(0, 0) = "키"
+            .TextMatrix(0, 1) = "분류"
+            .TextMatrix(0, 2) = "화면순서"
 
 
             ' The header row's Data holds the DAO field name, and the edit handlers use it to find
@@ -43,12 +43,12 @@ Partial Public Class frmVarDicShared
 
             Dim i As Integer
             For i = 0 To HidArray.Length - 1
-                .set_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, i, HidArray(i))
+                .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, i) = HidArray(i)
                 ' True hides the column. Here the key and screen-order columns are hidden and only
                 ' the name column is shown.
-                .set_ColHidden(i, VisibleArray(i))
-                .set_FixedAlignment(i, C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter)
-                .set_ColAlignment(i, AlignArray(i))
+                .ColHidden(i) = VisibleArray(i)
+                .FixedAlignment(i) = C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter
+                .ColAlignment(i) = AlignArray(i)
             Next
             gGridListing = False
         End With
@@ -67,16 +67,16 @@ Partial Public Class frmVarDicShared
             .FixedRows = 1
             .ExtendLastCol = True
             'Set the ColDataType property.
-            .set_ColDataType(0, GetType(Integer))
-            .set_ColDataType(1, GetType(Integer))
-            .set_ColDataType(2, GetType(String))
-            .set_ColDataType(3, GetType(Integer))
+            .ColDataType(0) = GetType(Integer)
+            .ColDataType(1) = GetType(Integer)
+            .ColDataType(2) = GetType(String)
+            .ColDataType(3) = GetType(Integer)
             'Set defaults properties.
-            .set_ColWidth(2, 1)
-            .set_TextMatrix(0, 0, "분류키")
-            .set_TextMatrix(0, 1, "키")
-            .set_TextMatrix(0, 2, "목록")
-            .set_TextMatrix(0, 3, "화면순서")
+            .ColWidth(2) = 1
+            .TextMatrix(0, 0) = "분류키"
+            .TextMatrix(0, 1) = "키"
+            .TextMatrix(0, 2) = "목록"
+            .TextMatrix(0, 3) = "화면순서"
 
 
             Dim HidArray As String() = New String(3) {"분류키", "키", "명칭", "화면순서"}
@@ -86,10 +86,10 @@ Partial Public Class frmVarDicShared
 
             Dim i As Integer
             For i = 0 To HidArray.Length - 1
-                .set_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, i, HidArray(i))
-                .set_ColHidden(i, VisibleArray(i))
-                .set_FixedAlignment(i, C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter)
-                .set_ColAlignment(i, AlignArray(i))
+                .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, i) = HidArray(i)
+                .ColHidden(i) = VisibleArray(i)
+                .FixedAlignment(i) = C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter
+                .ColAlignment(i) = AlignArray(i)
             Next
             gGridListing = False
         End With
@@ -109,16 +109,16 @@ Partial Public Class frmVarDicShared
             .FixedCols = FixCols
             .Rows = 1
             .FixedRows = 1
-            .set_ColWidth(0, SolGlobal.gCOLWIDTH)
-            .set_ColAlignment(0, C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter)
+            .ColWidth(0) = SolGlobal.gCOLWIDTH
+            .ColAlignment(0) = C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter
             'Set the ColDataType property.
-            .set_ColDataType(1, GetType(Integer))
-            .set_ColDataType(2, GetType(Integer))
-            .set_ColDataType(3, GetType(String))
-            .set_ColDataType(4, GetType(String))
-            .set_ColDataType(5, GetType(String))
-            .set_ColDataType(6, GetType(String))
-            .set_ColDataType(7, GetType(Integer))
+            .ColDataType(1) = GetType(Integer)
+            .ColDataType(2) = GetType(Integer)
+            .ColDataType(3) = GetType(String)
+            .ColDataType(4) = GetType(String)
+            .ColDataType(5) = GetType(String)
+            .ColDataType(6) = GetType(String)
+            .ColDataType(7) = GetType(Integer)
             Dim HidArray As String() = New String() {"목록키", "키", "변수", "명칭", "함수", "산식", "화면순서"}
             Dim VisibleArray As Boolean() = New Boolean() {True, True, False, False, False, False, True}
             Dim AlignArray As C1.Win.C1FlexGrid.Classic.AlignmentSettings() = New C1.Win.C1FlexGrid.Classic.AlignmentSettings() _
@@ -137,9 +137,9 @@ Partial Public Class frmVarDicShared
             For i = 0 To HidArray.Length - 1
                 ' Every column index is shifted by FixCols, so the arrays stay indexed by field
                 ' while the grid is indexed by column.
-                .set_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, i + FixCols, HidArray(i))
+                .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, i + FixCols) = HidArray(i)
 
-                .set_TextMatrix(0, i + FixCols, HidArray(i))
+                .TextMatrix(0, i + FixCols) = HidArray(i)
                 ' MColWidth is a custom DAO property kept on each field of "변수". If a field lacks
                 ' it, it is added to the table with the value 66. That change stays in the
                 ' database.
@@ -148,11 +148,11 @@ Partial Public Class frmVarDicShared
                 End If
                 ' The stored width is DPI-independent and is converted for the current screen on
                 ' every load.
-                .set_ColWidth(i + FixCols, Common.Windows.Dpi.ConvertDpi(MyTable.Fields(HidArray(i)).Properties("MColWidth").Value))
-                .set_ColHidden(i + FixCols, VisibleArray(i))
-                .set_FixedAlignment(i + FixCols, C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter)
-                .set_ColAlignment(i + FixCols, AlignArray(i))
-                .set_ColFormat(i + FixCols, FormatArray(i))
+                .ColWidth(i + FixCols) = Common.Windows.Dpi.ConvertDpi(MyTable.Fields(HidArray(i)).Properties("MColWidth").Value)
+                .ColHidden(i + FixCols) = VisibleArray(i)
+                .FixedAlignment(i + FixCols) = C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter
+                .ColAlignment(i + FixCols) = AlignArray(i)
+                .ColFormat(i + FixCols) = FormatArray(i)
             Next
             MyTable = Nothing
 
@@ -258,7 +258,7 @@ Partial Public Class frmVarDicShared
                     lngCnt += 1
                     ' This assumes the 키 cell holds an integer. A blank or text cell makes the
                     ' conversion fail.
-                    Dim KV As Integer = .get_TextMatrix(i, lngCol)
+                    Dim KV As Integer = .TextMatrix(i, lngCol)
                     sRS.Seek("=", KV)
                     sRS.Edit()
                     sRS.Fields("화면순서").Value = lngCnt
@@ -280,7 +280,7 @@ Partial Public Class frmVarDicShared
                 Exit Sub
             End If
             Dim Col As Integer = .Col
-            Dim sFieldName As String = .get_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, Col)
+            Dim sFieldName As String = .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, Col)
             Dim strValue As String
             strValue = .Text
             ' Spaces are removed and the text is uppercased before storing, so " ab c" becomes
@@ -289,11 +289,11 @@ Partial Public Class frmVarDicShared
             'Last Stage 자르기
             strValue = Prinevik.PrinevikGeneral.gfLeftH(strValue, _DB.TableDefs("분류").Fields(sFieldName).Size)
 
-            Dim KV As Integer = .get_TextMatrix(.Row, SolGrid.gfGridCol(grdClass, "키"))
+            Dim KV As Integer = .TextMatrix(.Row, SolGrid.gfGridCol(grdClass, "키"))
             ' The grid cell is updated only after the record write succeeds. Otherwise the old
             ' text is put back.
             If pfRecordEdit(_ClassRS, KV, sFieldName, strValue) Then
-                .set_TextMatrix(.Row, Col, strValue)
+                .TextMatrix(.Row, Col) = strValue
                 ' _EditVKey holds the last key pressed while editing, and it decides where the
                 ' cursor moves after a commit.
                 SolGrid.gsGridCellDown(grdClass, _EditVKey)
@@ -313,7 +313,7 @@ Partial Public Class frmVarDicShared
             Exit Sub
         End If
         With grdClass
-            Dim sCol As String = .get_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, e.Col)
+            Dim sCol As String = .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, e.Col)
             ' Key and screen-order columns are never edited by hand. StartEdit repeats the same
             ' check.
             If sCol = "분류키" OrElse sCol = "키" OrElse sCol = "화면순서" Then
@@ -402,7 +402,7 @@ Partial Public Class frmVarDicShared
         With grdClass
             ' The per-field key rule runs only when no text is selected in the editor.
             If .EditSelLength = 0 Then
-                Dim CurrField As Microsoft.Office.Interop.Access.Dao.Field = _DB.TableDefs("분류").Fields(.get_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, e.Col))
+                Dim CurrField As Microsoft.Office.Interop.Access.Dao.Field = _DB.TableDefs("분류").Fields(.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, e.Col))
                 Dim Cancel As Integer = gfFieldEditRule(CurrField, Asc(e.KeyChar), .EditText)
                 ' A return of 0 from gfFieldEditRule discards the typed character.
                 If Cancel = 0 Then
@@ -426,7 +426,7 @@ Partial Public Class frmVarDicShared
     End Sub
     Private Sub grdClass_StartEdit(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles grdClass.StartEdit
         With grdClass
-            Dim sCol As String = .get_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, e.Col)
+            Dim sCol As String = .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, e.Col)
             If sCol = "분류키" OrElse sCol = "키" OrElse sCol = "화면순서" Then
                 e.Cancel = True
                 Exit Sub
@@ -443,7 +443,7 @@ Partial Public Class frmVarDicShared
                 Exit Sub
             End If
             Dim Col As Integer = .Col
-            Dim sFieldName As String = .get_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, Col)
+            Dim sFieldName As String = .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, Col)
             Dim strValue As String
             strValue = .Text
             strValue = .Text.Replace(" ", "").ToUpper() '모든 공백 제거
@@ -458,9 +458,9 @@ Partial Public Class frmVarDicShared
                  "제한문자(" & gFAULT_VARDIC_LISTNAME & ")", "제한문자 사용!")
                 Exit Sub
             End If
-            Dim KV As Integer = .get_TextMatrix(.Row, SolGrid.gfGridCol(grdList, "키"))
+            Dim KV As Integer = .TextMatrix(.Row, SolGrid.gfGridCol(grdList, "키"))
             If pfRecordEdit(_ListRS, KV, sFieldName, strValue) Then
-                .set_TextMatrix(.Row, Col, strValue)
+                .TextMatrix(.Row, Col) = strValue
                 SolGrid.gsGridCellDown(grdList, _EditVKey)
             Else
                 .Text = SolGlobal.gBeforeText
@@ -476,7 +476,7 @@ Partial Public Class frmVarDicShared
             Exit Sub
         End If
         With grdList
-            Dim sCol As String = .get_Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, e.Col)
+            Dim sCol As String = .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, 0, e.Col)
             ' Unlike the class grid, this check does not block 분류키.
             If sCol = "키" OrElse sCol = "화면순서" Then
                 e.Cancel = True

@@ -45,12 +45,7 @@ Partial Public Class frmVarDicShared
     ''' The Dispose override above releases only the components container, so these DAO objects are
     ''' not released by it.
     ''' </summary>
-    Private _DB As dao.Database
-    Private _ClassRS As dao.Recordset
-    Private _ListRS As dao.Recordset
-    Private _VarRS As dao.Recordset
 
-    Private _DBName As String
 
     ''' <summary>
     ''' Shared by all three grids, so any state it carries applies to whichever grid is being

@@ -14,7 +14,7 @@ Public Class frmVarDicWrite
 
     Private _EditCancel As Boolean
 
-    Private _DB As Database
+    Private _DB As Microsoft.Office.Interop.Access.Dao.Database
     Private _ClassRS As Recordset
     Private _ListRS As Recordset
     Private _VarRS As Recordset

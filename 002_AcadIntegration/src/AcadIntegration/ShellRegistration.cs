@@ -102,7 +102,7 @@ namespace AcadIntegration
 					// tool's ProgID, so another program's association is left alone.
 					if (registryKey != null && registryKey.GetValue(null) as string == text)
 					{
-						registryKey.DeleteValue(null, throwOnMissingValue: false);
+						registryKey.DeleteValue(string.Empty, throwOnMissingValue: false);
 						result = true;
 					}
 				}

@@ -280,19 +280,18 @@ namespace DravoVex
             }
         }
         /// <summary>
-        /// Decodes the sender's Name by position: character 1 picks the group (compared with
-        /// StringTable.GetString08()), character 2 picks API versus VLX (compared with
-        /// GetString09()), and character 3 must be a single digit that is used as the row index.
-        /// Renaming a checkbox in the XAML changes what this handler reads, and int.Parse throws if
-        /// character 3 is not a digit.
+        /// Reads the sender's Name as the XAML gives it (bimApiCheckBox0 … elecVlxCheckBox3): the
+        /// prefix picks the group (bim or elec), Api or Vlx picks API versus VLX, and the last
+        /// character is the row index. Renaming a checkbox in the XAML changes what this handler
+        /// reads.
         /// </summary>
         private void Cb_Click(object sender, System.Windows.RoutedEventArgs e)
         {
             string Name = ((System.Windows.Controls.CheckBox)sender).Name;
             // cb 다음 index 하나가 S or E
-            bool IsSAPI = Name.Substring(1, 1) == StringTable.GetString08();
-            bool IsAPI = Name.Substring(2, 1) == StringTable.GetString09();
-            int CodeIndex = int.Parse(Name.Substring(3, 1));
+            bool IsSAPI = Name.StartsWith("bim");
+            bool IsAPI = Name.Contains("Api");
+            int CodeIndex = int.Parse(Name.Substring(Name.Length - 1));
             // 데이터 기준 바뀌면 무조건 리스트 변경 info 클래스 내 변경 버튼으로
             this.SetDicAt(IsSAPI, IsAPI, CodeIndex);
             // 체크 박스에 따라 true false
@@ -311,22 +310,22 @@ namespace DravoVex
             {
                 if (IsAPI)
                 {
-                    this.GetAcadRegList[CodeIndex].ISCheckSolAPI = !this.GetAcadRegList[CodeIndex].ISCheckSolAPI;
+                    this.GetAcadRegList[CodeIndex].ISCheckPrinevikAPI = !this.GetAcadRegList[CodeIndex].ISCheckPrinevikAPI;
                 }
                 else
                 {
-                    this.GetAcadRegList[CodeIndex].ISCheckSolVLX = !this.GetAcadRegList[CodeIndex].ISCheckSolVLX;
+                    this.GetAcadRegList[CodeIndex].ISCheckPrinevikVLX = !this.GetAcadRegList[CodeIndex].ISCheckPrinevikVLX;
                 }
             }
             else
             {
                 if (IsAPI)
                 {
-                    this.GetAcadRegList[CodeIndex].ISCheckSolEAPI = !this.GetAcadRegList[CodeIndex].ISCheckSolEAPI;
+                    this.GetAcadRegList[CodeIndex].ISCheckPrinevikEAPI = !this.GetAcadRegList[CodeIndex].ISCheckPrinevikEAPI;
                 }
                 else
                 {
-                    this.GetAcadRegList[CodeIndex].ISCheckSolEVLX = !this.GetAcadRegList[CodeIndex].ISCheckSolEVLX;
+                    this.GetAcadRegList[CodeIndex].ISCheckPrinevikEVLX = !this.GetAcadRegList[CodeIndex].ISCheckPrinevikEVLX;
                 }
             }
         }
@@ -629,10 +628,10 @@ namespace DravoVex
         {
             // The VLX box is enabled exactly when the stored API value is true, matching the rule
             // enforced by CheckDicStr.
-            api.IsChecked = (vlx.IsEnabled = cl.ISSolAPI);
-            vlx.IsChecked = cl.ISSolVLX;
-            apiE.IsChecked = (vlxE.IsEnabled = cl.ISSolEAPI);
-            vlxE.IsChecked = cl.ISSolEVLX;
+            api.IsChecked = (vlx.IsEnabled = cl.ISPrinevikAPI);
+            vlx.IsChecked = cl.ISPrinevikVLX;
+            apiE.IsChecked = (vlxE.IsEnabled = cl.ISPrinevikEAPI);
+            vlxE.IsChecked = cl.ISPrinevikEVLX;
         }
         /// <summary>
         /// The admin checkbox stays hidden unless the combined launcher path exists. Hidden boxes
@@ -801,13 +800,13 @@ namespace DravoVex
 
             // 버전단위 체크박스 상태를 개별 항목과 동기화
             if (api != null && api.Visibility == System.Windows.Visibility.Visible)
-                reg.ISCheckSolAPI = !(api.IsChecked.GetValueOrDefault() == reg.ISSolAPI);
+                reg.ISCheckPrinevikAPI = !(api.IsChecked.GetValueOrDefault() == reg.ISPrinevikAPI);
             if (vlx != null && vlx.Visibility == System.Windows.Visibility.Visible)
-                reg.ISCheckSolVLX = !(vlx.IsChecked.GetValueOrDefault() == reg.ISSolVLX);
+                reg.ISCheckPrinevikVLX = !(vlx.IsChecked.GetValueOrDefault() == reg.ISPrinevikVLX);
             if (apiE != null && apiE.Visibility == System.Windows.Visibility.Visible)
-                reg.ISCheckSolEAPI = !(apiE.IsChecked.GetValueOrDefault() == reg.ISSolEAPI);
+                reg.ISCheckPrinevikEAPI = !(apiE.IsChecked.GetValueOrDefault() == reg.ISPrinevikEAPI);
             if (vlxE != null && vlxE.Visibility == System.Windows.Visibility.Visible)
-                reg.ISCheckSolEVLX = !(vlxE.IsChecked.GetValueOrDefault() == reg.ISSolEVLX);
+                reg.ISCheckPrinevikEVLX = !(vlxE.IsChecked.GetValueOrDefault() == reg.ISPrinevikEVLX);
 
             System.Windows.Controls.CheckBox bg = this.GetBgCheckBox(index);
             if (bg != null && bg.Visibility == System.Windows.Visibility.Visible)

@@ -1,5 +1,6 @@
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.EditorInput
 Imports acApp = Autodesk.AutoCAD.ApplicationServices.Core.Application
 Imports err = AcadErr
 Imports System.Runtime.InteropServices

@@ -33,7 +33,7 @@ Public Class RectangleBox
     Public Function IsNull() As Boolean
         Return MinPoint.Equals(MaxPoint)
     End Function
-    Public Function GetHorizontalLine(LayerName As String) As Line
+    Public Function GetHorizontalLine(LayerName As String) As Autodesk.AutoCAD.DatabaseServices.Line
         ' pt1/pt2 are the ends of the left edge and pt3/pt4 the ends of the right edge.
         Dim pt1 As New Point3d(MinPoint.X, MaxPoint.Y, MinPoint.Z)
         Dim pt2 As Point3d = MinPoint
@@ -42,11 +42,11 @@ Public Class RectangleBox
         Dim p1 As Point3d = GetCenter2d(pt1, pt2)
         Dim p2 As Point3d = GetCenter2d(pt3, pt4)
         ' The line is new and not added to any database; the caller must append it.
-        Dim ln As New Line(p1, p2)
+        Dim ln As New Autodesk.AutoCAD.DatabaseServices.Line(p1, p2)
         ln.Layer = LayerName
         Return ln
     End Function
-    Public Function GetVerticalLine(LayerName As String) As Line
+    Public Function GetVerticalLine(LayerName As String) As Autodesk.AutoCAD.DatabaseServices.Line
         ' pt1/pt2 are the ends of the top edge and pt3/pt4 the ends of the bottom edge.
         Dim pt1 As New Point3d(MinPoint.X, MaxPoint.Y, MinPoint.Z)
         Dim pt2 As Point3d = MaxPoint
@@ -54,7 +54,7 @@ Public Class RectangleBox
         Dim pt4 As New Point3d(MaxPoint.X, MinPoint.Y, MaxPoint.Z)
         Dim p1 As Point3d = GetCenter2d(pt1, pt2)
         Dim p2 As Point3d = GetCenter2d(pt3, pt4)
-        Dim ln As New Line(p1, p2)
+        Dim ln As New Autodesk.AutoCAD.DatabaseServices.Line(p1, p2)
         ln.Layer = LayerName
         Return ln
     End Function

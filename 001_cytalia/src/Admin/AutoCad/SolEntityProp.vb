@@ -31,7 +31,7 @@ Public Class SolEntityProp
 
 
     '단일항목
-    Public Sub New(Trans As Transaction, Entity As Entity)
+    Public Sub New(Trans As Transaction, Entity As Autodesk.AutoCAD.DatabaseServices.Entity)
         Count = 1
         TypeName = Entity.GetType().Name
         LayerName = Entity.Layer
@@ -112,7 +112,7 @@ Public Class SolEntityProp
         Dim lastTypeName = String.Empty
         ' DirectCast throws if a selected object is not an Entity.
         For Each selObj As SelectedObject In Sels
-            Dim ent = DirectCast(Trans.GetObject(selObj.ObjectId, OpenMode.ForRead), Entity)
+            Dim ent = DirectCast(Trans.GetObject(selObj.ObjectId, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity)
             lastTypeName = ent.GetType().Name
             If dictLayerNames.ContainsKey(ent.Layer) = False Then
                 dictLayerNames.Add(ent.Layer, True)

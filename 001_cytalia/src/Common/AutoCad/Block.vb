@@ -5,6 +5,7 @@ Imports Acad = Autodesk.AutoCAD.ApplicationServices.Core.Application
 Imports cytalia.Common.Util
 Imports cytalia.Admin.AutoCad
 Imports Autodesk.AutoCAD.ApplicationServices
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 Namespace Common.AutoCad
     Public Class Block

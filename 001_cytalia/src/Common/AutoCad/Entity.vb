@@ -70,7 +70,7 @@ Public Class Entity
     ''' <summary>
     ''' 객체 감추기 해제
     ''' </summary>
-    Public Shared Function VisibleOn(ByVal Trans As Transaction, ByVal CadDB As Database, ByVal OnObjectIdDict As Dictionary(Of ObjectId, Boolean)) As Integer
+    Public Shared Function VisibleOn(ByVal Trans As Transaction, ByVal CadDB As Autodesk.AutoCAD.DatabaseServices.Database, ByVal OnObjectIdDict As Dictionary(Of ObjectId, Boolean)) As Integer
         ' 레이어 잠금 체크
         Dim LayerLockDict As New Dictionary(Of String, Boolean)
         ' Makes model space match OnObjectIdDict: ids among its keys end up visible and every
@@ -112,7 +112,7 @@ Public Class Entity
     ''' <summary>
     ''' 객체 감추기 해제
     ''' </summary>
-    Public Shared Function VisibleOnBlock(ByVal Trans As Transaction, ByVal CadDB As Database) As Integer
+    Public Shared Function VisibleOnBlock(ByVal Trans As Transaction, ByVal CadDB As Autodesk.AutoCAD.DatabaseServices.Database) As Integer
         ' 레이어 잠금 체크
         Dim LayerLockDict As New Dictionary(Of String, Boolean)
         ' Leaves only block references visible in model space and hides everything else on
@@ -202,7 +202,7 @@ Public Class Entity
     ''' <summary>
     ''' 객체 감추기
     ''' </summary>
-    Public Shared Sub VisibleOff(ByVal Trans As Transaction, ByVal CadDB As Database, ByVal EntityDict As Dictionary(Of DatabaseServices.Entity, Boolean))
+    Public Shared Sub VisibleOff(ByVal Trans As Transaction, ByVal CadDB As Autodesk.AutoCAD.DatabaseServices.Database, ByVal EntityDict As Dictionary(Of DatabaseServices.Entity, Boolean))
         Dim MsgText As String = "객체 감추기"
 
         ' Entities must already be open in Trans. This overload commits the caller's transaction
@@ -456,7 +456,7 @@ Public Class Entity
     ''' <summary>
     ''' 객체 복사 후 ObjectIdCollection로 리턴
     ''' </summary>
-    Public Shared Function DeepClone(ByVal CadDB As Database, ByVal Source As ObjectIdCollection) As ObjectId()
+    Public Shared Function DeepClone(ByVal CadDB As Autodesk.AutoCAD.DatabaseServices.Database, ByVal Source As ObjectIdCollection) As ObjectId()
         ' Clones into the current space of CadDB. DeepCloneObjects requires all source ids to
         ' share one owner.
         Dim Result As New ObjectIdCollection
@@ -479,7 +479,7 @@ Public Class Entity
     ''' <summary>
     ''' 객체 복사 후 ObjectId로 리턴
     ''' </summary>
-    Public Shared Function DeepClone(ByVal CadDB As Database, ByVal SourceObjectId As ObjectId) As ObjectId
+    Public Shared Function DeepClone(ByVal CadDB As Autodesk.AutoCAD.DatabaseServices.Database, ByVal SourceObjectId As ObjectId) As ObjectId
         Dim Source As ObjectIdCollection = New ObjectIdCollection From {SourceObjectId}
         Dim Result As New ObjectIdCollection
         Using IdMapping As New IdMapping
@@ -496,7 +496,7 @@ Public Class Entity
     ''' <summary>
     ''' 객체 복사(이동)
     ''' </summary>
-    Public Shared Sub DeepClone(ByVal Editor As Editor, ByVal CadDB As Database, ByVal Trans As Transaction, ByVal SourceEntity As DatabaseServices.Entity, ByVal SourcePoint As Point3d, ByVal TargetPoint As Point3d)
+    Public Shared Sub DeepClone(ByVal Editor As Editor, ByVal CadDB As Autodesk.AutoCAD.DatabaseServices.Database, ByVal Trans As Transaction, ByVal SourceEntity As DatabaseServices.Entity, ByVal SourcePoint As Point3d, ByVal TargetPoint As Point3d)
         ' 이동
         Dim CloneObjectIds As New ObjectIdCollection({SourceEntity.ObjectId})
         ' The source entity stays in place while its clone is moved from SourcePoint to

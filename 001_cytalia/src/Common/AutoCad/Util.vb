@@ -7,6 +7,7 @@ Imports Autodesk.AutoCAD.Interop.Common
 Imports Autodesk.AutoCAD.EditorInput
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.Windows
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 Namespace Common.AutoCad
     Friend Class Util
@@ -17,7 +18,7 @@ Namespace Common.AutoCad
 
         Private Const _VarOSMode As String = "OSMODE"
 
-        Public Shared Sub LineWeightDisplay(ByVal Database As Database, ByVal IsDisplay As Boolean)
+        Public Shared Sub LineWeightDisplay(ByVal Database As Autodesk.AutoCAD.DatabaseServices.Database, ByVal IsDisplay As Boolean)
             Database.LineWeightDisplay = IsDisplay
         End Sub
 

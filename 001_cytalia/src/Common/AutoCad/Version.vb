@@ -39,7 +39,7 @@ Namespace Common.AutoCad
         ''' Opens the file shared for reading and writing by others, allows code page conversion,
         ''' and uses no password.
         ''' </summary>
-        Public Shared Sub ReadDwgFile(ByVal DB As Database, ByVal File As String)
+        Public Shared Sub ReadDwgFile(ByVal DB As Autodesk.AutoCAD.DatabaseServices.Database, ByVal File As String)
             DB.ReadDwgFile(File, FileOpenMode.OpenForReadAndAllShare, True, String.Empty)
         End Sub
 

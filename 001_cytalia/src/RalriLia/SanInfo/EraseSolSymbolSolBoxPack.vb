@@ -7,6 +7,8 @@ Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 
 Imports IO = System.IO
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 Namespace RalriLia.SanInfo
 ''' <summary>
 ''' Deletes quantity boxes, symbols or both inside work areas. Each public call uses one transaction

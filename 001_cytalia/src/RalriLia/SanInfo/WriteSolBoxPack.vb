@@ -10,6 +10,8 @@ Imports cytalia.SolClass
 Imports Microsoft.VisualBasic.FileIO
 Imports Microsoft.Office.Interop.Access.Dao
 Imports System.Math
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace RalriLia.SanInfo
     Partial Friend Class WriteSolBoxPack

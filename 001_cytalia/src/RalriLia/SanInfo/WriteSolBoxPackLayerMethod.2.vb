@@ -3,6 +3,8 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Admin.AutoCad
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia.SanInfo
     Partial Friend Class WriteSolBoxPackLayerMethod

@@ -3,6 +3,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Admin.AutoCad
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace RalriLia.SanInfo
     Partial Friend Class WriteSolBoxPackLayerMethod

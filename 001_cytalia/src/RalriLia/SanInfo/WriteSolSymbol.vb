@@ -5,6 +5,9 @@ Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Colors
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 Namespace RalriLia.SanInfo
     Friend Class WriteSolSymbol
         Private _TEXTHEIGHT As Double

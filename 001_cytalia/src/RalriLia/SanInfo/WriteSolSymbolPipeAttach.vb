@@ -5,6 +5,8 @@ Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Runtime
 Imports cytalia.Common.AutoCad
 Imports cytalia.Admin.AutoCad
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace RalriLia.SanInfo
 ''' <summary>

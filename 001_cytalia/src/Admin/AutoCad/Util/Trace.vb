@@ -15,7 +15,7 @@ Namespace Admin.AutoCad.Util
         ''' TraceLoop.
         ''' </summary>
         Private Class _Line
-            Public Line As Line
+            Public Line As Autodesk.AutoCAD.DatabaseServices.Line
             Private _Point1 As Point3d
             Private _Point2 As Point3d
             Private _IndexKey As Integer
@@ -108,7 +108,7 @@ Namespace Admin.AutoCad.Util
                 End Set
             End Property
 
-            Public Sub New(Line As Line, IndexKey As Integer)
+            Public Sub New(Line As Autodesk.AutoCAD.DatabaseServices.Line, IndexKey As Integer)
                 Me.Line = Line
                 _Point1 = Trace.Round(Line.StartPoint)
                 _Point2 = Trace.Round(Line.EndPoint)
@@ -116,7 +116,7 @@ Namespace Admin.AutoCad.Util
             End Sub
         End Class
 
-        Public Sub LineOrder(LineList As List(Of Line), EndBlockPointList As List(Of Point3d), OrderedLineList As List(Of Line))
+        Public Sub LineOrder(LineList As List(Of Autodesk.AutoCAD.DatabaseServices.Line), EndBlockPointList As List(Of Point3d), OrderedLineList As List(Of Autodesk.AutoCAD.DatabaseServices.Line))
             Dim _LineList As New List(Of _Line)
             Dim _CurrentLine As _Line
 

@@ -1,0 +1,199 @@
+' Stand-in for the AutoCAD host program (not AutoCAD itself): loads a plug-in dll by reflection, calls every
+' IExtensionApplication.Initialize, registers every CommandMethod, opens a drawing (the stand-in's text format) and runs
+' commands read from text lines; prompts take the following lines as answers. Input forms: /work/notes/HOST_INPUT.md.
+Imports System.Reflection
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Runtime
+Imports Application = Autodesk.AutoCAD.ApplicationServices.Core.Application
+
+Public Class Host
+    ''' <summary>Registered commands by global name (case-insensitive).</summary>
+    Public ReadOnly Commands As New Dictionary(Of String, MethodInfo)(StringComparer.OrdinalIgnoreCase)
+    Public ReadOnly Applications As New List(Of IExtensionApplication)
+    Public Property Plugin As Assembly
+    ' instance methods: one object of the command class per document
+    Private ReadOnly _instances As New Dictionary(Of Document, Dictionary(Of Type, Object))
+
+    ''' <summary>Where messages and prompts go (standard output by default).</summary>
+    Public Property Output As TextWriter
+        Get
+            Return HostIO.Output
+        End Get
+        Set(value As TextWriter)
+            HostIO.Output = value
+            HostIO.AtLineStart = True
+        End Set
+    End Property
+
+    ''' <summary>Whether a prompt's answer is printed after it (on for piped input, so the transcript reads whole).</summary>
+    Public Property Echo As Boolean
+        Get
+            Return HostIO.Echo
+        End Get
+        Set(value As Boolean)
+            HostIO.Echo = value
+        End Set
+    End Property
+
+    Public ReadOnly Property Document As Document
+        Get
+            Return Application.DocumentManager.MdiActiveDocument
+        End Get
+    End Property
+
+    ''' <summary>Opens a drawing file as the active document.</summary>
+    Public Function Open(drawingPath As String) As Document
+        Return Application.DocumentManager.Open(drawingPath)
+    End Function
+
+    ''' <summary>Loads the plug-in: Initialize of every IExtensionApplication (an exception is printed, loading goes on),
+    ''' then every CommandMethod registered. An empty drawing is opened first when none is.</summary>
+    Public Sub Load(dllPath As String)
+        If Document Is Nothing Then Application.DocumentManager.Add("")
+        Plugin = Assembly.LoadFrom(Path.GetFullPath(dllPath))
+        Dim types As Type()
+        Try
+            types = Plugin.GetTypes()
+        Catch ex As ReflectionTypeLoadException
+            types = ex.Types.Where(Function(t) t IsNot Nothing).ToArray()
+        End Try
+        For Each t In types.Where(Function(x) GetType(IExtensionApplication).IsAssignableFrom(x) AndAlso x.IsClass AndAlso Not x.IsAbstract)
+            Try
+                Dim app = CType(Activator.CreateInstance(t), IExtensionApplication)
+                Applications.Add(app)
+                app.Initialize()
+            Catch ex As System.Exception
+                Say("Exception in " & t.FullName & ".Initialize: " & Unwrap(ex).ToString())
+            End Try
+        Next
+        For Each t In types
+            For Each m In t.GetMethods(BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.DeclaredOnly)
+                For Each a As CommandMethodAttribute In m.GetCustomAttributes(GetType(CommandMethodAttribute), False)
+                    If Not Commands.ContainsKey(a.GlobalName) Then Commands.Add(a.GlobalName, m)
+                Next
+            Next
+        Next
+    End Sub
+
+    ''' <summary>Calls Terminate of every IExtensionApplication (as at the host's exit).</summary>
+    Public Sub Unload()
+        For Each app In Applications
+            Try
+                app.Terminate()
+            Catch ex As System.Exception
+                Say("Exception in " & app.GetType().FullName & ".Terminate: " & Unwrap(ex).ToString())
+            End Try
+        Next
+    End Sub
+
+    ''' <summary>A line of the host's own on the command line.</summary>
+    Private Shared Sub Say(text As String)
+        HostIO.Write(vbLf & text & vbLf)
+    End Sub
+
+    Private Shared Function Unwrap(ex As System.Exception) As System.Exception
+        While TypeOf ex Is TargetInvocationException AndAlso ex.InnerException IsNot Nothing
+            ex = ex.InnerException
+        End While
+        Return ex
+    End Function
+
+    ''' <summary>Reads lines to the end: each is run by RunLine; prompts of a running command read the following lines.</summary>
+    Public Sub Run(input As TextReader)
+        HostIO.Input = input
+        Do
+            Dim line = HostIO.ReadLine()
+            If line Is Nothing Then Exit Do
+            RunLine(line)
+        Loop
+    End Sub
+
+    ''' <summary>One command-level line: a command name, a host line (":select …", ":save …", ":open …"), "#" comment or empty.</summary>
+    Public Sub RunLine(line As String)
+        Dim t = line.Trim()
+        If t = "" OrElse t.StartsWith("#") Then Return
+        If t.StartsWith(":") Then
+            HostLine(t.Substring(1))
+        Else
+            RunCommand(t)
+        End If
+    End Sub
+
+    Private Sub HostLine(t As String)
+        Dim sp = t.IndexOf(" "c)
+        Dim word = If(sp < 0, t, t.Substring(0, sp)).ToLowerInvariant()
+        Dim rest = If(sp < 0, "", t.Substring(sp + 1).Trim())
+        Select Case word
+            Case "select"
+                Dim found = Document.Editor.EntitiesFor(rest)
+                If found Is Nothing Then
+                    Say("*Invalid selection*")
+                Else
+                    Document.Editor.SetImpliedSelection(found.Select(Function(e) e.ObjectId).Distinct().ToArray())
+                    Say(found.Count & " selected")
+                End If
+            Case "save"
+                Document.Database.SaveAs(rest, DwgVersion.Current)
+                Say("Saved " & rest)
+            Case "open"
+                Open(rest)
+            Case Else
+                Say("Unknown host line "":" & t & """")
+        End Select
+    End Sub
+
+    ''' <summary>Runs a registered command on the active document. Without UsePickSet the pick-first set is cleared first;
+    ''' a pick-first set the command did not replace is used up by it.</summary>
+    Public Sub RunCommand(name As String)
+        Say("Command: " & name)
+        Dim m As MethodInfo = Nothing
+        If Not Commands.TryGetValue(name.TrimStart("_"c, "."c, "'"c), m) Then
+            Say("Unknown command """ & name.ToUpperInvariant() & """.")
+            Return
+        End If
+        Dim doc = Document
+        Dim ed = doc.Editor
+        Dim flags = CType(m.GetCustomAttributes(GetType(CommandMethodAttribute), False)(0), CommandMethodAttribute).Flags
+        If (flags And CommandFlags.UsePickSet) = 0 Then ed.Implied = New ObjectId() {}
+        Dim before = ed.Implied
+        HostIO.CommandActive += 1
+        Try
+            Dim target As Object = Nothing
+            If Not m.IsStatic Then
+                Dim perDoc As Dictionary(Of Type, Object) = Nothing
+                If Not _instances.TryGetValue(doc, perDoc) Then perDoc = New Dictionary(Of Type, Object) : _instances(doc) = perDoc
+                If Not perDoc.TryGetValue(m.DeclaringType, target) Then target = Activator.CreateInstance(m.DeclaringType, True) : perDoc(m.DeclaringType) = target
+            End If
+            Using doc.LockDocument()
+                m.Invoke(target, Nothing)
+            End Using
+        Catch ex As System.Exception
+            Say("Unhandled exception in command " & name & ": " & Unwrap(ex).ToString())
+        Finally
+            HostIO.CommandActive -= 1
+            If ed.Implied Is before Then ed.Implied = New ObjectId() {}
+            HostIO.CommandEnded()
+        End Try
+        Output.Flush()
+    End Sub
+End Class
+
+Public Module Program
+    ''' <summary>AcadHost.exe plugin.dll [drawing.txt]: opens the drawing, loads the plug-in, runs standard input.</summary>
+    <STAThread>
+    Public Function Main(args As String()) As Integer
+        If args.Length < 1 Then
+            Console.Error.WriteLine("usage: AcadHost.exe plugin.dll [drawing.txt] < input")
+            Return 2
+        End If
+        Dim h As New Host With {.Echo = Console.IsInputRedirected}
+        If args.Length > 1 Then h.Open(args(1))
+        h.Load(args(0))
+        h.Run(Console.In)
+        h.Unload()
+        HostIO.Write(vbLf)
+        Console.Out.Flush()
+        Return 0
+    End Function
+End Module

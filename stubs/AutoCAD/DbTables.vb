@@ -1,0 +1,358 @@
+' Stand-in for the AutoCAD .NET API (not AutoCAD itself): symbol tables and their records (blocks, layers, text styles,
+' linetypes, dimension styles, views, UCSs, registered applications, viewports).
+Imports Autodesk.AutoCAD.Colors
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.AutoCAD.Runtime
+
+Namespace Autodesk.AutoCAD.DatabaseServices
+
+    ''' <summary>A table of named records; enumerates the ids of its records (names compare case-insensitively).</summary>
+    Public MustInherit Class SymbolTable
+        Inherits DBObject
+        Implements IEnumerable
+        Friend Records As New List(Of ObjectId)
+
+        Private Function Find(name As String) As ObjectId
+            For Each r In Records
+                If Not r.Obj.IsErased AndAlso String.Equals(CType(r.Obj, SymbolTableRecord).Name, name, StringComparison.OrdinalIgnoreCase) Then Return r
+            Next
+            Return ObjectId.Null
+        End Function
+        Public Function Has(name As String) As Boolean
+            Return Not Find(name).IsNull
+        End Function
+        Public Function Has(id As ObjectId) As Boolean
+            Return Records.Contains(id) AndAlso Not id.IsErased
+        End Function
+        Default Public ReadOnly Property Item(name As String) As ObjectId
+            Get
+                Dim r = Find(name)
+                If r.IsNull Then Throw New Runtime.Exception(ErrorStatus.KeyNotFound)
+                Return r
+            End Get
+        End Property
+        Public Function Add(value As SymbolTableRecord) As ObjectId
+            If Has(value.Name) Then Throw New Runtime.Exception(ErrorStatus.DuplicateRecordName)
+            Database.AddObject(value, ObjectId)
+            Records.Add(value.ObjectId)
+            Return value.ObjectId
+        End Function
+        Public ReadOnly Property IncludingErased As SymbolTable
+            Get
+                Return Me
+            End Get
+        End Property
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return Records.Where(Function(i) Not i.IsErased).ToList().GetEnumerator()
+        End Function
+        Friend Overrides Sub AddOwned(o As DBObject, f As DwgFiler)
+            If Not Records.Contains(o.ObjectId) Then Records.Add(o.ObjectId)
+        End Sub
+        Friend Overrides Sub RemoveOwned(id As ObjectId)
+            Records.Remove(id)
+        End Sub
+        Friend Overrides Function DefaultOwnerId(db As Database) As ObjectId
+            Return ObjectId.Null
+        End Function
+    End Class
+
+    Public MustInherit Class SymbolTableRecord
+        Inherits DBObject
+        Public Property Name As String = ""
+        Public ReadOnly Property IsDependent As Boolean
+            Get
+                Return Name.Contains("|"c)
+            End Get
+        End Property
+        Public ReadOnly Property IsResolved As Boolean
+            Get
+                Return True
+            End Get
+        End Property
+        Friend Overrides Sub WriteFields(f As DwgFiler)
+            f.Write("name", Name)
+            MyBase.WriteFields(f)
+        End Sub
+        Friend Overrides Sub ReadFields(f As DwgFiler)
+            MyBase.ReadFields(f)
+            Name = f.Str("name", Name)
+        End Sub
+        Friend Overrides Function DefaultOwnerId(db As Database) As ObjectId
+            Return db.TableIdFor(Me)
+        End Function
+    End Class
+
+    Public Class BlockTable
+        Inherits SymbolTable
+    End Class
+
+    ''' <summary>A block definition (model/paper space too): enumerates the ids of its entities.</summary>
+    Public Class BlockTableRecord
+        Inherits SymbolTableRecord
+        Implements IEnumerable
+        Public Const ModelSpace As String = "*Model_Space"
+        Public Const PaperSpace As String = "*Paper_Space"
+        Friend Entities As New List(Of ObjectId)
+        Public Property Origin As Point3d = Point3d.Origin
+        Public Property Comments As String = ""
+        Public Property Explodable As Boolean = True
+        Public Property PathName As String = ""
+        ''' <summary>No preview image is kept in the stand-in's drawings.</summary>
+        Public ReadOnly Property HasPreviewIcon As Boolean
+            Get
+                Return PreviewIcon IsNot Nothing
+            End Get
+        End Property
+        Public Property PreviewIcon As System.Drawing.Bitmap
+
+        Public Function AppendEntity(entity As Entity) As ObjectId
+            If Database Is Nothing Then Throw New Runtime.Exception(ErrorStatus.NoDatabase)
+            Database.AddObject(entity, ObjectId)
+            Entities.Add(entity.ObjectId)
+            Return entity.ObjectId
+        End Function
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return Entities.Where(Function(i) Not i.IsErased).ToList().GetEnumerator()
+        End Function
+        Public ReadOnly Property IncludingErased As IEnumerable
+            Get
+                Return Entities.ToList()
+            End Get
+        End Property
+        Public ReadOnly Property IsLayout As Boolean
+            Get
+                Return Name.StartsWith("*Model_Space", StringComparison.OrdinalIgnoreCase) OrElse Name.StartsWith("*Paper_Space", StringComparison.OrdinalIgnoreCase)
+            End Get
+        End Property
+        Public ReadOnly Property IsAnonymous As Boolean
+            Get
+                Return Name.StartsWith("*") AndAlso Not IsLayout
+            End Get
+        End Property
+        Public ReadOnly Property IsFromExternalReference As Boolean
+            Get
+                Return False
+            End Get
+        End Property
+        Public ReadOnly Property IsFromOverlayReference As Boolean
+            Get
+                Return False
+            End Get
+        End Property
+        Public ReadOnly Property HasAttributeDefinitions As Boolean
+            Get
+                Return Entities.Any(Function(i) Not i.IsErased AndAlso TypeOf i.Obj Is AttributeDefinition)
+            End Get
+        End Property
+        ''' <summary>The block references (in any block) that point at this definition.</summary>
+        Public Function GetBlockReferenceIds(directOnly As Boolean, forceValidity As Boolean) As ObjectIdCollection
+            Dim r As New ObjectIdCollection()
+            If Database Is Nothing Then Return r
+            For Each o In Database.Objects.Values
+                Dim br = TryCast(o, BlockReference)
+                If br IsNot Nothing AndAlso Not br.IsErased AndAlso br.BlockTableRecord = ObjectId Then r.Add(br.ObjectId)
+            Next
+            Return r
+        End Function
+        Friend Overrides Sub AddOwned(o As DBObject, f As DwgFiler)
+            If Not Entities.Contains(o.ObjectId) Then Entities.Add(o.ObjectId)
+        End Sub
+        Friend Overrides Sub RemoveOwned(id As ObjectId)
+            Entities.Remove(id)
+        End Sub
+        Public Overrides Function Clone() As Object
+            Dim c = CType(MyBase.Clone(), BlockTableRecord)
+            c.Entities = New List(Of ObjectId)(Entities)   ' translated to the copies by MapIds
+            Return c
+        End Function
+        Friend Overrides Sub MapIds(map As Func(Of ObjectId, ObjectId))
+            MyBase.MapIds(map)
+            Entities = Entities.Select(map).ToList()
+        End Sub
+        Friend Overrides Function OwnedIds() As List(Of ObjectId)
+            Dim r = MyBase.OwnedIds()
+            r.AddRange(Entities)
+            Return r
+        End Function
+        Friend Overrides Sub WriteFields(f As DwgFiler)
+            MyBase.WriteFields(f)
+            If Origin <> Point3d.Origin Then f.Write("origin", Origin)
+            If Comments <> "" Then f.Write("comments", Comments)
+            If Not Explodable Then f.Write("explodable", False)
+        End Sub
+        Friend Overrides Sub ReadFields(f As DwgFiler)
+            MyBase.ReadFields(f)
+            Origin = f.Pt3("origin") : Comments = f.Str("comments", "") : Explodable = f.Bool("explodable", True)
+        End Sub
+    End Class
+
+    Public Class LayerTable
+        Inherits SymbolTable
+    End Class
+
+    Public Class LayerTableRecord
+        Inherits SymbolTableRecord
+        Public Property Color As Color = Color.FromColorIndex(ColorMethod.ByAci, 7)
+        Public Property IsOff As Boolean
+        Public Property IsFrozen As Boolean
+        Public Property IsLocked As Boolean
+        Public Property IsPlottable As Boolean = True
+        Public Property IsHidden As Boolean
+        Public Property Description As String = ""
+        Public Property LineWeight As LineWeight = LineWeight.ByLineWeightDefault
+        Private _lt As ObjectId
+        ''' <summary>Linetype; Continuous when not set.</summary>
+        Public Property LinetypeObjectId As ObjectId
+            Get
+                If _lt.IsNull AndAlso Database IsNot Nothing Then Return SymbolUtilityServices.GetLinetypeContinuousId(Database)
+                Return _lt
+            End Get
+            Set(value As ObjectId)
+                _lt = value
+            End Set
+        End Property
+        Public ReadOnly Property IsUsed As Boolean
+            Get
+                Return Database IsNot Nothing AndAlso Database.Objects.Values.Any(Function(o) TypeOf o Is Entity AndAlso Not o.IsErased AndAlso CType(o, Entity).LayerId = ObjectId)
+            End Get
+        End Property
+        Friend Overrides Sub MapIds(map As Func(Of ObjectId, ObjectId))
+            MyBase.MapIds(map)
+            _lt = map(_lt)
+        End Sub
+        Friend Overrides Sub WriteFields(f As DwgFiler)
+            MyBase.WriteFields(f)
+            f.Write("color", ColorText(Color))
+            If IsOff Then f.Write("off", True)
+            If IsFrozen Then f.Write("frozen", True)
+            If IsLocked Then f.Write("locked", True)
+            If Not IsPlottable Then f.Write("plot", False)
+            If Description <> "" Then f.Write("description", Description)
+            If LineWeight <> LineWeight.ByLineWeightDefault Then f.Write("lineweight", CInt(LineWeight))
+            If Not _lt.IsNull Then f.Write("linetype", CType(_lt.Obj, SymbolTableRecord).Name)
+        End Sub
+        Friend Overrides Sub ReadFields(f As DwgFiler)
+            MyBase.ReadFields(f)
+            If f.Has("color") Then Color = ParseColor(f.Str("color"))
+            IsOff = f.Bool("off") : IsFrozen = f.Bool("frozen") : IsLocked = f.Bool("locked") : IsPlottable = f.Bool("plot", True)
+            Description = f.Str("description", "")
+            LineWeight = CType(f.Int("lineweight", CInt(LineWeight.ByLineWeightDefault)), LineWeight)
+            If f.Has("linetype") Then _lt = f.RecordByName(f.Database.LinetypeTableId, f.Str("linetype"))
+        End Sub
+        ''' <summary>Colour as text: an index ("7", 256 ByLayer, 0 ByBlock) or "rgb:r,g,b" (as entities write it).</summary>
+        Friend Shared Function ColorText(c As Color) As String
+            If c.ColorMethod = ColorMethod.ByColor Then Return "rgb:" & c.Red & "," & c.Green & "," & c.Blue
+            Return c.ColorIndex.ToString()
+        End Function
+        Friend Shared Function ParseColor(s As String) As Color
+            Dim a = s.Replace("rgb:", "").Split(","c)
+            If a.Length = 3 Then Return Color.FromRgb(CByte(a(0)), CByte(a(1)), CByte(a(2)))
+            Dim i = CShort(a(0))
+            Return Color.FromColorIndex(If(i = 256, ColorMethod.ByLayer, If(i = 0, ColorMethod.ByBlock, ColorMethod.ByAci)), i)
+        End Function
+    End Class
+
+    Public Class TextStyleTable
+        Inherits SymbolTable
+    End Class
+
+    Public Class TextStyleTableRecord
+        Inherits SymbolTableRecord
+        Public Property FileName As String = ""
+        Public Property BigFontFileName As String = ""
+        Public Property TextSize As Double
+        Public Property XScale As Double = 1
+        Public Property ObliquingAngle As Double
+        Friend Overrides Sub WriteFields(f As DwgFiler)
+            MyBase.WriteFields(f)
+            f.Write("font", FileName)
+            If BigFontFileName <> "" Then f.Write("bigfont", BigFontFileName)
+            If TextSize <> 0 Then f.Write("size", TextSize)
+            If XScale <> 1 Then f.Write("xscale", XScale)
+            If ObliquingAngle <> 0 Then f.Write("oblique", ObliquingAngle)
+        End Sub
+        Friend Overrides Sub ReadFields(f As DwgFiler)
+            MyBase.ReadFields(f)
+            FileName = f.Str("font", FileName) : BigFontFileName = f.Str("bigfont", "")
+            TextSize = f.Dbl("size") : XScale = f.Dbl("xscale", 1) : ObliquingAngle = f.Dbl("oblique")
+        End Sub
+    End Class
+
+    Public Class LinetypeTable
+        Inherits SymbolTable
+    End Class
+
+    Public Class LinetypeTableRecord
+        Inherits SymbolTableRecord
+        Public Property AsciiDescription As String = ""
+        Public Property Comments As String = ""
+        Public Property PatternLength As Double
+        Friend Overrides Sub WriteFields(f As DwgFiler)
+            MyBase.WriteFields(f)
+            If AsciiDescription <> "" Then f.Write("description", AsciiDescription)
+            If PatternLength <> 0 Then f.Write("length", PatternLength)
+        End Sub
+        Friend Overrides Sub ReadFields(f As DwgFiler)
+            MyBase.ReadFields(f)
+            AsciiDescription = f.Str("description", "") : PatternLength = f.Dbl("length")
+        End Sub
+    End Class
+
+    Public Class DimStyleTable
+        Inherits SymbolTable
+    End Class
+
+    Public Class DimStyleTableRecord
+        Inherits SymbolTableRecord
+    End Class
+
+    Public Class ViewTable
+        Inherits SymbolTable
+    End Class
+
+    ''' <summary>A named view; also what the editor's GetCurrentView hands back.</summary>
+    Public Class ViewTableRecord
+        Inherits SymbolTableRecord
+        Public Property CenterPoint As Point2d
+        Public Property Height As Double = 100
+        Public Property Width As Double = 100
+        Public Property Target As Point3d = Point3d.Origin
+        Public Property ViewDirection As Vector3d = Vector3d.ZAxis
+        Public Property ViewTwist As Double
+        Friend Overrides Sub WriteFields(f As DwgFiler)
+            MyBase.WriteFields(f)
+            f.Write("center", CenterPoint) : f.Write("height", Height) : f.Write("width", Width)
+            f.Write("target", Target) : f.Write("direction", ViewDirection) : f.Write("twist", ViewTwist)
+        End Sub
+        Friend Overrides Sub ReadFields(f As DwgFiler)
+            MyBase.ReadFields(f)
+            CenterPoint = f.Pt2("center") : Height = f.Dbl("height", 100) : Width = f.Dbl("width", 100)
+            Target = f.Pt3("target") : ViewDirection = f.Vec3("direction", Vector3d.ZAxis) : ViewTwist = f.Dbl("twist")
+        End Sub
+    End Class
+
+    Public Class UcsTable
+        Inherits SymbolTable
+    End Class
+
+    Public Class UcsTableRecord
+        Inherits SymbolTableRecord
+    End Class
+
+    Public Class RegAppTable
+        Inherits SymbolTable
+    End Class
+
+    Public Class RegAppTableRecord
+        Inherits SymbolTableRecord
+    End Class
+
+    Public Class ViewportTable
+        Inherits SymbolTable
+    End Class
+
+    Public Class ViewportTableRecord
+        Inherits SymbolTableRecord
+    End Class
+
+End Namespace

@@ -1,3 +1,0 @@
-' Stand-in (see README.md): placeholder until filled.
-Namespace StubPlaceholder_AutoCAD
-End Namespace
