@@ -188,6 +188,10 @@ Public Module Program
             Return 2
         End If
         Dim h As New Host With {.Echo = Console.IsInputRedirected}
+        If args.Length > 1 AndAlso Not File.Exists(args(1)) Then
+            Console.Error.WriteLine("drawing not found: " & args(1))
+            Return 1
+        End If
         If args.Length > 1 Then h.Open(args(1))
         h.Load(args(0))
         h.Run(Console.In)

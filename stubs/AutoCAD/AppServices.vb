@@ -129,6 +129,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
     Public Delegate Sub DocumentCollectionEventHandler(sender As Object, e As DocumentCollectionEventArgs)
 
     Public NotInheritable Class DocumentCollection
+        Implements IEnumerable
         Private ReadOnly _docs As New List(Of Document)
         Private _active As Document
         Public Event DocumentActivated As DocumentCollectionEventHandler
@@ -146,6 +147,10 @@ Namespace Autodesk.AutoCAD.ApplicationServices
                 End If
             End Set
         End Property
+
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return _docs.GetEnumerator()
+        End Function
 
         Private Function Adopt(db As Database, name As String) As Document
             Dim doc As New Document(db, name)

@@ -65,6 +65,19 @@ Namespace Autodesk.AutoCAD.EditorInput
             Return True
         End Function
 
+        ''' <summary>A typed point is where the cursor went: PointMonitor handlers see it, with the entity under it.</summary>
+        Private Sub Hover(p As Point3d)
+            If PointMonitorEvent Is Nothing Then Return
+            Dim hit = PickAt(Db.CurrentSpaceId, p)
+            Dim paths = If(hit Is Nothing, New FullSubentityPath() {}, {New FullSubentityPath({hit.ObjectId}, New SubentityId(SubentityType.Null, IntPtr.Zero))})
+            Dim ctx As New InputPointContext(p, paths)
+            ctx.DrawContext.Viewport.PixelsPerUnit = ScreenSize.Y / ViewHeight
+            Try
+                RaiseEvent PointMonitor(Me, New PointMonitorEventArgs(ctx))
+            Catch ex As System.Exception
+            End Try
+        End Sub
+
         ' ---------------- point prompts ----------------
         Public Function GetPoint(message As String) As PromptPointResult
             Return GetPoint(New PromptPointOptions(message))
@@ -77,6 +90,7 @@ Namespace Autodesk.AutoCAD.EditorInput
                 Dim p As Point3d
                 If a <> "" AndAlso ParsePoint(a, If(options.UseBasePoint, options.BasePoint, LastPoint), p) Then
                     LastPoint = p
+                    Hover(p)
                     Return New PromptPointResult(PromptStatus.OK, p)
                 End If
                 If options.AllowArbitraryInput Then Return New PromptPointResult(PromptStatus.Keyword, Point3d.Origin, a)
@@ -97,6 +111,7 @@ Namespace Autodesk.AutoCAD.EditorInput
                 Dim p As Point3d
                 If ParsePoint(a, options.BasePoint, p) Then
                     LastPoint = p
+                    Hover(p)
                     Return New PromptPointResult(PromptStatus.OK, p)
                 End If
                 WriteMessage(vbLf & "Point or option keyword required.")
@@ -186,6 +201,7 @@ Namespace Autodesk.AutoCAD.EditorInput
                     picked = ByHandle(a.Substring(2).Trim())
                     If picked IsNot Nothing Then pt = picked.GeometricExtents.MinPoint : Return PromptStatus.OK
                 ElseIf ParsePoint(a, LastPoint, pt) Then
+                    Hover(pt)
                     picked = PickAt(Db.CurrentSpaceId, pt)
                     If picked IsNot Nothing Then Return PromptStatus.OK
                 Else

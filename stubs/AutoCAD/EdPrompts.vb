@@ -174,6 +174,10 @@ Namespace Autodesk.AutoCAD.EditorInput
         End Sub
     End Class
 
+    Public Class PromptEntityResultEventArgs
+        Inherits EventArgs
+    End Class
+
     Public Class PromptSelectionResult
         Public ReadOnly Property Status As PromptStatus
         Public ReadOnly Property Value As SelectionSet
@@ -245,7 +249,7 @@ Namespace Autodesk.AutoCAD.EditorInput
     Public Class InputPointContext
         Public ReadOnly Property ComputedPoint As Point3d
         Public ReadOnly Property RawPoint As Point3d
-        Public ReadOnly Property DrawContext As Autodesk.AutoCAD.GraphicsInterface.ViewportDraw
+        Public ReadOnly Property DrawContext As New Autodesk.AutoCAD.GraphicsInterface.ViewportDraw
         Private ReadOnly _picked As FullSubentityPath()
         Friend Sub New(point As Point3d, picked As FullSubentityPath())
             ComputedPoint = point

@@ -79,6 +79,19 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return Matrix3d.Displacement(_pos - Point3d.Origin) * Matrix3d.Rotation(_rot, Vector3d.ZAxis, Point3d.Origin) * sc * Matrix3d.Displacement(Point3d.Origin - o)
             End Get
         End Property
+        ''' <summary>Unit conversion from the block's units to the drawing's: the stand-in keeps one unit.</summary>
+        Public ReadOnly Property UnitFactor As Double
+            Get
+                Return 1
+            End Get
+        End Property
+        ''' <summary>Extents from the definition's entities as placed (GeometricExtents is computed the same way here).</summary>
+        Public Function GeometryExtentsBestFit() As Extents3d
+            Return GeometricExtents
+        End Function
+        Public Function GeometryExtentsBestFit(parentXform As Matrix3d) As Extents3d
+            Dim e = CType(Clone(), BlockReference) : e.Transform(parentXform) : Return e.GeometricExtents
+        End Function
         Private Function Def() As BlockTableRecord
             Dim id = BlockTableRecord : Return If(id.IsNull, Nothing, TryCast(id.Obj, BlockTableRecord))
         End Function

@@ -65,6 +65,21 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Next
             Next
         End Sub
+        Public Shared Operator =(a As Extents3d, b As Extents3d) As Boolean
+            Return a._min = b._min AndAlso a._max = b._max
+        End Operator
+        Public Shared Operator <>(a As Extents3d, b As Extents3d) As Boolean
+            Return Not a = b
+        End Operator
+        Public Function IsEqualTo(other As Extents3d) As Boolean
+            Return _min.IsEqualTo(other._min) AndAlso _max.IsEqualTo(other._max)
+        End Function
+        Public Overrides Function Equals(o As Object) As Boolean
+            Return TypeOf o Is Extents3d AndAlso Me = CType(o, Extents3d)
+        End Function
+        Public Overrides Function GetHashCode() As Integer
+            Return _min.GetHashCode() Xor _max.GetHashCode()
+        End Function
         Public Overrides Function ToString() As String
             Return "(" & _min.ToString() & "," & _max.ToString() & ")"
         End Function
@@ -215,10 +230,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Dim l = Segs()
             If Not extend OrElse l.Count = 0 OrElse Not TypeOf Me Is Curve OrElse CType(Me, Curve).Closed Then Return l
             l = l.Select(Function(s) s.Copy()).ToList()
-            If l.Count = 1 Then
-                If l(0).IsArc Then l(0).Sw = Math.Sign(l(0).Sw) * 2 * Math.PI Else l(0).Kind = 2
-                Return l
-            End If
+            ' the end pieces are prolonged: lines past their open end, arcs to full circles
+            Dim f = l(0), e = l(l.Count - 1)
+            If f.IsArc Then f.Sw = Math.Sign(f.Sw) * 2 * Math.PI Else f.Kind = If(l.Count = 1, 2, 3)
+            If e.IsArc Then e.Sw = Math.Sign(e.Sw) * 2 * Math.PI Else If l.Count > 1 Then e.Kind = 1
             Return l
         End Function
         Public Function GetPlane() As Plane
@@ -261,6 +276,23 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 t = t.BaseType
             End While
         End Sub
+        ''' <summary>Name of the block (space) holding the entity.</summary>
+        Public ReadOnly Property BlockName As String
+            Get
+                Return If(TryCast(OwnerId.Obj, BlockTableRecord)?.Name, "")
+            End Get
+        End Property
+        Public ReadOnly Property BlockId As ObjectId
+            Get
+                Return OwnerId
+            End Get
+        End Property
+        ''' <summary>The COM wrapper of the entity.</summary>
+        Public ReadOnly Property AcadObject As Object
+            Get
+                Return New Autodesk.AutoCAD.Interop.Common.AcadEntity(Me)
+            End Get
+        End Property
         Public Sub RecordGraphicsModified(setModified As Boolean)
         End Sub
         Public Sub Highlight()

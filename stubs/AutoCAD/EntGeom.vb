@@ -6,7 +6,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     ''' <summary>One piece of a curve in the XY plane: a straight piece (P0-P1) or an arc (centre C, radius R,
     ''' start angle A0, signed sweep Sw; counter-clockwise when Sw &gt; 0). Z runs linearly from Z0 to Z1.
-    ''' Kind: 0 bounded, 1 ray (t &gt;= 0), 2 unbounded line.</summary>
+    ''' Kind: 0 bounded, 1 ray (t &gt;= 0), 2 unbounded line, 3 open before its start (t &lt;= 1).</summary>
     Friend Class Seg
         Friend IsArc As Boolean, X0, Y0, X1, Y1, Z0, Z1, CX, CY, R, A0, Sw As Double, Kind As Integer
         Friend Const Eps As Double = 0.000000001
@@ -73,6 +73,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             t = ((x - X0) * dx + (y - Y0) * dy) / l2
             If ext OrElse Kind = 2 Then Return t
             If Kind = 1 Then Return Math.Max(0, t)
+            If Kind = 3 Then Return Math.Min(1, t)
             Return Math.Max(0, Math.Min(1, t))
         End Function
         ''' <summary>For an arc: t of angle a, taken in the window around the sweep ([-x, 1+x] wraps to nearest).</summary>
@@ -91,6 +92,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If IsArc Then Return ext OrElse (t >= -tol AndAlso t <= 1 + tol)
             If ext OrElse Kind = 2 Then Return True
             If Kind = 1 Then Return t >= -tol
+            If Kind = 3 Then Return t <= 1 + tol
             Return t >= -tol AndAlso t <= 1 + tol
         End Function
 

@@ -326,7 +326,11 @@ Namespace Microsoft.Office.Interop.Access.Dao
                 If Properties.Has("DefaultValue") Then Return Properties("DefaultValue").Value
                 If Db IsNot Nothing Then
                     Dim r = Db.Conn.Rows("SELECT dflt_value FROM pragma_table_info(@p0) WHERE name=@p1", TableName, _name)
-                    If r.Count > 0 AndAlso Not TypeOf r(0)(0) Is DBNull Then Return CStr(r(0)(0)).Trim("'"c)
+                    If r.Count > 0 AndAlso Not TypeOf r(0)(0) Is DBNull Then
+                        Dim d As String = CStr(r(0)(0))
+                        If d.StartsWith("'") Then Return """" & d.Substring(1, d.Length - 2).Replace("''", "'") & """"
+                        Return d
+                    End If
                 End If
                 Return ""
             End Get

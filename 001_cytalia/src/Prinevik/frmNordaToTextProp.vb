@@ -6,6 +6,7 @@ Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.MathF
 Imports cytalia.Common.Windows
 Imports cytalia.RalriLia.mRalriLiaAutoCAD
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 Namespace Prinevik
 Public Class frmNordaToTextProp

@@ -8,6 +8,7 @@ Imports cytalia.Common
 Imports cytalia.RalriLia.RalriLiaGeometry
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace Prinevik
 Public Class frmQA196

@@ -12,7 +12,7 @@ Partial Public Class frmSelectSanKind
             Do Until rs.EOF
                 If CStr(rs.Fields("경로명").Value) <> Path Then Exit Do
                 Dim Prop As String = String.Empty & rs.Fields("속성").Value
-                Rows.Add(Tuple.Create(CStr(rs.Fields("자재코드").Value), If(Prop.Length > 2, Prop(2), " "c), String.Empty & rs.Fields("명칭").Value))
+                Rows.Add(Tuple.Create(CStr(rs.Fields("자재코드").Value), If(Prop.Length > 2, Prop(2), " "c), CStr(String.Empty & rs.Fields("명칭").Value)))
                 rs.MoveNext()
             Loop
         End If

@@ -11,6 +11,9 @@ Imports cytalia.Common
 Imports cytalia.Common.AutoCad
 Imports cytalia.Common.CFlexGrid
 Imports cytalia.Common.Windows
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Block = cytalia.Common.AutoCad.Block
 
 Namespace Prinevik
 ''' <summary>

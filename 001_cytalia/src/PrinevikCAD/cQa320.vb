@@ -9,6 +9,7 @@ Imports Autodesk.AutoCAD.Publishing
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.Mathmatics
 Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace PrinevikCAD
 ''' <summary>

@@ -8,6 +8,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Publishing
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.Mathmatics
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace PrinevikCAD
 ''' <summary>

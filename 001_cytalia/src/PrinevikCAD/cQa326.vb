@@ -1,6 +1,7 @@
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports cytalia.Admin.AutoCad
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace PrinevikCAD
 ''' <summary>

@@ -475,6 +475,40 @@ Module RalriLiaGeometry
     Public Function gfGetConvertToPolylineOld(ByVal Ellipse As Ellipse) As Polyline
         Return CGeometry.ConvertToPolyline(Ellipse)
     End Function
+
+    ''' <summary>점과 Bulge 로 된 폴리선(닫힌 것은 끝에 첫 점이 한 번 더 있음)의 길이. 호 구간은 호 길이</summary>
+    Public Function gfGetPolylineLength(ByVal Points As yaong.Drawing.Point2D(), ByVal Bulges As Double()) As Double
+        Dim Length As Double = 0
+        For i As Integer = 0 To Points.Length - 2
+            Dim Chord As Double = Points(i).Distance(Points(i + 1))
+            Dim Bulge As Double = If(Bulges IsNot Nothing AndAlso i < Bulges.Length, Bulges(i), 0)
+            If Bulge = 0 OrElse Chord = 0 Then
+                Length += Chord
+            Else
+                Dim Angle As Double = 4 * Math.Atan(Math.Abs(Bulge))
+                Length += Chord / (2 * Math.Sin(Angle / 2)) * Angle
+            End If
+        Next
+        Return Length
+    End Function
+
+    ''' <summary>점과 Bulge 로 된 닫힌 폴리선의 면적 (다각형 면적 + 호 구간의 활꼴 면적)</summary>
+    Public Function gfGetAreaPolygon(ByVal Points As yaong.Drawing.Point2D(), ByVal Bulges As Double()) As Double
+        Dim Area As Double = 0
+        Dim Count As Integer = Points.Length
+        For i As Integer = 0 To Count - 1
+            Dim P1 As yaong.Drawing.Point2D = Points(i), P2 As yaong.Drawing.Point2D = Points((i + 1) Mod Count)
+            Area += (P1.X * P2.Y - P2.X * P1.Y) / 2
+            Dim Bulge As Double = If(Bulges IsNot Nothing AndAlso i < Bulges.Length, Bulges(i), 0)
+            Dim Chord As Double = P1.Distance(P2)
+            If Bulge <> 0 AndAlso Chord <> 0 Then
+                Dim Angle As Double = 4 * Math.Atan(Math.Abs(Bulge))
+                Dim Radius As Double = Chord / (2 * Math.Sin(Angle / 2))
+                Area += Math.Sign(Bulge) * Radius * Radius * (Angle - Math.Sin(Angle)) / 2
+            End If
+        Next
+        Return Math.Abs(Area)
+    End Function
 #End Region
 
 End Module

@@ -8,6 +8,8 @@ Imports cytalia.Sol
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports System.Text.RegularExpressions
+Imports Unit = cytalia.Admin.AutoCad.Unit
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
 

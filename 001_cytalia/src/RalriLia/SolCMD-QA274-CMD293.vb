@@ -11,6 +11,7 @@ Imports cytalia.Common.AutoCad.Selection
 
 Imports cytalia.Sol
 Imports cytalia.RalriLia
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
 ''' <summary>

@@ -5,6 +5,8 @@ Imports cytalia.RalriLia.Etc
 Imports cytalia.Sol
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.DatabaseServices
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 Namespace RalriLia
 ''' <summary>
 ''' Reads a table drawn as lines and single-line text. Each variable name and the numbers that
@@ -186,7 +188,7 @@ Class VarDicWirteByTable
     ''' </summary>
     Private Class VarText
         Private _VarTextList As List(Of String)
-        Private _ConvertVarText As Util.ConvertVarText
+        Private _ConvertVarText As Common.Text.ConvertVarText
         Private _SB As StringBuilder
         Private _Count As Integer
 
@@ -200,7 +202,7 @@ Class VarDicWirteByTable
         ''' </summary>
         Public Function GetTextList(Table As TextTable, ByRef GetMaxCol As Integer) As List(Of String)
             _VarTextList = New List(Of String)
-            _ConvertVarText = New Util.ConvertVarText
+            _ConvertVarText = New Common.Text.ConvertVarText
             _SB = New StringBuilder
             _Count = 0
 

@@ -9,6 +9,7 @@ Imports Autodesk.AutoCAD.Geometry
 
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
     ''' <summary>

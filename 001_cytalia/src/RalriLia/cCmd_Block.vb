@@ -5,6 +5,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace RalriLia
     Friend Class cCmd_Block

@@ -9,6 +9,7 @@ Imports Microsoft.Office.Interop.Access.Dao
 Imports Microsoft.VisualBasic.FileIO
 Imports cytalia.Admin
 Imports Recordset = Microsoft.Office.Interop.Access.Dao.Recordset
+Imports Unit = cytalia.Common.AutoCad.Unit
 
 Namespace RalriLia
 Friend Class cCmd_DrawWidthLine

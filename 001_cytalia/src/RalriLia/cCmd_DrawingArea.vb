@@ -6,6 +6,7 @@ Imports Autodesk.AutoCAD.Runtime
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Sol
 Imports cytalia.Common.AutoCad
+Imports Geometry = cytalia.Common.AutoCad.Geometry
 
 Namespace RalriLia
 Friend Class cCmd_DrawingArea

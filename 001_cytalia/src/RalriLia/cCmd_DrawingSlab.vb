@@ -8,6 +8,9 @@ Imports cytalia.Common.AutoCad
 Imports cytalia.Common.Eco
 Imports cytalia.RalriLia
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
+Imports Geometry = cytalia.Common.AutoCad.Geometry
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 
 Namespace RalriLia

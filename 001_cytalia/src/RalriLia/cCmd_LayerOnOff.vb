@@ -7,7 +7,7 @@ Namespace RalriLia
 ''' Layer visibility commands. Each command sub opens one transaction on the active drawing and
 ''' reports how many layers changed state.
 ''' </summary>
-Friend Class cCmd_LayerOnOff
+Partial Friend Class cCmd_LayerOnOff
 
     ''' <summary>
     ''' 전체 레이어 ON

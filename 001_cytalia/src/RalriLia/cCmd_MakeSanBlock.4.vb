@@ -8,6 +8,7 @@ Imports Autodesk.AutoCAD.Runtime
 Imports Microsoft.Office.Interop.Access
 Imports cytalia.Common.AutoCad
 Imports cytalia.Admin.AutoCad.ExtDict
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
 Partial Class cCmd_MakeSanBlock

@@ -9,6 +9,7 @@ Imports cytalia.Common.AutoCad
 Imports cytalia.Common.AutoCad.Util
 Imports cytalia.Common.AutoCad.Geometry
 Imports Autodesk.AutoCAD.EditorInput
+Imports Unit = cytalia.Common.AutoCad.Unit
 
 Namespace RalriLia
     Partial Friend Class cCmd_MakeSanBlock

@@ -16,7 +16,7 @@ Namespace RalriLia
 ''' around the picked object, matches are limited to that box. Each command opens its own
 ''' transaction and reports failures through WriteMessageError instead of throwing.
 ''' </summary>
-Friend Class cCmd_Select
+Partial Friend Class cCmd_Select
 
     ''' <summary>
     ''' Copies the object from the second pick onto the insertion point of every entity from the

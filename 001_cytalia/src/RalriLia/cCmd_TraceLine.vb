@@ -8,7 +8,7 @@ Namespace RalriLia
 ''' inside Try still runs Finally, which disposes the uncommitted transaction, so the layer creation
 ''' and any lines already added are dropped.
 ''' </summary>
-Friend Class cCmd_TraceLine
+Partial Friend Class cCmd_TraceLine
 
     ''' <summary>
     ''' The user picks summary boxes. Every symbol text in the drawing is then matched to them by

@@ -7,6 +7,7 @@ Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports cytalia.Sol
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Unit = cytalia.Common.AutoCad.Unit
 
 Namespace RalriLia
     Partial Friend Class cCmd_WriteTextLineOnRectCenter

@@ -5,6 +5,8 @@ Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Sol
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
 Partial Class cCmd_WriteTextLineOnRectCenter

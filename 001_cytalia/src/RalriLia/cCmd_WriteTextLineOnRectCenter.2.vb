@@ -7,6 +7,8 @@ Imports cytalia.Admin.AutoCad
 Imports cytalia.Admin.AutoCad.Formula
 Imports cytalia.Admin.AutoCad.Layer
 Imports cytalia.Common.AutoCad.Version
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
 Partial Friend Class cCmd_WriteTextLineOnRectCenter

@@ -6,6 +6,7 @@ Imports Common = cytalia.Common
 Imports Sol = cytalia.Sol
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Admin.AutoCad.AutoDraw
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
     Partial Class cCmd_WriteTextLineOnRectCenter

@@ -7,6 +7,7 @@ Imports DAO = Microsoft.Office.Interop.Access.Dao
 Imports cytalia.Sol
 Imports cytalia.Admin.AutoCad
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
 ''' <summary>

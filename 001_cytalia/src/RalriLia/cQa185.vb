@@ -7,6 +7,7 @@ Imports cytalia.Common.AutoCad
 Imports cytalia.Common
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Admin.AutoCad.Util
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 
 Namespace RalriLia

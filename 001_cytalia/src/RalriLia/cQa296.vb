@@ -11,6 +11,7 @@ Imports cytalia.Common.Util
 Imports cytalia.Sol
 Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
+Imports Unit = cytalia.Common.AutoCad.Unit
 
 Namespace RalriLia
 Public Class cQa296

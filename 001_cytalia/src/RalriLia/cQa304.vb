@@ -7,6 +7,7 @@ Imports cytalia.Common
 Imports cytalia.Common.AutoCad
 Imports cytalia.Common.Windows
 Imports cytalia.Sol
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
 ''' <summary>

@@ -6,6 +6,7 @@ Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports System.Text.RegularExpressions
 Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
 ''' <summary>

@@ -9,6 +9,9 @@ Imports cytalia.Common
 Imports cytalia.Common.AutoCad
 Imports cytalia.RalriLia
 Imports cytalia.Sol
+Imports Unit = cytalia.Common.AutoCad.Unit
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
 ''' <summary>

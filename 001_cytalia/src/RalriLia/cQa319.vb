@@ -7,6 +7,7 @@ Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports cytalia.RalriLia
 Imports cytalia.Sol
+Imports Geometry = cytalia.Common.AutoCad.Geometry
 
 Namespace RalriLia
 ''' <summary>

@@ -5,6 +5,8 @@ Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Common.AutoCad
 Imports cytalia.Admin.AutoCad.ExtDict
 Imports cytalia.Admin.AutoCad
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
 ''' <summary>

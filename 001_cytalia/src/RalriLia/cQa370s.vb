@@ -6,6 +6,7 @@ Imports cytalia.Admin.AutoCad.CommandWork.DrawSlab
 Imports cytalia.Admin.AutoCad.CommandWork.DrawSlab.DrawCmd
 Imports cytalia.Admin.AutoCad.Editor
 Imports cytalia.Common.AutoCad
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
 

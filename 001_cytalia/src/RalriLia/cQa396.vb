@@ -1,6 +1,7 @@
 Imports Autodesk.AutoCAD.EditorInput
 Imports cytalia.Admin
 Imports cytalia.Common
+Imports Excel = cytalia.Admin.Excel
 
 Namespace RalriLia
 Public Class cQa396

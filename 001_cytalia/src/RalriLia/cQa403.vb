@@ -5,6 +5,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports cytalia.Sol
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
 Public Class cQa403 'class name is command name
@@ -102,7 +103,7 @@ Public Class cQa403 'class name is command name
     ''' the rows at a picked point. Nothing is kept unless the transaction is committed.
     ''' </summary>
     Public Overrides Sub Run()
-        Dim oEditor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim oEditor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
         Dim cmdText As String = gQACommands.GetCommandText(Me.GetType.Name)
 
         Dim sel As SolSelect = New SolSelect
@@ -191,10 +192,10 @@ Public Class cQa403 'class name is command name
             '저장
             trans.Commit()
 
-            Editor.WriteMessageComplete(oEditor, cmdText)
+            Global.cytalia.Admin.AutoCad.Editor.WriteMessageComplete(oEditor, cmdText)
 
         Catch ex As Exception
-            Editor.WriteMessageError(oEditor, cmdText, ex)
+            Global.cytalia.Admin.AutoCad.Editor.WriteMessageError(oEditor, cmdText, ex)
 
         Finally
             trans.Dispose()

@@ -4,6 +4,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Block = cytalia.Common.AutoCad.Block
 
 Namespace RalriLia
 Public Class cQa405 'class name is command name

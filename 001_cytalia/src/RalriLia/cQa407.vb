@@ -16,11 +16,11 @@ Public Class cQa407 : Inherits MelteLorCommand
     ''' Totals quantities read from the selected texts per CODE and writes the totals out as a grid.
     ''' </summary>
     Public Overrides Sub Run()
-        Dim oEditor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim oEditor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
         Dim cmdText As String = gQACommands.GetCommandText(Me.GetType.Name)
 
         '선택
-        Editor.WriteMessage(oEditor, cmdText)
+        Global.cytalia.Admin.AutoCad.Editor.WriteMessage(oEditor, cmdText)
 
         Dim sel As SolSelect = New SolSelect
         Dim oSelection As SelectionSet = sel.GetSolTypeTextUserSelection(oEditor, String.Empty)
@@ -64,7 +64,7 @@ Public Class cQa407 : Inherits MelteLorCommand
             trans.Commit()
 
         Catch ex As Exception
-            Editor.WriteMessageError(oEditor, cmdText, ex)
+            Global.cytalia.Admin.AutoCad.Editor.WriteMessageError(oEditor, cmdText, ex)
 
         Finally
             CloseProject()

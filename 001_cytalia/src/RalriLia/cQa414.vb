@@ -9,6 +9,7 @@ Imports cytalia.Admin.AutoCad.Linetype
 Imports cytalia.Admin.AutoCad.PositionText
 Imports cytalia.Admin.MainSanUtil
 Imports cytalia.Common
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia
 Public Class cQa414

@@ -8,6 +8,7 @@ Imports cytalia.Admin.AutoCad.Editor
 Imports cytalia.Admin.Structure
 Imports cytalia.Sol
 Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 
 Namespace RalriLia

@@ -1,6 +1,7 @@
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports cytalia.RalriLia
+Imports Geometry = cytalia.Common.AutoCad.Geometry
 
 Namespace RalriLia
 ''' <summary>

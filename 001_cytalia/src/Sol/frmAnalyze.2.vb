@@ -18,6 +18,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports Application = Autodesk.AutoCAD.ApplicationServices.Core.Application
 
 Imports eF = Autodesk.AutoCAD.EditorInput
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace Sol
 Partial Public Class frmAnalyze

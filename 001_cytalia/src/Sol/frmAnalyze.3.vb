@@ -11,6 +11,7 @@ Imports cytalia.Admin
 Imports cytalia.Admin.AutoCad
 Imports DAO = Microsoft.Office.Interop.Access.Dao
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace Sol
 Partial Public Class frmAnalyze

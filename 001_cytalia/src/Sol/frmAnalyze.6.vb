@@ -12,6 +12,8 @@ Imports cytalia.Common.AutoCad.Util
 Imports cytalia.Common.AutoCad.Geometry
 Imports C1.Win.C1FlexGrid
 Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Unit = cytalia.Common.AutoCad.Unit
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace Sol
 Partial Public Class frmAnalyze

@@ -5,6 +5,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.MathF
 Imports cytalia.Common.Windows
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 Namespace Sol
 Public Class frmDrawBox

@@ -13,6 +13,8 @@ Imports cytalia.RalriLia
 Imports cytalia.Admin.AutoCad
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
+Imports Block = cytalia.Common.AutoCad.Block
 
 Namespace Sol
 

@@ -10,6 +10,7 @@ Imports cytalia.Common
 Imports cytalia.RalriLia
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Unit = cytalia.Common.AutoCad.Unit
 
 Namespace Sol
     ''' <summary>

@@ -78,9 +78,12 @@ Partial Public Class frmQAS
                 If .NoMatch Then Continue For
                 Do Until .EOF
                     If CStr(.Fields("경로명").Value) <> Parent.Path Then Exit Do
-                    PathCodeColorLayerList.Add(New PathCodeColorIndexLayer With {.ColorIndex = Parent.ColorIndex, .Path = Parent.Path,
-                                                                                .Code = CStr(.Fields("자재코드").Value),
-                                                                                .Layer = "-" & .Fields("비고").Value})
+                    Dim Item As New PathCodeColorIndexLayer
+                    Item.ColorIndex = Parent.ColorIndex
+                    Item.Path = Parent.Path
+                    Item.Code = CStr(.Fields("자재코드").Value)
+                    Item.Layer = "-" & .Fields("비고").Value
+                    PathCodeColorLayerList.Add(Item)
                     .MoveNext()
                 Loop
             End With

@@ -16,6 +16,7 @@ Imports Microsoft.Office.Interop.Access.Dao
 Imports cytalia.Common.AutoCad
 Imports cytalia.RalriLia
 Imports cytalia.Admin.AutoCad
+Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 
 Namespace Sol
 Public Class frmQAToolArchiBase

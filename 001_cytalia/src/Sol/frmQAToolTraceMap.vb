@@ -8,6 +8,8 @@ Imports cytalia.RalriLia
 Imports System.Math
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
+Imports Geometry = cytalia.Common.AutoCad.Geometry
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace Sol
 Public Class frmQAToolTraceMap

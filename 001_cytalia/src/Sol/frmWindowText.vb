@@ -8,6 +8,8 @@ Imports cytalia.Common.AutoCad
 Imports cytalia.Common.Windows
 Imports Application = Autodesk.AutoCAD.ApplicationServices.Core.Application
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace Sol
 

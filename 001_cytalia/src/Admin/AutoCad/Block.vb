@@ -11,7 +11,7 @@ Namespace Admin.AutoCad
             Dim BlockTableRecord As BlockTableRecord = Trans.GetObject(Block.BlockTableRecord, OpenMode.ForRead)
 
             For Each ObjID As ObjectId In BlockTableRecord
-                Dim Entity As Entity = Trans.GetObject(ObjID, OpenMode.ForRead)
+                Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(ObjID, OpenMode.ForRead)
 
                 If Entity IsNot Nothing Then
                     Select Case True

@@ -43,9 +43,9 @@ Namespace Admin.AutoCad
 
         Private Class _AreaEntity
             Public Area As Double
-            Public Entity As Entity
+            Public Entity As Autodesk.AutoCAD.DatabaseServices.Entity
 
-            Public Sub New(Entity As Entity, Area As Double)
+            Public Sub New(Entity As Autodesk.AutoCAD.DatabaseServices.Entity, Area As Double)
                 Me.Entity = Entity
                 Me.Area = Area
             End Sub
@@ -117,12 +117,12 @@ Namespace Admin.AutoCad
         ''' area is returned. For a point inside a circle of area 10 that lies in a rectangle of
         ''' area 100, the circle is returned.
         ''' </summary>
-        Public Shared Function GetContainsEntity(Trans As Transaction, InnerPoint As Point3d) As Entity
+        Public Shared Function GetContainsEntity(Trans As Transaction, InnerPoint As Point3d) As Autodesk.AutoCAD.DatabaseServices.Entity
             Dim SelectionSet As SelectionSet = GetSelectionByScreen(Core.Application.DocumentManager.MdiActiveDocument.Editor)
             If SelectionSet Is Nothing Then Return Nothing
             Dim Areas As New List(Of _AreaEntity)
             For Each Sobject As SelectedObject In SelectionSet
-                Dim Entity As Entity = CType(Trans.GetObject(Sobject.ObjectId, OpenMode.ForRead), Entity)
+                Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = CType(Trans.GetObject(Sobject.ObjectId, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity)
                 Dim ContainPolyline As cPolyline
                 Dim Area As Double
                 Select Case True
@@ -181,7 +181,7 @@ Namespace Admin.AutoCad
             ' This transaction is only read from and is never committed.
             Using Trans As Transaction = Editor.Document.Database.TransactionManager.StartTransaction
                 Try
-                    Dim ContainsEntity As Entity = GetContainsEntity(Trans, InnerPoint)
+                    Dim ContainsEntity As Autodesk.AutoCAD.DatabaseServices.Entity = GetContainsEntity(Trans, InnerPoint)
                     If ContainsEntity IsNot Nothing Then
                         MinMax = Common.AutoCad.Geometry.GeometryExtentsBestFit(ContainsEntity)
                         MinMaxExist = True
@@ -246,7 +246,7 @@ Namespace Admin.AutoCad
         ''' case of their own use the middle of their extents, or the origin if their extents cannot
         ''' be read.
         ''' </summary>
-        Public Shared Function InsertPoint(Entity As Entity) As Point3d
+        Public Shared Function InsertPoint(Entity As Autodesk.AutoCAD.DatabaseServices.Entity) As Point3d
             Select Case True
                 Case TypeOf Entity Is Polyline
                     Dim Polyline As Polyline = CType(Entity, Polyline)
@@ -349,12 +349,12 @@ Namespace Admin.AutoCad
                         Dim blkTblMdlSpc As BlockTableRecord = DirectCast(
                         trans.GetObject(blkTbl(BlockTableRecord.ModelSpace),
                         OpenMode.ForRead), BlockTableRecord)
-                        Dim entLst As New List(Of Entity)
+                        Dim entLst As New List(Of Autodesk.AutoCAD.DatabaseServices.Entity)
                         Dim allEntsExtents As Extents3d = Nothing
                         For Each objId As ObjectId In blkTblMdlSpc
                             ' Every entity is kept for moving, including those whose extents
                             ' cannot be read.
-                            Dim ent As Entity = DirectCast(trans.GetObject(objId, OpenMode.ForRead), Entity)
+                            Dim ent As Autodesk.AutoCAD.DatabaseServices.Entity = DirectCast(trans.GetObject(objId, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity)
                             entLst.Add(ent)
                             Try
                                 ' A default Extents3d marks "no extents yet". Entities that throw
@@ -376,7 +376,7 @@ Namespace Admin.AutoCad
                             Dim Center2d As Point3d = Common.AutoCad.Geometry.GetCenter2d(allEntsExtents.MinPoint, allEntsExtents.MaxPoint)
                             Dim MoveVector As New Vector3d(-Center2d.X, -Center2d.Y, 0)
 
-                            For Each ent As Entity In entLst
+                            For Each ent As Autodesk.AutoCAD.DatabaseServices.Entity In entLst
                                 ' UpgradeOpen throws for an entity on a locked layer. The catch
                                 ' below then skips the commit, so nothing is moved.
                                 ent.UpgradeOpen()

@@ -110,7 +110,7 @@ Namespace Admin.AutoCad
 
       If SolLock() = False Then Return False
       Try
-        Dim ed As Editor = DocumentManager.MdiActiveDocument.Editor
+        Dim ed As Autodesk.AutoCAD.EditorInput.Editor = DocumentManager.MdiActiveDocument.Editor
       Catch
         MessageBox.Show("도면을 먼저 여세요", "SolNetApi")
         Return False

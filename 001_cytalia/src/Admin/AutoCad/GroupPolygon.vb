@@ -52,7 +52,7 @@ Friend Class GroupPolygon
             Me.CPolyline = New cPolyline(Polyline)
 
             _Area = CType(Polyline, Curve).Area
-            _Layer = CType(Polyline, Entity).Layer
+            _Layer = CType(Polyline, Autodesk.AutoCAD.DatabaseServices.Entity).Layer
 
             Me.Children = New List(Of RectPolygon)
             Me.RebarInfoList = New List(Of PointText)
@@ -146,7 +146,7 @@ Friend Class GroupPolygon
                 Dim RebarrInfoBlockList As New List(Of BlockReference)
 
                 For Each Sel As SelectedObject In Sels
-                    Dim Ent As Entity = CType(Trans.GetObject(Sel.ObjectId, OpenMode.ForRead), Entity)
+                    Dim Ent As Autodesk.AutoCAD.DatabaseServices.Entity = CType(Trans.GetObject(Sel.ObjectId, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity)
                     Dim IsCond As Boolean = True
 
                     ' Select Case True style: the first matching TypeOf branch wins.
@@ -248,7 +248,7 @@ Friend Class GroupPolygon
             Dim Trans As Transaction = Application.DocumentManager.MdiActiveDocument.Editor.Document.Database.TransactionManager.StartTransaction
             Try
                 For Each Sel As SelectedObject In Sels
-                    Dim Ent As Entity = CType(Trans.GetObject(Sel.ObjectId, OpenMode.ForRead), Entity)
+                    Dim Ent As Autodesk.AutoCAD.DatabaseServices.Entity = CType(Trans.GetObject(Sel.ObjectId, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity)
 
                     Select Case True
                         ' Besides the type check, the layer must also pass IsSolTypeLayer. Open
@@ -323,7 +323,7 @@ Friend Class GroupPolygon
         End Function
 
         Private Shared Function GetUserSelection() As SelectionSet
-            Dim oEditor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+            Dim oEditor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
             Dim TypedValueList As New List(Of TypedValue)
 
             ' DXF filter codes: -4 groups conditions, 0 is the entity type, 8 is the layer. In
@@ -360,7 +360,7 @@ Friend Class GroupPolygon
         End Function
 
         Private Shared Function GetUserSelectionSolType() As SelectionSet
-            Dim oEditor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+            Dim oEditor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
             Dim TypedValueList As New List(Of TypedValue)
             TypedValueList.Add(New TypedValue(-4, "<and"))
             TypedValueList.Add(New TypedValue(8, "-####"))
@@ -411,7 +411,7 @@ Friend Class GroupPolygon
 
             _Thickness = Math.Round(Polyline.Thickness / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
 
-            _Layer = CType(Polyline, Entity).Layer
+            _Layer = CType(Polyline, Autodesk.AutoCAD.DatabaseServices.Entity).Layer
 
             _Entry = Entry
             Me.Children = New List(Of Polygon)
@@ -462,7 +462,7 @@ Friend Class GroupPolygon
 
             Try
                 For Each Sel As SelectedObject In Sels
-                    Dim Ent As Entity = CType(Trans.GetObject(Sel.ObjectId, OpenMode.ForRead), Entity)
+                    Dim Ent As Autodesk.AutoCAD.DatabaseServices.Entity = CType(Trans.GetObject(Sel.ObjectId, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity)
 
                     Select Case True
                         Case Admin.AutoCad.Layer.IsSolTypeLayer(Ent.Layer) AndAlso TypeOf Ent Is Polyline
@@ -539,7 +539,7 @@ Friend Class GroupPolygon
         End Function
 
         Private Shared Function GetUserSelection() As SelectionSet
-            Dim oEditor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+            Dim oEditor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
             Dim TypedValueList As New List(Of TypedValue)
 
             TypedValueList.Add(New TypedValue(-4, "<and"))

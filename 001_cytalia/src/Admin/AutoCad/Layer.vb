@@ -334,7 +334,7 @@ Friend Class Layer
     Public Shared Function ChangeLayerAtSelection(LayerNumberString As String) As Integer
         Const CommandName = "레이어 변경"
 
-        Dim Editor As Editor = acApp.DocumentManager.MdiActiveDocument.Editor
+        Dim Editor As Autodesk.AutoCAD.EditorInput.Editor = acApp.DocumentManager.MdiActiveDocument.Editor
 
         ' With no implied selection nothing is moved, but the target layer is still created and
         ' made current, and 0 is returned.
@@ -411,7 +411,7 @@ Friend Class Layer
                 '변경대상 레이어
                 For Each Selection As SelectedObject In SolSelection
                     If IsProgressBar Then ProgressMeter.MeterProgress()
-                    Dim Entity As Entity = Trans.GetObject(Selection.ObjectId, OpenMode.ForRead)
+                    Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(Selection.ObjectId, OpenMode.ForRead)
 
                     ' Entities on locked layers cannot be opened for write, so they are skipped
                     ' and not counted.
@@ -524,7 +524,7 @@ Friend Class Layer
     Public Shared Sub IncreaseSolTypeLayer(CommandName As String)
         Dim Description As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandName)
 
-        Dim Editor As Editor = acApp.DocumentManager.MdiActiveDocument.Editor
+        Dim Editor As Autodesk.AutoCAD.EditorInput.Editor = acApp.DocumentManager.MdiActiveDocument.Editor
         Editor.WriteMessage(Description)
 
         Dim SolSelect As New SolSelect
@@ -547,7 +547,7 @@ Friend Class Layer
             For Each Selection As SelectedObject In SolSelection
                 ' Opening for write fails for an entity on a locked layer; the Catch then reports
                 ' it and nothing is committed.
-                Dim Entity As Entity = Trans.GetObject(Selection.ObjectId, OpenMode.ForWrite)
+                Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(Selection.ObjectId, OpenMode.ForWrite)
 
                 '레이어 숫자 조정
                 Dim LayerNumber As Integer = GetNumberBySolTypeLayerName(Entity.Layer) + Num
@@ -713,7 +713,7 @@ Friend Class Layer
     Private Class _LineType
         Public Name As String
         Public ObjectId As ObjectId
-        Public Sub New(ByVal Entity As Entity)
+        Public Sub New(ByVal Entity As Autodesk.AutoCAD.DatabaseServices.Entity)
             Name = Entity.Linetype
             ObjectId = Entity.LinetypeId
         End Sub

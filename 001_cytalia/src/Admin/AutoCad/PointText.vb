@@ -89,7 +89,7 @@ Public Class PointText
 
         For Each Sel As SelectedObject In Sels
 
-            Dim Entity As Entity = Trans.GetObject(Sel.ObjectId, OpenMode.ForRead)
+            Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(Sel.ObjectId, OpenMode.ForRead)
 
             Select Case True
 

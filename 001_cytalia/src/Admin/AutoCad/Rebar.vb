@@ -460,7 +460,7 @@ Friend Class Rebar
     ''' Writes a text grid as single-line text, column positions sized to the widest entry. Empty
     ''' and Nothing cells are skipped but still keep their position.
     ''' </summary>
-    Public Shared Sub WriteTextList(ByVal Editor As Editor,
+    Public Shared Sub WriteTextList(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor,
                                     ByVal Trans As Transaction,
                                     ByVal CommandDescription As String,
                                     ByVal TextLayer As String,
@@ -644,7 +644,7 @@ Friend Class Rebar
         Dim RebarConnectLengthDict As Dictionary(Of Integer, Double) = GetRebarConnectLengthDict(RebarConnectList)
         Dim Dict As New Dictionary(Of String, Rebar)
         For Each SelectedObject As SelectedObject In SelectionSet
-            Dim Entity As Entity = Trans.GetObject(SelectedObject.ObjectId, OpenMode.ForRead)
+            Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(SelectedObject.ObjectId, OpenMode.ForRead)
 
             ' The selection filter already limits the layer names. This check keeps only the
             ' layers IsSolTypeLayer accepts.
@@ -734,7 +734,7 @@ Friend Class Rebar
     ''' Returns Nothing on cancel or an empty selection. Callers treat both as no rebar.
     ''' </summary>
     Private Shared Function GetUserSelection() As SelectionSet
-        Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim Editor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
 
         Dim TypedValueList As New List(Of TypedValue)
         TypedValueList.Add(New TypedValue(DxfCode.Operator, "<and"))
@@ -1145,7 +1145,7 @@ Friend Class Rebar
     Public Shared Sub WriteTextSolE1(ByVal CommandClassName As String)
         Dim CommandDescription As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
 
-        Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim Editor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
         Editor.WriteMessage(CommandDescription)
 
         Dim SelectionSet As SelectionSet = GetPolylineUserSelection()
@@ -1238,7 +1238,7 @@ Friend Class Rebar
         Return Horizontal > Vertical
     End Function
 
-    Private Shared Function GetOldTextPointHashSet(ByVal Editor As Editor, ByVal Trans As Transaction) As HashSet(Of Point2d)
+    Private Shared Function GetOldTextPointHashSet(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal Trans As Transaction) As HashSet(Of Point2d)
         Dim Point2dHashSet As New HashSet(Of Point2d)
 
         Dim SelectionSet As SelectionSet = GetTextSelection(Editor)
@@ -1267,7 +1267,7 @@ Friend Class Rebar
     End Function
 
     Private Shared Function GetPolylineUserSelection() As SelectionSet
-        Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim Editor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
 
         Dim TypedValueList As New List(Of TypedValue)
         TypedValueList.Add(New TypedValue(DxfCode.Start, "LWPolyline"))
@@ -1283,7 +1283,7 @@ Friend Class Rebar
         Return PromptSelectionResult.Value
     End Function
 
-    Private Shared Function GetTextSelection(ByVal Editor As Editor) As SelectionSet
+    Private Shared Function GetTextSelection(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor) As SelectionSet
         Dim TypedValueList As New List(Of TypedValue)
         TypedValueList.Add(New TypedValue(DxfCode.Start, "Text"))
 

@@ -13,7 +13,7 @@ Public Class SearchPattern
         Dim Items As String
     End Structure
     Private Class Item
-        Public Entity As Entity
+        Public Entity As Autodesk.AutoCAD.DatabaseServices.Entity
         Public X As Integer
         Public Y As Integer
         Public Items As String
@@ -27,7 +27,7 @@ Public Class SearchPattern
     ''' </summary>
     Public Function Search(Area As SolAreaBox, BaseSels As SelectionSet) As Integer
         Const FuncBaseName As String = "SearchPattern.Search"
-        Dim ed As Editor = acApp.DocumentManager.MdiActiveDocument.Editor
+        Dim ed As Autodesk.AutoCAD.EditorInput.Editor = acApp.DocumentManager.MdiActiveDocument.Editor
         Dim db As Database = ed.Document.Database
         ' The transaction is opened on the active document's database, the same one as db.
         Using acTrans As Transaction = acApp.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
@@ -36,7 +36,7 @@ Public Class SearchPattern
                 Dim StandardString As String
                 Dim Select0 As New SolSelect
                 For Each SelectedID As ObjectId In BaseSels
-                    Dim ent As Entity = CType(acTrans.GetObject(SelectedID, OpenMode.ForRead), Entity)
+                    Dim ent As Autodesk.AutoCAD.DatabaseServices.Entity = CType(acTrans.GetObject(SelectedID, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity)
                     Select0.GetSameSymbolEntityList(ed, acTrans, Area, ent)
                 Next
 
@@ -51,7 +51,7 @@ Public Class SearchPattern
         End Using
     End Function
 
-    Public Function GetSelection(Editor As Editor, Area As SolAreaBox) As SelectionSet
+    Public Function GetSelection(Editor As Autodesk.AutoCAD.EditorInput.Editor, Area As SolAreaBox) As SelectionSet
         ' DXF type names: "LWPolyline" matches lightweight polylines only, not older 2D or 3D
         ' POLYLINE entities.
         Dim f1 As New List(Of TypedValue) From {

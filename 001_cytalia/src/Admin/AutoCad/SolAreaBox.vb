@@ -4,6 +4,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Common.AutoCad
 Imports cytalia.Common.AutoCad.Geometry
+Imports cytalia.Common.AutoCad.Selection
 Imports cytalia.RalriLia
 Imports cytalia.RalriLia.RalriLiaGeometry
 Namespace Admin.AutoCad
@@ -306,7 +307,7 @@ Public Class SolAreaBox
     ''' An object inside two flow-height polygons of one area makes Add throw on the duplicate
     ''' ObjectId. That ends the caller at its Catch.
     ''' </summary>
-    Private Shared Sub SetFlowHeightDictionary(Editor As Editor, Trans As Transaction, SolAeraList As List(Of SolAreaBox))
+    Private Shared Sub SetFlowHeightDictionary(Editor As Autodesk.AutoCAD.EditorInput.Editor, Trans As Transaction, SolAeraList As List(Of SolAreaBox))
 
         Using VT As ViewTableRecord = Editor.GetCurrentView
             For Each Area As SolAreaBox In SolAeraList
@@ -338,7 +339,7 @@ Public Class SolAreaBox
     ''' This selects only LWPolylines on layer "-Sol-FH" that lie wholly inside the area, using
     ''' Window mode.
     ''' </summary>
-    Private Shared Function GetFlowHeightList(Editor As Editor, Trans As Transaction, Area As SolAreaBox) As SelectionSet
+    Private Shared Function GetFlowHeightList(Editor As Autodesk.AutoCAD.EditorInput.Editor, Trans As Transaction, Area As SolAreaBox) As SelectionSet
 
         Dim TypVals As New List(Of TypedValue)
         TypVals.Add(New TypedValue(DxfCode.Operator, "<and"))
@@ -359,7 +360,7 @@ Public Class SolAreaBox
     ''' <summary>
     ''' No filter is applied, so every entity wholly inside the polygon is taken.
     ''' </summary>
-    Private Shared Function GetFlowHeightItemList(Editor As Editor, Trans As Transaction, Polygon As Polyline) As SelectionSet
+    Private Shared Function GetFlowHeightItemList(Editor As Autodesk.AutoCAD.EditorInput.Editor, Trans As Transaction, Polygon As Polyline) As SelectionSet
 
         Dim Result As PromptSelectionResult =
             Common.AutoCad.Selection.SelectByPolygon(Editor, False, Polygon, PolygonSelectionMode.Window, {})
@@ -592,7 +593,7 @@ Public Class SolAreaBox
         Return SolAreaBoxList.ToArray
     End Function
 
-    Public Shared Function SelectWorkArea(Editor As Editor, CommandDescription As String) As SolAreaBox
+    Public Shared Function SelectWorkArea(Editor As Autodesk.AutoCAD.EditorInput.Editor, CommandDescription As String) As SolAreaBox
 
         Dim pPro As New PromptPointOptions(vbLf & CommandDescription & " - 사각영역을 지정하세요!")
 

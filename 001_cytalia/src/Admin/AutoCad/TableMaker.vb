@@ -14,7 +14,7 @@ Module TableMaker
     ''' Being a Structure, a new value leaves Symbols as Nothing until the caller assigns a list.
     ''' </summary>
     Structure RectangleSymbol
-        Dim Symbols As List(Of Entity)
+        Dim Symbols As List(Of Autodesk.AutoCAD.DatabaseServices.Entity)
         Dim R1C1_X As Double
         Dim R1C1_Y As Double
         Dim R2C2_X As Double

@@ -7,7 +7,7 @@ Namespace Admin.AutoCad
 
 Module TestModule
     Public Sub Test()
-        Dim ed As Editor = acApp.DocumentManager.MdiActiveDocument.Editor
+        Dim ed As Autodesk.AutoCAD.EditorInput.Editor = acApp.DocumentManager.MdiActiveDocument.Editor
         Dim options1 As PromptSelectionOptions = New PromptSelectionOptions()
         options1.MessageForAdding = vbLf + "Select objects to group: "
         options1.MessageForRemoval = vbLf + "Remove objects from selection: "

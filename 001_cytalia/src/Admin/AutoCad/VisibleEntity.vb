@@ -110,7 +110,7 @@ Namespace Admin.AutoCad
                 For I = 0 To Selection.Count - 1
 
                     Dim ObjectId As ObjectId = Selection.Item(I).ObjectId
-                    Dim Entity As Entity = Transaction.GetObject(ObjectId, OpenMode.ForRead)
+                    Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Transaction.GetObject(ObjectId, OpenMode.ForRead)
                     Dim Item As _Item
 
                     Select Case True
@@ -328,7 +328,7 @@ Namespace Admin.AutoCad
                     ' still be shown. The layer filter only admits the handled types.
                     VisibleDictionary.Add(ObjectId, True)
 
-                    Dim Entity As Entity = Transaction.GetObject(ObjectId, OpenMode.ForRead)
+                    Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Transaction.GetObject(ObjectId, OpenMode.ForRead)
                     Dim Item As _Item
 
                     Select Case True
@@ -609,7 +609,7 @@ Namespace Admin.AutoCad
                 For I = 0 To Selection.Count - 1
 
                     Dim ObjectId As ObjectId = Selection.Item(I).ObjectId
-                    Dim Entity As Entity = Transaction.GetObject(ObjectId, OpenMode.ForRead)
+                    Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Transaction.GetObject(ObjectId, OpenMode.ForRead)
 
                     VisibleDictionary.Add(ObjectId, True)
 
@@ -732,7 +732,7 @@ Namespace Admin.AutoCad
                 For I = 0 To Selection.Count - 1
 
                     Dim ObjectId As ObjectId = Selection.Item(I).ObjectId
-                    Dim Entity As Entity = Transaction.GetObject(ObjectId, OpenMode.ForRead)
+                    Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Transaction.GetObject(ObjectId, OpenMode.ForRead)
 
                     VisibleDictionary.Add(ObjectId, True)
 

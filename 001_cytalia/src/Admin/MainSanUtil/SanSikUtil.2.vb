@@ -19,10 +19,10 @@ Namespace Admin.MainSanUtil
                         If CStr(.Fields("경로명").Value) <> Path Then Exit Do
                         Dim Formula As String = (String.Empty & .Fields("산식").Value).Trim
                         If Formula.Length = 0 Then Formula = CStr(Val(String.Empty & .Fields("수량").Value))
-                        Rows.Add(New SolItemSet With {.ItemCode = CStr(.Fields("자재코드").Value), .Name = String.Empty & .Fields("명칭").Value,
-                                                      .Size = String.Empty & .Fields("규격").Value, .Unit = String.Empty & .Fields("단위").Value,
-                                                      .Formula = Formula, .Remark = String.Empty & .Fields("비고").Value,
-                                                      .Seq = CInt(Val(String.Empty & .Fields("화면순서").Value)), .Prop = String.Empty & .Fields("속성").Value})
+                        Rows.Add(New SolItemSet(CStr(.Fields("자재코드").Value), String.Empty & .Fields("명칭").Value,
+                                                String.Empty & .Fields("규격").Value, String.Empty & .Fields("단위").Value, 0D, Formula,
+                                                String.Empty & .Fields("비고").Value, CInt(Val(String.Empty & .Fields("화면순서").Value)),
+                                                String.Empty & .Fields("속성").Value))
                         .MoveNext()
                     Loop
                 End If

@@ -21,7 +21,7 @@ Namespace Common.AutoCad
         ''' </summary>
         Public Shared Function EraseCompletely(BlockNames As String()) As Integer
             Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Acad.DocumentManager.MdiActiveDocument
-            Dim ed As Editor = doc.Editor
+            Dim ed As Autodesk.AutoCAD.EditorInput.Editor = doc.Editor
             Dim db As Database = ed.Document.Database
             Using documentLock As DocumentLock = ed.Document.LockDocument()
                 Using trans As Transaction = db.TransactionManager.StartTransaction
@@ -75,7 +75,7 @@ Namespace Common.AutoCad
         ''' </summary>
         Public Shared Function ReName(OldName As String, NewName As String) As Boolean
             Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Acad.DocumentManager.MdiActiveDocument
-            Dim ed As Editor = doc.Editor
+            Dim ed As Autodesk.AutoCAD.EditorInput.Editor = doc.Editor
             Dim db As Database = ed.Document.Database
             Using documentLock As DocumentLock = ed.Document.LockDocument()
                 Using trans As Transaction = db.TransactionManager.StartTransaction
@@ -172,7 +172,7 @@ Namespace Common.AutoCad
             End Try
         End Function
 
-        Public Shared Sub Regen(Editor As Editor)
+        Public Shared Sub Regen(Editor As Autodesk.AutoCAD.EditorInput.Editor)
             Editor.Regen()
         End Sub
 
@@ -395,7 +395,7 @@ Namespace Common.AutoCad
         Public Shared Sub RefreshBlockIcon(BlockName As String)
             '아이콘 이식이 되어 있으면 패스
             If CheckBlockIcons(BlockName) = False Then
-                Dim ed As Editor = Acad.DocumentManager.MdiActiveDocument.Editor
+                Dim ed As Autodesk.AutoCAD.EditorInput.Editor = Acad.DocumentManager.MdiActiveDocument.Editor
                 Using l As DocumentLock = ed.Document.LockDocument()
                     ' The command goes through the late-bound COM document. Without it, nothing is
                     ' sent.
@@ -412,7 +412,7 @@ Namespace Common.AutoCad
             ' "*" becomes empty so that every block is checked.
             If BlockName = "*" Then BlockName = ""
 
-            Dim ed As Editor = Acad.DocumentManager.MdiActiveDocument.Editor
+            Dim ed As Autodesk.AutoCAD.EditorInput.Editor = Acad.DocumentManager.MdiActiveDocument.Editor
             Dim db As Database = ed.Document.Database
             Using l As DocumentLock = ed.Document.LockDocument()
                 Using trans As Transaction = db.TransactionManager.StartTransaction

@@ -25,7 +25,7 @@ Namespace Common.AutoCad
             Dim TextList As New List(Of _TEXTSTRU)
 
             For Each Sel As SelectedObject In Sels
-                Dim Ent As Entity = Trans.GetObject(Sel.ObjectId, OpenMode.ForRead)
+                Dim Ent As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(Sel.ObjectId, OpenMode.ForRead)
 
                 ' Only single-line DBText is taken; every other selected entity is skipped.
                 If TypeOf Ent Is DBText Then
@@ -133,7 +133,7 @@ Namespace Common.AutoCad
             Dim TextList As New List(Of _TEXTSTRU)
 
             For Each Sel As SelectedObject In Sels
-                Dim Ent As Entity = Trans.GetObject(Sel.ObjectId, OpenMode.ForRead)
+                Dim Ent As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(Sel.ObjectId, OpenMode.ForRead)
 
                 If TypeOf Ent Is DBText Then
                     With CType(Ent, DBText)

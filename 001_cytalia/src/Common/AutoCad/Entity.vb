@@ -16,7 +16,7 @@ Public Class Entity
     Public Shared Sub VisibleOn()
         Dim MsgText As String = "객체 감추기 해제"
 
-        Dim CadEditor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim CadEditor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
         Admin.AutoCad.Editor.WriteMessage(CadEditor, MsgText)
         Dim ObjectCount As Integer
 
@@ -164,7 +164,7 @@ Public Class Entity
     Public Shared Sub VisibleOff(ByVal ObjectIds() As ObjectId)
         Dim MsgText As String = "객체 감추기"
 
-        Dim CadEditor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim CadEditor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
         CadEditor.WriteMessage(vbLf & MsgText & "...")
         Dim ObjectCount As Integer
 
@@ -207,7 +207,7 @@ Public Class Entity
 
         ' Entities must already be open in Trans. This overload commits the caller's transaction
         ' on success. On failure it reports the error and commits nothing.
-        Dim CadEditor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim CadEditor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
         CadEditor.WriteMessage(vbLf & MsgText & "...")
         Dim ObjectCount As Integer
 
@@ -336,7 +336,7 @@ Public Class Entity
     ''' <param name="Trans"></param>
     ''' <param name="FindPoint"></param>
     ''' <returns></returns>
-    Public Shared Function GetEntityAtPoint(Editor As Editor, Trans As Transaction, FindPoint As Point3d) As List(Of DatabaseServices.Entity)
+    Public Shared Function GetEntityAtPoint(Editor As Autodesk.AutoCAD.EditorInput.Editor, Trans As Transaction, FindPoint As Point3d) As List(Of DatabaseServices.Entity)
         Dim Ratio As Double = 0.0001 ' 문제 발생시 사용자 정의로 변경
         Dim MinPoint As New Point3d(FindPoint.X - Ratio, FindPoint.Y - Ratio, FindPoint.Z)
         Dim MaxPoint As New Point3d(FindPoint.X + Ratio, FindPoint.Y + Ratio, FindPoint.Z)
@@ -496,7 +496,7 @@ Public Class Entity
     ''' <summary>
     ''' 객체 복사(이동)
     ''' </summary>
-    Public Shared Sub DeepClone(ByVal Editor As Editor, ByVal CadDB As Autodesk.AutoCAD.DatabaseServices.Database, ByVal Trans As Transaction, ByVal SourceEntity As DatabaseServices.Entity, ByVal SourcePoint As Point3d, ByVal TargetPoint As Point3d)
+    Public Shared Sub DeepClone(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal CadDB As Autodesk.AutoCAD.DatabaseServices.Database, ByVal Trans As Transaction, ByVal SourceEntity As DatabaseServices.Entity, ByVal SourcePoint As Point3d, ByVal TargetPoint As Point3d)
         ' 이동
         Dim CloneObjectIds As New ObjectIdCollection({SourceEntity.ObjectId})
         ' The source entity stays in place while its clone is moved from SourcePoint to

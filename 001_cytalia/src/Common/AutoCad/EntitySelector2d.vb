@@ -33,7 +33,7 @@ Namespace Common.AutoCad
         '''</summary>
         '''<param name="EntityList">エンティティリスト</param>
         '''<param name="PointUnit">座標精度</param>
-        Public Sub New(ByVal EntityList As List(Of Entity), ByVal PointUnit As Double)
+        Public Sub New(ByVal EntityList As List(Of Autodesk.AutoCAD.DatabaseServices.Entity), ByVal PointUnit As Double)
             ' The unit is rebuilt from the text length of the value, not its size. For example,
             ' 0.01 gives "0.01", four characters, so the unit is 1000. 100 gives 100, and 0 gives
             ' 1. The sign is dropped.
@@ -53,7 +53,7 @@ Namespace Common.AutoCad
         '''エンティティを追加
         '''</summary>
         '''<param name="Entity">対象のエンティティ</param>
-        Public Sub Add(ByVal Entity As Entity)
+        Public Sub Add(ByVal Entity As Autodesk.AutoCAD.DatabaseServices.Entity)
             ' Extents are read once here, so later edits to the entity are not seen by the search.
             Dim Item As New _Entity(Entity)
             ' Each entity is filed under the key of both of its corners, so it can sit in two
@@ -76,7 +76,7 @@ Namespace Common.AutoCad
         '''エンティティを追加
         '''</summary>
         '''<param name="EntityList">対象のエンティティリスト</param>
-        Public Sub Add(ByVal EntityList As List(Of Entity))
+        Public Sub Add(ByVal EntityList As List(Of Autodesk.AutoCAD.DatabaseServices.Entity))
             For Each Item In EntityList
                 Me.Add(Item)
             Next
@@ -87,11 +87,11 @@ Namespace Common.AutoCad
         '''</summary>
         '''<param name="MinPoint">エレメントの頂点（座標（X小、Y小））</param>
         '''<param name="MaxPoint">エレメントの頂点（座標（X大、Y大））</param>
-        Public Function SelectEntities(ByVal MinPoint As Point3d, ByVal MaxPoint As Point3d) As List(Of Entity)
+        Public Function SelectEntities(ByVal MinPoint As Point3d, ByVal MaxPoint As Point3d) As List(Of Autodesk.AutoCAD.DatabaseServices.Entity)
             ' Counts the distinct entities returned by this call only.
             Me._SearchCount = 0
             ' Keyed by entity so that an entity reached through both corner keys is returned once.
-            Dim Dict As New Dictionary(Of Entity, Boolean)
+            Dim Dict As New Dictionary(Of Autodesk.AutoCAD.DatabaseServices.Entity, Boolean)
             For Each Keyval In Me._EntityDict
                 ' A whole bucket is skipped unless its key lies in the box. The exact test on both
                 ' real corners follows.
@@ -163,11 +163,11 @@ Namespace Common.AutoCad
         '''エンティティ情報モデル
         '''</summary>
         Private Class _Entity
-            Public Entity As Entity
+            Public Entity As Autodesk.AutoCAD.DatabaseServices.Entity
             Public Property MinPoint As Point3d
             Public Property MaxPoint As Point3d
 
-            Public Sub New(ByVal Entity As Entity)
+            Public Sub New(ByVal Entity As Autodesk.AutoCAD.DatabaseServices.Entity)
                 Me.Entity = Entity
                 Me.MinPoint = Entity.GeometricExtents.MinPoint
                 Me.MaxPoint = Entity.GeometricExtents.MaxPoint

@@ -11,11 +11,11 @@ Namespace Common.AutoCad
         '''<param name="Editor">エディタオブジェクト</param>
         '''<param name="Trans">トランザクションオブジェクト</param>
         '''<param name="ObjectIds">削除するオブジェクトId</param>
-        Public Shared Sub ObjectIds(ByVal Editor As Editor, ByVal Trans As Transaction, ByVal ObjectIds As ObjectIdCollection)
+        Public Shared Sub ObjectIds(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal Trans As Transaction, ByVal ObjectIds As ObjectIdCollection)
             ' DirectCast throws if an id is not an Entity. Erasure takes effect through the given
             ' transaction.
             For Each Id As ObjectId In ObjectIds
-                DirectCast(Trans.GetObject(Id, OpenMode.ForWrite), Entity).Erase()
+                DirectCast(Trans.GetObject(Id, OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.Entity).Erase()
             Next
         End Sub
 
@@ -25,7 +25,7 @@ Namespace Common.AutoCad
         '''<param name="Editor">エディタオブジェクト</param>
         '''<param name="Trans">トランザクションオブジェクト</param>
         '''<param name="EntityList">エンティティリスト</param>
-        Public Shared Sub Entities(ByVal Editor As Editor, ByVal Trans As Transaction, ByVal EntityList As List(Of Entity))
+        Public Shared Sub Entities(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal Trans As Transaction, ByVal EntityList As List(Of Autodesk.AutoCAD.DatabaseServices.Entity))
             For Each Entity In EntityList
                 ' Entities may arrive opened for read, and Erase needs write access.
                 Entity.UpgradeOpen()
@@ -47,7 +47,7 @@ Namespace Common.AutoCad
         '''</summary>
         '''<param name="Editor">エディタオブジェクト</param>
         '''<param name="ObjectIds">回収リスト</param>
-        Public Shared Sub ReclaimMemory(ByVal Editor As Editor, ByVal ObjectIds As ObjectIdCollection)
+        Public Shared Sub ReclaimMemory(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal ObjectIds As ObjectIdCollection)
             ' Nothing and an empty collection are ignored.
             If ObjectIds IsNot Nothing AndAlso ObjectIds.Count <> 0 Then
                 Try

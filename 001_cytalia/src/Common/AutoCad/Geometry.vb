@@ -41,7 +41,7 @@ Namespace Common.AutoCad
         ''' </summary>
         ''' <param name="Polyline">ポリライン</param>
         ''' <returns>座標リスト</returns>
-        Friend Shared Function GetPointCollectionWCS(ByVal Editor As Editor, ByVal Polyline As Polyline) As Point3dCollection
+        Friend Shared Function GetPointCollectionWCS(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal Polyline As Polyline) As Point3dCollection
             With Polyline
                 ' Each vertex is mapped by the inverse of the current UCS matrix.
                 Dim inverse As Matrix3d = Editor.CurrentUserCoordinateSystem.Inverse()
@@ -381,7 +381,7 @@ Namespace Common.AutoCad
         '* 戻り値：True => 移動成功
         '* 　　　：False=> 失敗
         '****************************************************************
-        Public Shared Function MovePointEntity(ByVal SourcePosition As Point3d, ByVal TargetPosition As Point3d, ByVal Entity As Entity) As Boolean
+        Public Shared Function MovePointEntity(ByVal SourcePosition As Point3d, ByVal TargetPosition As Point3d, ByVal Entity As Autodesk.AutoCAD.DatabaseServices.Entity) As Boolean
             ' The entity must be open for write. Any exception gives False.
             Try
                 ' 指定された位置に移動させるための変換行列を生成する
@@ -594,7 +594,7 @@ Namespace Common.AutoCad
         End Function
 #End Region
 
-        Public Shared Function GeometryExtentsBestFit(ByVal Entity As Entity) As Extents3d
+        Public Shared Function GeometryExtentsBestFit(ByVal Entity As Autodesk.AutoCAD.DatabaseServices.Entity) As Extents3d
             ' Block references use their own GeometryExtentsBestFit. Every other entity uses
             ' GeometricExtents.
             If TypeOf (Entity) Is BlockReference Then
@@ -631,7 +631,7 @@ Namespace Common.AutoCad
             Return New Point3d(center.X, center.Y, Point1.Z)
         End Function
 
-        Public Shared Function Displacement(ByVal Editor As Editor, ByVal SourcePoint As Point3d, ByVal TargetPoint As Point3d) As Matrix3d
+        Public Shared Function Displacement(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal SourcePoint As Point3d, ByVal TargetPoint As Point3d) As Matrix3d
             Dim mxUCSMatrix As Matrix3d = Editor.CurrentUserCoordinateSystem
             '該当エンティティを前と同じ UCS 位置に複写する
             Dim ptCopyPosition As Point3d = TargetPoint.TransformBy(mxUCSMatrix)

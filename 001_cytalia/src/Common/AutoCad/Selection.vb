@@ -20,7 +20,7 @@ Public Class Selection
   ''' 단일 텍스의 선택 관련 기능
   ''' </summary>
   Public Shared Function GetTextSingleEntity(
-    Editor As Editor) As PromptEntityResult
+    Editor As Autodesk.AutoCAD.EditorInput.Editor) As PromptEntityResult
 
     Return GetTextSingleEntity(Editor, "텍스트를 선택하세요!")
   End Function
@@ -30,7 +30,7 @@ Public Class Selection
   ''' 단일 텍스의 선택 관련 기능
   ''' </summary>
   Public Shared Function GetTextSingleEntity(
-    Editor As Editor,
+    Editor As Autodesk.AutoCAD.EditorInput.Editor,
     Message As String) As PromptEntityResult
 
 
@@ -50,7 +50,7 @@ Public Class Selection
   ''' 텍스트 선택 관련 기능
   ''' </summary>
   Public Shared Function GetText(
-    ByRef Editor As Editor,
+    ByRef Editor As Autodesk.AutoCAD.EditorInput.Editor,
     Message As String) As SelectionSet
 
     ' "Text" matches single-line TEXT only; MTEXT is not selected.
@@ -81,7 +81,7 @@ Public Class Selection
   ''' </summary>
   ''' <param name="Filter">필터링 object type을 DxfCode 형태로 입력(배열입력 가능, Zero 인 경우 전체 Object 선택)</param>
   Public Shared Function SelectByPolygon(
-Editor As Editor,
+Editor As Autodesk.AutoCAD.EditorInput.Editor,
 ViewReset As Boolean,
 Polyline As Polyline,
 Mode As PolygonSelectionMode,
@@ -145,7 +145,7 @@ ParamArray Filter() As TypedValue) As PromptSelectionResult
   ''' </summary>
   ''' <param name="Filter">필터링 object type을 DxfCode 형태로 입력(배열입력 가능, Zero 인 경우 전체 Object 선택)</param>
   Public Shared Function SelectByPolygonNoZoom(
-    Editor As Editor,
+    Editor As Autodesk.AutoCAD.EditorInput.Editor,
     Polyline As Polyline,
     Mode As PolygonSelectionMode,
     ParamArray Filter() As TypedValue) As PromptSelectionResult
@@ -185,7 +185,7 @@ ParamArray Filter() As TypedValue) As PromptSelectionResult
   ''' Polygon으로 선택 (코어 기능: 모든 타입)
   ''' </summary>
   Public Shared Function SelectByPolygonNoZoom(
-  Editor As Editor,
+  Editor As Autodesk.AutoCAD.EditorInput.Editor,
   Mode As PolygonSelectionMode,
   ParamArray Filter() As TypedValue) As PromptSelectionResult
 
@@ -233,7 +233,7 @@ ParamArray Filter() As TypedValue) As PromptSelectionResult
   ''' <param name="Filter">선택 필터</param>
   ''' <returns>선택 집합 또는 Nothing</returns>
   Public Shared Function GetSelectionOrImplied(
-    Editor As Editor,
+    Editor As Autodesk.AutoCAD.EditorInput.Editor,
     Filter As SelectionFilter) As SelectionSet
 
     ' The pickfirst set survives only if the calling command keeps it (CommandFlags.UsePickSet);
@@ -261,7 +261,7 @@ ParamArray Filter() As TypedValue) As PromptSelectionResult
   ''' <param name="Editor">편집기</param>
   ''' <returns>선택 집합 또는 Nothing</returns>
   Public Shared Function GetSelectionOrImplied(
-    Editor As Editor) As SelectionSet
+    Editor As Autodesk.AutoCAD.EditorInput.Editor) As SelectionSet
 
     Dim Result As PromptSelectionResult = Editor.SelectImplied
 
@@ -283,7 +283,7 @@ ParamArray Filter() As TypedValue) As PromptSelectionResult
   ''' <param name="SingleOnly">단일 객체만 선택할지 여부</param>
   ''' <returns>선택 집합 또는 Nothing</returns>
   Public Shared Function GetSelectionOrImplied(
-    Editor As Editor,
+    Editor As Autodesk.AutoCAD.EditorInput.Editor,
     SingleOnly As Boolean) As SelectionSet
 
     Dim Result As PromptSelectionResult = Editor.SelectImplied
@@ -322,7 +322,7 @@ ParamArray Filter() As TypedValue) As PromptSelectionResult
   ''' <param name="Editor">편집기</param>
   ''' <returns>선택 집합 또는 Nothing</returns>
   Public Shared Function GetSelectionImplied(
-    Editor As Editor) As SelectionSet
+    Editor As Autodesk.AutoCAD.EditorInput.Editor) As SelectionSet
 
     Dim Result As PromptSelectionResult = Editor.SelectImplied
 
@@ -343,7 +343,7 @@ ParamArray Filter() As TypedValue) As PromptSelectionResult
   ''' <param name="Editor">편집기</param>
   ''' <returns>선택 집합 또는 Nothing</returns>
   Public Shared Function GetSelection(
-    Editor As Editor) As SelectionSet
+    Editor As Autodesk.AutoCAD.EditorInput.Editor) As SelectionSet
 
     Dim Result As PromptSelectionResult = Editor.GetSelection
 
@@ -365,7 +365,7 @@ ParamArray Filter() As TypedValue) As PromptSelectionResult
   ''' <param name="Filter">선택 필터</param>
   ''' <returns>선택 집합 또는 Nothing</returns>
   Public Shared Function GetSelection(
-    Editor As Editor,
+    Editor As Autodesk.AutoCAD.EditorInput.Editor,
     Filter As SelectionFilter) As SelectionSet
 
     Dim Result As PromptSelectionResult
@@ -388,7 +388,7 @@ ParamArray Filter() As TypedValue) As PromptSelectionResult
   ''' 선택 또는 암시된 객체 선택 해제
   ''' </summary>
   ''' <param name="Editor"></param>
-  Public Shared Sub ClearImpliedSelection(Editor As Editor)
+  Public Shared Sub ClearImpliedSelection(Editor As Autodesk.AutoCAD.EditorInput.Editor)
     Dim Result = Editor.SelectImplied
 
     ' The pickfirst set is cleared only when something is preselected.
@@ -414,7 +414,7 @@ ParamArray Filter() As TypedValue) As PromptSelectionResult
   ''' <param name="Editor">편집기</param>
   ''' <param name="SelectionMessage">사용자 메시지</param>
   Public Shared Function GetSelectionPolyline2d(
-    Editor As Editor,
+    Editor As Autodesk.AutoCAD.EditorInput.Editor,
     SelectionMessage As String) As SelectionSet
 
     ' Test Code
@@ -461,7 +461,7 @@ ParamArray Filter() As TypedValue) As PromptSelectionResult
   ''' <param name="Editor">편집기</param>
   ''' <param name="SelectionMessage">사용자 메시지</param>
   Public Shared Function GetSelectionPolyline3d(
-    Editor As Editor,
+    Editor As Autodesk.AutoCAD.EditorInput.Editor,
     SelectionMessage As String) As SelectionSet
 
     ' Test Code

@@ -27,7 +27,7 @@ Namespace Common.AutoCad
         ''' Height around it with Z set to 0. For example, center (10,5), target (0,0), width 40 and
         ''' height 20 give (-10,-5) to (30,15).
         ''' </summary>
-        Public Shared Function GetCADScreenSize(ByVal Editor As Editor) As SolAreaBox
+        Public Shared Function GetCADScreenSize(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor) As SolAreaBox
             Dim View As ViewTableRecord = Editor.GetCurrentView
             Dim Pt As Point3d = New Point3d(View.CenterPoint.X + View.Target.X, View.CenterPoint.Y + View.Target.Y, View.Target.Z)
             Return New SolAreaBox(New Point3d((Pt.X - (View.Width / 2)), (Pt.Y - (View.Height / 2)), 0R), New Point3d((Pt.X + (View.Width / 2)), (Pt.Y + (View.Height / 2)), 0R), String.Empty)
@@ -36,7 +36,7 @@ Namespace Common.AutoCad
         ''' <summary>
         ''' Same box as GetCADScreenSize, returned as Extents3d.
         ''' </summary>
-        Public Shared Function GetCADScreenBounds(ByVal Editor As Editor) As Extents3d
+        Public Shared Function GetCADScreenBounds(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor) As Extents3d
             Dim View As ViewTableRecord = Editor.GetCurrentView
             Dim Pt As Point3d = New Point3d(View.CenterPoint.X + View.Target.X, View.CenterPoint.Y + View.Target.Y, View.Target.Z)
             Return New Extents3d(New Point3d((Pt.X - (View.Width / 2)), (Pt.Y - (View.Height / 2)), 0R), New Point3d((Pt.X + (View.Width / 2)), (Pt.Y + (View.Height / 2)), 0R))
@@ -82,7 +82,7 @@ Namespace Common.AutoCad
         ''' Returns the WMF path, or an empty string when no COM selection set could be built or any
         ''' step throws. An exception from building the selection set is not caught here.
         ''' </summary>
-        Public Shared Function SaveWmfFile(ByVal Editor As Editor, ByVal Trans As Transaction, ByVal Sels As SelectionSet, ByVal SaveFileNameWithOutExt As String) As String
+        Public Shared Function SaveWmfFile(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal Trans As Transaction, ByVal Sels As SelectionSet, ByVal SaveFileNameWithOutExt As String) As String
             Dim Bounds As Extents3d = Entity.GetBounds(Trans, Sels)
             Dim AcadDoc As AcadDocument = Version.AcadDocumentObject(Editor)
             Dim acadSset As AcadSelectionSet = GetAcadSelectionSet(AcadDoc, Trans, Sels)
@@ -240,7 +240,7 @@ Namespace Common.AutoCad
         ''' Picks at the given point without prompting the user. On any non-OK status it returns the
         ''' default ObjectId.
         ''' </summary>
-        Public Shared Function GetNestedEntity(ByVal Editor As Editor, ByVal Point As Point3d) As ObjectId
+        Public Shared Function GetNestedEntity(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal Point As Point3d) As ObjectId
             Dim PneoPick As New PromptNestedEntityOptions(String.Empty)
             With PneoPick
                 .NonInteractivePickPoint = Point

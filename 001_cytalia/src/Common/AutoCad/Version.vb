@@ -72,11 +72,11 @@ Namespace Common.AutoCad
         ''' <summary>
         ''' Returns the COM document untyped. Callers convert it to AcadDocument.
         ''' </summary>
-        Public Shared Function AcadDocumentObject(ByVal Editor As Editor) As Object
+        Public Shared Function AcadDocumentObject(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor) As Object
             Return Editor.Document.GetAcadDocument
         End Function
 
-        Public Shared Sub TurnForcedPickOn(ByVal Editor As Editor)
+        Public Shared Sub TurnForcedPickOn(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor)
             Editor.TurnForcedPickOn()
         End Sub
 
@@ -98,7 +98,7 @@ Namespace Common.AutoCad
         ''' points of viewport 1 to world space. With PICKBOX 3, it returns the world width of 3
         ''' pixels.
         ''' </summary>
-        Public Shared Function GetPicBoxSize(ByVal Editor As Editor) As Double
+        Public Shared Function GetPicBoxSize(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor) As Double
             Dim PickBoxHalfSizeInPixel As Integer = Convert.ToInt32(Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("PICKBOX"))
             Dim WLHT As Point3d = Editor.PointToWorld(New System.Drawing.Point(0, 0), 1)
             Dim WRHT As Point3d = Editor.PointToWorld(New System.Drawing.Point(PickBoxHalfSizeInPixel, PickBoxHalfSizeInPixel), 1)

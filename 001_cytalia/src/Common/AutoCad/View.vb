@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.Geometry
 Namespace Common.AutoCad
     Friend Class View
 
-        Public Shared Sub ZoomAll(ByVal Editor As Editor)
+        Public Shared Sub ZoomAll(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor)
             Dim MinPoint As Point3d = Editor.Document.Database.Extmin
             Dim MaxPoint As Point3d = Editor.Document.Database.Extmax
             ' Uses the database EXTMIN and EXTMAX values as they currently stand.
@@ -17,7 +17,7 @@ Namespace Common.AutoCad
         ''' with MinusValue 20 becomes 120. The center is moved by half of MinusValue before
         ''' conversion.
         ''' </summary>
-        Public Shared Sub ZoomMinus(ByVal Editor As Editor, ByVal MinusValue As Double)
+        Public Shared Sub ZoomMinus(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal MinusValue As Double)
             Using CurrentView As ViewTableRecord = Editor.GetCurrentView()
                 CurrentView.Width += MinusValue
                 CurrentView.Height += MinusValue
@@ -32,7 +32,7 @@ Namespace Common.AutoCad
         ''' The span is rejected only when width or height is exactly zero, and the view is then
         ''' left unchanged.
         ''' </summary>
-        Public Shared Sub ZoomWindow(ByVal Editor As Editor, ByVal MinPoint As Point3d, ByVal MaxPoint As Point3d)
+        Public Shared Sub ZoomWindow(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal MinPoint As Point3d, ByVal MaxPoint As Point3d)
             If NullSize(MinPoint, MaxPoint) Then
                 Return
             End If
@@ -52,7 +52,7 @@ Namespace Common.AutoCad
         ''' The view is the box divided by Percent/100. A box 100 wide at Percent 80 gives a view
         ''' 125 wide.
         ''' </summary>
-        Public Shared Sub ZoomWindow(ByVal Editor As Editor, ByVal MinPoint As Point3d, ByVal MaxPoint As Point3d, ByVal Percent As Double)
+        Public Shared Sub ZoomWindow(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal MinPoint As Point3d, ByVal MaxPoint As Point3d, ByVal Percent As Double)
             If NullSize(MinPoint, MaxPoint) Then
                 Exit Sub
             End If
@@ -80,7 +80,7 @@ Namespace Common.AutoCad
             End If
         End Function
 
-        Public Shared Sub SetViewCenterByPoint(ByVal Editor As Editor, ByVal CenterPoint As Point3d)
+        Public Shared Sub SetViewCenterByPoint(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal CenterPoint As Point3d)
             Using CurrentView As ViewTableRecord = Editor.GetCurrentView()
                 CenterPoint = WCSInverse(CurrentView, CenterPoint)
                 CurrentView.CenterPoint = New Point2d(CenterPoint.X, CenterPoint.Y)

@@ -5,6 +5,8 @@ Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Unit = cytalia.Common.AutoCad.Unit
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia.Cmd
 

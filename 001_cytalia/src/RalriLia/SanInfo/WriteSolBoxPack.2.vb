@@ -6,6 +6,7 @@ Imports Microsoft.Office.Interop.Access.Dao
 Imports System.Management
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 Namespace RalriLia.SanInfo
     Partial Friend Class WriteSolBoxPack

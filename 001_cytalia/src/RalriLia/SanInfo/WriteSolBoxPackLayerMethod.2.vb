@@ -5,6 +5,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Admin.AutoCad
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
 Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
+Imports Line = Autodesk.AutoCAD.DatabaseServices.Line
 
 Namespace RalriLia.SanInfo
     Partial Friend Class WriteSolBoxPackLayerMethod

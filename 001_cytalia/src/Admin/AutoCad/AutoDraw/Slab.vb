@@ -174,7 +174,7 @@ Friend Class Slab
     ''' to.
     ''' </summary>
     Private Sub AddPropShared(ByVal Trans As Transaction _
-                                  , ByVal Entity As Entity)
+                                  , ByVal Entity As Autodesk.AutoCAD.DatabaseServices.Entity)
         _Layer = Entity.Layer
         ' The Entry value is read on its own, and the remaining extension-dictionary values go
         ' into ExtensionVars.
@@ -241,7 +241,7 @@ Friend Class Slab
             Dim li As New List(Of Slab)
             Try
                 For Each Entity As SelectedObject In CUTPolylines
-                    Dim AcEntity As Entity = Trans.GetObject(Entity.ObjectId, OpenMode.ForRead)
+                    Dim AcEntity As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(Entity.ObjectId, OpenMode.ForRead)
                     ' The layer is checked again here, on top of the "-####" selection filter.
                     If Global.cytalia.Admin.AutoCad.Layer.IsSolTypeLayer(AcEntity.Layer) Then
                         Select Case True
@@ -278,7 +278,7 @@ Friend Class Slab
         Dim li As New List(Of Slab)
         Try
             For Each Entity As SelectedObject In Sels
-                Dim AcEntity As Entity = Trans.GetObject(Entity.ObjectId, OpenMode.ForRead)
+                Dim AcEntity As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(Entity.ObjectId, OpenMode.ForRead)
                 If Global.cytalia.Admin.AutoCad.Layer.IsSolTypeLayer(AcEntity.Layer) AndAlso TypeOf AcEntity Is Polyline Then
                     Dim Polyline As Polyline = DirectCast(AcEntity, Polyline)
                     If Polyline.Closed Then
@@ -365,7 +365,7 @@ Friend Class Slab
     End Function
 
     Private Shared Function GetUserSelectionPolyline() As SelectionSet
-        Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim ed As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
         Dim SelFilter As New List(Of TypedValue) From {
             New TypedValue(DxfCode.Operator, "<and"),
             New TypedValue(DxfCode.LayerName, "-####"),
@@ -386,7 +386,7 @@ Friend Class Slab
         Return PromptSelection.Value
     End Function
     Private Shared Function GetUserSelectionAll() As SelectionSet
-        Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim ed As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
         ' The whole filter means "on a matching layer AND (polyline OR circle OR ellipse)".
         Dim SelFilter As New List(Of TypedValue) From {
             New TypedValue(DxfCode.Operator, "<and"),

@@ -162,7 +162,7 @@ Namespace Admin.AutoCad.AutoDraw
             Dim WindowTextList As New List(Of DBText)
 
             For Each SelObject As SelectedObject In Sels
-                Dim Entity As Entity = Trans.GetObject(SelObject.ObjectId, OpenMode.ForRead)
+                Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(SelObject.ObjectId, OpenMode.ForRead)
 
                 Select Case True
                     Case TypeOf Entity Is Polyline
@@ -302,7 +302,7 @@ Namespace Admin.AutoCad.AutoDraw
         ''' digit. Returns Nothing on cancel or empty selection.
         ''' </summary>
         Private Shared Function GetUserSelection() As SelectionSet
-            Dim ed As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
+            Dim ed As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
             Dim FilterList As New List(Of TypedValue)
 
             FilterList.Add(New TypedValue(DxfCode.Operator, "<or"))

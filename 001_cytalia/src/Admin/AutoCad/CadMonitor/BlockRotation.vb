@@ -23,7 +23,7 @@ Class BlockRotation
     Private _ObjectId As ObjectId
 
     Public Sub Start()
-        Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim Editor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
         AddHandler Editor.PointMonitor, AddressOf Monitor
 
         Common.AutoCad.Version.TurnForcedPickOn(Editor)
@@ -46,7 +46,7 @@ Class BlockRotation
                 Dim resultDegree As String = ""
                 Using Transaction As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                     Try
-                        Dim Entity As Entity = Transaction.GetObject(PromptEntityResult.ObjectId, OpenMode.ForRead)
+                        Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Transaction.GetObject(PromptEntityResult.ObjectId, OpenMode.ForRead)
                         Dim rotation As Double
 
                         Select Case True
@@ -94,7 +94,7 @@ Class BlockRotation
     End Sub
 
     Private Sub Monitor(sender As Object, e As PointMonitorEventArgs)
-        Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim Editor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
         ' Clears the previous highlight on every cursor move, before the object under the cursor
         ' is known.
         UnHighlight(Editor)
@@ -120,7 +120,7 @@ Class BlockRotation
                     Dim TextPoint As Point3d
                     Dim dRotation As Double
 
-                    Dim Entity As Entity = Transaction.GetObject(ObjectId, OpenMode.ForRead)
+                    Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Transaction.GetObject(ObjectId, OpenMode.ForRead)
                     Select Case True
                         Case TypeOf Entity Is BlockReference
                             '객체 형식 변환
@@ -185,14 +185,14 @@ Class BlockRotation
         Return Polyline
     End Function
 
-    Private Sub UnHighlight(Editor As Editor)
+    Private Sub UnHighlight(Editor As Autodesk.AutoCAD.EditorInput.Editor)
         ' Only one highlighted object is tracked, and it is reset afterwards, so repeat calls do
         ' nothing.
         If _ObjectId <> Nothing Then
             Using Editor.Document.LockDocument
                 Using Transaction As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                     Try
-                        Dim Entity As Entity = Transaction.GetObject(_ObjectId, OpenMode.ForRead)
+                        Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Transaction.GetObject(_ObjectId, OpenMode.ForRead)
                         Entity.Unhighlight()
                         _ObjectId = Nothing
                     Catch ex As Exception

@@ -92,7 +92,7 @@ Namespace Admin.AutoCad.CadMonitor
             Dim CadDB As Database = Ed.Document.Database
             Using TransAdd As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 Try
-                    Dim Entity As Entity = TransAdd.GetObject(per.ObjectId, OpenMode.ForRead)
+                    Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = TransAdd.GetObject(per.ObjectId, OpenMode.ForRead)
                     Dim Prop As New SolEntityProp(TransAdd, Entity)
                     Dim NordaToPropertyForm As New Sol.frmNordaToProperty(Prop)
                     Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(NordaToPropertyForm)
@@ -118,7 +118,7 @@ Namespace Admin.AutoCad.CadMonitor
             End Using
         End Sub
 
-        Private Sub WriteProp(ByVal CadDB As Database, ByVal Trans As Transaction, ByVal LayerTable As LayerTable, ByVal Entity As Entity, ByVal Prop As SolEntityProp, ByVal DeleteProp As Dictionary(Of String, Boolean))
+        Private Sub WriteProp(ByVal CadDB As Database, ByVal Trans As Transaction, ByVal LayerTable As LayerTable, ByVal Entity As Autodesk.AutoCAD.DatabaseServices.Entity, ByVal Prop As SolEntityProp, ByVal DeleteProp As Dictionary(Of String, Boolean))
 
             '레이어
             If Prop.LayerName <> "*다양함*" Then
@@ -184,7 +184,7 @@ Namespace Admin.AutoCad.CadMonitor
 
                     Dim LayerTable As LayerTable = TransAdd.GetObject(CadDB.LayerTableId, OpenMode.ForWrite)
                     For Each sel As SelectedObject In Sels
-                        Dim Entity As Entity = TransAdd.GetObject(sel.ObjectId, OpenMode.ForWrite)
+                        Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = TransAdd.GetObject(sel.ObjectId, OpenMode.ForWrite)
                         WriteProp(CadDB, TransAdd, LayerTable, Entity, Prop, DeleteProp)
                     Next
                     ' A failure on any entity skips Commit, so none of the entities are changed.
@@ -214,7 +214,7 @@ Namespace Admin.AutoCad.CadMonitor
 
                 Using TransAdd As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                     Try
-                        Dim Entity As Entity = TransAdd.GetObject(ObjectId, OpenMode.ForRead)
+                        Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = TransAdd.GetObject(ObjectId, OpenMode.ForRead)
                         Dim LayerTable As LayerTable = TransAdd.GetObject(CadDB.LayerTableId, OpenMode.ForRead)
                         Dim LayerRecord As LayerTableRecord = TransAdd.GetObject(Entity.LayerId, OpenMode.ForRead)
 
@@ -361,7 +361,7 @@ Namespace Admin.AutoCad.CadMonitor
                 Using Editor.Document.LockDocument()
                     Using TransAdd As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                         Try
-                            Dim Entity As Entity = TransAdd.GetObject(_ObjectId, OpenMode.ForRead)
+                            Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = TransAdd.GetObject(_ObjectId, OpenMode.ForRead)
                             Entity.Unhighlight()
                             ' Cleared only after success, so a failed unhighlight is tried again
                             ' on the next call.

@@ -140,7 +140,7 @@ Class NordaToSelect
             Dim LineArcObjectidCollection As New ObjectIdCollection
             Dim PolylineList As New List(Of Polyline)
             For Each ObjectId In ObjectIds
-                Dim Ent = CType(Trans.GetObject(ObjectId, OpenMode.ForWrite), Entity)
+                Dim Ent = CType(Trans.GetObject(ObjectId, OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.Entity)
                 Dim Polyline As Polyline = Nothing
                 ' The first matching TypeOf case wins.
                 Select Case True
@@ -200,7 +200,7 @@ Class NordaToSelect
     ''' Collects block references matching "-####" inside the polylines' bounding box for the join.
     ''' Returns Nothing, not an empty array, when none are found.
     ''' </summary>
-    Private Function GetCBlocks(Editor As Editor, Trans As Transaction, PolylineObjectIds() As ObjectId) As cBlock()
+    Private Function GetCBlocks(Editor As Autodesk.AutoCAD.EditorInput.Editor, Trans As Transaction, PolylineObjectIds() As ObjectId) As cBlock()
         Dim BoxExtents = GetBoxExtents(Trans, PolylineObjectIds)
         Dim SolSelect As New SolSelect()
         Dim SolAreaBox As New SolAreaBox(BoxExtents.MinPoint, BoxExtents.MaxPoint)
@@ -278,7 +278,7 @@ Class NordaToSelect
         Dim CadDB = Editor.Document.Database
         Dim Trans As Transaction = AutoCADApplication.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
         Try
-            Dim BaseEntity As Entity = CType(Trans.GetObject(BaseObjectId, OpenMode.ForRead), Entity)
+            Dim BaseEntity As Autodesk.AutoCAD.DatabaseServices.Entity = CType(Trans.GetObject(BaseObjectId, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity)
             Dim GeometricExtents As Extents3d = Common.AutoCad.Geometry.GeometryExtentsBestFit(BaseEntity)
             Dim ViewPoints() As Point3d = {GeometricExtents.MinPoint, GeometricExtents.MaxPoint}
             Dim SolAreaBox As SolAreaBox = SolAreaBox.FindMinAreaBox(_SolAreaList, ViewPoints)
@@ -344,13 +344,13 @@ Class NordaToSelect
         _ObjectIds = Nothing
         _BaseObjectId = Nothing
     End Sub
-    Private Sub UnHighlight(Editor As Editor)
+    Private Sub UnHighlight(Editor As Autodesk.AutoCAD.EditorInput.Editor)
         If _ObjectIds IsNot Nothing Then
             Using Editor.Document.LockDocument()
                 Dim Trans As Transaction = AutoCADApplication.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 Try
                     For Each ObjectId In _ObjectIds
-                        Dim Entity As Entity = CType(Trans.GetObject(ObjectId, OpenMode.ForRead), Entity)
+                        Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = CType(Trans.GetObject(ObjectId, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity)
                         Entity.Unhighlight()
                     Next
                 Catch ex As System.Exception

@@ -82,7 +82,7 @@ Friend Class NordaToSolProperty
             Dim CadDB As Database = Ed.Document.Database
             Using Trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 Try
-                    Dim Entity As Entity = Trans.GetObject(EnResult.ObjectId, OpenMode.ForRead)
+                    Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(EnResult.ObjectId, OpenMode.ForRead)
                     Dim Prop As New SolEntityProp(Trans, Entity)
                     Dim Dialog As New frmNordaToProperty(Prop)
                     Application.ShowModalDialog(Dialog)
@@ -116,7 +116,7 @@ Friend Class NordaToSolProperty
     ''' unchanged. When LayerName or Entry holds the marker string, that field is also left
     ''' unchanged.
     ''' </summary>
-    Private Sub WriteProp(ByVal CadDB As Database, ByVal Trans As Transaction, ByVal LayerTable As LayerTable, ByVal Entity As Entity, ByVal Prop As SolEntityProp, ByVal DeleteProp As Dictionary(Of String, Boolean))
+    Private Sub WriteProp(ByVal CadDB As Database, ByVal Trans As Transaction, ByVal LayerTable As LayerTable, ByVal Entity As Autodesk.AutoCAD.DatabaseServices.Entity, ByVal Prop As SolEntityProp, ByVal DeleteProp As Dictionary(Of String, Boolean))
         If Prop.LayerName <> "*다양함*" Then
             If Prop.ColorIndex < 0 Then
                 ' The layer must exist before Entity.Layer is set to its name. A new layer gets
@@ -149,7 +149,7 @@ Friend Class NordaToSolProperty
     End Sub
 
     Private Sub RunSelectImplied(ByVal Sels As Autodesk.AutoCAD.EditorInput.SelectionSet)
-        Dim Ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim Ed As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
         Dim CadDB As Database = Ed.Document.Database
         Using Trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
             Try
@@ -169,7 +169,7 @@ Friend Class NordaToSolProperty
                 For Each Sel As SelectedObject In Sels
                     ' Every selected object receives the same values from the one dialog. Any
                     ' exception skips Commit, so the whole set is left unchanged.
-                    Dim Entity As Entity = Trans.GetObject(Sel.ObjectId, OpenMode.ForWrite)
+                    Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(Sel.ObjectId, OpenMode.ForWrite)
                     WriteProp(CadDB, Trans, LayerTable, Entity, Prop, DeleteProp)
                 Next
 
@@ -193,7 +193,7 @@ Friend Class NordaToSolProperty
                 Dim CadDB As Database = Ed.Document.Database
                 Using Trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                     Try
-                        Dim Entity As Entity = Trans.GetObject(Id, OpenMode.ForRead)
+                        Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(Id, OpenMode.ForRead)
                         Dim LayerTable As LayerTable = Trans.GetObject(CadDB.LayerTableId, OpenMode.ForRead)
                         Dim Layer As LayerTableRecord = Trans.GetObject(Entity.LayerId, OpenMode.ForRead)
 
@@ -301,12 +301,12 @@ Friend Class NordaToSolProperty
         End If
     End Function
 
-    Private Sub UnHighlight(ByVal Editor As Editor)
+    Private Sub UnHighlight(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor)
         If _ObjectId <> Nothing Then
             Using Editor.Document.LockDocument
                 Dim Trans = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 Try
-                    Dim Entity As Entity = Trans.GetObject(_ObjectId, OpenMode.ForRead)
+                    Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(_ObjectId, OpenMode.ForRead)
                     Entity.Unhighlight()
                     _ObjectId = Nothing
                 Catch ex As Exception

@@ -74,7 +74,7 @@ Class Solid3
     End Sub
 
     Private Sub Monitor(ByVal sender As Object, ByVal e As PointMonitorEventArgs)
-        Dim Ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim Ed As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
         Dim Id As ObjectId = Editor.GetMonitorObjectId(Ed, e)
 
         If Id <> Nothing Then
@@ -82,7 +82,7 @@ Class Solid3
                 Dim CadDB As Database = Ed.Document.Database
                 Using Trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                     Try
-                        Dim Entity As Entity = Trans.GetObject(Id, OpenMode.ForRead)
+                        Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = Trans.GetObject(Id, OpenMode.ForRead)
                         If TypeOf Entity Is Solid3d Then
                             Dim Solid3 As Solid3d = Entity
                             ' Old edges are cleared only while the pointer is over a solid. They

@@ -9,7 +9,7 @@ Namespace Admin.AutoCad.Util
     ''' the caller commits.
     ''' </summary>
     Friend Class DeleteSymbolTextBoxNordatoText
-        Dim _ED As Editor
+        Dim _ED As Autodesk.AutoCAD.EditorInput.Editor
         Dim _Trans As Transaction
         ''' <summary>
         ''' Class Init
@@ -17,7 +17,7 @@ Namespace Admin.AutoCad.Util
         ''' <param name="Editor"></param>
         ''' <param name="TR"></param>
         ''' <remarks></remarks>
-        Public Sub New(ByVal Editor As Editor, ByVal TR As Transaction)
+        Public Sub New(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal TR As Transaction)
             _ED = Editor
             _Trans = TR
         End Sub
@@ -83,7 +83,7 @@ Namespace Admin.AutoCad.Util
                             ' decides its fate. Erasing it here would also make the later Erase
                             ' fail on an erased object.
                             If SymbolText.ObjectId <> SelectObject.ObjectId Then
-                                Dim SelectEntity As Entity
+                                Dim SelectEntity As Autodesk.AutoCAD.DatabaseServices.Entity
                                 SelectEntity = _Trans.GetObject(SelectObject.ObjectId, OpenMode.ForWrite)
                                 SelectEntity.Erase()
                             End If
@@ -148,7 +148,7 @@ Namespace Admin.AutoCad.Util
                     If ResultObjectID Is Nothing = False Then
                         For Each SelectObject As SelectedObject In ResultObjectID
                             If SymbolText.ObjectId <> SelectObject.ObjectId Then
-                                Dim SelectEntity As Entity
+                                Dim SelectEntity As Autodesk.AutoCAD.DatabaseServices.Entity
                                 SelectEntity = _Trans.GetObject(SelectObject.ObjectId, OpenMode.ForWrite)
                                 SelectEntity.Erase()
                             End If
@@ -171,7 +171,7 @@ Namespace Admin.AutoCad.Util
         ''' <param name="Editor"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Private Function GetSolBoxAll(ByVal Editor As Editor) As SelectionSet
+        Private Function GetSolBoxAll(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor) As SelectionSet
             ' Takes every LWPolyline on the box layer with color index 190.
             Dim FilterType As New List(Of TypedValue)
             FilterType.Add(New TypedValue(DxfCode.Operator, "<and"))

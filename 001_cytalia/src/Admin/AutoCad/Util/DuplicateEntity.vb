@@ -23,7 +23,7 @@ Namespace Admin.AutoCad.Util
 #Region "Public Method"
         Public Sub Seek(ByVal CommandClassName As String, ByVal WorkKind As WorkKindEnum, ByVal SelectKind As SelectKindEnum)
             Dim CommandText As String = gQACommands.GetCommandText(CommandClassName)
-            Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+            Dim Editor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
             Editor.WriteMessage(CommandText)
 
             Dim IsStartProgress As Boolean
@@ -73,7 +73,7 @@ Namespace Admin.AutoCad.Util
                     For Each SelectedObject As SelectedObject In SelectionSet
                         ProgressMeter.MeterProgress()
 
-                        Dim Entity As Entity = CType(Transaction.GetObject(SelectedObject.ObjectId, OpenMode.ForRead), Entity)
+                        Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = CType(Transaction.GetObject(SelectedObject.ObjectId, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity)
 
                         Dim Key As String = String.Empty
                         Dim IsOverlap As Boolean = False
@@ -302,7 +302,7 @@ Namespace Admin.AutoCad.Util
             Return Math.Round(DoubleValue, _DecPoint, MidpointRounding.AwayFromZero)
         End Function
 
-        Public Function GetSelection4(ByVal Editor As Editor) As SelectionSet
+        Public Function GetSelection4(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor) As SelectionSet
             ' DXF names: LWPolyline matches only lightweight polylines, Text only single-line
             ' text, Insert block references.
             Dim TypedValueList As New List(Of TypedValue) From {
@@ -328,7 +328,7 @@ Namespace Admin.AutoCad.Util
             Return Result.Value
         End Function
 
-        Public Function GetSelection2(ByVal Editor As Editor) As SelectionSet
+        Public Function GetSelection2(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor) As SelectionSet
             ' The layer name is an AutoCAD wildcard pattern joined by AND, so only lines and
             ' polylines on matching layers are offered.
             Dim TypedValueList As New List(Of TypedValue) From {

@@ -315,7 +315,7 @@ Namespace Admin.AutoCad.Util
         ''' <summary>
         ''' Returns the marker blocks whose rounded position equals one of the given end points.
         ''' </summary>
-        Public Function FindEndBlock(Editor As Editor, Trans As Transaction, EndBlockPointList As List(Of Point3d)) As List(Of BlockReference)
+        Public Function FindEndBlock(Editor As Autodesk.AutoCAD.EditorInput.Editor, Trans As Transaction, EndBlockPointList As List(Of Point3d)) As List(Of BlockReference)
             Dim BlockDict = GetBlockDict(Editor, Trans)
             Dim BlockList As New List(Of BlockReference)
 
@@ -333,7 +333,7 @@ Namespace Admin.AutoCad.Util
             Return BlockList
         End Function
 
-        Private Function GetBlockDict(Editor As Editor, Trans As Transaction) As Dictionary(Of Point3d, BlockReference)
+        Private Function GetBlockDict(Editor As Autodesk.AutoCAD.EditorInput.Editor, Trans As Transaction) As Dictionary(Of Point3d, BlockReference)
             Dim Dict As New Dictionary(Of Point3d, BlockReference)
             Dim PickSet = GetSelectAllSolE1Block(Editor)
             If PickSet Is Nothing Then Return Dict
@@ -358,7 +358,7 @@ Namespace Admin.AutoCad.Util
         ''' Only INSERT entities of the block named "-Sol-E1" are selected. On a failed or empty
         ''' selection this returns Nothing, and the caller then builds an empty dictionary.
         ''' </summary>
-        Private Function GetSelectAllSolE1Block(ByRef Editor As Editor) As SelectionSet
+        Private Function GetSelectAllSolE1Block(ByRef Editor As Autodesk.AutoCAD.EditorInput.Editor) As SelectionSet
             Dim Params() As TypedValue = {
                                       New TypedValue(DxfCode.Operator, "<and"),
                                         New TypedValue(DxfCode.BlockName, "-Sol-E1"),
