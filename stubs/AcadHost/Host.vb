@@ -68,11 +68,15 @@ Public Class Host
             End Try
         Next
         For Each t In types
-            For Each m In t.GetMethods(BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.DeclaredOnly)
-                For Each a As CommandMethodAttribute In m.GetCustomAttributes(GetType(CommandMethodAttribute), False)
-                    If Not Commands.ContainsKey(a.GlobalName) Then Commands.Add(a.GlobalName, m)
+            Try
+                For Each m In t.GetMethods(BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.DeclaredOnly)
+                    For Each a As CommandMethodAttribute In m.GetCustomAttributes(GetType(CommandMethodAttribute), False)
+                        If Not Commands.ContainsKey(a.GlobalName) Then Commands.Add(a.GlobalName, m)
+                    Next
                 Next
-            Next
+            Catch ex As System.Exception
+                Say("Commands of " & t.FullName & " not registered: " & Unwrap(ex).Message)
+            End Try
         Next
     End Sub
 
@@ -187,7 +191,9 @@ Public Module Program
             Console.Error.WriteLine("usage: AcadHost.exe plugin.dll [drawing.txt] < input")
             Return 2
         End If
-        Dim h As New Host With {.Echo = Console.IsInputRedirected}
+        Console.InputEncoding = New System.Text.UTF8Encoding(False)
+        Console.OutputEncoding = New System.Text.UTF8Encoding(False)
+        Dim h As New Host With {.Echo = Console.IsInputRedirected, .Output = Console.Out}
         If args.Length > 1 AndAlso Not File.Exists(args(1)) Then
             Console.Error.WriteLine("drawing not found: " & args(1))
             Return 1

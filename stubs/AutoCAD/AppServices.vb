@@ -105,8 +105,11 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             HostIO.Send(command)
         End Sub
 
+        Private _acad As Autodesk.AutoCAD.Interop.AcadDocument
+        ''' <summary>The COM-style document over this document (one per document).</summary>
         Public Function GetAcadDocument() As Object
-            Return New Autodesk.AutoCAD.Interop.AcadDocument(Me)
+            If _acad Is Nothing Then _acad = New Autodesk.AutoCAD.Interop.AcadDocument(Me)
+            Return _acad
         End Function
 
         Friend Sub OnImpliedSelectionChanged()

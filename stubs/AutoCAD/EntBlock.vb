@@ -56,16 +56,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 _btr = value
             End Set
         End Property
-        Public ReadOnly Property DynamicBlockTableRecord As ObjectId
-            Get
-                Return BlockTableRecord
-            End Get
-        End Property
-        Public ReadOnly Property IsDynamicBlock As Boolean
-            Get
-                Return False
-            End Get
-        End Property
         Public ReadOnly Property Name As String
             Get
                 Dim id = BlockTableRecord : Return If(id.IsNull, _blockName, RecName(id))
@@ -169,16 +159,13 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public Class AttributeDefinition
         Inherits DBText
         Public Property Tag As String = ""
-        Public Property Prompt As String = ""
-        Public Property Constant As Boolean
-        Public Property Invisible As Boolean
         Friend Overrides Sub WriteFields(f As DwgFiler)
             MyBase.WriteFields(f)
-            f.Write("tag", Tag) : If Prompt <> "" Then f.Write("prompt", Prompt)
+            f.Write("tag", Tag)
         End Sub
         Friend Overrides Sub ReadFields(f As DwgFiler)
             MyBase.ReadFields(f)
-            Tag = f.Str("tag", "") : Prompt = f.Str("prompt", "")
+            Tag = f.Str("tag", "")
         End Sub
     End Class
 
@@ -188,21 +175,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Private _p(3) As Point3d
         Public Sub New()
         End Sub
-        Public Sub New(pointer1 As Point3d, pointer2 As Point3d, pointer3 As Point3d)
-            Me.New(pointer1, pointer2, pointer3, pointer3)
-        End Sub
         Public Sub New(pointer1 As Point3d, pointer2 As Point3d, pointer3 As Point3d, pointer4 As Point3d)
             _p = {pointer1, pointer2, pointer3, pointer4}
         End Sub
         Public Overrides Function Clone() As Object
             Dim c = CType(MyBase.Clone(), Solid) : c._p = CType(_p.Clone(), Point3d()) : Return c
         End Function
-        Public Function GetPointAt(index As Short) As Point3d
-            Return _p(index)
-        End Function
-        Public Sub SetPointAt(index As Short, point As Point3d)
-            _p(index) = point
-        End Sub
         Friend Overrides Function Segs() As List(Of Seg)
             Return SegOps.Box(_p(0), _p(1), _p(3), _p(2))
         End Function
@@ -262,11 +240,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return New Solid3dMassProperties With {.Volume = ProfileArea() * Math.Abs(_height), .Centroid = New Point3d(cx, cy, _z + _height / 2)}
             End Get
         End Property
-        ''' <summary>A box of the given lengths centred on the origin.</summary>
-        Public Sub CreateBox(xLen As Double, yLen As Double, zLen As Double)
-            _profile = New List(Of Point2d) From {New Point2d(-xLen / 2, -yLen / 2), New Point2d(xLen / 2, -yLen / 2), New Point2d(xLen / 2, yLen / 2), New Point2d(-xLen / 2, yLen / 2)}
-            _z = -zLen / 2 : _height = zLen
-        End Sub
         Friend Overrides Function Segs() As List(Of Seg)
             Return SegOps.Box(_profile.Select(Function(p) New Point3d(p.X, p.Y, _z)).ToArray())
         End Function

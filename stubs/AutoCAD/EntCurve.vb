@@ -54,11 +54,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.NotApplicable)
             End Set
         End Property
-        Public ReadOnly Property IsPeriodic As Boolean
-            Get
-                Return TypeOf Me Is Circle OrElse (TypeOf Me Is Ellipse AndAlso Closed)
-            End Get
-        End Property
         ''' <summary>Area enclosed by the curve (an open curve closed by the chord from end to start).</summary>
         Public Overridable ReadOnly Property Area As Double
             Get
@@ -80,7 +75,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             For k = 0 To i - 1 : d += l(k).Length : Next
             Return d + l(i).Length * t
         End Function
-        Public Function GetParameterAtDistance(dist As Double) As Double
+        Friend Function GetParameterAtDistance(dist As Double) As Double
             Dim l = Segs(), d = dist
             If d < -0.000000001 OrElse d > SegOps.ChainLength(l) + 0.000000001 Then Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.InvalidInput)
             For k = 0 To l.Count - 1
@@ -98,23 +93,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If q.DistanceTo(point) > 0.00001 Then Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.InvalidInput)
             Return ParamOf(i, t)
         End Function
-        Public Function GetDistAtPoint(point As Point3d) As Double
-            Return GetDistanceAtParameter(GetParameterAtPoint(point))
-        End Function
         Public Function GetClosestPointTo(givenPoint As Point3d, extend As Boolean) As Point3d
             Dim i As Integer, t As Double
             Return SegOps.Nearest(ExtSegs(extend), givenPoint, extend, i, t)
-        End Function
-        Public Function GetClosestPointTo(givenPoint As Point3d, direction As Vector3d, extend As Boolean) As Point3d
-            Return GetClosestPointTo(givenPoint, extend)
-        End Function
-        Public Function GetFirstDerivative(value As Double) As Vector3d
-            Dim i As Integer, t As Double : PieceOf(value, i, t)
-            Dim s = Segs()(i), d = (ParamOf(i, 1) - ParamOf(i, 0))
-            Return s.Tangent(t) * (s.Length / If(d = 0, 1, d))
-        End Function
-        Public Function GetFirstDerivative(point As Point3d) As Vector3d
-            Return GetFirstDerivative(GetParameterAtPoint(point))
         End Function
 
         Public Function GetSplitCurves(points As Point3dCollection) As DBObjectCollection
@@ -148,9 +129,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             For Each c As Entity In res : c.SetPropertiesFrom(Me) : Next
             Return res
         End Function
-        Public Overridable Sub ReverseCurve()
-            Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.NotApplicable)
-        End Sub
         ''' <summary>Pieces as separate lines and arcs (explode of polylines).</summary>
         Friend Shared Function SegToCurve(s As Seg) As Curve
             If Not s.IsArc Then Return New Line(s.PointAt(0), s.PointAt(1))
@@ -237,9 +215,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return 0
             End Get
         End Property
-        Public Overrides Sub ReverseCurve()
-            Dim p = _p0 : _p0 = _p1 : _p1 = p
-        End Sub
         Friend Overrides Function EntElevation() As Double
             Return _p0.Z
         End Function
@@ -413,14 +388,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 _r = value
             End Set
         End Property
-        Public Property Diameter As Double
-            Get
-                Return 2 * _r
-            End Get
-            Set(value As Double)
-                _r = value / 2
-            End Set
-        End Property
         Public ReadOnly Property Circumference As Double
             Get
                 Return 2 * Math.PI * _r
@@ -469,16 +436,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Private Const N As Integer = 1024
         Public Sub New()
         End Sub
-        Public Sub New(center As Point3d, unitNormal As Vector3d, majorAxis As Vector3d, radiusRatio As Double, startAngle As Double, endAngle As Double)
-            _c = center : _normal = unitNormal : _major = majorAxis : _ratio = radiusRatio
-            _p0 = ParamOfAngle(startAngle) : _p1 = ParamOfAngle(endAngle)
-            If _p1 <= _p0 Then _p1 += 2 * Math.PI
-        End Sub
-        Private Function ParamOfAngle(a As Double) As Double
-            Dim p = Math.Atan2(Math.Sin(a) / _ratio, Math.Cos(a))
-            If Math.Abs(a - 2 * Math.PI) < 0.000000000001 Then Return 2 * Math.PI
-            Return If(p < 0 AndAlso a >= 0, p + 2 * Math.PI, p)
-        End Function
         Private Function AngleOfParam(p As Double) As Double
             Dim a = Math.Atan2(_ratio * Math.Sin(p), Math.Cos(p))
             If p >= 2 * Math.PI - 0.000000000001 Then Return 2 * Math.PI
@@ -525,7 +482,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
         Public Overrides ReadOnly Property Area As Double
             Get
-                If Closed Then Return Math.PI * MajorRadius * MinorRadius
+                If Closed Then Return Math.PI * MajorRadius * MajorRadius * _ratio
                 Return MyBase.Area
             End Get
         End Property
@@ -550,16 +507,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public ReadOnly Property MajorRadius As Double
             Get
                 Return _major.Length
-            End Get
-        End Property
-        Public ReadOnly Property MinorRadius As Double
-            Get
-                Return _major.Length * _ratio
-            End Get
-        End Property
-        Public ReadOnly Property RadiusRatio As Double
-            Get
-                Return _ratio
             End Get
         End Property
         Public ReadOnly Property Normal As Vector3d
@@ -648,14 +595,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
             Set(value As Point3d)
                 _dir = (value - _base).GetNormal()
-            End Set
-        End Property
-        Public Property UnitDir As Vector3d
-            Get
-                Return _dir
-            End Get
-            Set(value As Vector3d)
-                _dir = value.GetNormal()
             End Set
         End Property
         Public Overrides ReadOnly Property GeometricExtents As Extents3d

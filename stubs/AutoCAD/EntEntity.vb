@@ -54,26 +54,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub AddExtents(e As Extents3d)
             AddPoint(e.MinPoint) : AddPoint(e.MaxPoint)
         End Sub
-        Public Sub TransformBy(m As Matrix3d)
-            Dim a = _min, b = _max, first = True
-            For Each x In {a.X, b.X}
-                For Each y In {a.Y, b.Y}
-                    For Each z In {a.Z, b.Z}
-                        Dim p = New Point3d(x, y, z).TransformBy(m)
-                        If first Then _min = p : _max = p : first = False Else AddPoint(p)
-                    Next
-                Next
-            Next
-        End Sub
         Public Shared Operator =(a As Extents3d, b As Extents3d) As Boolean
             Return a._min = b._min AndAlso a._max = b._max
         End Operator
         Public Shared Operator <>(a As Extents3d, b As Extents3d) As Boolean
             Return Not a = b
         End Operator
-        Public Function IsEqualTo(other As Extents3d) As Boolean
-            Return _min.IsEqualTo(other._min) AndAlso _max.IsEqualTo(other._max)
-        End Function
         Public Overrides Function Equals(o As Object) As Boolean
             Return TypeOf o Is Extents3d AndAlso Me = CType(o, Extents3d)
         End Function
@@ -91,7 +77,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Friend _layer As String = "0", _color As Color = Color.FromColorIndex(ColorMethod.ByLayer, 256)
         Friend _linetype As String = "ByLayer", _lineWeight As LineWeight = LineWeight.ByLayer
-        Friend _visible As Boolean = True, _ltScale As Double = 1
+        Friend _visible As Boolean = True
 
         ''' <summary>Outline pieces in world XY: used for extents and intersections.</summary>
         Friend MustOverride Function Segs() As List(Of Seg)
@@ -159,14 +145,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 _linetype = RecName(value)
             End Set
         End Property
-        Public Property LinetypeScale As Double
-            Get
-                Return _ltScale
-            End Get
-            Set(value As Double)
-                _ltScale = value
-            End Set
-        End Property
         Public Property LineWeight As LineWeight
             Get
                 Return _lineWeight
@@ -196,8 +174,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
         Friend Overridable Sub SetDefaults(db As Database)
         End Sub
-        Public Sub SetPropertiesFrom(e As Entity)
-            _layer = e._layer : _color = e._color : _linetype = e._linetype : _lineWeight = e._lineWeight : _ltScale = e._ltScale : _visible = e._visible
+        Friend Sub SetPropertiesFrom(e As Entity)
+            _layer = e._layer : _color = e._color : _linetype = e._linetype : _lineWeight = e._lineWeight : _visible = e._visible
         End Sub
 
         Public Overridable ReadOnly Property GeometricExtents As Extents3d
@@ -208,9 +186,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub TransformBy(transform As Matrix3d)
             Me.Transform(transform)
         End Sub
-        Public Function GetTransformedCopy(transform As Matrix3d) As Entity
-            Dim c = CType(Clone(), Entity) : c.Transform(transform) : Return c
-        End Function
         ''' <summary>Pieces the entity breaks into (EXPLODE); the entity itself stays.</summary>
         Public Overridable Sub Explode(entitySet As DBObjectCollection)
             Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.NotApplicable)
@@ -282,11 +257,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return If(TryCast(OwnerId.Obj, BlockTableRecord)?.Name, "")
             End Get
         End Property
-        Public ReadOnly Property BlockId As ObjectId
-            Get
-                Return OwnerId
-            End Get
-        End Property
         ''' <summary>The COM wrapper of the entity.</summary>
         Public ReadOnly Property AcadObject As Object
             Get
@@ -305,7 +275,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If Not _color.IsByLayer Then f.Write("color", If(_color.ColorMethod = ColorMethod.ByColor, "rgb:" & _color.Red & "," & _color.Green & "," & _color.Blue, CStr(_color.ColorIndex)))
             If Not String.Equals(_linetype, "ByLayer", StringComparison.OrdinalIgnoreCase) Then f.Write("linetype", _linetype)
             If _lineWeight <> LineWeight.ByLayer Then f.Write("lweight", CInt(_lineWeight))
-            If _ltScale <> 1 Then f.Write("ltscale", _ltScale)
             If Not _visible Then f.Write("visible", False)
             MyBase.WriteFields(f)
         End Sub
@@ -321,7 +290,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End If
             _linetype = f.Str("linetype", "ByLayer")
             _lineWeight = CType(f.Int("lweight", -1), LineWeight)
-            _ltScale = f.Dbl("ltscale", 1)
             _visible = f.Bool("visible", True)
         End Sub
     End Class

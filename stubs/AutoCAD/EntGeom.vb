@@ -46,13 +46,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If IsArc Then Dim a = A0 + Sw * t : Return New Point3d(CX + R * Math.Cos(a), CY + R * Math.Sin(a), z)
             Return New Point3d(X0 + (X1 - X0) * t, Y0 + (Y1 - Y0) * t, z)
         End Function
-        ''' <summary>Unit tangent at t (direction of travel).</summary>
-        Friend Function Tangent(t As Double) As Vector3d
-            If IsArc Then Dim a = A0 + Sw * t, sg = Math.Sign(Sw) : Return New Vector3d(-Math.Sin(a) * sg, Math.Cos(a) * sg, 0)
-            Dim l = Math.Sqrt((X1 - X0) ^ 2 + (Y1 - Y0) ^ 2 + (Z1 - Z0) ^ 2)
-            If l = 0 Then Return New Vector3d(1, 0, 0)
-            Return New Vector3d((X1 - X0) / l, (Y1 - Y0) / l, (Z1 - Z0) / l)
-        End Function
         ''' <summary>Parameter t of the point of this piece nearest to (x, y); bounded pieces clamp to [0, 1] unless ext.</summary>
         Friend Function ClosestT(x As Double, y As Double, Optional ext As Boolean = False) As Double
             Dim t As Double

@@ -51,28 +51,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 _scale = value
             End Set
         End Property
-        Public Property PatternSpace As Double
-            Get
-                Return _scale
-            End Get
-            Set(value As Double)
-                _scale = value
-            End Set
-        End Property
         Public Property PatternAngle As Double
             Get
                 Return _angle
             End Get
             Set(value As Double)
                 _angle = value
-            End Set
-        End Property
-        Public Property PatternDouble As Boolean
-            Get
-                Return _double
-            End Get
-            Set(value As Boolean)
-                _double = value
             End Set
         End Property
         Public Property Associative As Boolean
@@ -109,16 +93,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
         ''' <summary>Point the pattern lines run through.</summary>
         Public Property Origin As Point2d
-        Public ReadOnly Property NumberOfLoops As Integer
-            Get
-                Return _loops.Count
-            End Get
-        End Property
-        Public ReadOnly Property IsSolidFill As Boolean
-            Get
-                Return String.Equals(_name, "SOLID", StringComparison.OrdinalIgnoreCase)
-            End Get
-        End Property
 
         ''' <summary>A loop made of the given curves' outlines, in order.</summary>
         Public Sub AppendLoop(loopType As HatchLoopTypes, dbObjIds As ObjectIdCollection)

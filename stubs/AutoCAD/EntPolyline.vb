@@ -22,8 +22,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Public Sub New()
         End Sub
-        Public Sub New(vertices As Integer)
-        End Sub
         Public Overrides Function Clone() As Object
             Dim c = CType(MyBase.Clone(), Polyline)
             c._v = _v.Select(Function(x) New Vtx With {.X = x.X, .Y = x.Y, .Bulge = x.Bulge, .SW = x.SW, .EW = x.EW}).ToList()
@@ -69,17 +67,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Overrides Sub Explode(entitySet As DBObjectCollection)
             For Each s In Segs()
                 Dim c = Curve.SegToCurve(s) : c.SetPropertiesFrom(Me) : entitySet.Add(c)
-            Next
-        End Sub
-        Public Overrides Sub ReverseCurve()
-            Dim n = _v.Count
-            If n < 2 Then Return
-            Dim old = _v.ToList()
-            For i = 0 To n - 1
-                Dim src = old(n - 1 - i)
-                ' the piece leaving new vertex i is the old piece arriving at old vertex n-1-i
-                Dim pi = If(i = n - 1, If(_closed, n - 1, -1), n - 2 - i)
-                _v(i) = New Vtx With {.X = src.X, .Y = src.Y, .Bulge = If(pi < 0, 0, -old(pi).Bulge), .SW = If(pi < 0, 0, old(pi).EW), .EW = If(pi < 0, 0, old(pi).SW)}
             Next
         End Sub
 
@@ -141,14 +128,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return _v.Any(Function(x) x.Bulge <> 0)
             End Get
         End Property
-        Public ReadOnly Property HasWidth As Boolean
+        Friend ReadOnly Property HasWidth As Boolean
             Get
                 Return _v.Any(Function(x) x.SW <> 0 OrElse x.EW <> 0)
-            End Get
-        End Property
-        Public ReadOnly Property IsOnlyLines As Boolean
-            Get
-                Return Not HasBulges
             End Get
         End Property
         Friend Overrides Function EntElevation() As Double

@@ -202,10 +202,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return _style
             End Get
         End Property
-        ''' <summary>Fixes Position from AlignmentPoint (the stand-in keeps them in step all the time).</summary>
-        Public Sub AdjustAlignment(alignmentDatabase As Database)
-            If IsAnchored Then _pos = Position
-        End Sub
         Friend Overrides Sub SetDefaults(db As Database)
             If Not db.Textstyle.IsNull Then _style = RecName(db.Textstyle)
         End Sub
@@ -313,12 +309,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 _w = value
             End Set
         End Property
-        Public ReadOnly Property ActualWidth As Double
+        Friend ReadOnly Property ActualWidth As Double
             Get
                 Return Lines().Max(Function(l) TextGeo.Width(l, _h, 1))
             End Get
         End Property
-        Public ReadOnly Property ActualHeight As Double
+        Friend ReadOnly Property ActualHeight As Double
             Get
                 Return (Lines().Count - 1) * _h * 5 / 3 + _h
             End Get

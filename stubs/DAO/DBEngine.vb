@@ -15,6 +15,7 @@ Namespace Microsoft.Office.Interop.Access.Dao
 
         Public Sub CompactDatabase(ByVal SrcName As String, ByVal DstName As String, Optional ByVal DstLocale As Object = Nothing, Optional ByVal Options As Object = Nothing, Optional ByVal SrcLocale As Object = Nothing)
             Dim dst As String = DaoCore.ResolvePath(DstName)
+            If DaoCore.Conns.ContainsKey(DaoCore.ResolvePath(SrcName)) Then Throw DaoCore.DaoError(3356, "The database is already open.")
             If IO.File.Exists(dst) Then Throw DaoCore.DaoError(3204, "Database already exists.")
             Dim c As DaoConn = DaoCore.OpenConn(SrcName, False)
             Try
@@ -24,7 +25,9 @@ Namespace Microsoft.Office.Interop.Access.Dao
             End Try
         End Sub
 
+        ' One transaction level for every open file, and for files opened while it lasts.
         Public Sub BeginTrans()
+            DaoCore.TransLevel += 1
             For Each c As DaoConn In DaoCore.Conns.Values
                 c.TransDepth += 1
                 c.Exec(If(c.TransDepth = 1, "BEGIN", "SAVEPOINT t" & c.TransDepth))
@@ -32,26 +35,28 @@ Namespace Microsoft.Office.Interop.Access.Dao
         End Sub
 
         Public Sub CommitTrans(Optional ByVal Option_ As Integer = 0)
-            Dim any As Boolean = False
-            For Each c As DaoConn In DaoCore.Conns.Values
-                If c.TransDepth = 0 Then Continue For
-                c.Exec(If(c.TransDepth = 1, "COMMIT", "RELEASE t" & c.TransDepth))
-                c.TransDepth -= 1
-                any = True
-            Next
-            If Not any Then Throw DaoCore.DaoError(3034, "You tried to commit or rollback a transaction without first beginning a transaction.")
+            EndTrans(False)
         End Sub
 
         Public Sub Rollback()
-            Dim any As Boolean = False
-            For Each c As DaoConn In DaoCore.Conns.Values
+            EndTrans(True)
+        End Sub
+
+        Private Sub EndTrans(ByVal undo As Boolean)
+            If DaoCore.TransLevel = 0 Then Throw DaoCore.DaoError(3034, "You tried to commit or rollback a transaction without first beginning a transaction.")
+            DaoCore.TransLevel -= 1
+            For Each c As DaoConn In New List(Of DaoConn)(DaoCore.Conns.Values)
                 If c.TransDepth = 0 Then Continue For
-                If c.TransDepth = 1 Then c.Exec("ROLLBACK") Else c.Exec("ROLLBACK TO t" & c.TransDepth) : c.Exec("RELEASE t" & c.TransDepth)
+                If c.TransDepth = 1 Then
+                    c.Exec(If(undo, "ROLLBACK", "COMMIT"))
+                Else
+                    If undo Then c.Exec("ROLLBACK TO t" & c.TransDepth)
+                    c.Exec("RELEASE t" & c.TransDepth)
+                End If
                 c.TransDepth -= 1
-                c.Touch(Nothing)
-                any = True
+                If undo Then c.Touch(Nothing)
+                If c.Users = 0 Then c.Users = 1 : DaoCore.CloseConn(c)
             Next
-            If Not any Then Throw DaoCore.DaoError(3034, "You tried to commit or rollback a transaction without first beginning a transaction.")
         End Sub
     End Class
 

@@ -61,6 +61,7 @@ Namespace Microsoft.Office.Interop.Access.Dao
     Friend Module DaoCore
         Public ReadOnly Conns As New Dictionary(Of String, DaoConn)(StringComparer.Ordinal)
         Public ReadOnly Counters As New Dictionary(Of String, Integer)
+        Public TransLevel As Integer
         Private _registered As Boolean
 
         Public Function DaoError(ByVal number As Integer, ByVal message As String) As Exception
@@ -110,12 +111,17 @@ Namespace Microsoft.Office.Interop.Access.Dao
                 Conns(path) = c
             End If
             c.Users += 1
+            While c.TransDepth < TransLevel
+                c.TransDepth += 1
+                c.Exec(If(c.TransDepth = 1, "BEGIN", "SAVEPOINT t" & c.TransDepth))
+            End While
             Return c
         End Function
 
+        ' A file closed inside a transaction stays open until the transaction ends (the workspace's transaction).
         Public Sub CloseConn(ByVal c As DaoConn)
             c.Users -= 1
-            If c.Users > 0 Then Return
+            If c.Users > 0 OrElse c.TransDepth > 0 Then Return
             Conns.Remove(c.Path)
             c.Cn.Close()
             c.Cn.Dispose()

@@ -144,8 +144,8 @@ Friend Class Util
     Public Shared Function SaveMetaDB(FileName As String, SaveName As String) As Boolean
         Dim ChunkSize As Integer = 1024000, FileLength As Integer, i As Integer
         Dim Buff() As Byte
-        Dim ZipFile As String = gTmpPath & gDirSep & IO.Path.GetFileNameWithoutExtension(FileName) & ".zip"
-        Dim FileExt As String = IO.Path.GetExtension(FileName)
+        Dim ZipFile As String = gTmpPath & gDirSep & System.IO.Path.GetFileNameWithoutExtension(FileName) & ".zip"
+        Dim FileExt As String = System.IO.Path.GetExtension(FileName)
         ' GetExtension keeps the leading dot. For example, "plan.PelroVan" gives "PelroVan" and then
         ' "scd".
         If FileExt.Length > 0 Then FileExt = FileExt.Remove(0, 1)
@@ -153,14 +153,14 @@ Friend Class Util
 
         Dim CopyName As String = gTmpPath & gDirSep & SaveName
 
-        If IO.File.Exists(CopyName) Then IO.File.Delete(CopyName)
-        If IO.File.Exists(ZipFile) Then IO.File.Delete(ZipFile)
-        IO.File.Copy(FileName, CopyName)
+        If System.IO.File.Exists(CopyName) Then System.IO.File.Delete(CopyName)
+        If System.IO.File.Exists(ZipFile) Then System.IO.File.Delete(ZipFile)
+        System.IO.File.Copy(FileName, CopyName)
 
         Dim Files(0) As String
         Files(0) = CopyName
         If Not Common.Util.SharpZip.gfZip(ZipFile, Files) Then Return False
-        IO.File.Delete(CopyName)
+        System.IO.File.Delete(CopyName)
 
         ' CInt throws for zip files over Integer.MaxValue bytes.
         FileLength = CInt(FileLen(ZipFile))
@@ -179,7 +179,7 @@ Friend Class Util
 
             .Fields("파일종류").Value = FileExt
 
-            Dim vStream As New System.IO.FileStream(ZipFile, IO.FileMode.Open)
+            Dim vStream As New System.IO.FileStream(ZipFile, System.IO.FileMode.Open)
             i = 0
             ' Writes in chunks of 1,024,000 bytes, with the last chunk sized to the rest. For
             ' example, 2,500,000 bytes go as 1,024,000, 1,024,000 and 452,000.
@@ -195,7 +195,7 @@ Friend Class Util
             Loop
             .Update()
             vStream.Close()
-            IO.File.Delete(ZipFile)
+            System.IO.File.Delete(ZipFile)
             Return True
         End With
     End Function

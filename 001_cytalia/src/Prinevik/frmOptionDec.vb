@@ -6,7 +6,7 @@ Public Class frmOptionDec
         InitializeComponent()
 
         ' InitializeComponent() 호출 뒤에 초기화 코드를 추가하세요.
-        cytalia.Admin.Windows.Form.LoadFormSizeFixedToolWindow(Me)
+        Common.Windows.Form.LoadFormSizeFixedToolWindow(Me)
         cytalia.Common.Windows.Form.EnsureVisible(Me)
 
         Call Init()
@@ -27,7 +27,7 @@ Public Class frmOptionDec
 
     Private Sub frmCalcText_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' This runs on both Apply and Close, so the window size is kept either way.
-        cytalia.Admin.Windows.Form.SaveFormSizeFixedToolWindow(Me)
+        Common.Windows.Form.SaveFormSizeFixedToolWindow(Me)
     End Sub
 
     Private Sub frmCalcText_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown

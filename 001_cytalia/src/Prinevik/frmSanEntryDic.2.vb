@@ -446,7 +446,7 @@ Partial Public Class frmSanEntryDic
 		psCloseSubDB()
 
 		Dim sPath As String = AutoCad.ExtDict.GetFileValue("SOLCAD_FILE_MAINSUB")
-		If (sPath.Length = 0) OrElse (Not IO.File.Exists(sPath)) Then Exit Sub
+		If (sPath.Length = 0) OrElse (Not System.IO.File.Exists(sPath)) Then Exit Sub
 
 		Try
 			_SubDB = MDB.DaoDBEngine.OpenDatabase(sPath,
@@ -503,7 +503,7 @@ Partial Public Class frmSanEntryDic
 		psCloseWorkDB()
 
 		Dim sPath As String = AutoCad.ExtDict.GetFileValue("SOLCAD_FILE_WORK")
-		If (sPath.Length = 0) OrElse (Not IO.File.Exists(sPath)) Then Exit Sub
+		If (sPath.Length = 0) OrElse (Not System.IO.File.Exists(sPath)) Then Exit Sub
 
 		Try
 			_WorkDB = MDB.DaoDBEngine.OpenDatabase(sPath,
@@ -568,7 +568,7 @@ Partial Public Class frmSanEntryDic
 		psCloseVarDB()
 
 		Dim sPath As String = AutoCad.ExtDict.GetFileValue("SOLCAD_MDBFILE_VARDIC")
-		If (sPath.Length = 0) OrElse (Not IO.File.Exists(sPath)) Then Exit Sub
+		If (sPath.Length = 0) OrElse (Not System.IO.File.Exists(sPath)) Then Exit Sub
 
 		Try
 			' If the upgrade fails, the database stays closed and _VarDBOpened stays False.

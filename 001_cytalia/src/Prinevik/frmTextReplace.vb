@@ -98,7 +98,7 @@ Public Class frmTextReplace
         InitializeComponent()
 
         ' InitializeComponent() 호출 뒤에 초기화 코드를 추가하세요.
-        Admin.Windows.Form.LoadFormSizeFixedToolWindowSplit1(Me, Me.spc)
+        Common.Windows.Form.LoadFormSizeFixedToolWindowSplit1(Me, Me.spc)
         Common.Windows.Form.EnsureVisible(Me)
         Me.Init()
         Me.InitGrid()
@@ -117,7 +117,7 @@ Public Class frmTextReplace
 
     Private Sub frmCalcText_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         Me.SaveOption()
-        Admin.Windows.Form.SaveFormSizeFixedToolWindowSplit1(Me, Me.spc)
+        Common.Windows.Form.SaveFormSizeFixedToolWindowSplit1(Me, Me.spc)
     End Sub
     Private Sub frmTextEditor_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Me.LoadText()

@@ -300,6 +300,24 @@ Module RalriLiaGeometry
     Public Function gfIsEqualAngleAround(ByVal Angle1 As Double, ByVal Angle2 As Double) As Boolean
         Return gfIsAngle0Around(Angle1, Angle2)
     End Function
+
+    ' Point1 → Point2 → Point3 의 꺾임 (사인값: + 반시계, - 시계, 0 일직선). 길이가 0 이면 0
+    Private Function GetTurnSine(ByVal Point1 As Point3d, ByVal Point2 As Point3d, ByVal Point3 As Point3d) As Double
+        Dim Len As Double = CGeometry.GetLineLength2d(Point1, Point2) * CGeometry.GetLineLength2d(Point2, Point3)
+        If Len = 0 Then Return 0
+        Return ((Point2.X - Point1.X) * (Point3.Y - Point2.Y) - (Point2.Y - Point1.Y) * (Point3.X - Point2.X)) / Len
+    End Function
+
+    ''' <summary>세 점이 일직선(면적 0)이면 True</summary>
+    Public Function gfIsClockWiseZero(ByVal Point1 As Point3d, ByVal Point2 As Point3d, ByVal Point3 As Point3d) As Boolean
+        Return Math.Abs(GetTurnSine(Point1, Point2, Point3)) < 0.000001
+    End Function
+
+    ''' <summary>Point1 → Point2 → Point3 이 시계방향으로 꺾이면 True. IsZero 이면 일직선도 True</summary>
+    Public Function gfIsClockWise(ByVal Point1 As Point3d, ByVal Point2 As Point3d, ByVal Point3 As Point3d, ByVal IsZero As Boolean) As Boolean
+        If gfIsClockWiseZero(Point1, Point2, Point3) Then Return IsZero
+        Return GetTurnSine(Point1, Point2, Point3) < 0
+    End Function
 #End Region
 
 #Region "호, 원"

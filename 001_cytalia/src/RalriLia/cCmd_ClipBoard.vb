@@ -53,7 +53,7 @@ Friend Class cCmd_ClipBoard
 
             '텍스트 작성
             Dim oStrBuilder As New System.Text.StringBuilder
-            oStrBuilder.Append(Windows.Forms.Clipboard.GetText)
+            oStrBuilder.Append(System.Windows.Forms.Clipboard.GetText)
             '맨마지막 \r\n 제거
             If oStrBuilder.ToString.EndsWith(ControlChars.NewLine) Then
                 ' This drops only the final line feed and leaves its carriage return on the last
@@ -196,8 +196,8 @@ SkipNext:
             oProgress.Dispose()
             ' Clipboard.SetText throws on an empty string, so if no code matched, the clipboard
             ' stays cleared and the Catch reports the error.
-            Windows.Forms.Clipboard.Clear()
-            Windows.Forms.Clipboard.SetText(oStrBuilder.ToString, Windows.Forms.TextDataFormat.Text)
+            System.Windows.Forms.Clipboard.Clear()
+            System.Windows.Forms.Clipboard.SetText(oStrBuilder.ToString, System.Windows.Forms.TextDataFormat.Text)
             oEditor.WriteMessage(vbLf & oCmdName & " " & dictCount.Count & "개 완료!")
 
             Exit Sub
@@ -271,8 +271,8 @@ SkipNext:
             Next
             oProgress.Stop()
             oProgress.Dispose()
-            Windows.Forms.Clipboard.Clear()
-            Windows.Forms.Clipboard.SetText(oStrBuilder.ToString, Windows.Forms.TextDataFormat.Text)
+            System.Windows.Forms.Clipboard.Clear()
+            System.Windows.Forms.Clipboard.SetText(oStrBuilder.ToString, System.Windows.Forms.TextDataFormat.Text)
             oEditor.WriteMessage(vbLf & oCmdName & " " & dictCount.Count & "개 완료!")
 
             Exit Sub

@@ -109,7 +109,7 @@ Namespace RalriLia
                     If Not (CurrentText Is Nothing) Then
                         If FirstFlg Then
                             FirstFlg = False
-                            SourceNumber = Admin.Windows.Text.GetNumbersAtSquareBrackets(CurrentText.TextString)
+                            SourceNumber = Common.Windows.Text.GetNumbersAtSquareBrackets(CurrentText.TextString)
                             If SourceNumber Is Nothing Then
                                 Exit For
                             End If
@@ -119,7 +119,7 @@ Namespace RalriLia
                             ' 번호 변경
                             SourceNumber = AddNumbers(SourceNumber, AddNumber)
                             CurrentText.TextString =
-                                    Admin.Windows.Text.ReplaceNumberAtSquareBrackets(CurrentText.TextString,
+                                    Common.Windows.Text.ReplaceNumberAtSquareBrackets(CurrentText.TextString,
                                                                                      SourceNumber)
                             ' Only texts whose string really changes are listed. AddNumber
                             ' restarts so the next text counts from this one.

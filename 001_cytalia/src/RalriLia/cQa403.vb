@@ -236,19 +236,19 @@ Public Class cQa403 'class name is command name
 
             ' Each column is as wide as its longest entry: oneTextWidth times gfLenH. For example,
             ' 80 × 6 gives 480.
-            tmpWidth = oneTextWidth * Sol.gfLenH(oItemKey.ConstKind)
+            tmpWidth = oneTextWidth * Prinevik.PrinevikGeneral.gfLenH(oItemKey.ConstKind)
             If maxLengthConstKind < tmpWidth Then maxLengthConstKind = tmpWidth
 
-            tmpWidth = oneTextWidth * Sol.gfLenH(oItem.Code)
+            tmpWidth = oneTextWidth * Prinevik.PrinevikGeneral.gfLenH(oItem.Code)
             If maxLengthCode < tmpWidth Then maxLengthCode = tmpWidth
 
-            tmpWidth = oneTextWidth * Sol.gfLenH(oItem.Name)
+            tmpWidth = oneTextWidth * Prinevik.PrinevikGeneral.gfLenH(oItem.Name)
             If maxLengthName < tmpWidth Then maxLengthName = tmpWidth
 
-            tmpWidth = oneTextWidth * Sol.gfLenH(oItem.Size)
+            tmpWidth = oneTextWidth * Prinevik.PrinevikGeneral.gfLenH(oItem.Size)
             If maxLengthSize < tmpWidth Then maxLengthSize = tmpWidth
 
-            tmpWidth = oneTextWidth * Sol.gfLenH(oItem.Unit)
+            tmpWidth = oneTextWidth * Prinevik.PrinevikGeneral.gfLenH(oItem.Unit)
             If MaxLengthUnit < tmpWidth Then MaxLengthUnit = tmpWidth
         Next
 

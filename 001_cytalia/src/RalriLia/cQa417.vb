@@ -77,13 +77,13 @@ Public Class cQa417
             Dim db As DAO.Database = Common.Database.MDB.DaoDBEngine.OpenDatabase(ProjectFile)
             ' MKindDic must contain at least one '|', otherwise index 1 throws.
             Result = SolGlobal.gDicPath & "\" & CType(db.Properties("MKindDic").Value, String).Split("|")(1)
-            If Not IO.File.Exists(Result) Then Result = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.MainSub)
+            If Not System.IO.File.Exists(Result) Then Result = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.MainSub)
         Else
-            If Not IO.File.Exists(Result) Then
+            If Not System.IO.File.Exists(Result) Then
                 Dim db As DAO.Database = Common.Database.MDB.DaoDBEngine.OpenDatabase(ProjectFile)
                 Result = SolGlobal.gDicPath & "\" & CType(db.Properties("MKindDic").Value, String).Split("|")(1)
                 db.Close()
-                If Not IO.File.Exists(Result) Then Result = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.MainSub)
+                If Not System.IO.File.Exists(Result) Then Result = Prinevik.PrinevikGeneral.gfGetOpenFile(Prinevik.PrinevikGeneral.gOpenFileKind.MainSub)
             End If
         End If
         Return Result

@@ -43,7 +43,7 @@ Public Class frmCalcText
         InitializeComponent()
 
         ' InitializeComponent() 호출 뒤에 초기화 코드를 추가하세요.
-        Admin.Windows.Form.LoadFormSizeFixedToolWindow(Me)
+        Common.Windows.Form.LoadFormSizeFixedToolWindow(Me)
         Common.Windows.Form.EnsureVisible(Me)
         Init()
 
@@ -74,7 +74,7 @@ Public Class frmCalcText
             SaveOption()
         End If
 
-        Admin.Windows.Form.SaveFormSizeFixedToolWindow(Me)
+        Common.Windows.Form.SaveFormSizeFixedToolWindow(Me)
     End Sub
 
 

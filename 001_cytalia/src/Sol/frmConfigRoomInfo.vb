@@ -3,7 +3,7 @@ Public Class frmConfigRoomInfo
 #Region "Constructor"
   Public Sub New()
     InitializeComponent()
-    Admin.Windows.Form.LoadFormSizeFixedToolWindow(Me)
+    Common.Windows.Form.LoadFormSizeFixedToolWindow(Me)
     Common.Windows.Form.EnsureVisible(Me)
   End Sub
 
@@ -13,7 +13,7 @@ Public Class frmConfigRoomInfo
   Private Sub frmConfigRoomInfo_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
     ' FormClosing runs for OK, Close and the window's close box, so the form size is saved on
     ' every close.
-    Admin.Windows.Form.SaveFormSizeFixedToolWindow(Me)
+    Common.Windows.Form.SaveFormSizeFixedToolWindow(Me)
   End Sub
 
   Private Sub frmConfigRoomInfo_Shown(sender As Object, e As EventArgs) Handles Me.Shown

@@ -29,7 +29,7 @@ Public Class frmDrawBox
         InitializeComponent()
 
         ' FormLoad 이벤트 코드에 초기화 코드를 추가하세요.
-        Admin.Windows.Form.LoadFormSizeFixedToolWindow(Me)
+        Common.Windows.Form.LoadFormSizeFixedToolWindow(Me)
         Call Common.Windows.Form.EnsureVisible(Me)
     End Sub
 
@@ -38,7 +38,7 @@ Public Class frmDrawBox
     ''' </summary>
     Private Sub frmConfigRoomInfo_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Call SaveOption()
-        Call Admin.Windows.Form.SaveFormSizeFixedToolWindow(Me)
+        Call Common.Windows.Form.SaveFormSizeFixedToolWindow(Me)
     End Sub
 
     Private Sub frmConfigRoomInfo_Shown(sender As Object, e As EventArgs) Handles Me.Shown

@@ -14,7 +14,7 @@ Public Class frmOptionExcelColumn
 
         ' Restore the saved size before EnsureVisible so the visibility check works on the final
         ' bounds.
-        Admin.Windows.Form.LoadFormSizeFixedToolWindow(Me)
+        Common.Windows.Form.LoadFormSizeFixedToolWindow(Me)
         Common.Windows.Form.EnsureVisible(Me)
 
 
@@ -26,7 +26,7 @@ Public Class frmOptionExcelColumn
     ''' </summary>
     Private Sub frmCalcText_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
-        Admin.Windows.Form.SaveFormSizeFixedToolWindow(Me)
+        Common.Windows.Form.SaveFormSizeFixedToolWindow(Me)
 
 
     End Sub

@@ -138,7 +138,7 @@ Public Class frmQA202
 
                         ' OrElse short-circuits, so solAreaBox is only read when a work area was
                         ' chosen, and it is never Nothing there.
-                        If nofilter OrElse cytalia.RalriLia.SolCADGeometry.gfIsContainBoxBox(solAreaBox.MinPoint,
+                        If nofilter OrElse RalriLia.RalriLiaGeometry.gfIsContainBoxBox(solAreaBox.MinPoint,
                                                                                                      solAreaBox.MaxPoint,
                                                                                                      minpoint,
                                                                                                      maxpoint) Then
@@ -179,7 +179,7 @@ Public Class frmQA202
                     Catch ex As System.Exception
                         Continue For
                     End Try
-                    If Not (nofilter OrElse cytalia.RalriLia.SolCADGeometry.gfIsContainBoxBox(solAreaBox.MinPoint,
+                    If Not (nofilter OrElse RalriLia.RalriLiaGeometry.gfIsContainBoxBox(solAreaBox.MinPoint,
                                                                                                       solAreaBox.MaxPoint,
                                                                                                       minpoint,
                                                                                                       maxpoint)) Then

@@ -432,9 +432,9 @@ Partial Public Class frmQAS
         ' cancels while it is set, so the mouse alone never opens an editor.
         _EditMouse = True
         Select Case e.Button
-            Case Windows.Forms.MouseButtons.XButton1
+            Case System.Windows.Forms.MouseButtons.XButton1
                 psGridChange(gGRIDCHANGEENUM.Up)
-            Case Windows.Forms.MouseButtons.XButton2
+            Case System.Windows.Forms.MouseButtons.XButton2
                 psGridChange(gGRIDCHANGEENUM.Down)
         End Select
     End Sub

@@ -371,13 +371,13 @@ Partial Public Class frmSanEntryDic
 
         ' This builds the Access lock file name from the database path: the same folder and base
         ' name with .ldb, so x.mdb gives x.ldb.
-        sLDBFIle = IO.Path.GetDirectoryName(sFile) & "\" & IO.Path.GetFileNameWithoutExtension(sFile) & ".ldb"
+        sLDBFIle = System.IO.Path.GetDirectoryName(sFile) & "\" & System.IO.Path.GetFileNameWithoutExtension(sFile) & ".ldb"
 
         ' A lock file that cannot be deleted is held by another open session. The import is
         ' abandoned with an "in use" message.
-        If IO.File.Exists(sLDBFIle) Then
+        If System.IO.File.Exists(sLDBFIle) Then
             Try
-                IO.File.Delete(sLDBFIle)
+                System.IO.File.Delete(sLDBFIle)
             Catch ex As Exception
                 MsgBox("'" & sFile & "' 파일이 사용중입니다.", MsgBoxStyle.Information, "산출사전 열기")
                 Exit Sub

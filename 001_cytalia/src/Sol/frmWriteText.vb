@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Runtime
 Imports cytalia.Admin
 Imports cytalia.Common
-Imports AdFormF = cytalia.Admin.Windows.Form
+Imports AdFormF = cytalia.Common.Windows.Form
 Imports CmFormF = cytalia.Common.Windows.Form
 
 Namespace Sol

@@ -41,7 +41,7 @@ Friend Class Layer
             Dim layerBIM As New LayerTableRecord
             With layerBIM
                 .Name = LayerName1
-                .Color = Util.FromColorIndex(255)
+                .Color = Common.AutoCad.Util.FromColorIndex(255)
                 .SetLayerDescription("솔빔 산출용 레이어")
 
                 sLayerTable.Add(layerBIM)
@@ -66,7 +66,7 @@ Friend Class Layer
             Dim layer_Sol_Box As New LayerTableRecord
             With layer_Sol_Box
                 .Name = LayerName1
-                .Color = Util.FromColorIndex(190)
+                .Color = Common.AutoCad.Util.FromColorIndex(190)
                 .SetLayerDescription("솔박스 레이어")
                 ' LayerTable에 추가
                 sLayerTable.Add(layer_Sol_Box)
@@ -88,7 +88,7 @@ Friend Class Layer
             Dim layer_SolAddVarBox As New LayerTableRecord
             With layer_SolAddVarBox
                 .Name = LayerName1
-                .Color = Util.FromColorIndex(210)
+                .Color = Common.AutoCad.Util.FromColorIndex(210)
                 .SetLayerDescription("솔추가변수박스 레이어")
                 sLayerTable.Add(layer_SolAddVarBox)
                 sTrans.AddNewlyCreatedDBObject(layer_SolAddVarBox, True)
@@ -113,7 +113,7 @@ Friend Class Layer
             Dim Layer As New LayerTableRecord
             With Layer
                 .Name = LayerName
-                .Color = Util.FromColorIndex(255)
+                .Color = Common.AutoCad.Util.FromColorIndex(255)
                 If IsSolTypeLayer(LayerName) Then
                     .LineWeight = LineWeight.LineWeight040
                 End If
@@ -142,7 +142,7 @@ Friend Class Layer
             Dim Layer As New LayerTableRecord
             With Layer
                 .Name = LayerName
-                .Color = Util.FromColorIndex(ColorIndex)
+                .Color = Common.AutoCad.Util.FromColorIndex(ColorIndex)
                 If IsSolTypeLayer(LayerName) Then
                     .LineWeight = LineWeight.LineWeight040
                 End If
@@ -488,7 +488,7 @@ Friend Class Layer
         ' The setting defaults to "1", so line weight display is turned on unless it was set
         ' otherwise.
         If GetSetting("SOLNETAPI", "Config", "LineWeightOnAtNumberLayerCommand", "1") = "1" Then
-            Util.LineWeightDisplay(CadDB, True)
+            Common.AutoCad.Util.LineWeightDisplay(CadDB, True)
         End If
 
         '현재레이어 지정
@@ -601,7 +601,7 @@ Friend Class Layer
     ''' </summary>
     Private Shared Function GetLayerColorByNotDuplicate(LayerNumber As Integer) As Color
         If LayerNumber <= 255 Then
-            Return Util.FromColorIndex(LayerNumber)
+            Return Common.AutoCad.Util.FromColorIndex(LayerNumber)
         Else
             Return pfGetLayerColorByNotDuplicate(LayerNumber)
         End If

@@ -429,10 +429,10 @@ Namespace Common.AutoCad
             If Parallel(PointA1, PointA2, PointB1, PointB2, 0.0001) = False Then Return False
             ' After the parallel test, one endpoint of either pair within 0.0001 of the other
             ' pair's line is enough, so segments that only touch end to end count as overlapping.
-            If cytalia.RalriLia.SolCADGeometry.gfGetDistanceLineToPoint(PointA1, PointA2, PointB1) < 0.0001 OrElse
-               cytalia.RalriLia.SolCADGeometry.gfGetDistanceLineToPoint(PointA1, PointA2, PointB2) < 0.0001 OrElse
-               cytalia.RalriLia.SolCADGeometry.gfGetDistanceLineToPoint(PointB1, PointB2, PointA1) < 0.0001 OrElse
-               cytalia.RalriLia.SolCADGeometry.gfGetDistanceLineToPoint(PointB1, PointB2, PointA2) < 0.0001 Then Return True
+            If RalriLia.RalriLiaGeometry.gfGetDistanceLineToPoint(PointA1, PointA2, PointB1) < 0.0001 OrElse
+               RalriLia.RalriLiaGeometry.gfGetDistanceLineToPoint(PointA1, PointA2, PointB2) < 0.0001 OrElse
+               RalriLia.RalriLiaGeometry.gfGetDistanceLineToPoint(PointB1, PointB2, PointA1) < 0.0001 OrElse
+               RalriLia.RalriLiaGeometry.gfGetDistanceLineToPoint(PointB1, PointB2, PointA2) < 0.0001 Then Return True
             Return False
         End Function
 #End Region
@@ -445,8 +445,8 @@ Namespace Common.AutoCad
         Public Shared Function OverlapContains(ByVal BigPoint1 As Point3d, ByVal BigPoint2 As Point3d, ByVal SmallPoint1 As Point3d, ByVal SmallPoint2 As Point3d) As Boolean
             If Parallel(BigPoint1, BigPoint2, SmallPoint1, SmallPoint2, 0.0001) = False Then Return False
             ' Both ends of the small pair must lie within 0.0001 of the big pair's line.
-            If cytalia.RalriLia.SolCADGeometry.gfGetDistanceLineToPoint(BigPoint1, BigPoint2, SmallPoint1) < 0.0001 AndAlso
-               cytalia.RalriLia.SolCADGeometry.gfGetDistanceLineToPoint(BigPoint1, BigPoint2, SmallPoint2) < 0.0001 Then Return True
+            If RalriLia.RalriLiaGeometry.gfGetDistanceLineToPoint(BigPoint1, BigPoint2, SmallPoint1) < 0.0001 AndAlso
+               RalriLia.RalriLiaGeometry.gfGetDistanceLineToPoint(BigPoint1, BigPoint2, SmallPoint2) < 0.0001 Then Return True
             Return False
         End Function
 #End Region
@@ -456,7 +456,7 @@ Namespace Common.AutoCad
             Return IsOnLine(Point1, Point2, CheckPoint, 0.0001)
         End Function
         Public Shared Function IsOnLine(ByVal Point1 As Point3d, ByVal Point2 As Point3d, ByVal CheckPoint As Point3d, ByVal Tolerance As Double) As Boolean
-            Return cytalia.RalriLia.SolCADGeometry.gfGetDistanceLineToPoint(Point1, Point2, CheckPoint) < Tolerance
+            Return RalriLia.RalriLiaGeometry.gfGetDistanceLineToPoint(Point1, Point2, CheckPoint) < Tolerance
         End Function
 #End Region
 #Region "■ポイントが円弧上判断"

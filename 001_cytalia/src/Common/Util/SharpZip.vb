@@ -43,11 +43,11 @@ Public Class SharpZip
         Try
             For Each _ZipEntry As ZipEntry In _ZipFile
                 Dim instream As System.IO.Stream = _ZipFile.GetInputStream(_ZipEntry)
-                Dim sTemp As String = sInstallPath & "\" & IO.Path.GetFileName(_ZipEntry.Name)
+                Dim sTemp As String = sInstallPath & "\" & System.IO.Path.GetFileName(_ZipEntry.Name)
 
                 ' pfMakeFile opens with File.OpenWrite, which does not truncate. Deleting first
                 ' keeps bytes of a longer old file from remaining at the end.
-                If IO.File.Exists(sTemp) Then IO.File.Delete(sTemp)
+                If System.IO.File.Exists(sTemp) Then System.IO.File.Delete(sTemp)
                 pfMakeFile(instream, sTemp)
             Next
 
@@ -131,13 +131,13 @@ Public Class SharpZip
     Public Shared Sub WriteDBBinaryField(sRS As Microsoft.Office.Interop.Access.Dao.Recordset, sFile As String)
         ' For example, dir\plan.dwg gives dir, then the separator, then plan.zip.
         Dim sZip As String = Path.GetDirectoryName(sFile) & SolGlobal.gDirSep & Path.GetFileNameWithoutExtension(sFile) & ".zip"
-        If IO.File.Exists(sZip) = True Then IO.File.Delete(sZip)
+        If System.IO.File.Exists(sZip) = True Then System.IO.File.Delete(sZip)
 
         Dim sUnZipFiles(0) As String
         sUnZipFiles(0) = sFile
         If gfZip(sZip, sUnZipFiles) = False Then Exit Sub
 
-        IO.File.Delete(sFile)
+        System.IO.File.Delete(sFile)
 
         Dim iLength As Integer
         Dim Data() As Byte = New Byte(1023999) {}
@@ -159,7 +159,7 @@ Public Class SharpZip
         Loop
         StreamRead.Close()
 
-        IO.File.Delete(sZip)
+        System.IO.File.Delete(sZip)
     End Sub
 
 End Class

@@ -78,8 +78,8 @@ Class Box
             ' so index 2.
             Dim Index = If(p.ShortSide * 2 < p.LongSide, 1, 2)
 
-            Dim A = p.ShortSide * Unit.Length
-            Dim B = p.LongSide * Unit.Length
+            Dim A = p.ShortSide * Common.AutoCad.Unit.Length
+            Dim B = p.LongSide * Common.AutoCad.Unit.Length
 
             If Not A = 0 AndAlso Not B = 0 Then
                 Dim Boxs As BoundingBox2D()
@@ -116,8 +116,8 @@ Class Box
     Public Function GetGirderBoxList(Point As Point2D, GirderList As List(Of Girder)) As List(Of LayerBox)
         Dim LayerBoxList As New List(Of LayerBox)
         For Each p In GirderList
-            Dim Length = p.Length * Unit.Length
-            Dim ConstW = p.ConstantWidth * Unit.Length
+            Dim Length = p.Length * Common.AutoCad.Unit.Length
+            Dim ConstW = p.ConstantWidth * Common.AutoCad.Unit.Length
 
             '칸단 계산시 문제점 때문에 임시로 만듦...
             Dim A = Length
@@ -163,8 +163,8 @@ Class Box
     Public Function GetWallBoxList(Point As Point2D, WallList As List(Of Wall)) As List(Of LayerBox)
         Dim LayerBoxList As New List(Of LayerBox)
         For Each p In WallList
-            Dim Length = p.Length * Unit.Length
-            Dim Thickness = p.Thickness * Unit.Length
+            Dim Length = p.Length * Common.AutoCad.Unit.Length
+            Dim Thickness = p.Thickness * Common.AutoCad.Unit.Length
             Dim SC = CalcFormula(p.GetValue("C"))
             Dim SD = CalcFormula(p.GetValue("D"))
             Dim SE = CalcFormula(p.GetValue("E"))
@@ -184,8 +184,8 @@ Class Box
             ' Gives each slab an equal-area rectangle whose width is ShortSide: Area 12 and
             ' ShortSide 3 give Length 4. A ShortSide of zero makes Decimal.Divide throw
             ' DivideByZeroException.
-            Dim Length = Decimal.Divide(p.Area, p.ShortSide) * Unit.Length
-            Dim Thickness = p.ShortSide * Unit.Length
+            Dim Length = Decimal.Divide(p.Area, p.ShortSide) * Common.AutoCad.Unit.Length
+            Dim Thickness = p.ShortSide * Common.AutoCad.Unit.Length
 
             Dim SC = CalcFormula(p.GetValue("C"))
             Dim SD = CalcFormula(p.GetValue("D"))
@@ -213,11 +213,11 @@ Class Box
     Public Function GetPillarBoxList(Point As Point2D, PolygonList As List(Of Pillar)) As List(Of LayerBox)
         Dim LayerBoxList As New List(Of LayerBox)
         For Each p In PolygonList
-            Dim Length = p.Length * Unit.Length
-            Dim Thickness = p.Thickness * Unit.Length
+            Dim Length = p.Length * Common.AutoCad.Unit.Length
+            Dim Thickness = p.Thickness * Common.AutoCad.Unit.Length
 
-            Dim Hori = p.SumRebarHori * Unit.Length
-            Dim Vert = p.SumRebarVert * Unit.Length
+            Dim Hori = p.SumRebarHori * Common.AutoCad.Unit.Length
+            Dim Vert = p.SumRebarVert * Common.AutoCad.Unit.Length
 
             Dim SC = CalcFormula(p.GetValue("E"))
             Dim SD = CalcFormula(p.GetValue("F"))

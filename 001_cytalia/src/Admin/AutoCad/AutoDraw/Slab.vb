@@ -123,10 +123,10 @@ Friend Class Slab
         _Centroid = CPolyline.GetCentroid
         ' Area is divided by Unit.Area and rounded away from zero at DecPoint digits. For example,
         ' with DecPoint 2, 2.345 becomes 2.35.
-        _Area = Math.Round(Polyline.Area / Unit.Area, DecPoint, MidpointRounding.AwayFromZero)
+        _Area = Math.Round(Polyline.Area / Common.AutoCad.Unit.Area, DecPoint, MidpointRounding.AwayFromZero)
         '장단변
-        Dim firsthorizontal As Double = Util.GetHorizontal(Polyline)
-        Dim firstvertical As Double = Util.GetVertical(Polyline)
+        Dim firsthorizontal As Double = Common.AutoCad.Util.GetHorizontal(Polyline)
+        Dim firstvertical As Double = Common.AutoCad.Util.GetVertical(Polyline)
         Dim firstarea As Double = Polyline.Area
         ' LongSide and ShortSide are still zero at this point. Their real values come back from
         ' GetLongShortSideForUnit.
@@ -137,7 +137,7 @@ Friend Class Slab
         _ShortSide = shortsideforunit
         _LongSide = longsideforunit
 
-        _Thickness = Math.Round(Polyline.Thickness / Unit.Length, DecPoint, MidpointRounding.AwayFromZero)
+        _Thickness = Math.Round(Polyline.Thickness / Common.AutoCad.Unit.Length, DecPoint, MidpointRounding.AwayFromZero)
 
         AddPropShared(Trans, Polyline)
     End Sub
@@ -150,8 +150,8 @@ Friend Class Slab
         _CPolyline = New cPolyline(Circle)
         _Centroid = CPolyline.GetCentroid
         ' For circles, long and short sides are not computed and stay zero.
-        _Area = Math.Round(Circle.Area / Unit.Area, DecPoint, MidpointRounding.AwayFromZero)
-        _Thickness = Math.Round(Circle.Thickness / Unit.Length, DecPoint, MidpointRounding.AwayFromZero)
+        _Area = Math.Round(Circle.Area / Common.AutoCad.Unit.Area, DecPoint, MidpointRounding.AwayFromZero)
+        _Thickness = Math.Round(Circle.Thickness / Common.AutoCad.Unit.Length, DecPoint, MidpointRounding.AwayFromZero)
 
         AddPropShared(Trans, Circle)
     End Sub
@@ -162,7 +162,7 @@ Friend Class Slab
 
         _CPolyline = New cPolyline(Ellipse)
         _Centroid = CPolyline.GetCentroid
-        _Area = Math.Round(Ellipse.Area / Unit.Area, DecPoint, MidpointRounding.AwayFromZero)
+        _Area = Math.Round(Ellipse.Area / Common.AutoCad.Unit.Area, DecPoint, MidpointRounding.AwayFromZero)
         ' Ellipse thickness is always zero.
         _Thickness = 0
 

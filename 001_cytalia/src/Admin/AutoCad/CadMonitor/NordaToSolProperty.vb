@@ -42,7 +42,7 @@ Friend Class NordaToSolProperty
             Try
                 Dim Ed = Application.DocumentManager.MdiActiveDocument.Editor
                 RemoveHandler Ed.PointMonitor, AddressOf Monitor
-                Util.SetDynmode(_Dynmode)
+                Common.AutoCad.Util.SetDynmode(_Dynmode)
                 UnHighlight(Ed)
             Catch
             End Try
@@ -69,8 +69,8 @@ Friend Class NordaToSolProperty
         Dim Msg = "솔 속성"
         Dim Ed = Application.DocumentManager.MdiActiveDocument.Editor
         ' Dynamic input stays off during the pick. The previous value is restored in RemoveHandle.
-        _Dynmode = Util.GetDynmode
-        Util.SetDynmode(False)
+        _Dynmode = Common.AutoCad.Util.GetDynmode
+        Common.AutoCad.Util.SetDynmode(False)
         AddHandler Ed.PointMonitor, AddressOf Monitor
         _AddedHandle = True
 
@@ -202,7 +202,7 @@ Friend Class NordaToSolProperty
                         If TypeOf Entity Is BlockReference Then
                             ' Block references take colour index 255 instead of their layer
                             ' colour.
-                            Color = Util.FromColorIndex(255)
+                            Color = Common.AutoCad.Util.FromColorIndex(255)
                         Else
                             Color = Layer.Color
                         End If

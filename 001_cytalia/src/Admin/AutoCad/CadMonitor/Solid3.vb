@@ -39,10 +39,10 @@ Class Solid3
     Private Sub RemoveHandle()
         If _AddedHandle Then
             ClearDrawnGraphics()
-            Util.SetOSMODE(_OSMODE)
+            Common.AutoCad.Util.SetOSMODE(_OSMODE)
             Try
                 RemoveHandler Application.DocumentManager.MdiActiveDocument.Editor.PointMonitor, AddressOf Monitor
-                Util.SetDynmode(_Dynmode)
+                Common.AutoCad.Util.SetDynmode(_Dynmode)
             Catch
             End Try
         End If
@@ -52,13 +52,13 @@ Class Solid3
 
         Dim Msg = "3D Solid 면적"
         Dim Ed = Application.DocumentManager.MdiActiveDocument.Editor
-        _Dynmode = Util.GetDynmode
-        Util.SetDynmode(False)
+        _Dynmode = Common.AutoCad.Util.GetDynmode
+        Common.AutoCad.Util.SetDynmode(False)
         AddHandler Ed.PointMonitor, AddressOf Monitor
-        _OSMODE = Util.GetOSMODE
+        _OSMODE = Common.AutoCad.Util.GetOSMODE
         ' Object snap is off so that ComputedPoint follows the cursor rather than a snap point.
         ' The old mode is restored in RemoveHandle.
-        Util.SetOSMODE(OsModes.None)
+        Common.AutoCad.Util.SetOSMODE(OsModes.None)
         _AddedHandle = True
 
         Version.TurnForcedPickOn(Ed)
@@ -104,7 +104,7 @@ Class Solid3
 
     Private Function GetAreaByDec(ByVal Value As Decimal) As Decimal
         ' Rounds half away from zero, so 2.345 at two places becomes 2.35, not 2.34.
-        Return Math.Round(Value / Unit.Area, _DecPoint, MidpointRounding.AwayFromZero)
+        Return Math.Round(Value / Common.AutoCad.Unit.Area, _DecPoint, MidpointRounding.AwayFromZero)
     End Function
 
     Private Function GetFaceArea(ByVal Solid3 As Solid3d, ByVal Point As Point3d) As Decimal
