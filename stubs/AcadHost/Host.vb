@@ -194,6 +194,7 @@ Public Module Program
         Console.InputEncoding = New System.Text.UTF8Encoding(False)
         Console.OutputEncoding = New System.Text.UTF8Encoding(False)
         Dim h As New Host With {.Echo = Console.IsInputRedirected, .Output = Console.Out}
+        HostIO.CloseFormsAtEnd = True
         If args.Length > 1 AndAlso Not File.Exists(args(1)) Then
             Console.Error.WriteLine("drawing not found: " & args(1))
             Return 1

@@ -2,6 +2,7 @@
 ' linetypes, dimension styles, views, UCSs, registered applications, viewports).
 Imports Autodesk.AutoCAD.Colors
 Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.AutoCAD.GraphicsInterface
 Imports Autodesk.AutoCAD.Runtime
 
 Namespace Autodesk.AutoCAD.DatabaseServices
@@ -263,8 +264,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property TextSize As Double
         Public Property XScale As Double = 1
         Public Property ObliquingAngle As Double
+        Public Property Font As New FontDescriptor("", False, False, 0, 0)
         Friend Overrides Sub WriteFields(f As DwgFiler)
             MyBase.WriteFields(f)
+            If Font.TypeFace <> "" Then f.Write("typeface", Font.TypeFace)
+            If Font.Bold Then f.Write("bold", True)
+            If Font.Italic Then f.Write("italic", True)
             f.Write("font", FileName)
             If BigFontFileName <> "" Then f.Write("bigfont", BigFontFileName)
             If TextSize <> 0 Then f.Write("size", TextSize)
@@ -275,6 +280,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             MyBase.ReadFields(f)
             FileName = f.Str("font", FileName) : BigFontFileName = f.Str("bigfont", "")
             TextSize = f.Dbl("size") : XScale = f.Dbl("xscale", 1) : ObliquingAngle = f.Dbl("oblique")
+            Font = New FontDescriptor(f.Str("typeface", ""), f.Bool("bold"), f.Bool("italic"), 0, 0)
         End Sub
     End Class
 
@@ -354,5 +360,21 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public Class ViewportTableRecord
         Inherits SymbolTableRecord
     End Class
+
+End Namespace
+
+Namespace Autodesk.AutoCAD.GraphicsInterface
+
+    ''' <summary>The font of a text style (kept here with TextStyleTableRecord.Font, its only user).</summary>
+    Public Structure FontDescriptor
+        Public Sub New(typeface As String, bold As Boolean, italic As Boolean, characterSet As Integer, pitchAndFamily As Integer)
+            Me.TypeFace = typeface : Me.Bold = bold : Me.Italic = italic : Me.CharacterSet = characterSet : Me.PitchAndFamily = pitchAndFamily
+        End Sub
+        Public ReadOnly Property TypeFace As String
+        Public ReadOnly Property Bold As Boolean
+        Public ReadOnly Property Italic As Boolean
+        Public ReadOnly Property CharacterSet As Integer
+        Public ReadOnly Property PitchAndFamily As Integer
+    End Structure
 
 End Namespace

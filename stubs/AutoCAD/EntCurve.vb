@@ -431,7 +431,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     ''' Lengths and closest points on a fine polygon (1024 pieces a turn).</summary>
     Public Class Ellipse
         Inherits Curve
-        Private _c As Point3d, _major As Vector3d = Vector3d.XAxis, _ratio As Double = 1, _p0 As Double, _p1 As Double = 2 * Math.PI
+        Friend _c As Point3d, _major As Vector3d = Vector3d.XAxis, _ratio As Double = 1, _p0 As Double, _p1 As Double = 2 * Math.PI
         Private _normal As Vector3d = Vector3d.ZAxis
         Private Const N As Integer = 1024
         Public Sub New()

@@ -86,8 +86,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 _pos = value
             End Set
         End Property
+        ''' <summary>The point an aligned text hangs on; for left/base text (which has none) its Position.</summary>
         Public Property AlignmentPoint As Point3d
             Get
+                If _hm = TextHorizontalMode.TextLeft AndAlso _vm = TextVerticalMode.TextBase Then Return _pos
                 Return _align
             End Get
             Set(value As Point3d)
@@ -202,6 +204,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return _style
             End Get
         End Property
+        Friend Overrides Sub MapRecs(src As Database, map As Func(Of ObjectId, ObjectId))
+            MyBase.MapRecs(src, map) : map(RecId(src.TextStyleTableId, _style))
+        End Sub
         Friend Overrides Sub SetDefaults(db As Database)
             If Not db.Textstyle.IsNull Then _style = RecName(db.Textstyle)
         End Sub
@@ -363,6 +368,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Dim w = If(_w > 0, _w, ActualWidth), h = ActualHeight
             Return TextGeo.Local(_loc, _rot, -col * w / 2, row * h / 2)
         End Function
+        Friend Overrides Sub MapRecs(src As Database, map As Func(Of ObjectId, ObjectId))
+            MyBase.MapRecs(src, map) : map(RecId(src.TextStyleTableId, _style))
+        End Sub
         Friend Overrides Sub SetDefaults(db As Database)
             If Not db.Textstyle.IsNull Then _style = RecName(db.Textstyle)
         End Sub
@@ -377,14 +385,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             _rot = TextGeo.TurnedAngle(_rot, m) : _loc = _loc.TransformBy(m)
             Dim sc = Seg.ScaleOf(m) : _h *= sc : _w *= sc
         End Sub
-        ''' <summary>One DBText a line, left aligned at the line's base.</summary>
+        ''' <summary>One DBText a line (left/base aligned), placed in the box as the attachment puts it.</summary>
         Public Overrides Sub Explode(entitySet As DBObjectCollection)
-            Dim tl = TopLeft(), ls = Lines()
+            Dim tl = TopLeft(), ls = Lines(), col = (CInt(_att) - 1) Mod 3, w = If(_w > 0, _w, ActualWidth)
             For i = 0 To ls.Count - 1
                 If ls(i).Length = 0 Then Continue For
                 Dim t As New DBText With {._text = ls(i), ._h = _h, ._rot = _rot, ._style = _style}
                 t.SetPropertiesFrom(Me)
-                t._pos = TextGeo.Local(tl, _rot, 0, -(_h + i * _h * 5 / 3)) : t._align = t._pos
+                t._pos = TextGeo.Local(tl, _rot, col * (w - TextGeo.Width(ls(i), _h, 1)) / 2, -(_h + i * _h * 5 / 3)) : t._align = t._pos
                 entitySet.Add(t)
             Next
         End Sub

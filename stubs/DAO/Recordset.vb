@@ -31,6 +31,7 @@ Namespace Microsoft.Office.Interop.Access.Dao
         Private _edit As EditModeEnum = EditModeEnum.dbEditNone
         Private _buf() As Object
         Private _editRow As Row
+        Private _defaults() As Object
 
         Friend Sub New(ByVal db As Database, ByVal table As String, ByVal sql As String)
             Me.Db = db
@@ -347,16 +348,15 @@ Namespace Microsoft.Office.Interop.Access.Dao
         Public Sub AddNew()
             CheckUpdatable()
             Sync()
-            ReDim _buf(_fields.Count - 1)
+            If _defaults Is Nothing Then
+                ReDim _defaults(_fields.Count - 1)
+                For i As Integer = 0 To _fields.Count - 1
+                    _defaults(i) = If(_fields.Items(i).TableName Is Nothing, DBNull.Value, _fields.Items(i).NewValue())
+                Next
+            End If
+            _buf = CType(_defaults.Clone(), Object())
             For i As Integer = 0 To _fields.Count - 1
-                Dim f As Field = _fields.Items(i)
-                If f.AutoIncr Then
-                    _buf(i) = NextCounter(f.Name)
-                ElseIf f.TableName IsNot Nothing Then
-                    _buf(i) = f.NewValue()
-                Else
-                    _buf(i) = DBNull.Value
-                End If
+                If _fields.Items(i).AutoIncr Then _buf(i) = NextCounter(_fields.Items(i).Name)
             Next
             _edit = EditModeEnum.dbEditAdd
         End Sub
@@ -403,8 +403,12 @@ Namespace Microsoft.Office.Interop.Access.Dao
                     Db.Conn.Exec(sql, vals.ToArray())
                     Dim row As New Row With {.Rid = CLng(Db.Conn.Rows("SELECT last_insert_rowid()")(0)(0)), .V = _buf}
                     Dim wasEof As Boolean = _pos >= _rows.Count
-                    _rows.Add(row)
-                    If _isTable Then SortRows()
+                    If _isTable AndAlso _indexCols IsNot Nothing Then
+                        Dim at As Integer = _rows.BinarySearch(row, Comparer(Of Row).Create(AddressOf RowCompare))
+                        _rows.Insert(If(at < 0, Not at, at), row)
+                    Else
+                        _rows.Add(row)
+                    End If
                     _pos = If(cur IsNot Nothing, _rows.IndexOf(cur), If(wasEof, _rows.Count, Math.Max(_pos, 0)))
                 ElseIf cols.Count > 0 Then
                     Dim sets As New List(Of String)

@@ -24,13 +24,13 @@ Namespace Admin
 
         ''' <summary>
         ''' Path 아래 행들을 합산한다.
-        ''' IsMain(산출 트리): 공종(1,2)은 하위 경로로 내려가고, 각 행은 자기 수량으로 합산된다.
-        ''' 산목(산출의 세부): 행 수량 × Qty(상위 산출 수량).
+        ''' 각 행은 행 수량 × Qty(상위 공종/산출의 수량) 로 합산된다. 산목(IsMain=False)에서는 곱한 수량을 산출 소수점(_SanFormat)으로 반올림한다.
+        ''' 공종(1,2)은 하위 경로로 내려간다.
         ''' 품목/목록(3,5)은 AddRecord, 산출(4)은 산목의 "\자재코드\" 로 내려간다. 수량 0 인 행은 건너뛴다.
         ''' </summary>
         Private Sub SumLoop(ByVal RS As Access.Dao.Recordset, ByVal IsMain As Boolean, ByVal Path As String, ByVal Qty As Decimal)
             For Each Row In GetRows(RS, Path)
-                Dim RowQty As Decimal = If(IsMain, Row.Item3, Row.Item3 * Qty)
+                Dim RowQty As Decimal = If(IsMain, Row.Item3 * Qty, Common.Util.MathUtil.Round(Row.Item3 * Qty, _SanFormat, MidpointRounding.AwayFromZero))
                 Select Case Row.Item2
                     Case "1"c, "2"c
                         SumLoop(RS, IsMain, Path & Row.Item1 & "\", RowQty)

@@ -125,19 +125,19 @@ Friend Class Code
         ' Each property holds "total length|head", and the tail length is the total minus the head
         ' length: "11|AB" gives head "AB" and a 9-digit tail. The first part becomes a number by
         ' implicit conversion, and a value without "|" makes Strs(1) throw.
-        Strs = CStr(DB.Properties("MCreate_General").Value).Split("|", StringSplitOptions.None)
+        Strs = CStr(DB.Properties("MCreate_General").Value).Split({"|"}, StringSplitOptions.None)
         ItemHead = Strs(1)
         ItemTailLen = Strs(0) - Strs(1).Length
 
-        Strs = CStr(DB.Properties("MCreate_SanPack").Value).Split("|", StringSplitOptions.None)
+        Strs = CStr(DB.Properties("MCreate_SanPack").Value).Split({"|"}, StringSplitOptions.None)
         SanHead = Strs(1)
         SanTailLen = Strs(0) - Strs(1).Length
 
-        Strs = CStr(DB.Properties("MCreate_Pack").Value).Split("|", StringSplitOptions.None)
+        Strs = CStr(DB.Properties("MCreate_Pack").Value).Split({"|"}, StringSplitOptions.None)
         ListHead = Strs(1)
         ListTailLen = Strs(0) - Strs(1).Length
 
-        Strs = CStr(DB.Properties("MCreate_Tag").Value).Split("|", StringSplitOptions.None)
+        Strs = CStr(DB.Properties("MCreate_Tag").Value).Split({"|"}, StringSplitOptions.None)
         TagHead = Strs(1)
         TagTailLen = Strs(0) - Strs(1).Length
 
@@ -426,7 +426,7 @@ Friend Class Code
             ' Paths end in "\", so the last split element is empty and the one before it is the
             ' last segment: "\A01\B02\" gives "B02". A child's code is that parent code followed
             ' by a kind text, and at the root nothing is put in front.
-            Dim Strs() As String = Path.Split("\", StringSplitOptions.None)
+            Dim Strs() As String = Path.Split({"\"}, StringSplitOptions.None)
             ParentPath = Strs(Strs.Length - 2)
         End If
 
@@ -483,7 +483,7 @@ Friend Class Code
         If Path = "\" Then
             ParentPath = String.Empty
         Else
-            Dim Strs() As String = Path.Split("\", StringSplitOptions.None)
+            Dim Strs() As String = Path.Split({"\"}, StringSplitOptions.None)
             ParentPath = Strs(Strs.Length - 2)
         End If
 
@@ -636,7 +636,7 @@ Friend Class Code
         ElseIf ParentKind = KindEnum.Kind Then
             ParentPath = String.Empty
         Else
-            Dim Strs() As String = Path.Split("\", StringSplitOptions.None)
+            Dim Strs() As String = Path.Split({"\"}, StringSplitOptions.None)
             ParentPath = Strs(Strs.Length - 2)
         End If
 
@@ -958,7 +958,7 @@ Friend Class Code
         ' Only the first comma field is read: "3,abc" gives 3, and an empty or blank first field
         ' gives -1. A non-numeric first field makes Integer.Parse throw, and a Nothing RemarkText
         ' makes Split throw.
-        Dim Strs() As String = RemarkText.Split(",", StringSplitOptions.None)
+        Dim Strs() As String = RemarkText.Split({","}, StringSplitOptions.None)
 
         If Strs Is Nothing OrElse String.IsNullOrWhiteSpace(Strs(0)) Then Return -1
 

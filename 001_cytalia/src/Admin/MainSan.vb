@@ -278,7 +278,7 @@ Namespace Admin
 
     Public Shared Function GetSanKindAtLastLevel(ParentForm As Form, FileName As String) As String
         Dim f As New frmSelectSanKind
-        f.SolProjectFile = FileName
+        f.PrinevikProjectFile = FileName
 
         If ParentForm Is Nothing Then
             f.ShowDialog()
@@ -297,7 +297,7 @@ Namespace Admin
     ''' Entries are not trimmed.
     ''' </summary>
     Public Shared Function GetRemarkLayerNames(RemarkText As String) As String()
-        Dim LayerNames As String() = RemarkText.Split(",", StringSplitOptions.None)
+        Dim LayerNames As String() = RemarkText.Split({","}, StringSplitOptions.None)
         If LayerNames Is Nothing OrElse (LayerNames.Length = 1 AndAlso LayerNames(0).Length = 0) Then Return Nothing
         Return LayerNames
     End Function
@@ -335,7 +335,7 @@ Namespace Admin
             If cText.EndsWith(vbCrLf) Then cText = cText.Remove(cText.Length - 1)
             cText = cText.Replace(vbCr, String.Empty)
 
-            Return cText.Split(vbLf, StringSplitOptions.None)
+            Return cText.Split({vbLf}, StringSplitOptions.None)
         Catch ex As Exception
             Return Nothing
         End Try

@@ -7,6 +7,7 @@ Imports cytalia.Admin.[Structure]
 Imports cytalia.PelroVan.[Global]
 Imports cytalia.Sol
 Imports cytalia.Common
+Imports Recordset = Microsoft.Office.Interop.Access.Dao.Recordset
 
 Namespace PelroVan
 Friend Class Util
@@ -346,8 +347,8 @@ Friend Class Util
         ' With an empty list Source.dat is left alone. OtherFunc stays 0, so 소스파일 is cleared
         ' rather than filled from an old file.
         If SolDrawItemList.Count > 0 Then
-            Dim vStream As IO.FileStream = Nothing, BufferList As List(Of Byte) = Nothing
-            vStream = New IO.FileStream(VFullName, IO.FileMode.Create)
+            Dim vStream As System.IO.FileStream = Nothing, BufferList As List(Of Byte) = Nothing
+            vStream = New System.IO.FileStream(VFullName, IO.FileMode.Create)
             BufferList = New List(Of Byte)()
             BufferList.AddRange([Global].EncodingUnicode.GetBytes("2019.02.16"))
             For Each item As SolDrawItem In SolDrawItemList

@@ -321,7 +321,7 @@ Public Class frmAutoCadNordaToCode
         End If
 
 
-        Dim Project As New PrinevikProject
+        Dim Project As New SolProject
 
         Project.Open(_MainFile, _MainSubFile)
 
@@ -391,7 +391,7 @@ Public Class frmAutoCadNordaToCode
 
                 psSanWork(TmpFile2)
 
-                Dim ResetData As New cytalia.Prinevik.Database.ResetFormulaLineAndLength(Sol.SolGlobal.gMainDB, Sol.SolGlobal.gMainSanRS)
+                Dim ResetData As New cytalia.Sol.Database.ResetFormulaLineAndLength(Sol.SolGlobal.gMainDB, Sol.SolGlobal.gMainSanRS)
 
                 ResetData.Run()
 

@@ -294,7 +294,7 @@ Public Class frmQA196
     If Me.tscWorkArea.SelectedIndex = 0 Then
       AreaBox = Nothing
     Else
-      Dim CurrentBox As SolAreaBox = Me._PrinevikAreaList(Me.tscWorkArea.SelectedIndex - 1)
+      Dim CurrentBox As SolAreaBox = Me._SolAreaList(Me.tscWorkArea.SelectedIndex - 1)
       AreaBox = New SolAreaBox(CurrentBox.MinPoint, CurrentBox.MaxPoint, String.Empty)
     End If
 
@@ -636,7 +636,7 @@ Public Class frmQA196
 
         Else
 
-          Dim Target As SolAreaBox = Me._PrinevikAreaList(AreaComboIndex - 1)
+          Dim Target As SolAreaBox = Me._SolAreaList(AreaComboIndex - 1)
           Dim MinPoint As Point3d
           Dim MaxPoint As Point3d
 
@@ -700,7 +700,7 @@ Public Class frmQA196
           GetAll = True
           Target = Nothing
         Else
-          Dim CurrentBox As SolAreaBox = Me._PrinevikAreaList(AreaComboIndex - 1)
+          Dim CurrentBox As SolAreaBox = Me._SolAreaList(AreaComboIndex - 1)
           Target = New SolAreaBox(CurrentBox.MinPoint, CurrentBox.MaxPoint, String.Empty)
         End If
 
@@ -772,7 +772,7 @@ Public Class frmQA196
           GetAll = True
           Target = Nothing
         Else
-          Dim CurrentBox As SolAreaBox = Me._PrinevikAreaList(AreaComboIndex - 1)
+          Dim CurrentBox As SolAreaBox = Me._SolAreaList(AreaComboIndex - 1)
           Target = New SolAreaBox(CurrentBox.MinPoint, CurrentBox.MaxPoint, String.Empty)
         End If
 

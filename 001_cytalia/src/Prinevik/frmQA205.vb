@@ -166,7 +166,7 @@ Public Class frmQA205
     Private Function GetSymbolList(Editor As Editor, Trans As Transaction) As List(Of DBText)
 
         Dim v_Select As New Admin.AutoCad.SolSelect
-        Return v_Select.GetPrinevikSymbolList(Editor, Trans, GetComboWorkArea, Nothing)
+        Return v_Select.GetSolSymbolList(Editor, Trans, GetComboWorkArea, Nothing)
 
     End Function
 
@@ -390,7 +390,7 @@ Public Class frmQA205
                     v_Trans.Commit()
 
                     ' Runs only after Commit, on the ids that were just erased.
-                    ReclaimMemory(v_Editor, v_EraseIds)
+                    Common.AutoCad.Erase.ReclaimMemory(v_Editor, v_EraseIds)
 
                     v_Editor.UpdateScreen()
                     gsProgress(Me, 100)

@@ -127,7 +127,7 @@ Partial Public Class frmSanEntryDic
 		Dim sAssAry(255) As String
 
 		For k As Integer = 0 To 255
-			sAssAry(k) = Excel.ColumntoAlpha(k + 1) & ":"
+			sAssAry(k) = Common.Excel.ColumntoAlpha(k + 1) & ":"
 		Next
 
 		Dim iDiv As Double = 1000.0#

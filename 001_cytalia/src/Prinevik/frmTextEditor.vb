@@ -217,7 +217,7 @@ Public Class frmTextEditor
     Private Function SplitNumbersByComma(ByVal NumberString As String) As String()
         ' "1, 2.5" gives "1" and "2.5" after trimming. An empty string gives one empty item, which
         ' IsNumerics rejects.
-        Dim Numbers As String() = NumberString.Split(",", StringSplitOptions.None)
+        Dim Numbers As String() = NumberString.Split({","}, StringSplitOptions.None)
         If Numbers Is Nothing Then
             Return Nothing
         End If
@@ -313,7 +313,7 @@ Public Class frmTextEditor
 
     Private Sub Calc()
         Dim DecKind As Integer = GetDecKind()
-        txtValue.Text = CStr(Round(CDec(gCalc.Evaluate(txtFormula.Text)), CInt(cboDec.Text), CType(DecKind, MathF.RoundMode)))
+        txtValue.Text = CStr(MathF.Round(CDec(gCalc.Evaluate(txtFormula.Text)), CInt(cboDec.Text), CType(DecKind, MathF.RoundMode)))
     End Sub
 
     Private Sub optDec_CheckedChanged(sender As Object, e As EventArgs) Handles optDecDown.CheckedChanged, optDecUp.CheckedChanged, optDecRound.CheckedChanged

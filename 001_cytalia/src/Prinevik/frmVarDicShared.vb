@@ -31,7 +31,7 @@ Partial Public Class frmVarDicShared
 
 			' The locale string is DAO's Korean collation, so text ordering and the unique name
 			' indexes compare Korean text. dbVersion40 creates a Jet 4 file.
-			Dim newdb As Database = cytalia.Common.Database.MDB.DaoDBEngine.CreateDatabase(sDBFileName, ";LANGID=0x0412;CP=949;COUNTRY=0", DatabaseTypeEnum.dbVersion40)
+			Dim newdb As Microsoft.Office.Interop.Access.Dao.Database = cytalia.Common.Database.MDB.DaoDBEngine.CreateDatabase(sDBFileName, ";LANGID=0x0412;CP=949;COUNTRY=0", DatabaseTypeEnum.dbVersion40)
 			Dim newtbl As TableDef
 			Dim newfld As Field
 			Dim newidx As Index

@@ -75,7 +75,7 @@ Namespace PrinevikCAD
                 If prs.Status = PromptStatus.OK Then
                     ss = prs.Value
                 Else
-                    ss = mAutoCADSelection.gfGetPrinevikSymbolUserSelection(ed, {2, 3, 4, 5}, "부호문자 선택")
+                    ss = mAutoCADSelection.gfGetSolSymbolUserSelection(ed, {2, 3, 4, 5}, "부호문자 선택")
                 End If
                 If ss Is Nothing Then Exit Sub
 

@@ -11,7 +11,7 @@ Public Class cQa321
         Dim Sel As New SolSelect
         ' Window mode. cQa322 makes the same call with Crossing, so the two commands differ only
         ' in this argument.
-        Sel.SetImpliedSelectionByPolygonPrinevikWD(Ed, STitle, PolygonSelectionMode.Window)
+        Sel.SetImpliedSelectionByPolygonSolWD(Ed, STitle, PolygonSelectionMode.Window)
 
     End Sub
 

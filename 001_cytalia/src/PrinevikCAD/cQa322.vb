@@ -12,7 +12,7 @@ Public Class cQa322
         Dim Sel As New SolSelect
         ' Crossing mode, otherwise the same as cQa321. Crossing also picks objects that the
         ' polygon's edge passes through, not only those wholly inside.
-        Sel.SetImpliedSelectionByPolygonPrinevikWD(Ed, STitle, PolygonSelectionMode.Crossing)
+        Sel.SetImpliedSelectionByPolygonSolWD(Ed, STitle, PolygonSelectionMode.Crossing)
 
     End Sub
 

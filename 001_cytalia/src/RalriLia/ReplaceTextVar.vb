@@ -557,7 +557,7 @@ Namespace RalriLia
             End If
 
             Dim VarDict As New Dictionary(Of String, Decimal)
-            For Each Value In List
+            For Each Value As _VarNameValue In List
                 '조회
                 Dim valuename = Value.Name
 

@@ -307,6 +307,36 @@ Partial Friend Class cCmd_AreaBoxNordatoText
     End Sub
 
     ''' <summary>
+    ''' 산목의 Path("\자재코드\") 아래 행을 읽어, 품목은 수량 × Mul 을 SanItem 에 코드별로 합산하고 하위 산출(속성 4)은 그 수량을 곱해 재귀한다.
+    ''' </summary>
+    Private Sub SanLoop(Path As String, Mul As Decimal, SanItem As _SanList)
+        Dim Rows As New List(Of Tuple(Of String, Char, Decimal))
+        With _MainSanRS
+            .Seek(">=", Path, -1)
+            If .NoMatch = False Then
+                Do Until .EOF
+                    If CStr(.Fields("경로명").Value) <> Path Then Exit Do
+                    Dim Prop As String = "" & .Fields("속성").Value
+                    Rows.Add(Tuple.Create(CStr(.Fields("자재코드").Value), If(Prop.Length > 2, Prop(2), " "c), CDec(Val("" & .Fields("수량").Value))))
+                    .MoveNext()
+                Loop
+            End If
+        End With
+
+        For Each Row In Rows
+            Dim Qty As Decimal = Row.Item3 * Mul
+            If Row.Item2 = "4"c Then
+                SanLoop("\" & Row.Item1 & "\", Qty, SanItem)
+            ElseIf SanItem.Hash.ContainsKey(Row.Item1) Then
+                SanItem.List(SanItem.Hash(Row.Item1)).SanQty += Qty
+            Else
+                SanItem.List.Add(New _SanCodeSet With {.Code = Row.Item1, .SanQty = Qty})
+                SanItem.Hash.Add(Row.Item1, SanItem.List.Count - 1)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
     ''' A code missing from the main table is still listed, with empty text and zero prices. The
     ''' code must not already be in _MasterDicHash, because Dictionary.Add throws on a duplicate
     ''' key.

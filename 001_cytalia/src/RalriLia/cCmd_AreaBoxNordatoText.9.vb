@@ -166,7 +166,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             End If
 
             ' Only the first two parts of the split kind are kept; any further parts are ignored.
-            Dim asKinds() As String = sTexts(0).Split(Sol.SolGlobal.gSanKindNameDelimiter, StringSplitOptions.None)
+            Dim asKinds() As String = sTexts(0).Split({Sol.SolGlobal.gSanKindNameDelimiter}, StringSplitOptions.None)
             SymbolText = asKinds(0)
             PartText = If(asKinds.Length > 1, asKinds(1), "")
 

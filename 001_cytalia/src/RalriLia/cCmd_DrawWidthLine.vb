@@ -286,7 +286,7 @@ Friend Class cCmd_DrawWidthLine
 
       ' The commit must come before ReclaimMemory, which receives the erased ids.
       Transaction.Commit()
-      ReclaimMemory(Editor, cIds)
+      [Erase].ReclaimMemory(Editor, cIds)
       Editor.WriteMessage(vbLf & cmdText & " 완료! (" & crtCount & "개)")
       Return True
     Catch ex As Exception
@@ -306,7 +306,7 @@ Friend Class cCmd_DrawWidthLine
 
     Dim sf As New SelectionFilter(tv)
 
-    Dim areaBox As SolAreaBox = GetCADScreenSize(Editor)
+    Dim areaBox As SolAreaBox = Common.AutoCad.Util.GetCADScreenSize(Editor)
 
     ' Only labels inside the current view are found, so selected lines off screen get no label.
     Dim result As PromptSelectionResult = Editor.SelectCrossingWindow(areaBox.MinPoint, areaBox.MaxPoint, sf)

@@ -87,7 +87,7 @@ Partial Friend Class cCmd_MakeSanBlock
 							End If
 							If Entry.Length > 0 AndAlso Entry.Contains(vbCrLf) Then
 								' Only the first line of a multi-line entry is kept.
-								Entry = Entry.Split(vbCrLf, StringSplitOptions.None)(0)
+								Entry = Entry.Split({vbCrLf}, StringSplitOptions.None)(0)
 							End If
 							Formula.Entry = Entry
 							Dim PartText As String = "" & .Fields("부위").Value

@@ -864,7 +864,7 @@ Namespace RalriLia
                     Dim ent As DBText = tr.GetObject(objSS(iFor).ObjectId, OpenMode.ForRead)
                     ' Split always returns at least one element, so the last part is always there.
                     ' Text without the delimiter is used whole.
-                    Dim sTextAry() As String = ent.TextString.Trim.ToUpper.Split(gSanKindNameDelimiter, StringSplitOptions.None)
+                    Dim sTextAry() As String = ent.TextString.Trim.ToUpper.Split({gSanKindNameDelimiter}, StringSplitOptions.None)
 
                     Dim sItemName As String = sTextAry(sTextAry.Length - 1)
 
@@ -1104,7 +1104,7 @@ Namespace RalriLia
 
                     ' The same parsing as psRun_Type2_Type3: last delimiter part, cut at the first
                     ' "~".
-                    Dim sTextAry() As String = ent.TextString.Trim.ToUpper.Split(gSanKindNameDelimiter, StringSplitOptions.None)
+                    Dim sTextAry() As String = ent.TextString.Trim.ToUpper.Split({gSanKindNameDelimiter}, StringSplitOptions.None)
                     Dim sItemName As String = sTextAry(sTextAry.Length - 1)
                     Dim iIndex As Integer = sItemName.IndexOf("~")
                     If iIndex > -1 Then
@@ -1322,7 +1322,7 @@ Namespace RalriLia
         Private Sub psLoadCodeAddRuleMeta()
             ' Read from the current user's VB program settings; the default applies when the value
             ' is unset. A value without "|" or with a non-numeric length throws here.
-            Dim iPreFix As String() = GetSetting("SOLNETAPI", "CAD_GLOBAL", "CAD_ADDRULE_META", "11|PANEL").Split("|", StringSplitOptions.None)
+            Dim iPreFix As String() = GetSetting("SOLNETAPI", "CAD_GLOBAL", "CAD_ADDRULE_META", "11|PANEL").Split({"|"}, StringSplitOptions.None)
             _AddRuleMeta_Length = CInt(iPreFix(0))
             _AddRuleMeta_Head = iPreFix(1)
         End Sub
@@ -1331,7 +1331,7 @@ Namespace RalriLia
         ''' psLoadCodeAddRuleSan2.
         ''' </summary>
         Private Sub psLoadCodeAddRuleSan()
-            Dim iPreFix As String() = GetSetting("SOLNETAPI", "CAD_GLOBAL", "CAD_ADDRULE_SAN", "11|EA").Split("|", StringSplitOptions.None)
+            Dim iPreFix As String() = GetSetting("SOLNETAPI", "CAD_GLOBAL", "CAD_ADDRULE_SAN", "11|EA").Split({"|"}, StringSplitOptions.None)
             _AddRuleSan_Length = CInt(iPreFix(0))
             _AddRuleSan_Head = iPreFix(1)
         End Sub
@@ -1340,7 +1340,7 @@ Namespace RalriLia
         ''' psLoadCodeAddRuleSan.
         ''' </summary>
         Private Sub psLoadCodeAddRuleSan2()
-            Dim iPreFix As String() = GetSetting("SOLNETAPI", "CAD_GLOBAL", "CAD_ADDRULE_SAN2", "11|MA").Split("|", StringSplitOptions.None)
+            Dim iPreFix As String() = GetSetting("SOLNETAPI", "CAD_GLOBAL", "CAD_ADDRULE_SAN2", "11|MA").Split({"|"}, StringSplitOptions.None)
             _AddRuleSan_Length = CInt(iPreFix(0))
             _AddRuleSan_Head = iPreFix(1)
         End Sub

@@ -227,7 +227,7 @@ Public Class cQa31 : Inherits MelteLorCommand
 
                 ' Gets the ids of the Lines erased in this run, and only after Commit has made the
                 ' erase final.
-                ReclaimMemory(Editor, EraseObjectIds)
+                [Erase].ReclaimMemory(Editor, EraseObjectIds)
                 Editor.WriteMessage(vbLf & strCmdName & " 완료! (" & Index & ")")
             Catch Exp As System.Exception
                 Editor.WriteMessageError(strCmdName, Exp)

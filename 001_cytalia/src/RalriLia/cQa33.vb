@@ -102,7 +102,7 @@ Public Class cQa33 : Inherits MelteLorCommand
                 Trans.Commit()
 
                 '//지우기
-                ReclaimMemory(EDITOR, EraseObjectIds)
+                [Erase].ReclaimMemory(EDITOR, EraseObjectIds)
 
                 EDITOR.WriteMessage(vbLf & strCmdName & " 완료! (" & CreateCount.ToString & " 개)")
             Catch Exp As System.Exception

@@ -252,7 +252,7 @@ Public Class cQa433
 
             Dim StringBuilder As New Text.StringBuilder
 
-            For Each Value In FormulaAnchorageValueList
+            For Each Value As Double In FormulaAnchorageValueList
                 Dim Item = CDec(Value)
                 ' Zero values are left out of the formula. The sum is unchanged because they add
                 ' nothing.
@@ -273,7 +273,7 @@ Public Class cQa433
 
             StringBuilder.Clear()
 
-            For Each Value In FormulaSpliceValueList
+            For Each Value As Double In FormulaSpliceValueList
                 Dim Item = CDec(Value)
                 If Item Then
                     Dim Count = FormulaSpliceDict(Item)
@@ -442,8 +442,8 @@ Public Class cQa433
             '☆ 문자스타일
             '☆☆☆☆☆☆☆☆☆
             Dim TextHeight = GetTextHeight()
-            Dim TextStyleId = CreateStyleSolArial(Trans, Database.TextStyleTableId)
-            Dim TextWidth = GetWidth(TextHeight, TextStyleId)
+            Dim TextStyleId = SolTextStyle.CreateStyleSolArial(Trans, Database.TextStyleTableId)
+            Dim TextWidth = SolTextStyle.GetWidth(TextHeight, TextStyleId)
 
             Dim TextGap = 2
 

@@ -399,7 +399,7 @@ Partial Public Class frmAnalyze
         If Item.EntityType = EntityType.Other Then
             EntityTypeName = Item.EntityName
         Else
-            EntityTypeName = Util.ComponentModel.GetEnumDescription(Item.EntityType)
+            EntityTypeName = Common.Util.ComponentModel.GetEnumDescription(Item.EntityType)
         End If
 
         Grid.TextMatrix(Row, 0) = Row

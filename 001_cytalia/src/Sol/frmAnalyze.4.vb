@@ -464,7 +464,7 @@ Partial Public Class frmAnalyze
             Exit Sub
         End If
 
-        Dim arr = sClip.Split(vbTab, StringSplitOptions.None)
+        Dim arr = sClip.Split({vbTab}, StringSplitOptions.None)
         ' The clipboard must hold exactly six tab-separated fields, in the order named in
         ' WorkName. Five or seven fields exit silently.
         If arr Is Nothing OrElse arr.Length <> 6 Then
@@ -502,7 +502,7 @@ Partial Public Class frmAnalyze
             Return False
         End If
 
-        Dim arr = sClip.Split(vbTab, StringSplitOptions.None)
+        Dim arr = sClip.Split({vbTab}, StringSplitOptions.None)
         If arr Is Nothing Then
             Return False
         End If

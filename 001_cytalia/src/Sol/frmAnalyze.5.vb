@@ -236,7 +236,7 @@ Partial Public Class frmAnalyze
         Const WorkName = "문자를 VALUE에 넣기"
 
         ' Menu items are told apart by Name. Only the All item selects the whole grid.
-        Dim SelectRange = If(sender.Name = mnuTool_SetValueByTextAll.Name, CFlexGrid.Range.All, CFlexGrid.Range.Select)
+        Dim SelectRange = If(sender.Name = mnuTool_SetValueByTextAll.Name, CFlexGrid.Range.All, CFlexGrid.Range.Selected)
         Dim RowList As List(Of Integer) = CFlexGrid.GetRowList(grdList, SelectRange, False)
         If RowList.Count = 0 Then
             Return
@@ -268,9 +268,9 @@ Partial Public Class frmAnalyze
             Return
         End If
 
-        Dim Output = New Sol.Cad.GridOutput(grdList)
+        Dim Output = New Prinevik.Cad.GridOutput(grdList)
 
-        Dim range As CFlexGrid.Range = If(sender.Name = mnuExcel_ExportPartFieldAll.Name, CFlexGrid.Range.All, CFlexGrid.Range.Select)
+        Dim range As CFlexGrid.Range = If(sender.Name = mnuExcel_ExportPartFieldAll.Name, CFlexGrid.Range.All, CFlexGrid.Range.Selected)
 
         Call Output.Output_Excel_AnalyzePart("분석표", range)
 
@@ -313,7 +313,7 @@ Partial Public Class frmAnalyze
         Dim WorkName As String = CType(sender, ToolStripMenuItem).Text
         gsStatus(Me, WorkName & "...")
 
-        Dim GridRange As CFlexGrid.Range = If(sender.Name = mnuTableKCNSUVTAll.Name, CFlexGrid.Range.All, CFlexGrid.Range.Select)
+        Dim GridRange As CFlexGrid.Range = If(sender.Name = mnuTableKCNSUVTAll.Name, CFlexGrid.Range.All, CFlexGrid.Range.Selected)
         Dim lstKCNSNTL As List(Of Admin.KCNSNTL) = GetListKCNSNVTL(GridRange, lstFieldName.ToArray)
 
         ' The form is hidden while the layer is built. It closes on success and reappears on
@@ -409,7 +409,7 @@ Partial Public Class frmAnalyze
             Return
         End If
 
-        Dim GridRange As CFlexGrid.Range = If(isAll, CFlexGrid.Range.All, CFlexGrid.Range.Select)
+        Dim GridRange As CFlexGrid.Range = If(isAll, CFlexGrid.Range.All, CFlexGrid.Range.Selected)
 
         Dim RowList As List(Of Integer) = CFlexGrid.GetRowList(grdList, GridRange, False)
         If RowList.Count = 0 Then

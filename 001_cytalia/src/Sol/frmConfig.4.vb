@@ -289,7 +289,7 @@ Partial Friend Class frmConfig
 
     Private Sub btnAutoFileSet_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnAutoFileSet.Click
         ' The base folder is the folder of the active drawing's file.
-        Dim BasePath As String = Path.GetDirectoryName(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.Document.Name)
+        Dim BasePath As String = System.IO.Path.GetDirectoryName(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.Document.Name)
 
         ' vCon and vDir are paired by index, so both arrays must keep the same order and length.
         ' Work and main files look in the same folder, so both get the same file when it

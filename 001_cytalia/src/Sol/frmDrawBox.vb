@@ -82,7 +82,7 @@ Public Class frmDrawBox
         ' The document must be locked before a non-modal form writes to the database.
         Using oEd.Document.LockDocument
 
-            Dim db As Database = oEd.Document.Database
+            Dim db As Autodesk.AutoCAD.DatabaseServices.Database = oEd.Document.Database
 
             Using tr As Transaction = db.TransactionManager.StartTransaction()
                 Try

@@ -261,7 +261,7 @@ Public Class frmQA195
 
             gsStatus(Me, "준비...")
 
-            Dim Database As Database = Editor.Document.Database
+            Dim Database As Autodesk.AutoCAD.DatabaseServices.Database = Editor.Document.Database
 
             Dim Trans As Transaction = Database.TransactionManager.StartTransaction
 

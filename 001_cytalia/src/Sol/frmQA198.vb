@@ -122,7 +122,7 @@ Public Class frmQA198
                 End With
             End If
 
-            Dim Database As Database = Editor.Document.Database
+            Dim Database As Autodesk.AutoCAD.DatabaseServices.Database = Editor.Document.Database
             Using Transaction As Transaction = Database.TransactionManager.StartTransaction()
                 Try
                     Dim LayerTable As LayerTable = Transaction.GetObject(Database.LayerTableId, OpenMode.ForRead)
@@ -303,7 +303,7 @@ Public Class frmQA198
         gsStatus(Me, "번호 매기기...")
 
         Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-        Dim Database As Database = Editor.Document.Database
+        Dim Database As Autodesk.AutoCAD.DatabaseServices.Database = Editor.Document.Database
 
         ' The document must be locked for this window to write to the database.
         Using Editor.Document.LockDocument

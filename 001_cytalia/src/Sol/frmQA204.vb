@@ -181,7 +181,7 @@ Public Class frmQA204
     Private Sub CaseLoadGrid(ByVal s As Object, ByVal e As EventArgs)
 
         Dim ThisEditor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-        Dim TargetDatabase As Database
+        Dim TargetDatabase As Autodesk.AutoCAD.DatabaseServices.Database
         Dim Trans As Transaction
         Dim RowIdx As Integer
         Dim i As Integer
@@ -298,7 +298,7 @@ Public Class frmQA204
     Private Sub CaseRun(ByVal s As Object, ByVal e As BoolEventArgs)
 
         Dim ThisEditor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-        Dim TargetDatabase As Database
+        Dim TargetDatabase As Autodesk.AutoCAD.DatabaseServices.Database
         Dim Trans As Transaction
         Dim Cnt As Integer
         Dim LastPercent As Integer
@@ -441,7 +441,7 @@ Public Class frmQA204
         _VarRS.Index = "목록키변수"
 
         Dim ThisEditor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-        Dim TargetDatabase As Database = ThisEditor.Document.Database
+        Dim TargetDatabase As Autodesk.AutoCAD.DatabaseServices.Database = ThisEditor.Document.Database
 
         Using ThisEditor.Document.LockDocument()
 

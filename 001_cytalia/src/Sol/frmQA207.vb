@@ -107,7 +107,7 @@ Namespace Sol
         Private Sub LoadColWidthGrid()
             ' Widths for columns 1 to 3 are stored as one pipe-separated string of DPI-independent
             ' values, e.g. "100|120|80". Column 0 keeps gCOLWIDTH and is never stored.
-            Dim arSplit = GetSetting("SOLNETAPI", _CommandKey, _REG_KEY_COLWIDTH, "100|100|100").Split("|", StringSplitOptions.None)
+            Dim arSplit = GetSetting("SOLNETAPI", _CommandKey, _REG_KEY_COLWIDTH, "100|100|100").Split({"|"}, StringSplitOptions.None)
 
             If arSplit.Length <> 3 Then ReDim Preserve arSplit(1)
 
@@ -158,7 +158,7 @@ Namespace Sol
             ' The index must be set before the Seek calls on label names below.
             _ListRS.Index = "명칭"
 
-            Dim Db As Database = Editor.Document.Database
+            Dim Db As Autodesk.AutoCAD.DatabaseServices.Database = Editor.Document.Database
 
             Dim Tr As Transaction = Db.TransactionManager.StartTransaction
 
@@ -301,7 +301,7 @@ Namespace Sol
             Dim counter As Integer
             Dim pIndex As Integer
             Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-            Dim Db As Database = Editor.Document.Database
+            Dim Db As Autodesk.AutoCAD.DatabaseServices.Database = Editor.Document.Database
             Using Editor.Document.LockDocument
 
                 Dim Tr As Transaction = Db.TransactionManager.StartTransaction

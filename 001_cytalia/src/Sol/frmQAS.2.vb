@@ -200,7 +200,7 @@ Partial Public Class frmQAS
         Dim LayerImageDictionary As New Dictionary(Of String, System.Drawing.Image)
 
         Dim Editor As Editor
-        Dim Database As Database
+        Dim Database As Autodesk.AutoCAD.DatabaseServices.Database
         Dim Trans As Transaction
         Dim TotalObjectCount As Integer
 
@@ -400,7 +400,7 @@ Partial Public Class frmQAS
         tsdbWorkColor.ImageScaling = ToolStripItemImageScaling.None
 
         Dim Editor As Editor = DocumentManager.MdiActiveDocument.Editor
-        Dim Database As Database = Editor.Document.Database
+        Dim Database As Autodesk.AutoCAD.DatabaseServices.Database = Editor.Document.Database
 
         Using DocumentLock = Editor.Document.LockDocument()
             Dim Trans As Transaction = Database.TransactionManager.StartTransaction()

@@ -17,7 +17,7 @@ Partial Public Class frmQAS
 
         Dim cb = New Image.GetThumbnailImageAbort(AddressOf ThumbnailCallback)
 
-        Dim db As Database = Application.DocumentManager.MdiActiveDocument.Editor.Document.Database
+        Dim db As Autodesk.AutoCAD.DatabaseServices.Database = Application.DocumentManager.MdiActiveDocument.Editor.Document.Database
 
         Dim tr As Transaction = db.TransactionManager.StartTransaction
         Try
@@ -47,7 +47,7 @@ Partial Public Class frmQAS
 
         Dim cb = New Image.GetThumbnailImageAbort(AddressOf ThumbnailCallback)
 
-        Dim db As Database = Application.DocumentManager.MdiActiveDocument.Editor.Document.Database
+        Dim db As Autodesk.AutoCAD.DatabaseServices.Database = Application.DocumentManager.MdiActiveDocument.Editor.Document.Database
 
         Dim tr As Transaction = db.TransactionManager.StartTransaction
         Try

@@ -216,7 +216,7 @@ Public Class frmQAToolBase
     Private Sub SetImageListAll()
         _ImageList = New ImageList With {.ImageSize = New Size(_ImageSizeWidth, _ImageSizeHeight)}
         Dim MyCallback As System.Drawing.Image.GetThumbnailImageAbort = New System.Drawing.Image.GetThumbnailImageAbort(AddressOf ThumbnailCallback)
-        Dim Database As Database = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.Document.Database
+        Dim Database As Autodesk.AutoCAD.DatabaseServices.Database = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.Document.Database
         Dim Trans As Transaction = Database.TransactionManager.StartTransaction
         Try
             Dim BlockTable As BlockTable = Trans.GetObject(Database.BlockTableId, OpenMode.ForRead)
@@ -242,7 +242,7 @@ Public Class frmQAToolBase
         _ImageList = New ImageList
         _ImageList.ImageSize = New Size(_ImageSizeWidth, _ImageSizeHeight)
         Dim MyCallback As System.Drawing.Image.GetThumbnailImageAbort = New System.Drawing.Image.GetThumbnailImageAbort(AddressOf ThumbnailCallback)
-        Dim Database As Database = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.Document.Database
+        Dim Database As Autodesk.AutoCAD.DatabaseServices.Database = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.Document.Database
         Dim Trans As Transaction = Database.TransactionManager.StartTransaction
         Try
             Dim BlockTable As BlockTable = Trans.GetObject(Database.BlockTableId, OpenMode.ForRead)

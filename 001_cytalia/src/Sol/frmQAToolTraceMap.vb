@@ -185,7 +185,7 @@ Public Class frmQAToolTraceMap
     End Sub
     Private Function ChanLayerNameSeletion(SelectedLine As _Line, LayerNumber As Integer) As Boolean
         Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-        Dim Database As Database = Editor.Document.Database
+        Dim Database As Autodesk.AutoCAD.DatabaseServices.Database = Editor.Document.Database
 
         ' A modeless form must lock the document before writing to the database.
         Using Lock As DocumentLock = Editor.Document.LockDocument()
@@ -232,7 +232,7 @@ Public Class frmQAToolTraceMap
 
     Private Sub ReadLayerColor()
         Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-        Dim Database As Database = Editor.Document.Database
+        Dim Database As Autodesk.AutoCAD.DatabaseServices.Database = Editor.Document.Database
 
         Using Lock As DocumentLock = Editor.Document.LockDocument()
             Dim Trans As Transaction = Database.TransactionManager.StartTransaction()
@@ -291,7 +291,7 @@ Public Class frmQAToolTraceMap
             If SelectionSetE1Block Is Nothing Then Exit Sub
             Dim SelectionSetLine As SelectionSet = GetSelectAllSolTypeLine(Editor)
             If SelectionSetLine Is Nothing Then Exit Sub
-            Dim Database As Database = Editor.Document.Database
+            Dim Database As Autodesk.AutoCAD.DatabaseServices.Database = Editor.Document.Database
 
             Dim Trans As Transaction = Database.TransactionManager.StartTransaction()
             Try
@@ -396,7 +396,7 @@ Public Class frmQAToolTraceMap
         Dim Index As Integer
         Dim SelectedIndex As Integer
         Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-        Dim Database As Database = Editor.Document.Database
+        Dim Database As Autodesk.AutoCAD.DatabaseServices.Database = Editor.Document.Database
 
         Dim Trans As Transaction = Database.TransactionManager.StartTransaction()
         Try
@@ -572,7 +572,7 @@ Public Class frmQAToolTraceMap
     Private Function GetLayernameAtEntity(LineObjectId As ObjectId) As String
         Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
 
-        Dim Database As Database = Editor.Document.Database
+        Dim Database As Autodesk.AutoCAD.DatabaseServices.Database = Editor.Document.Database
         Using Lock As DocumentLock = Editor.Document.LockDocument()
             Dim Trans As Transaction = Database.TransactionManager.StartTransaction()
             Try

@@ -458,7 +458,7 @@ Partial Public Class frmSanEntryDic
 
         Dim iCount As Integer
 
-        iCount = New cytalia.Sol.Cad.GridOutput(grdDic).Output(False)
+        iCount = New cytalia.Prinevik.Cad.GridOutput(grdDic).Output(False)
         Call Prinevik.PrinevikGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
     End Sub
 
@@ -468,7 +468,7 @@ Partial Public Class frmSanEntryDic
 
         Dim iCount As Integer
 
-        iCount = New cytalia.Sol.Cad.GridOutput(grdDic).Output(True)
+        iCount = New cytalia.Prinevik.Cad.GridOutput(grdDic).Output(True)
         Call Prinevik.PrinevikGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
     End Sub
 
@@ -478,7 +478,7 @@ Partial Public Class frmSanEntryDic
 
         Dim iCount As Integer
 
-        iCount = New cytalia.Sol.Cad.GridOutput(grdDic).Output_Notepad
+        iCount = New cytalia.Prinevik.Cad.GridOutput(grdDic).Output_Notepad
         Call Prinevik.PrinevikGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
     End Sub
 
@@ -488,7 +488,7 @@ Partial Public Class frmSanEntryDic
 
         Dim iCount As Integer
 
-        iCount = New cytalia.Sol.Cad.GridOutput(grdDic).Output_Excel("산출사전_그리드")
+        iCount = New cytalia.Prinevik.Cad.GridOutput(grdDic).Output_Excel("산출사전_그리드")
         Call Prinevik.PrinevikGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
     End Sub
 
@@ -498,7 +498,7 @@ Partial Public Class frmSanEntryDic
 
         Dim iCount As Integer
 
-        iCount = New cytalia.Sol.Cad.GridOutput(grdDic).Output_VarDic
+        iCount = New cytalia.Prinevik.Cad.GridOutput(grdDic).Output_VarDic
         Call Prinevik.PrinevikGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
     End Sub
 
@@ -510,7 +510,7 @@ Partial Public Class frmSanEntryDic
 
         ' This entry works on the selection in grdList, not grdDic, and passes the whole
         ' dictionary recordset along.
-        iCount = New cytalia.Sol.Cad.GridOutput(grdList).Output_VarDicByList(_DicRS)
+        iCount = New cytalia.Prinevik.Cad.GridOutput(grdList).Output_VarDicByList(_DicRS)
         Call Prinevik.PrinevikGeneral.gsStatus(Me, "완료! (" & iCount.ToString & " 개 블록)")
     End Sub
 

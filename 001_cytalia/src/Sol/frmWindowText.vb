@@ -265,7 +265,7 @@ Namespace Sol
         Private Function SetTextList() As List(Of WindowText)
 
             Dim doc As Document = Application.DocumentManager.MdiActiveDocument
-            Dim db As Database = doc.Editor.Document.Database
+            Dim db As Autodesk.AutoCAD.DatabaseServices.Database = doc.Editor.Document.Database
             Dim textList As List(Of WindowText) = New List(Of WindowText)
 
             Using t As Transaction = db.TransactionManager.StartTransaction()
@@ -411,7 +411,7 @@ Namespace Sol
             _TextHeight = GetSetting("SOLNETAPI", "Config", "RoomInfo_TextHeight", "100")
 
             Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-            Dim db As Database = ed.Document.Database
+            Dim db As Autodesk.AutoCAD.DatabaseServices.Database = ed.Document.Database
 
             Using doclock As DocumentLock = ed.Document.LockDocument()
 
@@ -506,7 +506,7 @@ Namespace Sol
             _TextHeight = GetSetting("SOLNETAPI", "Config", "RoomInfo_TextHeight", "100")
 
             Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-            Dim db As Database = ed.Document.Database
+            Dim db As Autodesk.AutoCAD.DatabaseServices.Database = ed.Document.Database
 
             Using doclock As DocumentLock = ed.Document.LockDocument()
 
@@ -667,7 +667,7 @@ Namespace Sol
             Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
 
             Using doclock As DocumentLock = ed.Document.LockDocument()
-                Dim db As Database = ed.Document.Database
+                Dim db As Autodesk.AutoCAD.DatabaseServices.Database = ed.Document.Database
 
                 Using trans As Transaction = db.TransactionManager.StartTransaction()
                     Try
@@ -791,7 +791,7 @@ Namespace Sol
                 Exit Sub
             End If
 
-            Dim output As Sol.Cad.GridOutput = New Cad.GridOutput(grdList)
+            Dim output As Prinevik.Cad.GridOutput = New Cad.GridOutput(grdList)
             Dim rowRange As CFlexGrid.Range
 
             ' The two menu items are told apart by name.
@@ -811,7 +811,7 @@ Namespace Sol
             Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
 
             Using doclock As DocumentLock = ed.Document.LockDocument()
-                Dim db As Database = ed.Document.Database
+                Dim db As Autodesk.AutoCAD.DatabaseServices.Database = ed.Document.Database
 
                 Using trans As Transaction = db.TransactionManager.StartTransaction()
                     Try
@@ -956,7 +956,7 @@ Namespace Sol
                 '------------------------------------------------------------------------------------------
                 Using docLock As DocumentLock = ed.Document.LockDocument
                     ' BeginTrans----------------------------------------------------------------------------------------
-                    Dim db As Database = ed.Document.Database
+                    Dim db As Autodesk.AutoCAD.DatabaseServices.Database = ed.Document.Database
                     Dim trans As Transaction = db.TransactionManager.StartTransaction
 
                     Try

@@ -264,7 +264,7 @@ Public Class frmWriteText
         ' [변수 설정]
         Dim acadDoc As Autodesk.AutoCAD.ApplicationServices.Document = Application.DocumentManager.MdiActiveDocument
         Dim acadEd As Editor = acadDoc.Editor
-        Dim db As Database = acadDoc.Database
+        Dim db As Autodesk.AutoCAD.DatabaseServices.Database = acadDoc.Database
 
         ' [코드]
         Using acadDoc.LockDocument()

@@ -115,5 +115,13 @@ Module SolDirectXGlobal
         Return New Vector3(CSng(A1.X + (A2.X - A1.X) * t), CSng(A1.Y + (A2.Y - A1.Y) * t), A1.Z)
     End Function
 
+    ''' <summary>두 무한직선의 교점 (평행이면 NaN)</summary>
+    Public Function gfGetIntersectBeamBeam(ByVal A1 As Vector3, ByVal A2 As Vector3, ByVal B1 As Vector3, ByVal B2 As Vector3) As Vector3
+        Dim u As Double
+        Dim t As Double = GetLineParam(A1, A2, B1, B2, u)
+        If Double.IsNaN(t) Then Return New Vector3(Single.NaN, Single.NaN, 0)
+        Return New Vector3(CSng(A1.X + (A2.X - A1.X) * t), CSng(A1.Y + (A2.Y - A1.Y) * t), A1.Z)
+    End Function
+
 End Module
 End Namespace

@@ -15,7 +15,7 @@ Namespace Admin.AutoCad
 
                 If Entity IsNot Nothing Then
                     Select Case True
-                        Case TypeOf Entity Is Line
+                        Case TypeOf Entity Is Autodesk.AutoCAD.DatabaseServices.Line
                             GetLineCount += 1
                         Case TypeOf Entity Is BlockReference
                             GetLineCount += Admin.AutoCad.Block.GetLineCount(Trans, Entity)

@@ -63,7 +63,7 @@ Public Class EntityFormula
       'Value 값 배열로 옮김
       Dim BuildFormula As New StringBuilder
       For Each tKey As String In KeysArray
-        Dim SplitKey = tKey.Split(_Delimiter, StringSplitOptions.None)
+        Dim SplitKey = tKey.Split({_Delimiter}, StringSplitOptions.None)
         Dim Key As String = SplitKey(0)
         Dim KindNumber As Integer = CInt(SplitKey(1))
         Dim KindName As String = MainSan.LayerKind.GetLayerKindName(CType(KindNumber, MainSan.LayerKind.KindEnum))
@@ -109,7 +109,7 @@ Public Class EntityFormula
         Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = CType(Trans.GetObject(tSelectedObject.ObjectId, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity)
         ' First matching type wins. Entity types not listed here add nothing.
         Select Case True
-          Case TypeOf Entity Is Line : AddLine(Trans, LayerKindFormulaDict, CType(Entity, Line), Kind)
+          Case TypeOf Entity Is Autodesk.AutoCAD.DatabaseServices.Line : AddLine(Trans, LayerKindFormulaDict, CType(Entity, Autodesk.AutoCAD.DatabaseServices.Line), Kind)
           Case TypeOf Entity Is Arc : AddArc(Trans, LayerKindFormulaDict, CType(Entity, Arc), Kind)
           Case TypeOf Entity Is Polyline : AddPolyline(Trans, LayerKindFormulaDict, CType(Entity, Polyline), Kind)
           Case TypeOf Entity Is Circle : AddCircle(Trans, LayerKindFormulaDict, CType(Entity, Circle), Kind)
@@ -152,7 +152,7 @@ Public Class EntityFormula
       'Value 값 배열로 옮김
       Dim BuildFormula As New StringBuilder
       For Each tKey As String In KeysArray
-        Dim SplitKey = tKey.Split(_Delimiter, StringSplitOptions.None)
+        Dim SplitKey = tKey.Split({_Delimiter}, StringSplitOptions.None)
         Dim Layer As String = SplitKey(0)
         ' Keys here have three parts. The first part is the 공종 value built by
         ' GetConstKindItemCode, not the entity's layer.
@@ -238,7 +238,7 @@ Public Class EntityFormula
   ''' <param name="LayerKindFormulaDict"></param>
   ''' <param name="Entity"></param>
   ''' <remarks></remarks>
-  Private Sub AddLine(ByVal Trans As Transaction, ByVal LayerKindFormulaDict As Dictionary(Of String, List(Of String)), ByVal Entity As Line, ByVal Kind As Kind)
+  Private Sub AddLine(ByVal Trans As Transaction, ByVal LayerKindFormulaDict As Dictionary(Of String, List(Of String)), ByVal Entity As Autodesk.AutoCAD.DatabaseServices.Line, ByVal Kind As Kind)
     ' Drawing length is divided by the unit factor and rounded half away from zero. With a factor
     ' of 1000 and one decimal, 1250 becomes 1.3. A result of 0 is dropped later.
     Dim ValueLength As Decimal = CDec(Math.Round(Entity.Length / common.AutoCad.Unit.Length, _DecPoint, MidpointRounding.AwayFromZero))

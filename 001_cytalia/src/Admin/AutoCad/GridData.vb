@@ -153,7 +153,7 @@ Namespace Admin.AutoCad
               _FixedRows = Grid.FixedRows
             End If
 
-          Case cytalia.Common.CFlexGrid.Range.Selection
+          Case cytalia.Common.CFlexGrid.Range.Selected
 
             ' Here lFirstRow counts the header rows kept: 0 when fixed rows are excluded,
             ' FixedRows otherwise. This is the reverse of the All case.

@@ -104,7 +104,7 @@ Public Class PointText
 
                 Case TypeOf (Entity) Is BlockReference
 
-                    Dim List As List(Of PointText) = Block.GetPointTextList(Trans, Entity)
+                    Dim List As List(Of PointText) = Common.AutoCad.Block.GetPointTextList(Trans, Entity)
 
                     If List.Count <> 0 Then
                         List_Text.AddRange(List)

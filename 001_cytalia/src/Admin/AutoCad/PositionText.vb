@@ -92,8 +92,8 @@ Public Class PositionText
             Else
                 Dim CheckDec As Integer = SUnit.LastIndexOf("0")
                 ' Small heights with more decimals are capped at DecLimit.
-                If CheckDec > DecLimit Then         'Round Limit for 2 decimal(0.001=>0.00)
-                    Return DecLimit
+                If CheckDec > [Global].DecLimit Then         'Round Limit for 2 decimal(0.001=>0.00)
+                    Return [Global].DecLimit
                 Else
                     Return CheckDec
                 End If

@@ -664,8 +664,8 @@ Friend Class Rebar
                         ' into one SizeDict entry.
                         Length = Math.Round(Polyline.Length / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
 
-                    Case TypeOf Entity Is Line
-                        Dim Line As Line = Entity
+                    Case TypeOf Entity Is Autodesk.AutoCAD.DatabaseServices.Line
+                        Dim Line As Autodesk.AutoCAD.DatabaseServices.Line = Entity
 
                         Length = Math.Round(Line.Length / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
 

@@ -13,6 +13,16 @@ Public Class SolAreaBox
     Public Text As String
     Public MinPoint As Point3d
     Public MaxPoint As Point3d
+    Public ReadOnly Property Left As Double
+        Get
+            Return MinPoint.X
+        End Get
+    End Property
+    Public ReadOnly Property Bottom As Double
+        Get
+            Return MinPoint.Y
+        End Get
+    End Property
     Private _Entry As String
     Private _Area As Double
     Public SelectionMode As PolygonSelectionMode

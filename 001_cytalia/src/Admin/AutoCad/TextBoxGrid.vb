@@ -1718,10 +1718,10 @@ Partial Class TextBoxGrid
         Box.SetDatabaseDefaults()
         ' Y is the top edge. The vertices run clockwise from the top-left, and the box extends
         ' Height downward.
-        Box.AddVertexAt(0, New Geometry.Point2d(X, Y), 0, 0, 0)
-        Box.AddVertexAt(1, New Geometry.Point2d(X + Width, Y), 0, 0, 0)
-        Box.AddVertexAt(2, New Geometry.Point2d(X + Width, Y - Height), 0, 0, 0)
-        Box.AddVertexAt(3, New Geometry.Point2d(X, Y - Height), 0, 0, 0)
+        Box.AddVertexAt(0, New Autodesk.AutoCAD.Geometry.Point2d(X, Y), 0, 0, 0)
+        Box.AddVertexAt(1, New Autodesk.AutoCAD.Geometry.Point2d(X + Width, Y), 0, 0, 0)
+        Box.AddVertexAt(2, New Autodesk.AutoCAD.Geometry.Point2d(X + Width, Y - Height), 0, 0, 0)
+        Box.AddVertexAt(3, New Autodesk.AutoCAD.Geometry.Point2d(X, Y - Height), 0, 0, 0)
     End Sub
 
     ''' <summary>

@@ -131,8 +131,8 @@ Namespace Admin.AutoCad
                                 Item = New _Polyline(Polyline)
                             End If
 
-                        Case TypeOf Entity Is Line '선
-                            Dim Line As Line = Entity
+                        Case TypeOf Entity Is Autodesk.AutoCAD.DatabaseServices.Line '선
+                            Dim Line As Autodesk.AutoCAD.DatabaseServices.Line = Entity
                             Item = New _Line(Line)
 
                         Case TypeOf Entity Is Arc '호
@@ -303,7 +303,7 @@ Namespace Admin.AutoCad
                 Dim SolTypeLayerDictionary As New Dictionary(Of String, Boolean)
                 For I = 0 To Selection.Count - 1
                     Dim ObjectId As ObjectId = Selection.Item(I).ObjectId
-                    Dim Layer As String = Transaction.GetObject(ObjectId, OpenMode.ForRead).Layer
+                    Dim Layer As String = CType(Transaction.GetObject(ObjectId, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity).Layer
                     If IsSolTypeLayer(Layer) = True AndAlso Not SolTypeLayerDictionary.ContainsKey(Layer) Then SolTypeLayerDictionary.Add(Layer, True)
                 Next
                 If SolTypeLayerDictionary.Count = 0 Then
@@ -344,8 +344,8 @@ Namespace Admin.AutoCad
                                 Item = New _Polyline(Polyline)
                             End If
 
-                        Case TypeOf Entity Is Line
-                            Dim Line As Line = Entity
+                        Case TypeOf Entity Is Autodesk.AutoCAD.DatabaseServices.Line
+                            Dim Line As Autodesk.AutoCAD.DatabaseServices.Line = Entity
                             Item = New _Line(Line)
 
                         Case TypeOf Entity Is Arc
@@ -1562,9 +1562,9 @@ Namespace Admin.AutoCad
         Private Class _Line
             Inherits _Item
 
-            Private _BaseLine As Line
+            Private _BaseLine As Autodesk.AutoCAD.DatabaseServices.Line
 
-            Public Sub New(ByVal Line As Line)
+            Public Sub New(ByVal Line As Autodesk.AutoCAD.DatabaseServices.Line)
                 MyBase.New()
                 SymbolChar = "L"c
                 _BaseLine = Line

@@ -620,7 +620,7 @@ Namespace Admin.AutoCad
             Me.Cells = Cells
             Me.Rows = Rows
             Me.Cols = Cols
-            Dim ConvertVarText As New Common.Util.ConvertVarText
+            Dim ConvertVarText As New Common.Text.ConvertVarText
             For Col = 0 To Cols - 1
                 For Row = 0 To Rows - 1
                     SetBoxText(Cells(Row, Col), TextList)

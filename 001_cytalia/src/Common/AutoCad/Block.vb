@@ -22,7 +22,7 @@ Namespace Common.AutoCad
         Public Shared Function EraseCompletely(BlockNames As String()) As Integer
             Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Acad.DocumentManager.MdiActiveDocument
             Dim ed As Autodesk.AutoCAD.EditorInput.Editor = doc.Editor
-            Dim db As Database = ed.Document.Database
+            Dim db As Autodesk.AutoCAD.DatabaseServices.Database = ed.Document.Database
             Using documentLock As DocumentLock = ed.Document.LockDocument()
                 Using trans As Transaction = db.TransactionManager.StartTransaction
                     Try
@@ -76,7 +76,7 @@ Namespace Common.AutoCad
         Public Shared Function ReName(OldName As String, NewName As String) As Boolean
             Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Acad.DocumentManager.MdiActiveDocument
             Dim ed As Autodesk.AutoCAD.EditorInput.Editor = doc.Editor
-            Dim db As Database = ed.Document.Database
+            Dim db As Autodesk.AutoCAD.DatabaseServices.Database = ed.Document.Database
             Using documentLock As DocumentLock = ed.Document.LockDocument()
                 Using trans As Transaction = db.TransactionManager.StartTransaction
                     Try
@@ -413,7 +413,7 @@ Namespace Common.AutoCad
             If BlockName = "*" Then BlockName = ""
 
             Dim ed As Autodesk.AutoCAD.EditorInput.Editor = Acad.DocumentManager.MdiActiveDocument.Editor
-            Dim db As Database = ed.Document.Database
+            Dim db As Autodesk.AutoCAD.DatabaseServices.Database = ed.Document.Database
             Using l As DocumentLock = ed.Document.LockDocument()
                 Using trans As Transaction = db.TransactionManager.StartTransaction
                     Try

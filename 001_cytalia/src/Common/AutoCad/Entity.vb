@@ -20,7 +20,7 @@ Public Class Entity
         Admin.AutoCad.Editor.WriteMessage(CadEditor, MsgText)
         Dim ObjectCount As Integer
 
-        Dim CadDB As Database = CadEditor.Document.Database
+        Dim CadDB As Autodesk.AutoCAD.DatabaseServices.Database = CadEditor.Document.Database
         ' Changes are committed only after the whole loop succeeds. If anything throws, the
         ' transaction is disposed uncommitted and every visibility change made so far is rolled
         ' back.
@@ -168,7 +168,7 @@ Public Class Entity
         CadEditor.WriteMessage(vbLf & MsgText & "...")
         Dim ObjectCount As Integer
 
-        Dim CadDB As Database = CadEditor.Document.Database
+        Dim CadDB As Autodesk.AutoCAD.DatabaseServices.Database = CadEditor.Document.Database
         Using Trans As Transaction = CadDB.TransactionManager.StartTransaction()
             Try
                 ' 레이어 잠금 체크

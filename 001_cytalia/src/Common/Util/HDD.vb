@@ -404,7 +404,7 @@ Partial Friend Class HDD
         Dim sSerialOrigin As String = Serial.Replace(" ", "")
         ' Only a 40-character value with no hex digit is returned unchanged. Everything else is
         ' tried as hex pairs.
-        If Not Text.RegularExpressions.Regex.IsMatch(sSerialOrigin, "[a-fA-F0-9]") AndAlso sSerialOrigin.Length = 40 Then
+        If Not System.Text.RegularExpressions.Regex.IsMatch(sSerialOrigin, "[a-fA-F0-9]") AndAlso sSerialOrigin.Length = 40 Then
             Return sSerialOrigin
         End If
 

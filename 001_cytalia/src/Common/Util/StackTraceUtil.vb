@@ -22,7 +22,7 @@ Public Class StackTraceUtil
     Public Shared Function GetStackTraceLastLine(ex As Exception) As String
         ' Keeps the first line of the trace, which is the innermost frame, trimmed of its leading
         ' spaces.
-        Dim sBefore As String = ex.StackTrace.Split(vbNewLine, StringSplitOptions.None)(0)
+        Dim sBefore As String = ex.StackTrace.Split({vbNewLine}, StringSplitOptions.None)(0)
         Return sBefore.TrimStart
     End Function
 

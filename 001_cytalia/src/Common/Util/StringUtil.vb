@@ -16,7 +16,7 @@ Public Class StringUtil
     ''' "1,,3", "1,a" and "" fail.
     ''' </summary>
     Public Shared Function IsCommaDigit(TextValue As String) As Boolean
-        Dim ValueArray As String() = TextValue.Split(",", StringSplitOptions.None)
+        Dim ValueArray As String() = TextValue.Split({","}, StringSplitOptions.None)
         If ValueArray Is Nothing Then Return False
 
         For Each Value As String In ValueArray
@@ -36,7 +36,7 @@ Public Class StringUtil
     ''' gives {1, 3}.
     ''' </summary>
     Public Shared Function GetSplitDouble(TextValue As String, Delimiter As String, Sort As Boolean) As Double()
-        Dim Values As String() = TextValue.Replace(" ", String.Empty).Split(Delimiter, StringSplitOptions.None)
+        Dim Values As String() = TextValue.Replace(" ", String.Empty).Split({Delimiter}, StringSplitOptions.None)
         Dim ListValue As New List(Of Double)
         For Each SValue As String In Values
             If IsNumeric(SValue) Then ListValue.Add(Double.Parse(SValue))
@@ -50,7 +50,7 @@ Public Class StringUtil
     ''' Same rules as GetSplitDouble, but parses as Decimal.
     ''' </summary>
     Public Shared Function GetSplitDecimal(TextValue As String, Delimiter As String, Sort As Boolean) As Decimal()
-        Dim Values As String() = TextValue.Replace(" ", String.Empty).Split(Delimiter, StringSplitOptions.None)
+        Dim Values As String() = TextValue.Replace(" ", String.Empty).Split({Delimiter}, StringSplitOptions.None)
         Dim ListValue As New List(Of Decimal)
         For Each SValue As String In Values
             If IsNumeric(SValue) Then ListValue.Add(Decimal.Parse(SValue))

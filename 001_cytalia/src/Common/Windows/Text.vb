@@ -18,5 +18,9 @@ Public Class Text
         Return System.Text.Encoding.GetEncoding(51949)
     End Function
 
+    Public Shared Function EncodingUnicode() As Encoding
+        Return System.Text.Encoding.Unicode
+    End Function
+
 End Class
 End Namespace

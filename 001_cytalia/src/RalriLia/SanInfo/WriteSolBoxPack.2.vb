@@ -189,7 +189,7 @@ Namespace RalriLia.SanInfo
                         End If
 
                         If e3.Length > 0 AndAlso e3.Contains(vbCrLf) = True Then
-                            e3 = e3.Split(vbCrLf, StringSplitOptions.None)(0)
+                            e3 = e3.Split({vbCrLf}, StringSplitOptions.None)(0)
                         End If
 
                         Form.Entry = e3

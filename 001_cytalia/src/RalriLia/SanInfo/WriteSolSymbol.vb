@@ -95,7 +95,7 @@ Namespace RalriLia.SanInfo
 
             Dim ItemList As New List(Of _Item)
             Dim RunCount As Integer
-            For Each Entity In EntityList
+            For Each Entity As Entity In EntityList
                 ' The label takes the entity's resolved face color, which takes the layer color
                 ' into account, rather than the raw entity color.
                 Dim ColorObj As Autodesk.AutoCAD.Colors.Color = cytalia.Admin.AutoCad.Layer.GetFaceColor(Trans, LayerColorDict, Entity.LayerId, Entity.Color)

@@ -100,7 +100,7 @@ Friend Class WriteSolSymbolPipeAttach
                     Dim TextPosition = Me.TextPosition
                     Dim LineCount = 0
 
-                    For Each Text In Texts
+                    For Each Text As String In Texts
                         LineCount += 1
                         If LineCount > 1 Then TextPosition = New Point3d(TextPosition.X, TextPosition.Y - (Me.TextHeight * 2), TextPosition.Z)
 
@@ -174,7 +174,7 @@ Friend Class WriteSolSymbolPipeAttach
             Dim ContainCount As Integer
             Dim LineList As New List(Of _RefLine)
             Dim EndPointLineList As New List(Of _RefLine)
-            For Each Line In RefLineList
+            For Each Line As _RefLine In RefLineList
                 If gfIsIntersectBoxLine(MinPoint, MaxPoint, Line.StartPoint, Line.EndPoint) Then
                     IntersectCount += 1
                     Dim NewLine As New _RefLine
@@ -351,7 +351,7 @@ Friend Class WriteSolSymbolPipeAttach
             ' the id dictionary keeps each pipe to a single entry.
             Dim Result_ResultLineList As New List(Of _RefLine)
             Dim Result_ResultObjectIdHash As New Dictionary(Of ObjectId, Integer)
-            For Each Line In EndPointRefLineList
+            For Each Line As _RefLine In EndPointRefLineList
                 If Line.LayerNumber = LayerNumber AndAlso Not Result_ResultObjectIdHash.ContainsKey(Line.ObjectId) Then
                     Result_ResultLineList.Add(Line)
                     Result_ResultObjectIdHash.Add(Line.ObjectId, 0)
@@ -363,7 +363,7 @@ Friend Class WriteSolSymbolPipeAttach
             ' pipes cross it.
             Result_ResultObjectIdHash.Clear()
             Dim MeetBlockCount As Integer
-            For Each Line In Result_ResultLineList
+            For Each Line As _RefLine In Result_ResultLineList
                 For Each Block In RefBlockList
                     If Not Result_ResultObjectIdHash.ContainsKey(Block.ObjectId) AndAlso gfIsIntersectBoxLine(Block.MinPoint, Block.MaxPoint, Line.StartPoint, Line.EndPoint) Then
                         Result_ResultObjectIdHash.Add(Block.ObjectId, 0)
@@ -388,7 +388,7 @@ Friend Class WriteSolSymbolPipeAttach
             Dim FindMinEndPoint = New Point3d(FindLine.EndPoint.X - 1, FindLine.EndPoint.Y - 1, FindLine.EndPoint.Z)
             Dim FindMaxEndPoint = New Point3d(FindLine.EndPoint.X + 1, FindLine.EndPoint.Y + 1, FindLine.EndPoint.Z)
 
-            For Each Line In RefLineList
+            For Each Line As _RefLine In RefLineList
                 If Not ResultObjectIdHash.ContainsKey(Line.ObjectId) Then
                     If gfIsContainBoxPoint(FindMinStartPoint, FindMaxStartPoint, Line.StartPoint) OrElse gfIsContainBoxPoint(FindMinStartPoint, FindMaxStartPoint, Line.EndPoint) Then
                         ResultLineList.Add(Line)
@@ -414,7 +414,7 @@ Friend Class WriteSolSymbolPipeAttach
                 Return Nothing
             Else
                 Dim SelectTextList As New List(Of ObjectId)
-                For Each Text In TextList
+                For Each Text As _DELETETEXT In TextList
                     Dim TextMinPoint = New Point3d(Text.Position.X - 1, Text.Position.Y - 1, Text.Position.Z)
                     Dim TextMaxPoint = New Point3d(Text.Position.X + 1, Text.Position.Y + 1, Text.Position.Z)
                     Dim Position = Me.TextPosition
@@ -469,7 +469,7 @@ Friend Class WriteSolSymbolPipeAttach
         Private Function GetEraseText(ByRef TextList As List(Of _DELETETEXT), ByRef TextHash As Dictionary(Of ObjectId, Integer)) As ObjectId()
             Dim SelectTextList As New List(Of ObjectId)
 
-            For Each Text In TextList
+            For Each Text As _DELETETEXT In TextList
                 Dim TextMinPoint = New Point3d(Text.Position.X - 1, Text.Position.Y - 1, Text.Position.Z)
                 Dim TextMaxPoint = New Point3d(Text.Position.X + 1, Text.Position.Y + 1, Text.Position.Z)
 
@@ -573,13 +573,13 @@ Friend Class WriteSolSymbolPipeAttach
 
         Dim ItemList As New List(Of _Item)
         Dim RefLineList As New List(Of _RefLine)
-        For Each Line In SolTypeLineList
+        For Each Line As Line In SolTypeLineList
             ' Pipe lines go into ItemList first, so line labels are written before block labels.
             RefLineList.Add(New _RefLine(Line))
             ItemList.Add(New _Line(Line, Layer.GetFaceColor(_Trans, LayerColorDict, Line.LayerId, Line.Color), _EntryTextHeight))
         Next
         Dim RefTempLineList As New List(Of _RefLine)
-        For Each Line In TempTextLineList
+        For Each Line As Line In TempTextLineList
             RefTempLineList.Add(New _RefLine(Line))
         Next
         Dim RefBlockList As New List(Of _RefBlock)

@@ -329,7 +329,7 @@ Namespace Sol.Calc
             End If
             ' Commas separate function arguments. An empty formula gives no arguments, and
             ' GetFuncCalcValue then returns 0.
-            Dim _Val() As String = Formula.Split(","c, StringSplitOptions.RemoveEmptyEntries)
+            Dim _Val() As String = Formula.Split({","c}, StringSplitOptions.RemoveEmptyEntries)
             If _Val Is Nothing Then
                 _Val = New String() {"0"}
             End If
@@ -369,7 +369,7 @@ Namespace Sol.Calc
                 Next
                 Formula = Join(KeyArr, String.Empty)
             End If
-            Dim _Val() As String = Formula.Split(","c, StringSplitOptions.RemoveEmptyEntries)
+            Dim _Val() As String = Formula.Split({","c}, StringSplitOptions.RemoveEmptyEntries)
             If _Val Is Nothing Then
                 _Val = New String() {"0"}
             End If
@@ -433,7 +433,7 @@ Namespace Sol.Calc
             Dim KeyList As New List(Of Integer)
             GetParse(_CheckReplaceCharF9, Criterion, KeyArr, KeyList)
             For Each i As Integer In KeyList
-                Dim ArrSplit() As String = KeyArr(i).Split(":", StringSplitOptions.None)
+                Dim ArrSplit() As String = KeyArr(i).Split({":"}, StringSplitOptions.None)
                 Select Case ArrSplit.Length
                     Case 1
                         KeyArr(i) = ListName & ":" & ArrSplit(0)
@@ -460,7 +460,7 @@ Namespace Sol.Calc
             Dim KeyList As New List(Of Integer)
             GetParse(_CheckReplaceCharF8, Criterion, KeyArr, KeyList)
             For Each i As Integer In KeyList
-                Dim ArrSplit() As String = KeyArr(i).Split(":", StringSplitOptions.None)
+                Dim ArrSplit() As String = KeyArr(i).Split({":"}, StringSplitOptions.None)
                 Select Case ArrSplit.Length
                     Case 1
                         KeyArr(i) = ListName & ":" & ArrSplit(0)

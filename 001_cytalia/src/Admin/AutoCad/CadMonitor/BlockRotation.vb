@@ -166,7 +166,7 @@ Class BlockRotation
     End Sub
 
     Private Function GetArrowPolyline(StartPoint As Point3d, EndPoint As Point3d, ArrowDistance As Double) As Polyline
-        Dim Line As New Line(StartPoint, EndPoint)
+        Dim Line As New Autodesk.AutoCAD.DatabaseServices.Line(StartPoint, EndPoint)
         ' The arrowhead base sits ArrowDistance before the end. This needs the line to be longer
         ' than ArrowDistance; both scale by the same factor, so the 150 to 15 ratio holds.
         Dim ArrowPoint3d As Point3d = Line.GetPointAtDist(Line.Length - ArrowDistance)

@@ -148,8 +148,8 @@ Class NordaToSelect
                         Polyline = Common.AutoCad.Geometry.ConvertToPolyline(CType(Ent, Arc))
                         PolylineList.Add(Polyline)
                         LineArcObjectidCollection.Add(ObjectId)
-                    Case TypeOf Ent Is Line
-                        Polyline = Common.AutoCad.Geometry.ConvertToPolyline(CType(Ent, Line))
+                    Case TypeOf Ent Is Autodesk.AutoCAD.DatabaseServices.Line
+                        Polyline = Common.AutoCad.Geometry.ConvertToPolyline(CType(Ent, Autodesk.AutoCAD.DatabaseServices.Line))
                         PolylineList.Add(Polyline)
                         LineArcObjectidCollection.Add(ObjectId)
                     Case TypeOf Ent Is Polyline

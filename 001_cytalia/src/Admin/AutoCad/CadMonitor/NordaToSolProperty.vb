@@ -137,7 +137,7 @@ Friend Class NordaToSolProperty
             ExtDict.SetEntityEntryValue(Trans, Entity, Prop.Entry)
         End If
         If Prop.KeyValueDict IsNot Nothing Then
-            For Each Value In Prop.KeyValueDict.Values
+            For Each Value As ExtDict.KeyValue In Prop.KeyValueDict.Values
                 ExtDict.SetEntityValue(Trans, Entity, Value)
             Next
         End If

@@ -165,7 +165,7 @@ Class Solid3
     Private Function GetDrawable(Curve As Curve3d) As Drawable
         ' Each edge is drawn as a straight segment between its ends, so curved edges appear as
         ' chords.
-        Dim Line As New Line(Curve.StartPoint, Curve.EndPoint)
+        Dim Line As New Autodesk.AutoCAD.DatabaseServices.Line(Curve.StartPoint, Curve.EndPoint)
         Line.ColorIndex = 1
         Line.LineWeight = LineWeight.LineWeight015
         Return Line

@@ -80,8 +80,8 @@ Namespace Admin.AutoCad.Util
 
                         '1-1. 선
                         Select Case True
-                            Case TypeOf Entity Is Line
-                                Key = GetLineKey(CType(Entity, Line))
+                            Case TypeOf Entity Is Autodesk.AutoCAD.DatabaseServices.Line
+                                Key = GetLineKey(CType(Entity, Autodesk.AutoCAD.DatabaseServices.Line))
                                 ' An empty key means no key could be built; the entity is neither
                                 ' kept as first copy nor counted.
                                 If Key.Length = 0 Then
@@ -197,7 +197,7 @@ Namespace Admin.AutoCad.Util
             Return True
         End Function
 
-        Private Function GetLineKey(ByVal Line As Line) As String
+        Private Function GetLineKey(ByVal Line As Autodesk.AutoCAD.DatabaseServices.Line) As String
             Dim Key As String = GetTwoPointRoundKey(Line.StartPoint, Line.EndPoint)
             Return Key
         End Function
@@ -205,7 +205,7 @@ Namespace Admin.AutoCad.Util
         Private Function GetTwoPointRoundKey(ByVal Point1 As Point3d, ByVal Point2 As Point3d) As String
             ' Both directions of the same line give one key when RightLine orders the ends
             ' consistently.
-            If Geometry.RightLine(Point1, Point2, _DecPoint) Then
+            If Common.AutoCad.Geometry.RightLine(Point1, Point2, _DecPoint) Then
                 Return CStr(Round(Point1.X)) & "," & CStr(Round(Point1.Y)) & "," & CStr(Round(Point2.X)) & "," & CStr(Round(Point2.Y))
             End If
 
@@ -213,7 +213,7 @@ Namespace Admin.AutoCad.Util
         End Function
 
         Private Function GetTwoPointKey(ByVal Point1 As Point3d, ByVal Point2 As Point3d) As String
-            If Geometry.RightLine(Point1, Point2) Then
+            If Common.AutoCad.Geometry.RightLine(Point1, Point2) Then
                 Return CStr(Point1.X) & "," & CStr(Point1.Y) & "," & CStr(Point2.X) & "," & CStr(Point2.Y)
             End If
 
@@ -383,7 +383,7 @@ Namespace Admin.AutoCad.Util
 
                 ' Each segment is stored in the order Geometry.RightLine picks, so a reversed copy
                 ' gives the same entries whenever that check orders the two ends consistently.
-                If Geometry.RightLine(StartPoint, EndPoint) Then
+                If Common.AutoCad.Geometry.RightLine(StartPoint, EndPoint) Then
                     SegmentList.Add(New _Segment(StartPoint, EndPoint, Radius))
                 Else
                     SegmentList.Add(New _Segment(EndPoint, StartPoint, Radius))

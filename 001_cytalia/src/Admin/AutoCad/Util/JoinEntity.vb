@@ -7,7 +7,7 @@ Namespace Admin.AutoCad.Util
   Public Sub JoineEntitySharePoint_AtCallQATool(ObjectIds As Autodesk.AutoCAD.DatabaseServices.ObjectId())
    Dim Editor As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
    Dim CommandName As String = "연결 폴리선 만들기"
-   cytalia.Common.AutoCad.Editor.WriteMessage(Editor, CommandName)
+   cytalia.Admin.AutoCad.Editor.WriteMessage(Editor, CommandName)
    ' The document lock is needed to write to the database when the call does not come from a
    ' registered command.
    Using Editor.Document.LockDocument()
@@ -21,7 +21,7 @@ Namespace Admin.AutoCad.Util
       cytalia.Common.AutoCad.Erase.ReclaimMemory(Editor, Erased)
       Editor.WriteMessage(vbLf & CommandName & " 완료! (" & Polylines.Count.ToString & " 개)")
      Catch Ex As System.Exception
-      cytalia.Common.AutoCad.Editor.WriteMessageError(Editor, CommandName, Ex)
+      cytalia.Admin.AutoCad.Editor.WriteMessageError(Editor, CommandName, Ex)
      End Try
     End Using
    End Using
