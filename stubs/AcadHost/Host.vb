@@ -2,6 +2,7 @@
 ' IExtensionApplication.Initialize, registers every CommandMethod, opens a drawing (the stand-in's text format) and runs
 ' commands read from text lines; prompts take the following lines as answers. Input forms: /work/notes/HOST_INPUT.md.
 Imports System.Reflection
+Imports System.Windows.Forms
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Runtime
@@ -14,6 +15,12 @@ Public Class Host
     Public Property Plugin As Assembly
     ' instance methods: one object of the command class per document
     Private ReadOnly _instances As New Dictionary(Of Document, Dictionary(Of Type, Object))
+    ' modal forms (dialogs, message boxes) are found by this timer, which ticks inside their modal loops
+    Private WithEvents _watch As New Timer With {.Interval = 100}
+    Private ReadOnly _driven As New HashSet(Of Form)
+
+    ''' <summary>At the end of input a modal form still up is closed (the host program); else it is left open (tests).</summary>
+    Public Property CloseFormsAtEnd As Boolean
 
     ''' <summary>Where messages and prompts go (standard output by default).</summary>
     Public Property Output As TextWriter
@@ -106,12 +113,71 @@ Public Class Host
     ''' <summary>Reads lines to the end: each is run by RunLine; prompts of a running command read the following lines.</summary>
     Public Sub Run(input As TextReader)
         HostIO.Input = input
+        _watch.Start()
         Do
             Dim line = HostIO.ReadLine()
             If line Is Nothing Then Exit Do
             RunLine(line)
         Loop
+        _watch.Stop()
     End Sub
+
+    Private Sub Watch(sender As Object, e As EventArgs) Handles _watch.Tick
+        For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
+            If f.Modal AndAlso f.Visible AndAlso _driven.Add(f) Then
+                AddHandler f.FormClosed, Sub() _driven.Remove(f)
+                DriveForm(f)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>While a modal form is up, input lines act on it: ":set control value", ":click control", ":close".
+    ''' Controls are found by Name, else by their text (message box buttons: OK, Yes, No, Cancel…).</summary>
+    Private Sub DriveForm(form As Form)
+        Dim msg = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Say("[" & If(msg Is Nothing, form.Name, "MessageBox") & "] " & form.Text & If(msg Is Nothing, "", ": " & CStr(msg.GetValue(form))) &
+            " (" & String.Join(" ", AllControls(form).OfType(Of Button)().Select(Function(b) If(b.Name <> "", b.Name, b.Text.Replace("&", "")))) & ")")
+        Do While form.Visible AndAlso form.DialogResult = DialogResult.None
+            Dim line = HostIO.ReadLine()
+            If line Is Nothing Then
+                If CloseFormsAtEnd Then form.Close()
+                Return
+            End If
+            If Echo Then HostIO.Write(line & vbLf)
+            Dim w = line.Trim().Split(New Char() {" "c}, 3)
+            Dim name = If(w.Length > 1, w(1), "")
+            Dim c = AllControls(form).FirstOrDefault(Function(x) x.Name = name)
+            If c Is Nothing Then c = AllControls(form).FirstOrDefault(Function(x) String.Equals(x.Text.Replace("&", ""), name, StringComparison.OrdinalIgnoreCase))
+            Dim v = If(w.Length > 2, w(2), "")
+            Select Case w(0).ToLowerInvariant()
+                Case ":close", "*cancel*" : form.Close()
+                Case ":click", ":set"
+                    If c Is Nothing Then
+                        Say("no control " & name)
+                    ElseIf TypeOf c Is Button AndAlso w(0) = ":click" Then
+                        CType(c, Button).PerformClick()
+                    ElseIf TypeOf c Is CheckBox Then
+                        CType(c, CheckBox).Checked = If(w(0) = ":click", Not CType(c, CheckBox).Checked, v = "1" OrElse v.ToLowerInvariant() = "true")
+                    ElseIf TypeOf c Is RadioButton Then
+                        CType(c, RadioButton).Checked = True
+                    ElseIf TypeOf c Is NumericUpDown Then
+                        CType(c, NumericUpDown).Value = CDec(Val(v))
+                    ElseIf TypeOf c Is ComboBox AndAlso CType(c, ComboBox).FindStringExact(v) >= 0 Then
+                        CType(c, ComboBox).SelectedIndex = CType(c, ComboBox).FindStringExact(v)
+                    ElseIf TypeOf c Is ListBox AndAlso CType(c, ListBox).FindStringExact(v) >= 0 Then
+                        CType(c, ListBox).SelectedIndex = CType(c, ListBox).FindStringExact(v)
+                    Else
+                        c.Text = v
+                    End If
+                Case Else : Say("a form is open: :set <control> <value> | :click <control> | :close")
+            End Select
+            System.Windows.Forms.Application.DoEvents()
+        Loop
+    End Sub
+
+    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
 
     ''' <summary>One command-level line: a command name, a host line (":select …", ":save …", ":open …"), "#" comment or empty.</summary>
     Public Sub RunLine(line As String)
@@ -193,8 +259,7 @@ Public Module Program
         End If
         Console.InputEncoding = New System.Text.UTF8Encoding(False)
         Console.OutputEncoding = New System.Text.UTF8Encoding(False)
-        Dim h As New Host With {.Echo = Console.IsInputRedirected, .Output = Console.Out}
-        HostIO.CloseFormsAtEnd = True
+        Dim h As New Host With {.Echo = Console.IsInputRedirected, .Output = Console.Out, .CloseFormsAtEnd = True}
         If args.Length > 1 AndAlso Not File.Exists(args(1)) Then
             Console.Error.WriteLine("drawing not found: " & args(1))
             Return 1

@@ -224,6 +224,9 @@ Namespace Autodesk.AutoCAD.ApplicationServices.Core
             Return formToShow.ShowDialog(owner)
         End Function
 
+        Public Shared Sub UpdateScreen()
+        End Sub
+
         Public Shared Sub ShowModelessDialog(formToShow As Form)
             formToShow.Show()
         End Sub

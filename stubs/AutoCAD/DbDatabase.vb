@@ -167,7 +167,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Dim c = CType(o.Clone(), DBObject)
             c._extDict = o._extDict
             AddObject(c, ownerId)
-            mapping.Pairs.Add(New IdPair(o.ObjectId, c.ObjectId, True, primary, True))
+            mapping.Add(New IdPair(o.ObjectId, c.ObjectId, True, primary, True))
             made.Add(c)
             For Each child In o.OwnedIds()
                 If Not child.IsNull AndAlso Not child.IsErased Then CloneTree(child.Obj, c.ObjectId, mapping, made, False)
@@ -178,8 +178,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         ''' the same-named symbol record here (copied over when missing).</summary>
         Friend Function Translate(id As ObjectId, mapping As IdMapping) As ObjectId
             If id.IsNull Then Return id
-            Dim p = mapping.Pairs.FirstOrDefault(Function(x) x.Key = id)
-            If p IsNot Nothing Then Return p.Value
+            Dim p As IdPair = Nothing
+            If mapping.Index.TryGetValue(id, p) Then Return p.Value
             If id.Database Is Me OrElse id.Database Is Nothing Then Return id
             Dim rec = TryCast(id.Obj, SymbolTableRecord)
             If rec Is Nothing Then Return ObjectId.Null
@@ -213,14 +213,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Inherits RXObject
         Implements IEnumerable
         Friend ReadOnly Pairs As New List(Of IdPair)
-        Public ReadOnly Property Item(key As ObjectId) As IdPair
-            Get
-                Return Pairs.First(Function(p) p.Key = key)
-            End Get
-        End Property
-        Public Function Contains(key As ObjectId) As Boolean
-            Return Pairs.Any(Function(p) p.Key = key)
-        End Function
+        Friend ReadOnly Index As New Dictionary(Of ObjectId, IdPair)
+        Friend Sub Add(p As IdPair)
+            Pairs.Add(p) : Index(p.Key) = p
+        End Sub
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return Pairs.GetEnumerator()
         End Function

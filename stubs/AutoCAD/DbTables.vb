@@ -112,8 +112,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Entities.Add(entity.ObjectId)
             Return entity.ObjectId
         End Function
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Entities.Where(Function(i) Not i.IsErased).ToList().GetEnumerator()
+        Public Function GetEnumerator() As BlockTableRecordEnumerator
+            Return New BlockTableRecordEnumerator(Entities.Where(Function(i) Not i.IsErased).ToList())
+        End Function
+        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return GetEnumerator()
         End Function
         Public ReadOnly Property IncludingErased As IEnumerable
             Get
@@ -184,6 +187,34 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend Overrides Sub ReadFields(f As DwgFiler)
             MyBase.ReadFields(f)
             Origin = f.Pt3("origin") : Comments = f.Str("comments", "") : Explodable = f.Bool("explodable", True)
+        End Sub
+    End Class
+
+    ''' <summary>Walks the entity ids of a block (those erased at its start left out).</summary>
+    Public Class BlockTableRecordEnumerator
+        Implements IEnumerator, IDisposable
+        Private ReadOnly _ids As List(Of ObjectId)
+        Private _i As Integer = -1
+        Friend Sub New(ids As List(Of ObjectId))
+            _ids = ids
+        End Sub
+        Public ReadOnly Property Current As ObjectId
+            Get
+                Return _ids(_i)
+            End Get
+        End Property
+        Private ReadOnly Property Current1 As Object Implements IEnumerator.Current
+            Get
+                Return Current
+            End Get
+        End Property
+        Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
+            _i += 1 : Return _i < _ids.Count
+        End Function
+        Public Sub Reset() Implements IEnumerator.Reset
+            _i = -1
+        End Sub
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
 

@@ -400,6 +400,9 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Shared Operator *(f As Double, a As Vector2d) As Vector2d
             Return a.MultiplyBy(f)
         End Operator
+        Public Shared Operator /(a As Vector2d, f As Double) As Vector2d
+            Return New Vector2d(a.X / f, a.Y / f)
+        End Operator
         Public Shared Operator =(a As Vector2d, b As Vector2d) As Boolean
             Return a.IsEqualTo(b)
         End Operator

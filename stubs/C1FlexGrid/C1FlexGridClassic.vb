@@ -385,7 +385,7 @@ Namespace C1.Win.C1FlexGrid.Classic
             End Get
         End Property
 
-        Public ReadOnly Property Item(Row As Integer, Col As Integer) As Object
+        Default Public ReadOnly Property Item(Row As Integer, Col As Integer) As Object
             Get
                 Return TextMatrix(Row, Col)
             End Get

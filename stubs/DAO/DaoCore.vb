@@ -107,7 +107,6 @@ Namespace Microsoft.Office.Interop.Access.Dao
                 c = New DaoConn With {.Path = path, .Cn = New SqliteConnection("Data Source=" & path)}
                 c.Cn.Open()
                 c.Exec("PRAGMA synchronous=OFF")
-                c.Exec("PRAGMA journal_mode=MEMORY")
                 c.Exec("CREATE TABLE IF NOT EXISTS __dao_props (tbl TEXT NOT NULL, fld TEXT NOT NULL, name TEXT NOT NULL COLLATE NOCASE, type INTEGER, value, PRIMARY KEY (tbl, fld, name))")
                 Conns(path) = c
             End If

@@ -32,6 +32,7 @@ Namespace Microsoft.Office.Interop.Access.Dao
         Private _buf() As Object
         Private _editRow As Row
         Private _defaults() As Object
+        Private _native() As Object
 
         Friend Sub New(ByVal db As Database, ByVal table As String, ByVal sql As String)
             Me.Db = db
@@ -350,8 +351,11 @@ Namespace Microsoft.Office.Interop.Access.Dao
             Sync()
             If _defaults Is Nothing Then
                 ReDim _defaults(_fields.Count - 1)
+                ReDim _native(_fields.Count - 1)
                 For i As Integer = 0 To _fields.Count - 1
-                    _defaults(i) = If(_fields.Items(i).TableName Is Nothing, DBNull.Value, _fields.Items(i).NewValue())
+                    If _fields.Items(i).TableName Is Nothing Then Continue For
+                    _defaults(i) = _fields.Items(i).NewValue()
+                    _native(i) = _fields.Items(i).NativeDefault()
                 Next
             End If
             _buf = CType(_defaults.Clone(), Object())
@@ -390,6 +394,8 @@ Namespace Microsoft.Office.Interop.Access.Dao
             For i As Integer = 0 To _fields.Count - 1
                 If _fields.Items(i).TableName Is Nothing Then Continue For
                 If _edit = EditModeEnum.dbEditInProgress AndAlso Object.Equals(_buf(i), _editRow.V(i)) Then Continue For
+                ' A value SQLite would give the new record anyway is left out of the INSERT.
+                If _edit = EditModeEnum.dbEditAdd AndAlso Object.Equals(_buf(i), _native(i)) Then Continue For
                 cols.Add("""" & _fields.Items(i).Name & """")
                 vals.Add(DaoCore.ToDb(_buf(i)))
             Next

@@ -357,6 +357,19 @@ Namespace Microsoft.Office.Interop.Access.Dao
         End Sub
 
         ' The value a new record starts with (DefaultValue evaluated as a constant).
+        ' What SQLite itself puts in the column when an INSERT leaves it out.
+        Friend Function NativeDefault() As Object
+            Dim r = Db.Conn.Rows("SELECT dflt_value FROM pragma_table_info(@p0) WHERE name=@p1", TableName, _name)
+            If r.Count = 0 OrElse TypeOf r(0)(0) Is DBNull Then Return DBNull.Value
+            Dim d As String = CStr(r(0)(0))
+            If d.StartsWith("'") Then d = d.Substring(1, d.Length - 2).Replace("''", "'")
+            Try
+                Return DaoCore.ToDao(d, _type)
+            Catch
+                Return Nothing
+            End Try
+        End Function
+
         Friend Function NewValue() As Object
             Dim d As Object = DefaultValue
             If d Is Nothing OrElse CStr(d).Length = 0 Then Return DBNull.Value

@@ -7,6 +7,14 @@ Namespace SlimDX
         Public Sub New(X As Single, Y As Single, Z As Single)
             Me.X = X : Me.Y = Y : Me.Z = Z
         End Sub
+
+        Public Shared Operator =(A As Vector3, B As Vector3) As Boolean
+            Return A.X = B.X AndAlso A.Y = B.Y AndAlso A.Z = B.Z
+        End Operator
+
+        Public Shared Operator <>(A As Vector3, B As Vector3) As Boolean
+            Return Not A = B
+        End Operator
     End Structure
 
     ''' <summary>A row-major 4x4 matrix for row vectors (v * M), translation in the fourth row.</summary>

@@ -348,7 +348,7 @@ Friend Class Util
         ' rather than filled from an old file.
         If SolDrawItemList.Count > 0 Then
             Dim vStream As System.IO.FileStream = Nothing, BufferList As List(Of Byte) = Nothing
-            vStream = New System.IO.FileStream(VFullName, IO.FileMode.Create)
+            vStream = New System.IO.FileStream(VFullName, System.IO.FileMode.Create)
             BufferList = New List(Of Byte)()
             BufferList.AddRange([Global].EncodingUnicode.GetBytes("2019.02.16"))
             For Each item As SolDrawItem In SolDrawItemList

@@ -98,7 +98,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
         ' Opened before the Try so Finally can always dispose it. It is never committed and every
         ' object is opened ForRead, so disposing it leaves the drawing unchanged.
         Dim tr As Transaction = _ED.Document.Database.TransactionManager.StartTransaction
-        Dim pm As New ProgressMeter
+        Dim pm As New Common.AutoCad.ProgressMeter
 
         ' Must equal the number of MeterProgress calls below, which is seven.
         pm.SetLimit(7)
@@ -125,7 +125,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             Try
                 If Not SolDatabase.gfUpgradeSanEntryDicDB(SanFile) Then Return False
 
-                _SanDicDB = MDB.DaoDBEngine.OpenDatabase(SanFile)
+                _SanDicDB = Common.Database.MDB.DaoDBEngine.OpenDatabase(SanFile)
                 _SanDicRS = _SanDicDB.OpenRecordset("사전")
                 ' Seek in AddSolbomTextList depends on this index, keyed by entry code then color.
                 _SanDicRS.Index = "요소색상"
@@ -156,7 +156,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
                         End If
                     End If
 
-                    _MainDB = MDB.DaoDBEngine.OpenDatabase(CurrentTargetFile)
+                    _MainDB = Common.Database.MDB.DaoDBEngine.OpenDatabase(CurrentTargetFile)
                     _MainDicRS = _MainDB.OpenRecordset("사전")
                     _MainSanRS = _MainDB.OpenRecordset("산목")
 

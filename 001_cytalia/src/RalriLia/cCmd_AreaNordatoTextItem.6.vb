@@ -21,8 +21,9 @@ Partial Friend Class cCmd_AreaNordatoTextItem
         _CommandDescription = "평당분석표"
         ThisDrawing.WriteMessage(vbLf & _CommandDescription)
 
-        Dim SquareResult As PromptDoubleResult = ThisDrawing.GetDouble(New PromptDoubleOptions(vbLf & "연면적(M2) : ") With {.AllowNegative = False, .AllowZero = False})
-        If SquareResult.Status <> PromptStatus.OK Then Exit Sub
+        Dim SquareResult As PromptResult = ThisDrawing.GetString(vbLf & "연면적(M2) : ")
+        Dim Square As Double
+        If SquareResult.Status <> PromptStatus.OK OrElse Not Double.TryParse(SquareResult.StringResult, Square) OrElse Square <= 0 Then Exit Sub
 
         _SanDicFile = gfGetSanDicFile()
         If _SanDicFile.Length = 0 Then Exit Sub
@@ -77,7 +78,7 @@ Partial Friend Class cCmd_AreaNordatoTextItem
             WsPerSubName.Name = _SheetNamePerSubName
             psExcelPerPyung_PerSubName(WsPerSubName, sDecFormat)
             WsSum.Activate()
-            psExcelPerPyung_Sum(WsSum, SquareResult.Value)
+            psExcelPerPyung_Sum(WsSum, Square)
             Common.Excel.ActivateApplication(xlApp)
             Common.Excel.ReleaseObject(WsPerSubName, False)
             Common.Excel.ReleaseObject(WsSum, False)

@@ -49,13 +49,13 @@ Friend Class cCmd_DrawingArea
                 ' exact equality, so a sliver of any non-zero width still passes.
                 If pt1.X.Equals(pt3.X) Then Exit Sub
                 If pt1.Y.Equals(pt3.Y) Then Exit Sub
-                Dim frm = New frmSanKindNameHeight(If(IsSan, frmSanKindNameHeight.FormTypeEnum.산출, frmSanKindNameHeight.FormTypeEnum.내역))
+                Dim frm = New frmSanKindNameHeight(If(IsSan, frmSanKindNameHeight.FormTypeEnum.SanKind, frmSanKindNameHeight.FormTypeEnum.Kind))
                 frm.txtKindName.Text = KindName
                 Application.ShowModalDialog(frm)
                 ' A missing name counts as empty, so a cancelled or blank dialog stops here before
                 ' anything is written.
                 Dim AreaName As String = If(frm.KindName, "")
-                Dim FloorHeight As Double = If(frm.FloorHeight, "")
+                Dim FloorHeight As Double = frm.FloorHeight
                 frm.Dispose()
                 If AreaName.Trim.Length = 0 Then
                     Exit Sub

@@ -14,7 +14,6 @@ Friend Class cCmd_DrawingCGWS
         Public CrossPoints As List(Of Autodesk.AutoCAD.Geometry.Point3d)
         Public PillarCrossPoints As List(Of Autodesk.AutoCAD.Geometry.Point3d)
         Public Sub New(Line As Autodesk.AutoCAD.DatabaseServices.Line)
-            Me = New _BOXSTRU()
             MinPoint = gfPoint3dMinRound4(Line.StartPoint, Line.EndPoint)
             MaxPoint = gfPoint3dMaxRound4(Line.StartPoint, Line.EndPoint)
             CrossPoints = New List(Of Autodesk.AutoCAD.Geometry.Point3d)
@@ -25,7 +24,6 @@ Friend Class cCmd_DrawingCGWS
         ''' these boxes must never be used as grid lines.
         ''' </summary>
         Public Sub New(Polyline As Autodesk.AutoCAD.DatabaseServices.Polyline)
-            Me = New _BOXSTRU()
             MinPoint = Polyline.GeometricExtents.MinPoint
             MaxPoint = Polyline.GeometricExtents.MaxPoint
         End Sub

@@ -266,7 +266,7 @@ Partial Class cCmd_MakeSanBlock
             Me._VarMaster.VarDicListHash = New Dictionary(Of String, Integer)
 
             Dim sel = New Admin.AutoCad.SolSelect()
-            Dim CADTextList As List(Of Autodesk.AutoCAD.DatabaseServices.DBText) = sel.GetSolSymbolList(_Editor, _Trans, Nothing, Nothing)
+            Dim CADTextList As List(Of Autodesk.AutoCAD.DatabaseServices.DBText) = sel.GetSolSymbolList(_Editor, _Trans, Nothing)
 
             For Each ACADText As Autodesk.AutoCAD.DatabaseServices.DBText In CADTextList
                 Dim TextRotation As Double = ACADText.Rotation

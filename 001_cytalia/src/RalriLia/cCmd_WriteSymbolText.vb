@@ -137,7 +137,7 @@ Friend Class cCmd_WriteSymbolText
                     ' All kinds take every symbol text as erase candidates. A single kind only
                     ' takes texts of its own colour, matching the ColorIndex its item writes: 2
                     ' column, 3 girder, 4 slab, 5 wall.
-                    Case WriteKindOption.All : TextList = SolSelect.GetSolSymbolList(Editor, Trans, Nothing, Nothing)
+                    Case WriteKindOption.All : TextList = SolSelect.GetSolSymbolList(Editor, Trans, Nothing)
                     Case WriteKindOption.Pillar : TextList = SolSelect.GetSolSymbolColorList(Editor, Trans, {2})
                     Case WriteKindOption.Girder : TextList = SolSelect.GetSolSymbolColorList(Editor, Trans, {3})
                     Case WriteKindOption.Slab : TextList = SolSelect.GetSolSymbolColorList(Editor, Trans, {4})

@@ -179,7 +179,7 @@ Namespace RalriLia
                 Dim LengthSum As Decimal = Lines.Sum(Function(ByVal a As _LayerLine) a.Length)
 
                 ' The terms are taken in the order SeekLayerPerLine returned the lines.
-                Dim StrList As List(Of String) = (From ln In Lines Select ln.Length.ToString).ToList
+                Dim StrList As List(Of String) = (From ln In Lines Select S = ln.Length.ToString).ToList
                 Dim LengthFormula As String = String.Join("+", StrList)
 
                 ' Lines matched by SeekLayerPerLine are listed first, unsorted and ungrouped, and

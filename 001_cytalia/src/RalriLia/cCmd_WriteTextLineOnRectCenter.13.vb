@@ -11,6 +11,7 @@ Imports cytalia.Admin.Structure
 Imports cytalia.Common.AutoCad
 Imports cytalia.Sol
 Imports Editor = Autodesk.AutoCAD.EditorInput.Editor
+Imports Unit = cytalia.Common.AutoCad.Unit
 
 Namespace RalriLia
 	Partial Friend Class cCmd_WriteTextLineOnRectCenter
@@ -407,7 +408,7 @@ Namespace RalriLia
 
 			Using Trans As Transaction = CadDB.TransactionManager.StartTransaction
 				Try
-					Dim WallList As List(Of Wall) = Wall.GetList(Trans, CurrentDono)
+					Dim WallList As List(Of Wall) = AutoDraw.Wall.GetList(Trans, CurrentDono)
 					' Assumes Wall.GetList returns a list and never Nothing.
 					If WallList.Count = 0 Then
 						Editor.WriteMessage(vbLf & CommandText & " - 작성 대상 없음")

@@ -6,6 +6,7 @@ Imports cytalia.Admin.AutoCad
 Imports cytalia.Common.AutoCad
 Imports cytalia.Common.Util
 Imports cytalia.Sol
+Imports Unit = cytalia.Common.AutoCad.Unit
 
 Namespace RalriLia
 ''' <summary>

@@ -118,7 +118,7 @@ Namespace RalriLia
                             ' several blocks but only once for each.
                             Dim ObjectIds As New Dictionary(Of Autodesk.AutoCAD.DatabaseServices.ObjectId,
                                                               Boolean)
-                            For Each Line As Autodesk.AutoCAD.DatabaseServices.Entity In Lines
+                            For Each Line As Autodesk.AutoCAD.DatabaseServices.Curve In Lines
                                 ' Both tests must hold: an end point inside the block's box, and
                                 ' IsIntersectWith. A line that only crosses the box without ending
                                 ' in it is not counted.

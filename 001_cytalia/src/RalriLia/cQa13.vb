@@ -28,7 +28,7 @@ Public Class cQa13
         ' No work area means stop before any writer is built, so nothing reaches the drawing.
         If areaBox Is Nothing Then Exit Sub
 
-        Dim writer_ As New cCmd_MakeSanBlock_SimpleOld1(writeLog:=False)
+        Dim writer_ As New cCmd_MakeSanBlock_SimpleOld1(False)
 
         ' These flags go to Run by position; keep their order in step with its parameter list.
         Dim Addtext As Boolean = True

@@ -101,7 +101,7 @@ Public Class frmQA195
 
         NewName = InputBox("블록 이름을 입력하세요", "'" & OldName & "' 이름 바꾸기", OldName)
 
-        If Util.StringUtil.IsNullOrWhiteSpace(NewName) Then Return
+        If Common.Util.StringUtil.IsNullOrWhiteSpace(NewName) Then Return
         ' The comparison ignores case, so a rename that only changes letter case is dropped here.
         If OldName.Equals(NewName, StringComparison.CurrentCultureIgnoreCase) Then Return
 

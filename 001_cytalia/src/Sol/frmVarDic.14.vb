@@ -162,7 +162,7 @@ Partial Public Class frmVarDic
         Dim SanSiks As String()
         Dim Temp As String()
 
-        Dim Rs As Dao.Recordset
+        Dim Rs As Access.Dao.Recordset
         _SanDicRS.Index = "요소색상"
 
         Dim VarHashKey As String

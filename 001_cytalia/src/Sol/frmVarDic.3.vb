@@ -20,6 +20,8 @@ Partial Public Class frmVarDic
 
     Private Const _BOOKMARK_LISTNAME As String = "BOOKMARK_LISTNAME"
     Private Const _BOOKMARK_CLASSNAME As String = "BOOKMARK_CLASSNAME"
+    Private Const _FLDNAME_CLASS_NAME As String = "명칭"
+    Private Const _FLDNAME_LIST_NAME As String = "명칭"
     ''' <summary>
     ''' NONE means the file is absent. ERR means it exists but failed to upgrade or open. OPENED
     ''' means its recordsets are usable.

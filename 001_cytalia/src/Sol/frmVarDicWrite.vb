@@ -3,7 +3,7 @@ Imports cytalia.Common.Database
 Imports cytalia.Common.Windows
 Imports cytalia.RalriLia
 Imports cytalia.Common.Function
-Imports cytalia.Sol.Cad
+Imports cytalia.Prinevik.Cad
 
 Namespace Sol
 Public Class frmVarDicWrite

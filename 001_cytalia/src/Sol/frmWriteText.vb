@@ -180,11 +180,11 @@ Public Class frmWriteText
         Dim DecKind As Integer
 
         If optDecDown.Checked Then
-            DecKind = MathF.RoundMode.Down
+            DecKind = MathF.RoundMode.RoundDown
         ElseIf optDecRound.Checked Then
-            DecKind = MathF.RoundMode.Round
+            DecKind = MathF.RoundMode.Normal
         Else
-            DecKind = MathF.RoundMode.Up
+            DecKind = MathF.RoundMode.RoundUp
         End If
 
         Return DecKind

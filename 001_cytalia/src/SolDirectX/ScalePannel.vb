@@ -529,8 +529,8 @@ Dodraw:
 
             Dim ts As TimeSpan = _Stopwatch.Elapsed
             ' Paint time as hh:mm:ss:fff.
-            _DrawTick = Format(ts.Hours, "00") & ":" & Format(ts.Minutes, "00") & ":" &
-                        Format(ts.Seconds, "00") & ":" & Format(ts.Milliseconds, "000")
+            _DrawTick = Strings.Format(ts.Hours, "00") & ":" & Strings.Format(ts.Minutes, "00") & ":" &
+                        Strings.Format(ts.Seconds, "00") & ":" & Strings.Format(ts.Milliseconds, "000")
 
             ' Later paints reuse the cache until something sets Draw again.
             Me._PaintMode = PaintModeEnum.Redraw
