@@ -6,11 +6,14 @@ Friend Class uIconArch
     Public Sub New()
         InitializeComponent()
         ' Must follow InitializeComponent, which creates the buttons.
-        Call Init()
+        InitButtons(Me, tt)
     End Sub
 
-    Private Sub Init()
-        For Each ctrl As Control In Me.Controls
+    ''' <summary>
+    ''' "btn17" gets the text of QA17 as its tooltip and runs "QA17" on click (uIconSum uses it too).
+    ''' </summary>
+    Friend Shared Sub InitButtons(Owner As Control, tt As ToolTip)
+        For Each ctrl As Control In Owner.Controls
             If ctrl.Name.Length >= 4 AndAlso
                 ctrl.Name.StartsWith("btn") AndAlso
                 IsNumeric(ctrl.Name.Remove(0, 3)) Then
@@ -20,8 +23,8 @@ Friend Class uIconArch
         Next
     End Sub
 
-    Private Sub btnClick(sender As Object, e As EventArgs)
-        ' "btn17" runs "QA17"; the line feed submits the command.
+    Private Shared Sub btnClick(sender As Object, e As EventArgs)
+        ' The line feed submits the command.
         Autodesk.AutoCAD.ApplicationServices.Core.Application _
              .DocumentManager.MdiActiveDocument _
              .Editor.Document.SendStringToExecute("QA" & CType(sender, Button).Name.Remove(0, 3) & vbLf, True, False, True)

@@ -16,7 +16,7 @@ Public Class Host
     ' instance methods: one object of the command class per document
     Private ReadOnly _instances As New Dictionary(Of Document, Dictionary(Of Type, Object))
     ' modal forms (dialogs, message boxes) are found by this timer, which ticks inside their modal loops
-    Private WithEvents _watch As New Timer With {.Interval = 100}
+    Private WithEvents _watch As Timer
     Private ReadOnly _driven As New HashSet(Of Form)
 
     ''' <summary>At the end of input a modal form still up is closed (the host program); else it is left open (tests).</summary>
@@ -113,13 +113,18 @@ Public Class Host
     ''' <summary>Reads lines to the end: each is run by RunLine; prompts of a running command read the following lines.</summary>
     Public Sub Run(input As TextReader)
         HostIO.Input = input
-        _watch.Start()
+        ' without a display (run without xvfb-run) no form can come up, and no timer can run
+        Dim watching = Environment.OSVersion.Platform <> PlatformID.Unix OrElse Environment.GetEnvironmentVariable("DISPLAY") <> ""
+        If watching Then
+            If _watch Is Nothing Then _watch = New Timer With {.Interval = 100}
+            _watch.Start()
+        End If
         Do
             Dim line = HostIO.ReadLine()
             If line Is Nothing Then Exit Do
             RunLine(line)
         Loop
-        _watch.Stop()
+        If watching Then _watch.Stop()
     End Sub
 
     Private Sub Watch(sender As Object, e As EventArgs) Handles _watch.Tick

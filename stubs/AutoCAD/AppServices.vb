@@ -90,12 +90,6 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             Editor = New Editor(Me)
         End Sub
 
-        Public ReadOnly Property TransactionManager As Autodesk.AutoCAD.DatabaseServices.TransactionManager
-            Get
-                Return Database.TransactionManager
-            End Get
-        End Property
-
         Public Function LockDocument() As DocumentLock
             Return New DocumentLock(Me)
         End Function

@@ -112,28 +112,8 @@ Namespace Autodesk.AutoCAD.Colors
                 Return ColorMethod = ColorMethod.ByLayer
             End Get
         End Property
-        Public ReadOnly Property IsByBlock As Boolean
-            Get
-                Return ColorMethod = ColorMethod.ByBlock
-            End Get
-        End Property
-        Public ReadOnly Property IsByAci As Boolean
-            Get
-                Return ColorMethod = ColorMethod.ByAci
-            End Get
-        End Property
-        Public ReadOnly Property IsByColor As Boolean
-            Get
-                Return ColorMethod = ColorMethod.ByColor
-            End Get
-        End Property
         ''' <summary>Colour-book name: these colours have none.</summary>
         Public ReadOnly Property ColorName As String
-            Get
-                Return ""
-            End Get
-        End Property
-        Public ReadOnly Property BookName As String
             Get
                 Return ""
             End Get

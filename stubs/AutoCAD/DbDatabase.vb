@@ -6,15 +6,11 @@ Imports Autodesk.AutoCAD.Runtime
 Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Enum FileOpenMode
-        OpenForReadAndReadShare = 1
-        OpenForReadAndWriteNoShare = 2
         OpenForReadAndAllShare = 3
-        OpenTryForReadShare = 4
     End Enum
 
     Public Enum DwgVersion
         Current = 0
-        Newest = 1
     End Enum
 
     Partial Public Class Database
@@ -39,25 +35,18 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             LayerTableId = AddObject(New LayerTable(), ObjectId.Null)
             TextStyleTableId = AddObject(New TextStyleTable(), ObjectId.Null)
             LinetypeTableId = AddObject(New LinetypeTable(), ObjectId.Null)
-            DimStyleTableId = AddObject(New DimStyleTable(), ObjectId.Null)
-            ViewTableId = AddObject(New ViewTable(), ObjectId.Null)
-            UcsTableId = AddObject(New UcsTable(), ObjectId.Null)
-            RegAppTableId = AddObject(New RegAppTable(), ObjectId.Null)
-            ViewportTableId = AddObject(New ViewportTable(), ObjectId.Null)
             NamedObjectsDictionaryId = AddObject(New DBDictionary(), ObjectId.Null)
             Dim lt = CType(LinetypeTableId.Obj, SymbolTable)
             For Each n In {"ByBlock", "ByLayer", "Continuous"}
-                lt.Add(New LinetypeTableRecord With {.Name = n, .AsciiDescription = If(n = "Continuous", "Solid line", "")})
+                lt.Add(New LinetypeTableRecord With {.Name = n})
             Next
             Dim l0 As New LayerTableRecord With {.Name = "0"}
             CType(LayerTableId.Obj, SymbolTable).Add(l0)
-            Dim st As New TextStyleTableRecord With {.Name = "Standard", .FileName = "txt"}
+            Dim st As New TextStyleTableRecord With {.Name = "Standard"}
             CType(TextStyleTableId.Obj, SymbolTable).Add(st)
-            CType(DimStyleTableId.Obj, SymbolTable).Add(New DimStyleTableRecord With {.Name = "Standard"})
-            CType(RegAppTableId.Obj, SymbolTable).Add(New RegAppTableRecord With {.Name = "ACAD"})
             Dim bt = CType(BlockTableId.Obj, SymbolTable)
             CurrentSpaceId = bt.Add(New BlockTableRecord With {.Name = BlockTableRecord.ModelSpace})
-            bt.Add(New BlockTableRecord With {.Name = BlockTableRecord.PaperSpace})
+            bt.Add(New BlockTableRecord With {.Name = "*Paper_Space"})
             Clayer = l0.ObjectId : Textstyle = st.ObjectId : Celtype = lt("ByLayer")
         End Sub
 
@@ -89,11 +78,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property LayerTableId As ObjectId
         Public Property TextStyleTableId As ObjectId
         Public Property LinetypeTableId As ObjectId
-        Public Property DimStyleTableId As ObjectId
-        Public Property ViewTableId As ObjectId
-        Public Property UcsTableId As ObjectId
-        Public Property RegAppTableId As ObjectId
-        Public Property ViewportTableId As ObjectId
         Public Property NamedObjectsDictionaryId As ObjectId
         Public Property CurrentSpaceId As ObjectId
         Public Property Clayer As ObjectId
@@ -182,8 +166,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If mapping.Index.TryGetValue(id, p) Then Return p.Value
             If id.Database Is Me OrElse id.Database Is Nothing Then Return id
             Dim rec = TryCast(id.Obj, SymbolTableRecord)
-            If rec Is Nothing Then Return ObjectId.Null
-            Dim table = CType(TableIdFor(rec).Obj, SymbolTable)
+            Dim table = If(rec Is Nothing, Nothing, TryCast(TableIdFor(rec).Obj, SymbolTable))
+            If table Is Nothing Then Return ObjectId.Null
             If table.Has(rec.Name) Then Return table(rec.Name)
             Dim made As New List(Of DBObject)
             Dim c = CloneTree(rec, table.ObjectId, mapping, made, False)
@@ -199,11 +183,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Case TypeOf rec Is LayerTableRecord : Return LayerTableId
                 Case TypeOf rec Is TextStyleTableRecord : Return TextStyleTableId
                 Case TypeOf rec Is LinetypeTableRecord : Return LinetypeTableId
-                Case TypeOf rec Is DimStyleTableRecord : Return DimStyleTableId
-                Case TypeOf rec Is ViewTableRecord : Return ViewTableId
-                Case TypeOf rec Is UcsTableRecord : Return UcsTableId
-                Case TypeOf rec Is RegAppTableRecord : Return RegAppTableId
-                Case Else : Return ViewportTableId
+                Case Else : Return ObjectId.Null   ' a view: kept in no table here
             End Select
         End Function
     End Class
@@ -244,11 +224,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend Sub New(tm As TransactionManager)
             _tm = tm
         End Sub
-        Public ReadOnly Property TransactionManager As TransactionManager
-            Get
-                Return _tm
-            End Get
-        End Property
         Friend Shared Function OpenObject(id As ObjectId, mode As OpenMode, openErased As Boolean) As DBObject
             If id.IsNull Then Throw New Runtime.Exception(ErrorStatus.NullObjectId)
             If id.Obj.IsErased AndAlso Not openErased Then Throw New Runtime.Exception(ErrorStatus.WasErased)
@@ -266,9 +241,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return OpenObject(id, mode, False)
         End Function
         Public Overridable Function GetObject(id As ObjectId, mode As OpenMode, openErased As Boolean) As DBObject
-            Return OpenObject(id, mode, openErased)
-        End Function
-        Public Overridable Function GetObject(id As ObjectId, mode As OpenMode, openErased As Boolean, forceOpenOnLockedLayer As Boolean) As DBObject
             Return OpenObject(id, mode, openErased)
         End Function
         ''' <summary>Objects are tracked when they enter the database (AppendEntity, Add, SetAt...); one not yet in it goes in with no owner.</summary>
@@ -312,13 +284,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
     End Class
 
-    Public Class OpenCloseTransaction
-        Inherits Transaction
-        Friend Sub New(tm As TransactionManager)
-            MyBase.New(tm)
-        End Sub
-    End Class
-
     Public Class TransactionManager
         Inherits RXObject
         Friend ReadOnly Database As Database
@@ -331,34 +296,16 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             _stack.Add(t)
             Return t
         End Function
-        Public Function StartOpenCloseTransaction() As OpenCloseTransaction
-            Dim t As New OpenCloseTransaction(Me)
-            _stack.Add(t)
-            Return t
-        End Function
         ''' <summary>Removes t from the stack; returns the transaction that now is on top.</summary>
         Friend Function Pop(t As Transaction) As Transaction
             _stack.Remove(t)
             Return TopTransaction
         End Function
-        Public ReadOnly Property TopTransaction As Transaction
+        Friend ReadOnly Property TopTransaction As Transaction
             Get
                 Return If(_stack.Count = 0, Nothing, _stack(_stack.Count - 1))
             End Get
         End Property
-        Public ReadOnly Property NumberOfActiveTransactions As Integer
-            Get
-                Return _stack.Count
-            End Get
-        End Property
-        Public Function GetObject(id As ObjectId, mode As OpenMode, Optional openErased As Boolean = False, Optional forceOpenOnLockedLayer As Boolean = False) As DBObject
-            Return Transaction.OpenObject(id, mode, openErased)
-        End Function
-        Public Sub AddNewlyCreatedDBObject(obj As DBObject, add As Boolean)
-            If TopTransaction IsNot Nothing Then TopTransaction.AddNewlyCreatedDBObject(obj, add) Else If add AndAlso obj.Database Is Nothing Then Database.AddObject(obj, ObjectId.Null)
-        End Sub
-        Public Sub QueueForGraphicsFlush()
-        End Sub
     End Class
 
     Public Class HostApplicationServices
@@ -376,37 +323,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public NotInheritable Class SymbolUtilityServices
         Public Const LinetypeByBlockName As String = "ByBlock"
-        Public Const LinetypeByLayerName As String = "ByLayer"
-        Public Const LinetypeContinuousName As String = "Continuous"
-        Public Const LayerZeroName As String = "0"
         Public Shared Function GetBlockModelSpaceId(db As Database) As ObjectId
             Return CType(db.BlockTableId.Obj, BlockTable)(BlockTableRecord.ModelSpace)
         End Function
-        Public Shared Function GetBlockPaperSpaceId(db As Database) As ObjectId
-            Return CType(db.BlockTableId.Obj, BlockTable)(BlockTableRecord.PaperSpace)
-        End Function
-        Public Shared Function GetLinetypeContinuousId(db As Database) As ObjectId
-            Return CType(db.LinetypeTableId.Obj, LinetypeTable)(LinetypeContinuousName)
-        End Function
-        Public Shared Function GetLinetypeByLayerId(db As Database) As ObjectId
-            Return CType(db.LinetypeTableId.Obj, LinetypeTable)(LinetypeByLayerName)
-        End Function
-        Public Shared Function GetLinetypeByBlockId(db As Database) As ObjectId
-            Return CType(db.LinetypeTableId.Obj, LinetypeTable)(LinetypeByBlockName)
-        End Function
-        Public Shared Function GetLayerZeroId(db As Database) As ObjectId
-            Return CType(db.LayerTableId.Obj, LayerTable)(LayerZeroName)
-        End Function
-        ''' <summary>Throws when the name can't be a symbol name (empty, or holding &lt;&gt;/\":;?*|,=`).</summary>
-        Public Shared Sub ValidateSymbolName(name As String, allowVerticalBar As Boolean)
-            If Not IsValidSymbolName(name, allowVerticalBar) Then Throw New Runtime.Exception(ErrorStatus.InvalidSymbolTableName)
-        End Sub
-        Friend Shared Function IsValidSymbolName(name As String, allowVerticalBar As Boolean) As Boolean
-            If String.IsNullOrEmpty(name) OrElse name.Trim() <> name Then Return False
-            For Each ch In "<>/\"":;?*,=`"
-                If name.Contains(ch) Then Return False
-            Next
-            Return allowVerticalBar OrElse Not name.Contains("|"c)
+        Friend Shared Function GetLinetypeContinuousId(db As Database) As ObjectId
+            Return CType(db.LinetypeTableId.Obj, LinetypeTable)("Continuous")
         End Function
     End Class
 

@@ -24,26 +24,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub New(typeCode As Integer, value As Object)
             Me.TypeCode = CShort(typeCode) : Me.Value = value
         End Sub
-        Public Sub New(typeCode As Integer)
-            Me.New(typeCode, Nothing)
-        End Sub
         Public ReadOnly Property TypeCode As Short
         Public ReadOnly Property Value As Object
-        Public Overrides Function ToString() As String
-            Return "(" & TypeCode & "," & Convert.ToString(Value, CultureInfo.InvariantCulture) & ")"
-        End Function
-        Public Overrides Function Equals(obj As Object) As Boolean
-            Return TypeOf obj Is TypedValue AndAlso CType(obj, TypedValue).TypeCode = TypeCode AndAlso Object.Equals(CType(obj, TypedValue).Value, Value)
-        End Function
-        Public Overrides Function GetHashCode() As Integer
-            Return TypeCode.GetHashCode() Xor If(Value Is Nothing, 0, Value.GetHashCode())
-        End Function
-        Public Shared Operator =(a As TypedValue, b As TypedValue) As Boolean
-            Return a.Equals(b)
-        End Operator
-        Public Shared Operator <>(a As TypedValue, b As TypedValue) As Boolean
-            Return Not a.Equals(b)
-        End Operator
 
         ''' <summary>What kind of value a group code holds: "s" text, "p" point, "d" real, "i" integer, "h" object id.</summary>
         Friend Shared Function Kind(code As Integer) As String
@@ -85,12 +67,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub New(ParamArray values As TypedValue())
             Me.Values.AddRange(values)
         End Sub
-        Public Sub Add(value As TypedValue)
-            Values.Add(value)
-        End Sub
-        Public Function AsArray() As TypedValue()
-            Return Values.ToArray()
-        End Function
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return Values.GetEnumerator()
         End Function
@@ -175,16 +151,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If i < 0 Then Throw New Runtime.Exception(ErrorStatus.KeyNotFound)
             Return Entries(i).Value
         End Function
-        Default Public ReadOnly Property Item(entryName As String) As ObjectId
-            Get
-                Return GetAt(entryName)
-            End Get
-        End Property
         Public Function Contains(entryName As String) As Boolean
             Return IndexOf(entryName) >= 0
-        End Function
-        Public Function Contains(id As ObjectId) As Boolean
-            Return Entries.Any(Function(e) e.Value = id AndAlso Not id.IsErased)
         End Function
         ''' <summary>Takes the entry out (the object stays, without owner).</summary>
         Public Function Remove(entryName As String) As ObjectId
@@ -195,12 +163,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             id.Obj.OwnerId = ObjectId.Null
             Return id
         End Function
-        Public Sub Remove(id As ObjectId)
-            Dim i = Entries.FindIndex(Function(e) e.Value = id)
-            If i < 0 Then Throw New Runtime.Exception(ErrorStatus.KeyNotFound)
-            Entries.RemoveAt(i)
-            id.Obj.OwnerId = ObjectId.Null
-        End Sub
         Public ReadOnly Property Count As Integer
             Get
                 Return Entries.Where(Function(e) Not e.Value.IsErased).Count()

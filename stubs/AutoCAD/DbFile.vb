@@ -15,9 +15,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             LoadText(File.ReadAllLines(fileName, Encoding.UTF8))
             Me.Filename = fileName
         End Sub
-        Public Sub ReadDwgFile(fileName As String, mode As FileShare, allowCPConversion As Boolean, password As String)
-            ReadDwgFile(fileName, FileOpenMode.OpenForReadAndAllShare, allowCPConversion, password)
-        End Sub
 
         ''' <summary>Writes the drawing as text.</summary>
         Public Sub SaveAs(fileName As String, version As DwgVersion)
@@ -155,8 +152,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 If h > 0 AndAlso Objects.TryGetValue(h, o) AndAlso o.GetType() IsNot ct Then o = Nothing
                 Dim rec = TryCast(If(o, Activator.CreateInstance(ct)), DBObject)
                 If o Is Nothing AndAlso TypeOf rec Is SymbolTableRecord AndAlso f.Has("name") Then
-                    Dim table = CType(TableIdFor(CType(rec, SymbolTableRecord)).Obj, SymbolTable)
-                    If table.Has(f.Str("name")) Then o = table(f.Str("name")).Obj
+                    Dim table = TryCast(TableIdFor(CType(rec, SymbolTableRecord)).Obj, SymbolTable)
+                    If table IsNot Nothing AndAlso table.Has(f.Str("name")) Then o = table(f.Str("name")).Obj
                 End If
                 Dim isNew = o Is Nothing
                 If isNew Then o = rec : AddObject(o, ObjectId.Null, h)

@@ -17,23 +17,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Overrides Function ToString() As String
             Return Value.ToString("X")
         End Function
-        Public Overrides Function GetHashCode() As Integer
-            Return Value.GetHashCode()
-        End Function
-        Public Overrides Function Equals(obj As Object) As Boolean
-            Return TypeOf obj Is Handle AndAlso CType(obj, Handle).Value = Value
-        End Function
-        Public Shared Operator =(a As Handle, b As Handle) As Boolean
-            Return a.Value = b.Value
-        End Operator
-        Public Shared Operator <>(a As Handle, b As Handle) As Boolean
-            Return a.Value <> b.Value
-        End Operator
     End Structure
 
     ''' <summary>Identifies an object of a database: holds the object itself.</summary>
     Public Structure ObjectId
-        Implements IComparable(Of ObjectId)
         Friend ReadOnly Obj As DBObject
         Friend Sub New(o As DBObject)
             Obj = o
@@ -58,11 +45,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return Obj IsNot Nothing AndAlso Obj.IsErased
             End Get
         End Property
-        Public ReadOnly Property IsEffectivelyErased As Boolean
-            Get
-                Return IsErased
-            End Get
-        End Property
         Public ReadOnly Property Handle As Handle
             Get
                 Return If(Obj Is Nothing, New Handle(0), Obj.Handle)
@@ -78,16 +60,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return If(Obj Is Nothing, Nothing, RXObject.GetClass(Obj.GetType()))
             End Get
         End Property
-        Public ReadOnly Property OldId As Long
-            Get
-                Return Handle.Value
-            End Get
-        End Property
         Public Function GetObject(mode As OpenMode, Optional openErased As Boolean = False, Optional forceOpenOnLockedLayer As Boolean = False) As DBObject
             Return Transaction.OpenObject(Me, mode, openErased)
-        End Function
-        Public Function Open(mode As OpenMode, Optional openErased As Boolean = False, Optional forceOpenOnLockedLayer As Boolean = False) As DBObject
-            Return GetObject(mode, openErased)
         End Function
         Public Overrides Function Equals(o As Object) As Boolean
             Return TypeOf o Is ObjectId AndAlso CType(o, ObjectId).Obj Is Obj
@@ -97,9 +71,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
         Public Overrides Function ToString() As String
             Return "(" & Handle.Value.ToString() & ")"
-        End Function
-        Public Function CompareTo(other As ObjectId) As Integer Implements IComparable(Of ObjectId).CompareTo
-            Return Handle.Value.CompareTo(other.Handle.Value)
         End Function
         Public Shared Operator =(a As ObjectId, b As ObjectId) As Boolean
             Return a.Obj Is b.Obj
@@ -159,21 +130,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return _write OrElse _db Is Nothing
             End Get
         End Property
-        Public ReadOnly Property IsReadEnabled As Boolean
-            Get
-                Return True
-            End Get
-        End Property
-        Public ReadOnly Property IsNewObject As Boolean
-            Get
-                Return _db Is Nothing
-            End Get
-        End Property
-        Public ReadOnly Property IsPersistent As Boolean
-            Get
-                Return _db IsNot Nothing
-            End Get
-        End Property
         Public Sub UpgradeOpen()
             _write = True
             KeepForUndo()
@@ -193,7 +149,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             _erased = erasing
         End Sub
 
-        ' ---------- extension dictionary and XData ----------
+        ' ---------- extension dictionary ----------
         Public ReadOnly Property ExtensionDictionary As ObjectId
             Get
                 Return _extDict
@@ -204,46 +160,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Dim d As New DBDictionary()
             _extDict = _db.AddObject(d, ObjectId)
         End Sub
-        Public Sub ReleaseExtensionDictionary()
-            If _extDict.IsNull Then Return
-            _extDict.Obj.Erase()
-            _extDict = ObjectId.Null
-        End Sub
-        ''' <summary>All XData: groups each starting with (1001, application name).</summary>
-        Public Property XData As ResultBuffer
-            Get
-                Return If(_xdata.Count = 0, Nothing, New ResultBuffer(_xdata.ToArray()))
-            End Get
-            Set(value As ResultBuffer)
-                If value Is Nothing Then Return
-                ' setting replaces the groups of the applications named in value
-                Dim groups = SplitXData(value.AsArray())
-                Dim mine = SplitXData(_xdata.ToArray())
-                For Each g In groups
-                    mine(g.Key) = g.Value
-                Next
-                _xdata.Clear()
-                For Each g In mine
-                    If g.Value.Count > 1 Then _xdata.AddRange(g.Value)
-                Next
-            End Set
-        End Property
-        Private Shared Function SplitXData(vals As TypedValue()) As Dictionary(Of String, List(Of TypedValue))
-            Dim r As New Dictionary(Of String, List(Of TypedValue))(StringComparer.OrdinalIgnoreCase)
-            Dim cur As List(Of TypedValue) = Nothing
-            For Each tv In vals
-                If tv.TypeCode = 1001 Then
-                    cur = New List(Of TypedValue) : r(CStr(tv.Value)) = cur
-                End If
-                If cur IsNot Nothing Then cur.Add(tv)
-            Next
-            Return r
-        End Function
-        Public Function GetXDataForApplication(applicationName As String) As ResultBuffer
-            Dim g As List(Of TypedValue) = Nothing
-            If Not SplitXData(_xdata.ToArray()).TryGetValue(applicationName, g) Then Return Nothing
-            Return New ResultBuffer(g.ToArray())
-        End Function
 
         ''' <summary>A copy not in any database (entities override for a deep copy).</summary>
         Public Overridable Function Clone() As Object
@@ -307,26 +223,21 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Enum SubentityType
         Null = 0
-        Face = 1
-        Edge = 2
-        Vertex = 3
     End Enum
 
     Public Structure SubentityId
         Public Sub New(type As SubentityType, index As IntPtr)
-            Me.Type = type : Me.IndexPtr = index
+            Me.Type = type
         End Sub
         Public ReadOnly Property Type As SubentityType
-        Public ReadOnly Property IndexPtr As IntPtr
     End Structure
 
     ''' <summary>A path of nested objects (outermost first) and a part of the last one.</summary>
     Public Class FullSubentityPath
         Private ReadOnly _ids As ObjectId()
         Public Sub New(objectIds As ObjectId(), subentId As SubentityId)
-            _ids = objectIds : Me.SubentId = subentId
+            _ids = objectIds
         End Sub
-        Public ReadOnly Property SubentId As SubentityId
         Public Function GetObjectIds() As ObjectId()
             Return CType(_ids.Clone(), ObjectId())
         End Function

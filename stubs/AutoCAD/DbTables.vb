@@ -38,11 +38,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Records.Add(value.ObjectId)
             Return value.ObjectId
         End Function
-        Public ReadOnly Property IncludingErased As SymbolTable
-            Get
-                Return Me
-            End Get
-        End Property
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return Records.Where(Function(i) Not i.IsErased).ToList().GetEnumerator()
         End Function
@@ -60,16 +55,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public MustInherit Class SymbolTableRecord
         Inherits DBObject
         Public Property Name As String = ""
-        Public ReadOnly Property IsDependent As Boolean
-            Get
-                Return Name.Contains("|"c)
-            End Get
-        End Property
-        Public ReadOnly Property IsResolved As Boolean
-            Get
-                Return True
-            End Get
-        End Property
         Friend Overrides Sub WriteFields(f As DwgFiler)
             f.Write("name", Name)
             MyBase.WriteFields(f)
@@ -92,12 +77,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Inherits SymbolTableRecord
         Implements IEnumerable
         Public Const ModelSpace As String = "*Model_Space"
-        Public Const PaperSpace As String = "*Paper_Space"
         Friend Entities As New List(Of ObjectId)
         Public Property Origin As Point3d = Point3d.Origin
-        Public Property Comments As String = ""
-        Public Property Explodable As Boolean = True
-        Public Property PathName As String = ""
         ''' <summary>No preview image is kept in the stand-in's drawings.</summary>
         Public ReadOnly Property HasPreviewIcon As Boolean
             Get
@@ -118,11 +99,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
             Return GetEnumerator()
         End Function
-        Public ReadOnly Property IncludingErased As IEnumerable
-            Get
-                Return Entities.ToList()
-            End Get
-        End Property
         Public ReadOnly Property IsLayout As Boolean
             Get
                 Return Name.StartsWith("*Model_Space", StringComparison.OrdinalIgnoreCase) OrElse Name.StartsWith("*Paper_Space", StringComparison.OrdinalIgnoreCase)
@@ -131,21 +107,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public ReadOnly Property IsAnonymous As Boolean
             Get
                 Return Name.StartsWith("*") AndAlso Not IsLayout
-            End Get
-        End Property
-        Public ReadOnly Property IsFromExternalReference As Boolean
-            Get
-                Return False
-            End Get
-        End Property
-        Public ReadOnly Property IsFromOverlayReference As Boolean
-            Get
-                Return False
-            End Get
-        End Property
-        Public ReadOnly Property HasAttributeDefinitions As Boolean
-            Get
-                Return Entities.Any(Function(i) Not i.IsErased AndAlso TypeOf i.Obj Is AttributeDefinition)
             End Get
         End Property
         ''' <summary>The block references (in any block) that point at this definition.</summary>
@@ -181,12 +142,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend Overrides Sub WriteFields(f As DwgFiler)
             MyBase.WriteFields(f)
             If Origin <> Point3d.Origin Then f.Write("origin", Origin)
-            If Comments <> "" Then f.Write("comments", Comments)
-            If Not Explodable Then f.Write("explodable", False)
         End Sub
         Friend Overrides Sub ReadFields(f As DwgFiler)
             MyBase.ReadFields(f)
-            Origin = f.Pt3("origin") : Comments = f.Str("comments", "") : Explodable = f.Bool("explodable", True)
+            Origin = f.Pt3("origin")
         End Sub
     End Class
 
@@ -228,10 +187,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property IsOff As Boolean
         Public Property IsFrozen As Boolean
         Public Property IsLocked As Boolean
-        Public Property IsPlottable As Boolean = True
-        Public Property IsHidden As Boolean
         Public Property Description As String = ""
-        Public Property LineWeight As LineWeight = LineWeight.ByLineWeightDefault
         Private _lt As ObjectId
         ''' <summary>Linetype; Continuous when not set.</summary>
         Public Property LinetypeObjectId As ObjectId
@@ -243,11 +199,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 _lt = value
             End Set
         End Property
-        Public ReadOnly Property IsUsed As Boolean
-            Get
-                Return Database IsNot Nothing AndAlso Database.Objects.Values.Any(Function(o) TypeOf o Is Entity AndAlso Not o.IsErased AndAlso CType(o, Entity).LayerId = ObjectId)
-            End Get
-        End Property
         Friend Overrides Sub MapIds(map As Func(Of ObjectId, ObjectId))
             MyBase.MapIds(map)
             _lt = map(_lt)
@@ -258,17 +209,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If IsOff Then f.Write("off", True)
             If IsFrozen Then f.Write("frozen", True)
             If IsLocked Then f.Write("locked", True)
-            If Not IsPlottable Then f.Write("plot", False)
             If Description <> "" Then f.Write("description", Description)
-            If LineWeight <> LineWeight.ByLineWeightDefault Then f.Write("lineweight", CInt(LineWeight))
             If Not _lt.IsNull Then f.Write("linetype", CType(_lt.Obj, SymbolTableRecord).Name)
         End Sub
         Friend Overrides Sub ReadFields(f As DwgFiler)
             MyBase.ReadFields(f)
             If f.Has("color") Then Color = ParseColor(f.Str("color"))
-            IsOff = f.Bool("off") : IsFrozen = f.Bool("frozen") : IsLocked = f.Bool("locked") : IsPlottable = f.Bool("plot", True)
+            IsOff = f.Bool("off") : IsFrozen = f.Bool("frozen") : IsLocked = f.Bool("locked")
             Description = f.Str("description", "")
-            LineWeight = CType(f.Int("lineweight", CInt(LineWeight.ByLineWeightDefault)), LineWeight)
             If f.Has("linetype") Then _lt = f.RecordByName(f.Database.LinetypeTableId, f.Str("linetype"))
         End Sub
         ''' <summary>Colour as text: an index ("7", 256 ByLayer, 0 ByBlock) or "rgb:r,g,b" (as entities write it).</summary>
@@ -290,27 +238,15 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Class TextStyleTableRecord
         Inherits SymbolTableRecord
-        Public Property FileName As String = ""
-        Public Property BigFontFileName As String = ""
-        Public Property TextSize As Double
-        Public Property XScale As Double = 1
-        Public Property ObliquingAngle As Double
         Public Property Font As New FontDescriptor("", False, False, 0, 0)
         Friend Overrides Sub WriteFields(f As DwgFiler)
             MyBase.WriteFields(f)
             If Font.TypeFace <> "" Then f.Write("typeface", Font.TypeFace)
             If Font.Bold Then f.Write("bold", True)
             If Font.Italic Then f.Write("italic", True)
-            f.Write("font", FileName)
-            If BigFontFileName <> "" Then f.Write("bigfont", BigFontFileName)
-            If TextSize <> 0 Then f.Write("size", TextSize)
-            If XScale <> 1 Then f.Write("xscale", XScale)
-            If ObliquingAngle <> 0 Then f.Write("oblique", ObliquingAngle)
         End Sub
         Friend Overrides Sub ReadFields(f As DwgFiler)
             MyBase.ReadFields(f)
-            FileName = f.Str("font", FileName) : BigFontFileName = f.Str("bigfont", "")
-            TextSize = f.Dbl("size") : XScale = f.Dbl("xscale", 1) : ObliquingAngle = f.Dbl("oblique")
             Font = New FontDescriptor(f.Str("typeface", ""), f.Bool("bold"), f.Bool("italic"), 0, 0)
         End Sub
     End Class
@@ -321,33 +257,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Class LinetypeTableRecord
         Inherits SymbolTableRecord
-        Public Property AsciiDescription As String = ""
-        Public Property Comments As String = ""
-        Public Property PatternLength As Double
-        Friend Overrides Sub WriteFields(f As DwgFiler)
-            MyBase.WriteFields(f)
-            If AsciiDescription <> "" Then f.Write("description", AsciiDescription)
-            If PatternLength <> 0 Then f.Write("length", PatternLength)
-        End Sub
-        Friend Overrides Sub ReadFields(f As DwgFiler)
-            MyBase.ReadFields(f)
-            AsciiDescription = f.Str("description", "") : PatternLength = f.Dbl("length")
-        End Sub
     End Class
 
-    Public Class DimStyleTable
-        Inherits SymbolTable
-    End Class
-
-    Public Class DimStyleTableRecord
-        Inherits SymbolTableRecord
-    End Class
-
-    Public Class ViewTable
-        Inherits SymbolTable
-    End Class
-
-    ''' <summary>A named view; also what the editor's GetCurrentView hands back.</summary>
+    ''' <summary>A view: what the editor's GetCurrentView hands back (kept in no table here).</summary>
     Public Class ViewTableRecord
         Inherits SymbolTableRecord
         Public Property CenterPoint As Point2d
@@ -356,40 +268,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Target As Point3d = Point3d.Origin
         Public Property ViewDirection As Vector3d = Vector3d.ZAxis
         Public Property ViewTwist As Double
-        Friend Overrides Sub WriteFields(f As DwgFiler)
-            MyBase.WriteFields(f)
-            f.Write("center", CenterPoint) : f.Write("height", Height) : f.Write("width", Width)
-            f.Write("target", Target) : f.Write("direction", ViewDirection) : f.Write("twist", ViewTwist)
-        End Sub
-        Friend Overrides Sub ReadFields(f As DwgFiler)
-            MyBase.ReadFields(f)
-            CenterPoint = f.Pt2("center") : Height = f.Dbl("height", 100) : Width = f.Dbl("width", 100)
-            Target = f.Pt3("target") : ViewDirection = f.Vec3("direction", Vector3d.ZAxis) : ViewTwist = f.Dbl("twist")
-        End Sub
-    End Class
-
-    Public Class UcsTable
-        Inherits SymbolTable
-    End Class
-
-    Public Class UcsTableRecord
-        Inherits SymbolTableRecord
-    End Class
-
-    Public Class RegAppTable
-        Inherits SymbolTable
-    End Class
-
-    Public Class RegAppTableRecord
-        Inherits SymbolTableRecord
-    End Class
-
-    Public Class ViewportTable
-        Inherits SymbolTable
-    End Class
-
-    Public Class ViewportTableRecord
-        Inherits SymbolTableRecord
     End Class
 
 End Namespace

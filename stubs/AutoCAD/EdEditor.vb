@@ -99,10 +99,6 @@ Namespace Autodesk.AutoCAD.EditorInput
             Loop
         End Function
 
-        Public Function GetCorner(message As String, basePoint As Point3d) As PromptPointResult
-            Return GetCorner(New PromptCornerOptions(message, basePoint))
-        End Function
-
         Public Function GetCorner(options As PromptCornerOptions) As PromptPointResult
             Do
                 Dim a = Ask(options.Message)
@@ -224,10 +220,6 @@ Namespace Autodesk.AutoCAD.EditorInput
                 If options.IsAllowed(e.GetType()) Then Return New PromptEntityResult(PromptStatus.OK, e.ObjectId, pt)
                 WriteMessage(options.RejectMessage)
             Loop
-        End Function
-
-        Public Function GetNestedEntity(message As String) As PromptNestedEntityResult
-            Return GetNestedEntity(New PromptNestedEntityOptions(message))
         End Function
 
         ''' <summary>Picks the entity under a point, going down through block references to the innermost entity hit.</summary>

@@ -6,13 +6,11 @@ Imports Autodesk.AutoCAD.Geometry
 Namespace Autodesk.AutoCAD.EditorInput
 
     Public Enum PromptStatus
-        None = 5000
-        Modeless = 5027
-        Other = 5028
-        OK = 5100
-        Keyword = -5005
-        Cancel = -5002
-        [Error] = -5001
+        None
+        OK
+        Keyword
+        Cancel
+        [Error]
     End Enum
 
     Public Enum SamplerStatus
@@ -31,15 +29,8 @@ Namespace Autodesk.AutoCAD.EditorInput
         End Sub
     End Class
 
-    Public Class PromptEditorOptions
-        Inherits PromptOptions
-        Protected Sub New(message As String)
-            MyBase.New(message)
-        End Sub
-    End Class
-
     Public Class PromptCornerOptions
-        Inherits PromptEditorOptions
+        Inherits PromptOptions
         Public Property BasePoint As Point3d
         Public Property UseDashedLine As Boolean
         Public Sub New(message As String, basePoint As Point3d)
@@ -58,7 +49,7 @@ Namespace Autodesk.AutoCAD.EditorInput
     End Class
 
     Public Class PromptEntityOptions
-        Inherits PromptEditorOptions
+        Inherits PromptOptions
         Friend RejectMessage As String
         Friend ReadOnly Allowed As New List(Of KeyValuePair(Of Type, Boolean))
         Public Sub New(message As String)
@@ -68,7 +59,6 @@ Namespace Autodesk.AutoCAD.EditorInput
             RejectMessage = message
         End Sub
         Public Sub AddAllowedClass(type As Type, exactMatch As Boolean)
-            If RejectMessage Is Nothing Then Throw New InvalidOperationException("SetRejectMessage must be called before AddAllowedClass")
             Allowed.Add(New KeyValuePair(Of Type, Boolean)(type, exactMatch))
         End Sub
         Friend Function IsAllowed(t As Type) As Boolean
@@ -77,7 +67,7 @@ Namespace Autodesk.AutoCAD.EditorInput
     End Class
 
     Public Class PromptNestedEntityOptions
-        Inherits PromptEditorOptions
+        Inherits PromptOptions
         Public Property NonInteractivePickPoint As Point3d
         Public Property UseNonInteractivePickPoint As Boolean
         Public Sub New(message As String)
@@ -86,7 +76,7 @@ Namespace Autodesk.AutoCAD.EditorInput
     End Class
 
     Public Class PromptStringOptions
-        Inherits PromptEditorOptions
+        Inherits PromptOptions
         Public Property AllowSpaces As Boolean
         Public Sub New(message As String)
             MyBase.New(message)
@@ -94,7 +84,7 @@ Namespace Autodesk.AutoCAD.EditorInput
     End Class
 
     Public Class PromptIntegerOptions
-        Inherits PromptEditorOptions
+        Inherits PromptOptions
         Public Property AllowZero As Boolean = True
         Public Property AllowNegative As Boolean = True
         Public Property LowerLimit As Integer = Integer.MinValue
@@ -133,9 +123,6 @@ Namespace Autodesk.AutoCAD.EditorInput
             Me.Status = status
             Me.StringResult = stringResult
         End Sub
-        Public Overrides Function ToString() As String
-            Return "(" & Status.ToString() & "," & StringResult & ")"
-        End Function
     End Class
 
     Public Class PromptPointResult

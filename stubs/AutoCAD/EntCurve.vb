@@ -236,10 +236,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend _thickness As Double, _normal As Vector3d = Vector3d.ZAxis
         Public Sub New()
         End Sub
-        Public Sub New(center As Point3d, radius As Double, startAngle As Double, endAngle As Double)
+        Friend Sub New(center As Point3d, radius As Double, startAngle As Double, endAngle As Double)
             _c = center : _r = radius : Me.StartAngle = startAngle : Me.EndAngle = endAngle
         End Sub
-        Public Sub New(center As Point3d, normal As Vector3d, radius As Double, startAngle As Double, endAngle As Double)
+        Friend Sub New(center As Point3d, normal As Vector3d, radius As Double, startAngle As Double, endAngle As Double)
             Me.New(center, radius, startAngle, endAngle)
             _normal = normal
         End Sub

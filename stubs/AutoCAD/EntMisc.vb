@@ -9,9 +9,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Private _p As Point3d
         Public Sub New()
         End Sub
-        Public Sub New(position As Point3d)
-            _p = position
-        End Sub
         Public Property Position As Point3d
             Get
                 Return _p
@@ -34,24 +31,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
     End Class
 
-    Public Enum Poly2dType
-        SimplePoly = 0 : FitCurvePoly = 1 : QuadSplinePoly = 2 : CubicSplinePoly = 3
-    End Enum
-    Public Enum Poly3dType
-        SimplePoly = 0 : QuadSplinePoly = 1 : CubicSplinePoly = 2
-    End Enum
-
     ''' <summary>2D polyline: the geometry of a lightweight polyline at an elevation.</summary>
     Public Class Polyline2d
         Inherits Curve
         Friend _pl As New Polyline
         Public Sub New()
-        End Sub
-        Public Sub New(type As Poly2dType, vertices As Point3dCollection, elevation As Double, closed As Boolean, startWidth As Double, endWidth As Double, bulges As DoubleCollection)
-            For i = 0 To vertices.Count - 1
-                _pl.AddVertexAt(i, New Point2d(vertices(i).X, vertices(i).Y), If(bulges IsNot Nothing AndAlso i < bulges.Count, bulges(i), 0), startWidth, endWidth)
-            Next
-            _pl.Elevation = elevation : _pl.Closed = closed
         End Sub
         Public Overrides Function Clone() As Object
             Dim c = CType(MyBase.Clone(), Polyline2d) : c._pl = CType(_pl.Clone(), Polyline) : Return c
@@ -108,10 +92,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Inherits Curve
         Friend _pts As New List(Of Point3d), _closed As Boolean
         Public Sub New()
-        End Sub
-        Public Sub New(polyType As Poly3dType, vertices As Point3dCollection, closed As Boolean)
-            For Each p As Point3d In vertices : _pts.Add(p) : Next
-            _closed = closed
         End Sub
         Public Overrides Function Clone() As Object
             Dim c = CType(MyBase.Clone(), Polyline3d) : c._pts = New List(Of Point3d)(_pts) : Return c

@@ -39,9 +39,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Function GetPoint() As Point3d
             Return Point
         End Function
-        Public Function GetParameter() As Double
-            Return Parameter
-        End Function
     End Class
 
     Public MustInherit Class Curve3d
@@ -73,9 +70,6 @@ Namespace Autodesk.AutoCAD.Geometry
         End Function
         Public Overrides Function IsOn(p As Point3d, tol As Tolerance) As Boolean
             Return GetDistanceTo(p) <= tol.EqualPoint
-        End Function
-        Public Function GetParameterOf(p As Point3d) As Double
-            Return ClosestParam(p)
         End Function
         Public Overridable Function GetLength(fromParam As Double, toParam As Double) As Double
             Return GetLength(fromParam, toParam, 0.000001)
@@ -127,15 +121,6 @@ Namespace Autodesk.AutoCAD.Geometry
         End Function
         Public Overloads Overrides Function GetLength(fromParam As Double, toParam As Double, tol As Double) As Double
             Return Math.Abs(toParam - fromParam) * _d.Length
-        End Function
-        Public Function IsParallelTo(other As LinearEntity3d) As Boolean
-            Return _d.IsParallelTo(other._d)
-        End Function
-        Public Function IsPerpendicularTo(other As LinearEntity3d) As Boolean
-            Return _d.IsPerpendicularTo(other._d)
-        End Function
-        Public Function GetPerpendicularPlane(p As Point3d) As Plane
-            Return New Plane(p, _d)
         End Function
         Public Overrides Function TransformBy(m As Matrix3d) As Entity3d
             Dim a = m * _p, b = m * (_p + _d)
@@ -211,11 +196,6 @@ Namespace Autodesk.AutoCAD.Geometry
                 Return _p + _d
             End Get
         End Property
-        Public ReadOnly Property MidPoint As Point3d
-            Get
-                Return _p + _d * 0.5
-            End Get
-        End Property
         Public ReadOnly Property Length As Double
             Get
                 Return _d.Length
@@ -283,11 +263,6 @@ Namespace Autodesk.AutoCAD.Geometry
                 Return _a1
             End Get
         End Property
-        Public ReadOnly Property IsClosed As Boolean
-            Get
-                Return _a1 - _a0 >= 2 * Math.PI - 0.000000001
-            End Get
-        End Property
         Public Function GetPlane() As Plane
             Return New Plane(_c, _n)
         End Function
@@ -353,11 +328,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Sub New(p1 As Point2d, p2 As Point2d)
             StartPoint = p1 : EndPoint = p2
         End Sub
-        Public ReadOnly Property MidPoint As Point2d
-            Get
-                Return New Point2d((StartPoint.X + EndPoint.X) / 2, (StartPoint.Y + EndPoint.Y) / 2)
-            End Get
-        End Property
         Public ReadOnly Property Length As Double
             Get
                 Return StartPoint.DistanceTo(EndPoint)

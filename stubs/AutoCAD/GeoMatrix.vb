@@ -31,18 +31,6 @@ Namespace Autodesk.AutoCAD.Geometry
             Dim ax = If(Math.Abs(n.X) < 1 / 64 AndAlso Math.Abs(n.Y) < 1 / 64, Vector3d.YAxis.CrossProduct(n), Vector3d.ZAxis.CrossProduct(n)).GetNormal()
             Return New CoordinateSystem3d(PointOnPlane, ax, n.CrossProduct(ax).GetNormal())
         End Function
-        Public Function DistanceTo(p As Point3d) As Double
-            Return Math.Abs(SignedDistanceTo(p))
-        End Function
-        Public Function SignedDistanceTo(p As Point3d) As Double
-            Return (p - PointOnPlane).DotProduct(Normal)
-        End Function
-        Public Function ClosestPointTo(p As Point3d) As Point3d
-            Return p - Normal * SignedDistanceTo(p)
-        End Function
-        Public Function IsOn(p As Point3d) As Boolean
-            Return DistanceTo(p) <= Tolerance.Global.EqualPoint
-        End Function
     End Class
 
     Public Structure Matrix3d
@@ -58,9 +46,6 @@ Namespace Autodesk.AutoCAD.Geometry
                 Return _m(row * 4 + col)
             End Get
         End Property
-        Public Function ElementAt(row As Integer, col As Integer) As Double
-            Return Item(row, col)
-        End Function
         Public Function ToArray() As Double()
             Dim a(15) As Double
             For i = 0 To 15 : a(i) = Item(i \ 4, i Mod 4) : Next
@@ -88,25 +73,6 @@ Namespace Autodesk.AutoCAD.Geometry
                                    t * x * z - s * y, t * y * z + s * x, t * z * z + c, 0,
                                    0, 0, 0, 1})
             Return Displacement(center.GetAsVector()) * r * Displacement(center.GetAsVector().Negate())
-        End Function
-        Public Shared Function Mirroring(p As Point3d) As Matrix3d
-            Return Displacement(p.GetAsVector()) * Scaling(-1, Point3d.Origin) * Displacement(p.GetAsVector().Negate())
-        End Function
-        Public Shared Function Mirroring(pl As Plane) As Matrix3d
-            Dim n = pl.Normal, d = pl.PointOnPlane.GetAsVector().DotProduct(n)
-            Return New Matrix3d({1 - 2 * n.X * n.X, -2 * n.X * n.Y, -2 * n.X * n.Z, 2 * d * n.X,
-                                 -2 * n.Y * n.X, 1 - 2 * n.Y * n.Y, -2 * n.Y * n.Z, 2 * d * n.Y,
-                                 -2 * n.Z * n.X, -2 * n.Z * n.Y, 1 - 2 * n.Z * n.Z, 2 * d * n.Z,
-                                 0, 0, 0, 1})
-        End Function
-        ''' <summary>Mirror across a line (rotation by 180 degrees about it).</summary>
-        Public Shared Function Mirroring(l As Line3d) As Matrix3d
-            Return Rotation(Math.PI, l.Direction, l.PointOnLine)
-        End Function
-        ''' <summary>Maps the "from" coordinate system onto the "to" coordinate system.</summary>
-        Public Shared Function AlignCoordinateSystem(fromOrigin As Point3d, fromX As Vector3d, fromY As Vector3d, fromZ As Vector3d,
-                                                     toOrigin As Point3d, toX As Vector3d, toY As Vector3d, toZ As Vector3d) As Matrix3d
-            Return FromAxes(toOrigin, toX, toY, toZ) * FromAxes(fromOrigin, fromX, fromY, fromZ).Inverse()
         End Function
         Private Shared Function FromAxes(o As Point3d, x As Vector3d, y As Vector3d, z As Vector3d) As Matrix3d
             Return New Matrix3d({x.X, y.X, z.X, o.X, x.Y, y.Y, z.Y, o.Y, x.Z, y.Z, z.Z, o.Z, 0, 0, 0, 1})
@@ -136,10 +102,6 @@ Namespace Autodesk.AutoCAD.Geometry
                                               New Vector3d(Item(0, 0), Item(1, 0), Item(2, 0)), New Vector3d(Item(0, 1), Item(1, 1), Item(2, 1)))
             End Get
         End Property
-        ''' <summary>Uniform scale factor (length of the transformed X axis).</summary>
-        Public Function GetScale() As Double
-            Return New Vector3d(Item(0, 0), Item(1, 0), Item(2, 0)).Length
-        End Function
         Public Function Determinant() As Double
             Return Item(0, 0) * (Item(1, 1) * Item(2, 2) - Item(1, 2) * Item(2, 1)) -
                    Item(0, 1) * (Item(1, 0) * Item(2, 2) - Item(1, 2) * Item(2, 0)) +
@@ -150,17 +112,6 @@ Namespace Autodesk.AutoCAD.Geometry
                 If Math.Abs(Item(i \ 4, i Mod 4) - m(i \ 4, i Mod 4)) > Tolerance.Global.EqualVector Then Return False
             Next
             Return True
-        End Function
-        Public Function PreMultiplyBy(m As Matrix3d) As Matrix3d
-            Return m * Me
-        End Function
-        Public Function PostMultiplyBy(m As Matrix3d) As Matrix3d
-            Return Me * m
-        End Function
-        Public Function Transpose() As Matrix3d
-            Dim a(15) As Double
-            For i = 0 To 15 : a(i) = Item(i Mod 4, i \ 4) : Next
-            Return New Matrix3d(a)
         End Function
         ''' <summary>Gauss-Jordan inverse of the 4x4 matrix.</summary>
         Public Function Inverse() As Matrix3d

@@ -58,24 +58,14 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Function RotateBy(angle As Double, axis As Vector3d, center As Point3d) As Point3d
             Return Matrix3d.Rotation(angle, axis, center) * Me
         End Function
-        Public Function ScaleBy(factor As Double, center As Point3d) As Point3d
-            Return center + (Me - center) * factor
-        End Function
         Public Function Add(v As Vector3d) As Point3d
             Return Me + v
-        End Function
-        Public Function Subtract(v As Vector3d) As Point3d
-            Return Me - v
         End Function
         Public Function MultiplyBy(f As Double) As Point3d
             Return New Point3d(X * f, Y * f, Z * f)
         End Function
         Public Function DivideBy(f As Double) As Point3d
             Return New Point3d(X / f, Y / f, Z / f)
-        End Function
-        Public Function Convert2d(pl As Plane) As Point2d
-            Dim p = Matrix3d.WorldToPlane(pl) * Me
-            Return New Point2d(p.X, p.Y)
         End Function
         Public Function ToArray() As Double()
             Return {X, Y, Z}
@@ -158,12 +148,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Function Add(v As Vector2d) As Point2d
             Return Me + v
         End Function
-        Public Function Subtract(v As Vector2d) As Point2d
-            Return Me - v
-        End Function
-        Public Function Convert3d() As Point3d
-            Return New Point3d(X, Y, 0)
-        End Function
         Public Function ToArray() As Double()
             Return {X, Y}
         End Function
@@ -242,23 +226,8 @@ Namespace Autodesk.AutoCAD.Geometry
             If CrossProduct(v).DotProduct(reference) < 0 Then a = 2 * Math.PI - a
             Return a
         End Function
-        Public Function AngleOnPlane(pl As Plane) As Double
-            Dim v = TransformBy(Matrix3d.WorldToPlane(pl))
-            Dim a = Math.Atan2(v.Y, v.X)
-            Return If(a < 0, a + 2 * Math.PI, a)
-        End Function
-        Public Function Convert2d(pl As Plane) As Vector2d
-            Dim v = TransformBy(Matrix3d.WorldToPlane(pl))
-            Return New Vector2d(v.X, v.Y)
-        End Function
         Public Function GetPerpendicularVector() As Vector3d
             Return If(Math.Abs(X) < 0.015625 AndAlso Math.Abs(Y) < 0.015625, YAxis.CrossProduct(Me), ZAxis.CrossProduct(Me)).GetNormal()
-        End Function
-        Public Function IsZeroLength() As Boolean
-            Return Length <= Tolerance.Global.EqualVector
-        End Function
-        Public Function IsUnitLength() As Boolean
-            Return Math.Abs(Length - 1) <= Tolerance.Global.EqualVector
         End Function
         Public Function IsEqualTo(v As Vector3d) As Boolean
             Return IsEqualTo(v, Tolerance.Global)
@@ -271,15 +240,6 @@ Namespace Autodesk.AutoCAD.Geometry
         End Function
         Public Function IsParallelTo(v As Vector3d, tol As Tolerance) As Boolean
             Return GetNormal().CrossProduct(v.GetNormal()).Length <= tol.EqualVector
-        End Function
-        Public Function IsCodirectionalTo(v As Vector3d) As Boolean
-            Return IsParallelTo(v) AndAlso DotProduct(v) > 0
-        End Function
-        Public Function IsPerpendicularTo(v As Vector3d) As Boolean
-            Return IsPerpendicularTo(v, Tolerance.Global)
-        End Function
-        Public Function IsPerpendicularTo(v As Vector3d, tol As Tolerance) As Boolean
-            Return Math.Abs(GetNormal().DotProduct(v.GetNormal())) <= tol.EqualVector
         End Function
         Public Function TransformBy(m As Matrix3d) As Vector3d
             Return m * Me
@@ -295,9 +255,6 @@ Namespace Autodesk.AutoCAD.Geometry
         End Function
         Public Function Add(v As Vector3d) As Vector3d
             Return Me + v
-        End Function
-        Public Function Subtract(v As Vector3d) As Vector3d
-            Return Me - v
         End Function
         Public Function ToArray() As Double()
             Return {X, Y, Z}
@@ -342,8 +299,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Sub New(x As Double, y As Double)
             Me.X = x : Me.Y = y
         End Sub
-        Public Shared ReadOnly Property XAxis As New Vector2d(1, 0)
-        Public Shared ReadOnly Property YAxis As New Vector2d(0, 1)
         Public ReadOnly Property Length As Double
             Get
                 Return Math.Sqrt(X * X + Y * Y)
@@ -378,9 +333,6 @@ Namespace Autodesk.AutoCAD.Geometry
         End Function
         Public Function MultiplyBy(f As Double) As Vector2d
             Return New Vector2d(X * f, Y * f)
-        End Function
-        Public Function Convert3d() As Vector3d
-            Return New Vector3d(X, Y, 0)
         End Function
         Public Function ToArray() As Double()
             Return {X, Y}

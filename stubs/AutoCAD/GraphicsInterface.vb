@@ -54,8 +54,6 @@ Namespace Autodesk.AutoCAD.GraphicsInterface
         Public Function EraseTransient(d As Drawable, viewportNumbers As Autodesk.AutoCAD.Geometry.IntegerCollection) As Boolean
             Return _items.Remove(d)
         End Function
-        Public Sub UpdateTransient(d As Drawable, viewportNumbers As Autodesk.AutoCAD.Geometry.IntegerCollection)
-        End Sub
     End Class
 
 End Namespace

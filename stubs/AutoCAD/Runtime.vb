@@ -33,20 +33,12 @@ Namespace Autodesk.AutoCAD.Runtime
     Public NotInheritable Class CommandMethodAttribute
         Inherits Attribute
         Public ReadOnly Property GlobalName As String
-        Public ReadOnly Property GroupName As String
-        Public ReadOnly Property LocalizedNameId As String
         Public ReadOnly Property Flags As CommandFlags
         Public Sub New(globalName As String)
-            Me.New(Nothing, globalName, Nothing, CommandFlags.Modal)
+            Me.New(globalName, CommandFlags.Modal)
         End Sub
         Public Sub New(globalName As String, flags As CommandFlags)
-            Me.New(Nothing, globalName, Nothing, flags)
-        End Sub
-        Public Sub New(groupName As String, globalName As String, flags As CommandFlags)
-            Me.New(groupName, globalName, Nothing, flags)
-        End Sub
-        Public Sub New(groupName As String, globalName As String, localizedNameId As String, flags As CommandFlags)
-            Me.GroupName = groupName : Me.GlobalName = globalName : Me.LocalizedNameId = localizedNameId : Me.Flags = flags
+            Me.GlobalName = globalName : Me.Flags = flags
         End Sub
     End Class
 
@@ -114,16 +106,8 @@ Namespace Autodesk.AutoCAD.Runtime
     Public MustInherit Class DisposableWrapper
         Implements IDisposable
         Public ReadOnly Property IsDisposed As Boolean
-        Public Property AutoDelete As Boolean = True
-        Public ReadOnly Property UnmanagedObject As IntPtr
-            Get
-                Return IntPtr.Zero
-            End Get
-        End Property
-        Protected Overridable Sub DeleteUnmanagedObject()
-        End Sub
         Public Overridable Sub Dispose() Implements IDisposable.Dispose
-            If Not _IsDisposed Then _IsDisposed = True : DeleteUnmanagedObject()
+            _IsDisposed = True
         End Sub
     End Class
 
@@ -170,19 +154,6 @@ Namespace Autodesk.AutoCAD.Runtime
                 Return If(_dxf.TryGetValue(_type.Name, d), d, _type.Name.ToUpperInvariant())
             End Get
         End Property
-        Public ReadOnly Property MyParent As RXClass
-            Get
-                Return If(_type.BaseType Is Nothing, Nothing, [For](_type.BaseType))
-            End Get
-        End Property
-        Friend ReadOnly Property ManagedType As Type
-            Get
-                Return _type
-            End Get
-        End Property
-        Public Function IsDerivedFrom(other As RXClass) As Boolean
-            Return other IsNot Nothing AndAlso other._type.IsAssignableFrom(_type)
-        End Function
         Public Overrides Function ToString() As String
             Return Name
         End Function

@@ -3,10 +3,9 @@ Namespace Autodesk.AutoCAD.Windows
 
     Public Class Palette
         Public ReadOnly Property Name As String
-        Public ReadOnly Property PaletteSet As PaletteSet
         Friend ReadOnly Page As System.Windows.Forms.TabPage
-        Friend Sub New(owner As PaletteSet, name As String, page As System.Windows.Forms.TabPage)
-            Me.Name = name : PaletteSet = owner : Me.Page = page
+        Friend Sub New(name As String, page As System.Windows.Forms.TabPage)
+            Me.Name = name : Me.Page = page
         End Sub
     End Class
 
@@ -14,12 +13,8 @@ Namespace Autodesk.AutoCAD.Windows
         Inherits System.Windows.Forms.Form
         Private ReadOnly _tabs As New System.Windows.Forms.TabControl With {.Dock = System.Windows.Forms.DockStyle.Fill}
         Private ReadOnly _palettes As New List(Of Palette)
-        Public ReadOnly Property Id As Guid
-        Public Sub New(name As String)
-            Me.New(name, Guid.Empty)
-        End Sub
         Public Sub New(name As String, toolId As Guid)
-            Me.Name = name : Text = name : Id = toolId
+            Me.Name = name : Text = name
             ShowInTaskbar = False
             Controls.Add(_tabs)
         End Sub
@@ -28,7 +23,7 @@ Namespace Autodesk.AutoCAD.Windows
             control.Dock = System.Windows.Forms.DockStyle.Fill
             page.Controls.Add(control)
             _tabs.TabPages.Add(page)
-            Dim p As New Palette(Me, name, page)
+            Dim p As New Palette(name, page)
             _palettes.Add(p)
             Return p
         End Function
@@ -37,17 +32,9 @@ Namespace Autodesk.AutoCAD.Windows
                 Return _palettes.Count
             End Get
         End Property
-        Default Public ReadOnly Property Item(index As Integer) As Palette
-            Get
-                Return _palettes(index)
-            End Get
-        End Property
         Public Sub Remove(index As Integer)
             _tabs.TabPages.Remove(_palettes(index).Page)
             _palettes.RemoveAt(index)
-        End Sub
-        Public Sub Activate(index As Integer)
-            _tabs.SelectedIndex = index
         End Sub
     End Class
 

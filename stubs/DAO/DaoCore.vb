@@ -292,10 +292,11 @@ Namespace Microsoft.Office.Interop.Access.Dao
                     Dim j As Integer = sql.IndexOf("]"c, i)
                     If j < 0 Then j = sql.Length - 1
                     Dim name As String = sql.Substring(i + 1, j - i - 1)
+                    flush()
                     If paramNames IsNot Nothing AndAlso paramNames.Contains(name) Then
-                        code.Append(" @").Append(ParamId(name)).Append(" ")
+                        sb.Append(" @").Append(ParamId(name)).Append(" ")
                     Else
-                        code.Append("""").Append(name.Replace("""", """""")).Append("""")
+                        sb.Append("""").Append(name.Replace("""", """""")).Append("""")
                     End If
                     i = j + 1
                 ElseIf ch = "#"c AndAlso Regex.IsMatch(sql.Substring(i), "^#[^#]+#") Then

@@ -178,6 +178,14 @@ Namespace Microsoft.Office.Interop.Access.Dao
             End Get
         End Property
 
+        ' The file keeps no creation time: the table's place in the order of creation stands for it.
+        Public ReadOnly Property DateCreated As Date
+            Get
+                If _table Is Nothing Then Throw DaoCore.DaoError(3251, "Operation is not supported for this type of object.")
+                Return New Date(2000, 1, 1).AddSeconds(CLng(Db.Conn.Rows("SELECT rowid FROM sqlite_master WHERE type='table' AND name=@p0", _table)(0)(0)))
+            End Get
+        End Property
+
         Public ReadOnly Property EditMode As Integer
             Get
                 Return _edit
@@ -200,14 +208,14 @@ Namespace Microsoft.Office.Interop.Access.Dao
         Public ReadOnly Property BOF As Boolean
             Get
                 Sync()
-                Return _rows.Count = 0 OrElse _pos < 0
+                Return _pos < 0 OrElse (_rows.Count = 0 AndAlso Not _deleted)
             End Get
         End Property
 
         Public ReadOnly Property EOF As Boolean
             Get
                 Sync()
-                Return _rows.Count = 0 OrElse (_pos >= _rows.Count AndAlso Not _deleted)
+                Return _pos >= _rows.Count AndAlso Not _deleted
             End Get
         End Property
 

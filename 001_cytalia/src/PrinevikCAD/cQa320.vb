@@ -59,7 +59,7 @@ Public Class cQa320
                                 Else
                                     ' 열려있는 폴리선 처리 로직 추가
                                     ' 단 선이 두개이상인것은 제외
-                                    If cytalia.Common.AutoCad.Polyline.GetSegementLineCount(poly) = 1 Then
+                                    If cytalia.Common.AutoCad.PolylineTool.GetSegementLineCount(poly) = 1 Then
                                         LineList.Add(New LineEx(poly))
                                     End If
                                 End If

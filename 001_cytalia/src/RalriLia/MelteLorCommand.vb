@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports cytalia.Admin
 Imports cytalia.AutoCadCommand
-Imports cytalia.Common.AutoCad.Layer
+Imports cytalia.Common.AutoCad.LayerTool
 Imports cytalia.CommonExp
 Imports cytalia.RalriLiaGlobal
 Imports cytalia.RalriLia

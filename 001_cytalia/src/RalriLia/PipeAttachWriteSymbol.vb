@@ -293,6 +293,25 @@ Namespace RalriLia
             Private IsWriteEquipNumber As Boolean
             Private EquipNumber As _EquipNumber
 
+            ''' <summary>
+            ''' 블록의 외곽 상자 중심에 문자를 쓰고, 교차하는 배관으로 문자를 정하며, 그 자리의 기존 문자를 지울 대상으로 잡는다.
+            ''' </summary>
+            Public Sub New(ByRef Block As BlockReference, TextHeight As Double, RefLineList As List(Of _RefLine), RefTempLineList As List(Of _RefLine),
+                           RefBlockList As List(Of _RefBlock), BlockLayerType As BlockLayerType, DeleteTextList As List(Of _DELETETEXT),
+                           DeleteTextHash As Dictionary(Of ObjectId, Integer), IsMachineEquip As Boolean, IsWriteEquipNumber As Boolean,
+                           RunOption As RunOption, EquipNumber As _EquipNumber)
+                MyBase.New(Block, TextHeight)
+                Dim Ext As Extents3d = Common.AutoCad.Geometry.GeometryExtentsBestFit(Block)
+                MinPoint = Ext.MinPoint
+                MaxPoint = Ext.MaxPoint
+                TextPosition = Common.AutoCad.Geometry.GetCenter2d(MinPoint, MaxPoint)
+                _BlockLayerType = BlockLayerType
+                Me.IsWriteEquipNumber = IsWriteEquipNumber
+                Me.EquipNumber = EquipNumber
+                Texts = GetText(RefLineList, RefTempLineList, RefBlockList, IsMachineEquip, RunOption)
+                If DeleteTextList IsNot Nothing Then EraseObjectIds = GetEraseText(DeleteTextList, DeleteTextHash)
+            End Sub
+
             Public ReadOnly Property BlockLayerType As BlockLayerType
                 Get
                     Return _BlockLayerType
@@ -311,7 +330,7 @@ Namespace RalriLia
                 Dim PutPos As Point3d = TextPosition
                 Dim TextLen As Integer = 0
 
-                For Each Text In Texts
+                For Each Text As String In Texts
                     TextLen += 1
                     If TextLen > 1 Then PutPos = New Point3d(PutPos.X, PutPos.Y - TextHeight * 2, PutPos.Z)
 
@@ -729,13 +748,13 @@ Namespace RalriLia
                 Dim EraseTexts As New List(Of ObjectId)
                 Dim PutPos As Point3d
                 Dim TextLen As Integer
-                For Each EraseText In TextList
+                For Each EraseText As _DELETETEXT In TextList
                     Dim SPoint1 As New Point3d(EraseText.Position.X - 1, EraseText.Position.Y - 1, EraseText.Position.Z)
                     Dim SPoint2 As New Point3d(EraseText.Position.X + 1, EraseText.Position.Y + 1, EraseText.Position.Z)
 
                     PutPos = TextPosition
                     TextLen = 0
-                    For Each Text In Texts
+                    For Each Text As String In Texts
                         TextLen += 1
                         If TextLen > 1 Then PutPos = New Point3d(PutPos.X, PutPos.Y - TextHeight * 2, PutPos.Z)
 
@@ -758,12 +777,26 @@ Namespace RalriLia
         End Class
 
         Partial Private Class _Line : Inherits _Item
+            ''' <summary>
+            ''' 배관선은 "L" + 도면층 이름(첫 글자 제외)을 선분 위(0.493 지점)에 쓴다.
+            ''' </summary>
+            Public Sub New(ByRef Line As Line, TextHeight As Double, DeleteTextList As List(Of _DELETETEXT), DeleteTextHash As Dictionary(Of ObjectId, Integer))
+                MyBase.New(Line, TextHeight)
+                With Line
+                    MinPoint = RalriLia.RalriLiaGeometry.gfPoint3dMinRound4(.StartPoint, .EndPoint)
+                    MaxPoint = RalriLia.RalriLiaGeometry.gfPoint3dMaxRound4(.StartPoint, .EndPoint)
+                    TextPosition = RalriLia.RalriLiaGeometry.gfGetPointLineOnPercent(MinPoint, MaxPoint, 0.493)
+                    Texts = New String() {"L" & .Layer.Remove(0, 1)}
+                End With
+                If DeleteTextList IsNot Nothing Then EraseObjectIds = GetEraseText(DeleteTextList, DeleteTextHash)
+            End Sub
+
             Public Overrides Function WriteSymbolText(Trans As Transaction, BlockRecord As BlockTableRecord, CadDB As Database, LayerTable As LayerTable, TextStyleId As ObjectId) As Integer
                 If Texts Is Nothing Then Return 0
 
                 Dim PutPos As Point3d = TextPosition
                 Dim TextLen As Integer = 0
-                For Each Text In Texts
+                For Each Text As String In Texts
                     TextLen += 1
                     If TextLen > 1 Then PutPos = New Point3d(PutPos.X, PutPos.Y - TextHeight * 2, PutPos.Z)
 
@@ -803,7 +836,7 @@ Namespace RalriLia
             Private Function GetEraseText(ByRef TextList As List(Of _DELETETEXT), ByRef TextHash As Dictionary(Of ObjectId, Integer)) As ObjectId()
 
                 Dim EraseTexts As New List(Of ObjectId)
-                For Each EraseText In TextList
+                For Each EraseText As _DELETETEXT In TextList
                     Dim SPoint1 As New Point3d(EraseText.Position.X - 1, EraseText.Position.Y - 1, EraseText.Position.Z)
                     Dim SPoint2 As New Point3d(EraseText.Position.X + 1, EraseText.Position.Y + 1, EraseText.Position.Z)
                     If RalriLia.RalriLiaGeometry.gfIsIntersectBoxLine(SPoint1, SPoint2, MinPoint, MaxPoint) Then

@@ -456,7 +456,7 @@ Public Class cQaERRIP
               pl.ConstantWidth = 0.0
               ErrWidthCount += 1
             End Try
-            If Common.AutoCad.Polyline.NullLineAndArc(pl) Then
+            If Common.AutoCad.PolylineTool.NullLineAndArc(pl) Then
               If Not pl.IsWriteEnabled Then pl.UpgradeOpen()
               ' Ids are collected so the erased polylines can be passed to ReclaimMemory after the
               ' commit.

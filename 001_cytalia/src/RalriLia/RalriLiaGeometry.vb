@@ -459,7 +459,8 @@ Module RalriLiaGeometry
     End Function
 
     ''' <summary>폴리선의 꺾인 점을 Radius 의 호로 둥글게 바꾼다 (직선 구간만)</summary>
-    Public Sub gfConvertCornerChamfer(ByVal Polyline As Polyline, ByVal Radius As Double)
+    Public Function gfConvertCornerChamfer(ByVal Polyline As Polyline, ByVal Radius As Double) As Boolean
+        Dim Changed As Boolean = False
         For i As Integer = Polyline.NumberOfVertices - 2 To 1 Step -1
             If Polyline.GetBulgeAt(i - 1) <> 0 OrElse Polyline.GetBulgeAt(i) <> 0 Then Continue For
             Dim A As Point2d = Polyline.GetPoint2dAt(i - 1), B As Point2d = Polyline.GetPoint2dAt(i), C As Point2d = Polyline.GetPoint2dAt(i + 1)
@@ -477,8 +478,10 @@ Module RalriLiaGeometry
             Polyline.RemoveVertexAt(i)
             Polyline.AddVertexAt(i, P2, 0, 0, 0)
             Polyline.AddVertexAt(i, P1, Sign * Math.Tan(Turn / 4), 0, 0)
+            Changed = True
         Next
-    End Sub
+        Return Changed
+    End Function
 
     Public Function gfIsPointOnCurveByGetClosestPointTo(ByVal Curve As Curve, ByVal Point As Point3d, ByVal Tolerance As Double) As Boolean
         Return Curve.GetClosestPointTo(Point, False).DistanceTo(Point) <= Tolerance

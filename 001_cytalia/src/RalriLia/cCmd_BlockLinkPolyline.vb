@@ -411,7 +411,7 @@ Friend Class cCmd_BlockLinkPolyline
                 End If
             Else
                 '기존 선의 정중앙 지점
-                Dim CenterPoint As Point3d = Common.AutoCad.Polyline.GetCentroid(Poly)
+                Dim CenterPoint As Point3d = Common.AutoCad.PolylineTool.GetCentroid(Poly)
                 ' The side of the chord midpoint on which the centroid lies tells where the
                 ' current bend is. On a rising line, a bend on the right moves to the upper left;
                 ' a bend on the left is straightened.
@@ -440,7 +440,7 @@ Friend Class cCmd_BlockLinkPolyline
                 RemakePolyline(Poly, DrawMethod.RoundLeft, True, ChamferRadius)
             Else
                 '기존 선의 정중앙 지점
-                Dim CenterPoint As Point3d = Common.AutoCad.Polyline.GetCentroid(Poly)
+                Dim CenterPoint As Point3d = Common.AutoCad.PolylineTool.GetCentroid(Poly)
                 If StartToEndCenter.X < CenterPoint.X Then
                     RemakePolyline(Poly, DrawMethod.Direct, False, ChamferRadius)
                 Else
@@ -454,7 +454,7 @@ Friend Class cCmd_BlockLinkPolyline
                 RemakePolyline(Poly, DrawMethod.RoundDown, True, ChamferRadius)
             Else
                 '기존 선의 정중앙 지점
-                Dim CenterPoint As Point3d = Common.AutoCad.Polyline.GetCentroid(Poly)
+                Dim CenterPoint As Point3d = Common.AutoCad.PolylineTool.GetCentroid(Poly)
                 If StartToEndCenter.Y < CenterPoint.Y Then
                     RemakePolyline(Poly, DrawMethod.Direct, False, ChamferRadius)
                 Else
@@ -476,7 +476,7 @@ Friend Class cCmd_BlockLinkPolyline
         Dim IsStraight As Boolean = Poly.NumberOfVertices = 2 AndAlso Poly.HasBulges = False AndAlso Poly.Length > 0.0001
         Dim StartToEndCenter As Point3d = Common.AutoCad.Geometry.GetCenter2d(Poly.StartPoint, Poly.EndPoint)
         ' Used to tell the rounded form of a shape from its sharp form.
-        Dim IsRightAngle As Boolean = Common.AutoCad.Polyline.HasArc(Poly)
+        Dim IsRightAngle As Boolean = Common.AutoCad.PolylineTool.HasArc(Poly)
 
         If Poly.StartPoint.X <> Poly.EndPoint.X AndAlso Poly.StartPoint.Y <> Poly.EndPoint.Y Then
             'I자 배치
@@ -502,7 +502,7 @@ Friend Class cCmd_BlockLinkPolyline
                 End If
             Else
                 '기존 선의 정중앙 지점
-                Dim CenterPoint As Point3d = Common.AutoCad.Polyline.GetCentroid(Poly)
+                Dim CenterPoint As Point3d = Common.AutoCad.PolylineTool.GetCentroid(Poly)
                 If IsY_LargeAndX_Small Then
                     ' Rising line, bend right of the midpoint: a sharp shape is redrawn rounded as
                     ' RightAngleX, and a rounded one becomes a sharp RightAngleY.
@@ -554,7 +554,7 @@ Friend Class cCmd_BlockLinkPolyline
                 RemakePolyline(Poly, DrawMethod.RoundLeft, False, ChamferRadius)
             Else
                 '기존 선의 정중앙 지점
-                Dim CenterPoint As Point3d = Common.AutoCad.Polyline.GetCentroid(Poly)
+                Dim CenterPoint As Point3d = Common.AutoCad.PolylineTool.GetCentroid(Poly)
                 ' Detour on the right: rounded is straightened, sharp is rounded as RoundRight.
                 ' Detour on the left: rounded becomes a sharp RoundRight, sharp is rounded as
                 ' RoundLeft.
@@ -577,7 +577,7 @@ Friend Class cCmd_BlockLinkPolyline
                 RemakePolyline(Poly, DrawMethod.RoundDown, False, ChamferRadius)
             Else
                 '기존 선의 정중앙 지점
-                Dim CenterPoint As Point3d = Common.AutoCad.Polyline.GetCentroid(Poly)
+                Dim CenterPoint As Point3d = Common.AutoCad.PolylineTool.GetCentroid(Poly)
                 ' Detour above: rounded is straightened, sharp is rounded as RoundUp. Detour
                 ' below: rounded becomes a sharp RoundUp, sharp is rounded as RoundDown.
                 If StartToEndCenter.Y < CenterPoint.Y Then

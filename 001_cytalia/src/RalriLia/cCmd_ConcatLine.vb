@@ -487,7 +487,7 @@ NewRun:
 
                 '블록 생성
                 Dim TableRecord As BlockTableRecord = Trans.GetObject(Database.CurrentSpaceId, OpenMode.ForWrite)
-                Dim CurrentLayerName As String = Common.AutoCad.Layer.GetCurrentLayer()
+                Dim CurrentLayerName As String = Common.AutoCad.LayerTool.GetCurrentLayer()
 
                 For Each LineOne In SimpleLineList
                     Dim NewLine As New Line(LineOne.Point(0), LineOne.Point(1))
@@ -595,7 +595,7 @@ NewRun:
 
                 '블록 생성
                 Dim TableRecord As BlockTableRecord = Trans.GetObject(Database.CurrentSpaceId, OpenMode.ForWrite)
-                Dim CurrentLayerName As String = Common.AutoCad.Layer.GetCurrentLayer()
+                Dim CurrentLayerName As String = Common.AutoCad.LayerTool.GetCurrentLayer()
 
                 For Each LineOne In SimpleLineList
                     Dim NewLine As New Line(LineOne.Point(0), LineOne.Point(1))

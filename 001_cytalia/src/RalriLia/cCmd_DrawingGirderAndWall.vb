@@ -975,7 +975,7 @@ Friend Class cCmd_DrawingGirderAndWall
                 ' 문(WiDoor 변수사전)
                 ' 창호(SolStem 변수사전)
                 '------------------------------------------------------------------------
-                Dim Items As String() = tResultStr.Split(",", StringSplitOptions.None)
+                Dim Items As String() = tResultStr.Split({","}, StringSplitOptions.None)
                 ' Items(1) and Items(2) are the X and Y values in label units. The name must not
                 ' contain a comma, because the string is split on commas.
                 tLenText = Items(0)
@@ -1261,7 +1261,7 @@ Friend Class cCmd_DrawingGirderAndWall
             ' 문(WiDoor 변수사전)
             ' 창호(SolStem 변수사전)
             '------------------------------------------------------------------------
-            Dim Items As String() = tResultStr.Split(",", StringSplitOptions.None)
+            Dim Items As String() = tResultStr.Split({","}, StringSplitOptions.None)
             tLenText = Items(0)
             tLen = CDbl(Items(1))
             tWid = CDbl(Items(2))
@@ -1492,7 +1492,7 @@ Friend Class cCmd_DrawingGirderAndWall
             ' 문(WiDoor 변수사전)
             ' 창호(SolStem 변수사전)
             '------------------------------------------------------------------------
-            Dim Items As String() = tResultStr.Split(",", StringSplitOptions.None)
+            Dim Items As String() = tResultStr.Split({","}, StringSplitOptions.None)
             tStr = Items(0)
             tLen = CDbl(Items(1))
             tWid = CDbl(Items(2))

@@ -15,6 +15,7 @@ Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
+Imports OpenMode = Autodesk.AutoCAD.DatabaseServices.OpenMode
 
 
 Namespace RalriLia
@@ -308,9 +309,9 @@ Friend Class cCmd_MakeSanBlock_SimpleOld
         If SolKnownList.Count = 0 Then Return 0
         '있으면 산출부호(TEXT) 리스트 리턴
         ReDim _SolSymbols(SolSymbolTextList.Count - 1)
-        SolSymbolTextList.ToList(Of Entity).CopyTo(_SolSymbols)
+        SolSymbolTextList.ToList.CopyTo(_SolSymbols)
         ReDim _SolKnownEntities(SolKnownList.Count - 1)
-        SolKnownList.ToList(Of Entity).CopyTo(_SolKnownEntities)
+        SolKnownList.ToList.CopyTo(_SolKnownEntities)
         'SolSymbols에 해당되며 SolknownEntites에 해당되지 않는 기존 '!솔박스 레이어 아이템에 해당되는 박스를 찾아서 삭제
         DelOldBlock(Editor, Trans, _NordaToTextHeight)
         '아이템 리스트 - !Sol-BIM 아이템 및 기타객체

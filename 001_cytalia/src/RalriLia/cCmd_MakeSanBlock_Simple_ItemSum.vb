@@ -25,7 +25,7 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
         ' The registry value is text and is converted to Integer here. If no value is stored,
         ' quantities are rounded to 3 decimal places.
         _SanBlockQtyDecPoint = GetSetting("SOLNETAPI", "Config", "SanBlock_DecPoint", "3")
-        Call New _SanBlockList(ED, IsBlockAll, WriteOption, CommandDescription, _SanBlockQtyDecPoint)
+        Dim SanBlockList As New _SanBlockList(ED, IsBlockAll, WriteOption, CommandDescription, _SanBlockQtyDecPoint)
     End Sub
 
     Partial Private Class _SanBlockList
@@ -839,6 +839,14 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
 
         Partial Private Class _Line : Inherits _Item
             Friend Points() As Point3d
+            Public Sub New(ByRef Trans As Transaction, ByRef Line As Line, ByVal ItemDecPoint As Integer)
+                MyBase.New(Line)
+                With Line
+                    InsertPoint = RalriLia.RalriLiaGeometry.gfGetPointLineOnPercent(.StartPoint, .EndPoint, 0.493)
+                    BaseValue = Admin.AutoCad.Unit.GetLength(.Length, ItemDecPoint)
+                    Points = New Point3d() {.StartPoint, .EndPoint}
+                End With
+            End Sub
         End Class
 
         Partial Private Class _Arc : Inherits _Item
@@ -846,27 +854,92 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
             Public EndRadian As Double
             Public Radius As Double
             Public Center As Point3d
+            Public Sub New(ByRef Trans As Transaction, ByRef Arc As Arc, ByVal ItemDecPoint As Integer)
+                MyBase.New(Arc)
+                With Arc
+                    InsertPoint = RalriLia.RalriLiaGeometry.gfGetPointArcOnPercent(Arc, 0.493)
+                    BaseValue = Admin.AutoCad.Unit.GetLength(.Length, ItemDecPoint)
+                    StartRadian = .StartAngle
+                    EndRadian = .EndAngle
+                    Radius = .Radius
+                    Center = .Center
+                End With
+            End Sub
         End Class
 
         Partial Private Class _Circle : Inherits _Item
             Public BasePolyline As cytalia.RalriLia.cPolyline
+            Public Sub New(ByRef Trans As Transaction, ByRef Circle As Circle, ByVal ItemDecPoint As Integer)
+                MyBase.New(Circle)
+                BasePolyline = New cytalia.RalriLia.cPolyline(Circle)
+                InsertPoint = Common.AutoCad.Geometry.GetCenter2d(Circle.GeometricExtents.MinPoint, Circle.GeometricExtents.MaxPoint)
+                BaseValue = Admin.AutoCad.Unit.GetArea(Circle.Area, ItemDecPoint)
+            End Sub
         End Class
 
         Partial Private Class _Ellipse : Inherits _Item
             Public BasePolyline As cytalia.RalriLia.cPolyline
+            Public Sub New(ByRef Trans As Transaction, ByRef Ellipse As Ellipse, ByVal ItemDecPoint As Integer)
+                MyBase.New(Ellipse)
+                BasePolyline = New cytalia.RalriLia.cPolyline(Ellipse)
+                InsertPoint = Common.AutoCad.Geometry.GetCenter2d(Ellipse.GeometricExtents.MinPoint, Ellipse.GeometricExtents.MaxPoint)
+                BaseValue = Admin.AutoCad.Unit.GetArea(Ellipse.Area, ItemDecPoint)
+            End Sub
         End Class
 
         Partial Private Class _Polyline : Inherits _Item
             Public BasePolyline As cytalia.RalriLia.cPolyline
+            Public Sub New(ByRef Trans As Transaction, ByRef Polyline As Polyline, ByVal ItemDecPoint As Integer)
+                MyBase.New(Polyline)
+                BasePolyline = New cytalia.RalriLia.cPolyline(Polyline)
+                InsertPoint = BasePolyline.GetPercentOnPoint(0.493)
+                BaseValue = Admin.AutoCad.Unit.GetLength(Polyline.Length, ItemDecPoint)
+            End Sub
         End Class
 
         Partial Private Class _Block : Inherits _Item
             Friend MinPoint As Point3d
             Friend MaxPoint As Point3d
+            Public Sub New(ByRef Trans As Transaction, ByRef Block As BlockReference)
+                MyBase.New(Block)
+                Dim Ext As Extents3d = Common.AutoCad.Geometry.GeometryExtentsBestFit(Block)
+                MinPoint = Ext.MinPoint
+                MaxPoint = Ext.MaxPoint
+                InsertPoint = Common.AutoCad.Geometry.GetCenter2d(MinPoint, MaxPoint)
+                ' 블록은 1개가 1 단위
+                BaseValue = 1
+            End Sub
         End Class
 
         Partial Private Class _Polygon : Inherits _Item
             Public BasePolyline As cytalia.RalriLia.cPolyline
+            Public Sub New(ByRef Trans As Transaction, ByRef Polyline As Polyline, ByVal ItemDecPoint As Integer)
+                MyBase.New(Polyline)
+                BasePolyline = New cytalia.RalriLia.cPolyline(Polyline)
+                InsertPoint = BasePolyline.GetCentroid()
+                BaseValue = Admin.AutoCad.Unit.GetArea(Polyline.Area, ItemDecPoint)
+            End Sub
+        End Class
+
+        ''' <summary>
+        ''' 문자는 끝점(오른쪽, 회전 방향)에서 찾고, 문자 값(숫자)이 기준값이 된다.
+        ''' </summary>
+        Private Class _DBText : Inherits _Item
+            Public Sub New(ByRef Trans As Transaction, ByRef DBText As DBText)
+                MyBase.New(DBText)
+                With DBText
+                    InsertPoint = RalriLia.RalriLiaGeometry.gfGetMovePointByRadianCAD(.Position, .Rotation, .GeometricExtents.MaxPoint.X - .GeometricExtents.MinPoint.X)
+                    BaseValue = Val(.TextString.Replace(" ", ""))
+                End With
+            End Sub
+        End Class
+
+        Private Class _Hatch : Inherits _Item
+            Public Sub New(ByRef Trans As Transaction, ByRef Hatch As Hatch, ByVal ItemDecPoint As Integer)
+                MyBase.New(Hatch)
+                InsertPoint = Common.AutoCad.Geometry.GetCenter2d(Hatch.GeometricExtents.MinPoint, Hatch.GeometricExtents.MaxPoint)
+                BaseValue = Admin.AutoCad.Unit.GetArea(Hatch.Area, ItemDecPoint)
+            End Sub
         End Class
     End Class
 

@@ -238,7 +238,7 @@ Namespace RalriLia
                     ' the table. The message is written after Commit succeeds.
                     If _Layer.StartsWith(_NoUpdateChar) = False AndAlso _LayerTable.Has(_Layer) Then
                         Dim _LayerTableRecord As LayerTableRecord = DirectCast(_Tr.GetObject(_LayerTable.Item(_Layer), OpenMode.ForWrite), LayerTableRecord)
-                        _CheckSetCurrentLayer = Common.AutoCad.Layer.SetCurrentLayer(_Db, _LayerTableRecord)
+                        _CheckSetCurrentLayer = Common.AutoCad.LayerTool.SetCurrentLayer(_Db, _LayerTableRecord)
                     End If
                     '===============================================================================================================================================================
                     _Tr.Commit()

@@ -1296,7 +1296,7 @@ Partial Friend Class cCmd_TraceLine
     ''' </summary>
     Private Sub SetTraceLineLayerFullOn(ByVal Trans As Transaction, ByVal LayerTable As LayerTable)
         Dim LayerTableRecord As LayerTableRecord = Trans.GetObject(LayerTable("!추적선"), OpenMode.ForWrite)
-        Common.AutoCad.Layer.On(Trans, LayerTableRecord, False, False, False)
+        Common.AutoCad.LayerTool.On(Trans, LayerTableRecord, False, False, False)
     End Sub
 End Class
 End Namespace

@@ -754,7 +754,7 @@ Class cCmd_WriteRoomInfoText
     Private Sub WriteInfoLine(ByVal Trans As Transaction, ByVal CadDB As Database, ByVal LayerTable As LayerTable, ByVal BlockRecord As BlockTableRecord, ByVal LayerName As String, ByVal LineItem As _BaseLine, ByVal TextUnitWidth As Double, ByVal TextStyleId As ObjectId, ByVal WriteNumber As Boolean, ByVal IsClosed As Boolean)
 
         Dim CurrentLayerName As String
-        CurrentLayerName = Common.AutoCad.Layer.GetCurrentLayer(Trans, CadDB)
+        CurrentLayerName = Common.AutoCad.LayerTool.GetCurrentLayer(Trans, CadDB)
 
         Dim WriteList As List(Of _NameValueText)
         WriteList = GetWriteInfoLine(LayerName, CurrentLayerName, LineItem, WriteNumber, IsClosed)

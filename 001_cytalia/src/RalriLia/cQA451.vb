@@ -34,7 +34,7 @@ Namespace RalriLia
                 ' the count shown in the completion message, and an exception only writes a
                 ' message.
                 Dim Count As Integer =
-                    Common.AutoCad.Polyline.Polyline2dToPolyline(SelectSet.GetObjectIds.ToList)
+                    Common.AutoCad.PolylineTool.Polyline2dToPolyline(SelectSet.GetObjectIds.ToList)
 
                 ' 완료
                 Admin.AutoCad.Editor.WriteMessageComplete(Editor, CommandName, Count)

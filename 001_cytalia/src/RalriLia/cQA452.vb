@@ -26,7 +26,7 @@ Namespace RalriLia
             Using Trans As Autodesk.AutoCAD.DatabaseServices.Transaction = Database.TransactionManager.StartTransaction()
                 Try
                     'Layer都on
-                    Common.AutoCad.Layer.OnAll(Database, Trans)
+                    Common.AutoCad.LayerTool.OnAll(Database, Trans)
 
                     ' コミット
                     Trans.Commit()

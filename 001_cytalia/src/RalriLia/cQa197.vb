@@ -12,7 +12,7 @@ Namespace RalriLia
             ' Resizing is done entirely by AutoSizeChange; this command writes no message of its
             ' own.
             Dim CCommand As New cCmd_PipeSize
-            Dim blRes As Boolean = CCommand.AutoSizeChange() '수정
+            CCommand.AutoSizeChange() '수정
         End Sub
     End Class
 End Namespace

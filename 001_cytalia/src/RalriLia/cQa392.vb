@@ -97,7 +97,7 @@ Public Class cQa392
                         Dim oEntity As Entity = oTrans.GetObject(oId, OpenMode.ForWrite)
                         lstSelEntity.Add(oEntity)
                     Next
-                    Dim oJoin As New AutoCad.Util.JoinEntity
+                    Dim oJoin As New Admin.AutoCad.Util.JoinEntity
                     Dim oIdCol As New ObjectIdCollection
                     oJoin.JoineEntitySharePoint(oEditor, oTrans, lstSelEntity.ToArray, oIdCol, True)
 

@@ -440,7 +440,7 @@ Namespace RalriLia
                         ' Open polylines are skipped. Only closed ones are passed on.
                         If Poly.Closed = True Then
                             ' Only polylines for which RotateLanding reports True are counted.
-                            If Common.AutoCad.Polyline.RotateLanding(Poly, False) = True Then
+                            If Common.AutoCad.PolylineTool.RotateLanding(Poly, False) = True Then
                                 Count += 1
                             End If
                         End If

@@ -253,7 +253,7 @@ Public Class cQa403 'class name is command name
         Next
 
         '레이어 생성
-        Call Admin.AutoCad.Layer.CreateLayer(Trans, CadDB, lt, "!솔규격", Common.AutoCad.Color.Ltype.ByLayer)
+        Call Admin.AutoCad.Layer.CreateLayer(Trans, CadDB, lt, "!솔규격", 256)
 
         'blockname
         Dim blockName As String = "solblocklist"

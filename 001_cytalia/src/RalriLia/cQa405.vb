@@ -14,7 +14,7 @@ Public Class cQa405 'class name is command name
         Dim oEditor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
         Dim cmdText As String = gQACommands.GetCommandText(Me.GetType.Name)
 
-        Editor.WriteMessage(oEditor, cmdText)
+        Admin.AutoCad.Editor.WriteMessage(oEditor, cmdText)
 
         Dim sslist As SelectionSet = GetSolTypeBlockSelection(oEditor)
 
@@ -34,7 +34,7 @@ Public Class cQa405 'class name is command name
                 oEditor.WriteMessage(vbLf + cmdText + " 완료! (" & cnt & " 개)")
 
             Catch ex As Exception
-                Editor.WriteMessageError(oEditor, cmdText, ex)
+                Admin.AutoCad.Editor.WriteMessageError(oEditor, cmdText, ex)
             Finally
                 trans.Dispose()
             End Try

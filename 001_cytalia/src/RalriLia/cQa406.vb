@@ -17,7 +17,7 @@ Public Class cQa406 'class name is command name
         Dim oEditor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
         Dim cmdText As String = gQACommands.GetCommandText(Me.GetType.Name)
 
-        Editor.WriteMessage(oEditor, cmdText)
+        Admin.AutoCad.Editor.WriteMessage(oEditor, cmdText)
 
         Dim oSelection As SelectionSet = GetSolTypeSelection(oEditor, "원본")
         If oSelection Is Nothing Then
@@ -66,7 +66,7 @@ Public Class cQa406 'class name is command name
 
             oEditor.WriteMessage(vbLf + cmdText + " 완료! (" & cnt & " 개)")
         Catch ex As Exception
-            Editor.WriteMessageError(oEditor, cmdText, ex)
+            Admin.AutoCad.Editor.WriteMessageError(oEditor, cmdText, ex)
 
         Finally
             trans.Dispose()

@@ -52,7 +52,7 @@ Public Class cQa407 : Inherits MelteLorCommand
 
             Dim grid = Admin.Grid.MakeGridForNeSum(lst)
 
-            Dim oGridData As New GridData(grid, "", 200, True, False, Range.All)
+            Dim oGridData As New GridData(grid, "", 200, True, False, Common.CFlexGrid.Range.All)
             If oGridData.IsNull Then
                 MessageBox.Show(_Msg_WorkNothing, cmdText)
                 Exit Sub

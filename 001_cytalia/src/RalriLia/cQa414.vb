@@ -495,7 +495,7 @@ Public Class cQa414
         Dim Texts = Expr.Split(_ParenthesesLeft, _ParenthesesRight)
         Dim Dic = New Dictionary(Of Integer, Boolean)
 
-        For Each Text In Texts
+        For Each Text As String In Texts
             Dim IntValue As Integer
             If Integer.TryParse(Text, IntValue) Then
                 If Not Dic.ContainsKey(IntValue) Then

@@ -30,7 +30,7 @@ Public Class cQa415
         If oPP.Status <> PromptStatus.OK Then Exit Sub
         ' The dialog is modeless, so Run returns at once; the layer and point are captured here,
         ' before the dialog shows.
-        Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(New frmWriteText() With {.Text = _CmdText, .CommandDescription = _CmdText, .CurrentLayer = Common.AutoCad.Layer.GetCurrentLayer(), .TextPosition = oPP.Value})
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(New frmWriteText() With {.Text = _CmdText, .CommandDescription = _CmdText, .CurrentLayer = Common.AutoCad.LayerTool.GetCurrentLayer(), .TextPosition = oPP.Value})
     End Sub
 End Class
 End Namespace

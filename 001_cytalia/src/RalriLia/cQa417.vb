@@ -97,7 +97,7 @@ Public Class cQa417
             ' column 4 the quantity.
             If strs.Length <> 5 Then Continue For
             Dim strCode As String = strs(0)
-            If Not Code.IsCode(strCode) Then Continue For
+            If Not Admin.Code.IsCode(strCode) Then Continue For
             Dim strQty As String = (String.Empty & strs(4)).Trim
             ' Each row is rounded to 3 decimals, half away from zero, before summing; a value of
             ' 1/3 becomes 0.333.

@@ -90,7 +90,7 @@ Public Class cQa418
             ' quantity expression.
             If strs.Length <> 5 Then Continue For
             Dim strCode As String = strs(0)
-            If Not Code.IsCode(strCode) Then Continue For
+            If Not Admin.Code.IsCode(strCode) Then Continue For
             Dim strQty As String = (String.Empty & strs(4)).Trim
             ' Rounding to 3 decimals happens per row, before summing, so totals are sums of
             ' rounded values.

@@ -11,7 +11,7 @@ Public Class cQa442
     Inherits MelteLorCommand
 
     Public Overrides Sub Run()
-        Dim mDocumentManager As DocumentManager = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager
+        Dim mDocumentManager As DocumentCollection = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager
         Dim mEditor As Autodesk.AutoCAD.EditorInput.Editor = mDocumentManager.MdiActiveDocument.Editor
         Dim mCommand As String = RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType().Name)
 

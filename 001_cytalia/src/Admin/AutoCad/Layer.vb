@@ -443,7 +443,7 @@ Friend Class Layer
                                 Dim ObjectCollecion As New DBObjectCollection
                                 ' The MText is erased only when the explode succeeds; its ID is
                                 ' kept for the memory reclaim after commit.
-                                If cytalia.Common.AutoCad.MText.ExplodeX(Trans, Model, MText) Then
+                                If cytalia.Common.AutoCad.MTextTool.ExplodeX(Trans, Model, MText) Then
                                     objectIdCollection.Add(MText.ObjectId)
                                     MText.UpgradeOpen()
                                     MText.Erase() '여러줄문자를 지우고
@@ -499,7 +499,7 @@ Friend Class Layer
             ' the Catch below reports it.
             Dim LayerRec As LayerTableRecord = Trans.GetObject(LayerTable(LayerName), OpenMode.ForWrite)
 
-            Dim SetCurrent As Boolean = cytalia.Common.AutoCad.Layer.SetCurrentLayer(CadDB, LayerRec)
+            Dim SetCurrent As Boolean = cytalia.Common.AutoCad.LayerTool.SetCurrentLayer(CadDB, LayerRec)
             Trans.Commit()
 
             If SetCurrent Then

@@ -80,9 +80,9 @@ Namespace Prinevik.Cad
                             Dim Ratio As String = If(.TextMatrix(r, ColUnit) Is Nothing, "", .TextMatrix(r, ColUnit))
                             Dim Sanship As String = If(.TextMatrix(r, ColSan) Is Nothing, "", .TextMatrix(r, ColSan)) : Sanship = Sanship.Trim()
                             Dim LoadNumberUnit As String = If(.TextMatrix(r, ColElement) Is Nothing, "", .TextMatrix(r, ColElement)) : LoadNumberUnit = LoadNumberUnit.Trim()
-                            AwayLow = cytalia.Common.AutoCad.Layer.GetLayerCheckName(AwayLow.Replace(CheckProperty, "").Replace(vbCr, "").Replace(vbLf, ""))
-                            Hwasik = cytalia.Common.AutoCad.Layer.GetLayerCheckName(Hwasik.Replace(CheckProperty, "").Replace(vbCr, "").Replace(vbLf, ""))
-                            Ratio = cytalia.Common.AutoCad.Layer.GetLayerCheckName(Ratio.Replace(CheckProperty, "").Replace(vbCr, "").Replace(vbLf, ""))
+                            AwayLow = cytalia.Common.AutoCad.LayerTool.GetLayerCheckName(AwayLow.Replace(CheckProperty, "").Replace(vbCr, "").Replace(vbLf, ""))
+                            Hwasik = cytalia.Common.AutoCad.LayerTool.GetLayerCheckName(Hwasik.Replace(CheckProperty, "").Replace(vbCr, "").Replace(vbLf, ""))
+                            Ratio = cytalia.Common.AutoCad.LayerTool.GetLayerCheckName(Ratio.Replace(CheckProperty, "").Replace(vbCr, "").Replace(vbLf, ""))
                             ' Layer name has the shape S Code S Name S Size S Unit S, with S the
                             ' separator for the row's property. Name, size and unit have S and
                             ' line breaks removed first, so they cannot add fields.

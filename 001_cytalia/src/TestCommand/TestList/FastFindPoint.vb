@@ -135,7 +135,7 @@ Namespace TestCommand.TestList
             Dim res As Boolean = False
             Dim cnt As Int32 = 0
 
-            Parallel.ForEach(PointList, Sub(tPoint, LoopState)
+            Tasks.Parallel.ForEach(PointList, Sub(tPoint, LoopState)
                                             If res = False Then
                                                 Interlocked.Add(cnt, 1)
                                                 If Common.AutoCad.Geometry.GetLineLength2d(CheckPoint, tPoint) < _CircleLength30 Then
