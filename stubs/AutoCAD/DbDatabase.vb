@@ -20,9 +20,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend NextHandle As Long = 1
         Private ReadOnly _tm As TransactionManager
 
-        Public Sub New()
-            Me.New(True, False)
-        End Sub
         Public Sub New(buildDefaultDrawing As Boolean, noDocument As Boolean)
             _tm = New TransactionManager(Me)
             BuildDefaults()

@@ -33,9 +33,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend Sub Write(key As String, value As Integer)
             Write(key, value.ToString(Inv))
         End Sub
-        Friend Sub Write(key As String, value As Long)
-            Write(key, value.ToString(Inv))
-        End Sub
         Friend Sub Write(key As String, value As Boolean)
             Write(key, If(value, "1", "0"))
         End Sub

@@ -188,6 +188,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property IsFrozen As Boolean
         Public Property IsLocked As Boolean
         Public Property Description As String = ""
+        Public Property LineWeight As LineWeight = LineWeight.ByLineWeightDefault
         Private _lt As ObjectId
         ''' <summary>Linetype; Continuous when not set.</summary>
         Public Property LinetypeObjectId As ObjectId
@@ -210,6 +211,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If IsFrozen Then f.Write("frozen", True)
             If IsLocked Then f.Write("locked", True)
             If Description <> "" Then f.Write("description", Description)
+            If LineWeight <> LineWeight.ByLineWeightDefault Then f.Write("lineweight", CInt(LineWeight))
             If Not _lt.IsNull Then f.Write("linetype", CType(_lt.Obj, SymbolTableRecord).Name)
         End Sub
         Friend Overrides Sub ReadFields(f As DwgFiler)
@@ -217,6 +219,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If f.Has("color") Then Color = ParseColor(f.Str("color"))
             IsOff = f.Bool("off") : IsFrozen = f.Bool("frozen") : IsLocked = f.Bool("locked")
             Description = f.Str("description", "")
+            LineWeight = CType(f.Int("lineweight", CInt(LineWeight.ByLineWeightDefault)), LineWeight)
             If f.Has("linetype") Then _lt = f.RecordByName(f.Database.LinetypeTableId, f.Str("linetype"))
         End Sub
         ''' <summary>Colour as text: an index ("7", 256 ByLayer, 0 ByBlock) or "rgb:r,g,b" (as entities write it).</summary>

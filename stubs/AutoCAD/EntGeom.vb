@@ -205,7 +205,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Next
             Return a
         End Function
-        ''' <summary>Points where line y = ... crosses: the t values where the chain meets an unbounded line.</summary>
+        ''' <summary>Intersection points of two sets of pieces (points on the first set; duplicates dropped).</summary>
         Friend Function CrossAll(a As List(Of Seg), b As List(Of Seg), extA As Boolean, extB As Boolean) As List(Of Point3d)
             Dim res As New List(Of Point3d)
             For Each s In a

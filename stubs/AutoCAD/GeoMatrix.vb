@@ -46,6 +46,9 @@ Namespace Autodesk.AutoCAD.Geometry
                 Return _m(row * 4 + col)
             End Get
         End Property
+        Public Function ElementAt(row As Integer, col As Integer) As Double
+            Return Item(row, col)
+        End Function
         Public Function ToArray() As Double()
             Dim a(15) As Double
             For i = 0 To 15 : a(i) = Item(i \ 4, i Mod 4) : Next

@@ -262,7 +262,7 @@ Namespace Microsoft.Office.Interop.Access.Dao
                 If Not _isTable Then Throw DaoCore.DaoError(3251, "Operation is not supported for this type of object.")
                 Sync()
                 Dim ix As Index = Nothing
-                For Each x As Index In New TableDef(Db, _table).Indexes
+                For Each x As Index In New TableDef(Db, _table).Indexes.Items
                     If String.Equals(x.Name, value, StringComparison.OrdinalIgnoreCase) Then ix = x
                 Next
                 If ix Is Nothing Then Throw DaoCore.DaoError(3800, "'" & value & "' is not an index in this table.")

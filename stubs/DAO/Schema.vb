@@ -30,12 +30,6 @@ Namespace Microsoft.Office.Interop.Access.Dao
             End Get
         End Property
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Names().Count
-            End Get
-        End Property
-
         Public Sub Append(ByVal [Object] As Object)
             Dim td As TableDef = CType([Object], TableDef)
             If _db.HasTable(td.Name) Then Throw DaoCore.DaoError(3010, "Table '" & td.Name & "' already exists.")
@@ -72,17 +66,10 @@ Namespace Microsoft.Office.Interop.Access.Dao
             _name = name
         End Sub
 
-        Public Property Name As String
+        Public ReadOnly Property Name As String
             Get
                 Return _name
             End Get
-            Set(ByVal value As String)
-                If Db IsNot Nothing Then
-                    Db.Conn.Exec("ALTER TABLE """ & _name & """ RENAME TO """ & value & """")
-                    Db.Conn.Exec("UPDATE __dao_props SET tbl=@p0 WHERE tbl=@p1", value, _name)
-                End If
-                _name = value
-            End Set
         End Property
 
         ' Plain tables only (no system or linked tables here).
@@ -114,7 +101,7 @@ Namespace Microsoft.Office.Interop.Access.Dao
                         For Each r As Object() In Db.Conn.Rows("SELECT name, ""unique"" FROM pragma_index_list(@p0)", _name)
                             Dim n As String = CStr(r(0))
                             If Not n.StartsWith(_name & ".", StringComparison.OrdinalIgnoreCase) Then Continue For
-                            Dim ix As New Index(Me, n.Substring(_name.Length + 1)) With {.Unique = CLng(r(1)) <> 0, .Attached = True}
+                            Dim ix As New Index(n.Substring(_name.Length + 1)) With {.Unique = CLng(r(1)) <> 0}
                             Dim cols As New List(Of String)
                             For Each c As Object() In Db.Conn.Rows("SELECT name, ""desc"" FROM pragma_index_xinfo(@p0) WHERE key=1 ORDER BY seqno", n)
                                 cols.Add(If(CLng(c(1)) <> 0, "-", "+") & CStr(c(0)))
@@ -141,7 +128,7 @@ Namespace Microsoft.Office.Interop.Access.Dao
         End Function
 
         Public Function CreateIndex(Optional ByVal Name As Object = Nothing) As Index
-            Return New Index(Me, CStr(Name))
+            Return New Index(CStr(Name))
         End Function
 
         Public Function CreateProperty(Optional ByVal Name As Object = Nothing, Optional ByVal Type As Object = Nothing, Optional ByVal Value As Object = Nothing, Optional ByVal DDL As Object = Nothing) As [Property]
@@ -418,7 +405,6 @@ Namespace Microsoft.Office.Interop.Access.Dao
     End Class
 
     Public Class Indexes
-        Implements IEnumerable
         Friend ReadOnly Items As New List(Of Index)
         Private ReadOnly _td As TableDef
 
@@ -439,12 +425,6 @@ Namespace Microsoft.Office.Interop.Access.Dao
             End Get
         End Property
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
-
         Public Sub Append(ByVal [Object] As Object)
             Dim ix As Index = CType([Object], Index)
             If _td.Db IsNot Nothing Then
@@ -454,7 +434,6 @@ Namespace Microsoft.Office.Interop.Access.Dao
                     cols.Add("""" & c.TrimStart("+"c, "-"c) & """" & If(c.StartsWith("-"), " DESC", ""))
                 Next
                 _td.Db.Conn.Exec("CREATE " & If(ix.Unique OrElse ix.Primary, "UNIQUE ", "") & "INDEX """ & _td.Name & "." & ix.Name & """ ON """ & _td.Name & """ (" & String.Join(", ", cols) & ")")
-                ix.Attached = True
             End If
             Items.Add(ix)
         End Sub
@@ -464,18 +443,10 @@ Namespace Microsoft.Office.Interop.Access.Dao
             If _td.Db IsNot Nothing Then _td.Db.Conn.Exec("DROP INDEX """ & _td.Name & "." & ix.Name & """")
             Items.Remove(ix)
         End Sub
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Items.GetEnumerator()
-        End Function
     End Class
 
     Public Class Index
-        Private ReadOnly _td As TableDef
-        Friend Attached As Boolean
-
-        Friend Sub New(ByVal td As TableDef, ByVal name As String)
-            _td = td
+        Friend Sub New(ByVal name As String)
             Me.Name = name
         End Sub
 
@@ -492,7 +463,6 @@ Namespace Microsoft.Office.Interop.Access.Dao
     End Class
 
     Public Class Properties
-        Implements IEnumerable
         Private _db As Database
         Private _tbl As String
         Private _fld As String
@@ -535,12 +505,6 @@ Namespace Microsoft.Office.Interop.Access.Dao
             End Get
         End Property
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _items.Count
-            End Get
-        End Property
-
         Public Sub Append(ByVal [Object] As Object)
             Dim p As [Property] = CType([Object], [Property])
             If Has(p.Name) Then Throw DaoCore.DaoError(3367, "Cannot append. An object with that name already exists in the collection.")
@@ -550,16 +514,6 @@ Namespace Microsoft.Office.Interop.Access.Dao
             End If
             _items.Add(p)
         End Sub
-
-        Public Sub Delete(ByVal Name As String)
-            Dim p As [Property] = Item(Name)
-            If _db IsNot Nothing Then _db.Conn.Exec("DELETE FROM __dao_props WHERE tbl=@p0 AND fld=@p1 AND name=@p2", _tbl, _fld, p.Name)
-            _items.Remove(p)
-        End Sub
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _items.GetEnumerator()
-        End Function
     End Class
 
     Public Class [Property]
@@ -597,7 +551,6 @@ Namespace Microsoft.Office.Interop.Access.Dao
     End Class
 
     Public Class Parameters
-        Implements IEnumerable
         Friend ReadOnly Items As New List(Of Parameter)
 
         Default Public ReadOnly Property Item(ByVal Index As Object) As Parameter
@@ -612,16 +565,6 @@ Namespace Microsoft.Office.Interop.Access.Dao
                 Return x
             End Get
         End Property
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Items.GetEnumerator()
-        End Function
     End Class
 
     ' A temporary query: a bracketed name that is no column of the file is a parameter.

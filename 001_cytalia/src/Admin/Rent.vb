@@ -127,7 +127,7 @@ Public Class Rent
             SourceRentRS.Seek("=", Code)
             If SourceRentRS.NoMatch Then
                 TargetRentRS.AddNew()
-                DaoProc.CopyRecordDefault(SourceRentRS, TargetRentRS)
+                DaoProcClr.CopyRecordDefault(SourceRentRS, TargetRentRS)
                 TargetRentRS.Fields("화면순서").Value = TargetRentRS.RecordCount + 1
                 TargetRentRS.Update()
             End If

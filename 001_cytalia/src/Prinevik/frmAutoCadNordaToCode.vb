@@ -864,7 +864,7 @@ lb_NEXT:
         gSubSanRS.Seek("=", sCode)
 
         gSanRS.AddNew()
-        Common.Database.DaoProc.CopyRecordDefault(gSubSanRS, gSanRS)
+        Common.Database.DaoProcClr.CopyRecordDefault(gSubSanRS, gSanRS)
         gSanRS.Fields("화면순서").Value = gSanRS.RecordCount + 1
         gSanRS.Fields("경로명").Value = "\"
         gSanRS.Update(1, False)
@@ -884,13 +884,13 @@ lb_NEXT:
         gSubListRS.Seek("=", ItemCode)
 
         gListRS.AddNew()
-        Common.Database.DaoProc.CopyRecordDefault(gSubListRS, gListRS)
+        Common.Database.DaoProcClr.CopyRecordDefault(gSubListRS, gListRS)
         gListRS.Fields("화면순서").Value = gListRS.RecordCount + 1
         gListRS.Fields("경로명").Value = "\"
         gListRS.Update(1, False)
 
         gDicRS.AddNew()
-        Common.Database.DaoProc.CopyRecordDefault(gSubListRS, gDicRS)
+        Common.Database.DaoProcClr.CopyRecordDefault(gSubListRS, gDicRS)
         gDicRS.Fields("화면순서").Value = gDicRS.RecordCount + 1
         gDicRS.Fields("경로명").Value = "\"
         gDicRS.Update(1, False)
@@ -908,7 +908,7 @@ lb_NEXT:
         gSubRS.Seek("=", ItemCode)
 
         gDicRS.AddNew()
-        Common.Database.DaoProc.CopyRecordDefault(gSubRS, gDicRS)
+        Common.Database.DaoProcClr.CopyRecordDefault(gSubRS, gDicRS)
         gDicRS.Fields("화면순서").Value = gDicRS.RecordCount + 1
         gDicRS.Fields("경로명").Value = "\"
         gDicRS.Update(1, False)
@@ -974,7 +974,7 @@ NEXT_CODE:
         ' The dictionary copy is taken from the pending AddNew buffer of gMainSanRS, so it must
         ' come before gMainSanRS.Update. The copy keeps name, size and unit but not the formula,
         ' quantity or path.
-        Common.Database.DaoProc.CopyRecordDefault(gMainSanRS, gSanRS)
+        Common.Database.DaoProcClr.CopyRecordDefault(gMainSanRS, gSanRS)
         gSanRS.Fields("산식").Value = ""
         gSanRS.Fields("수량").Value = 0
         gSanRS.Fields("경로명").Value = "\"
@@ -997,7 +997,7 @@ NEXT_CODE:
         gSanRS.Seek("=", ItemCode)
 
         gMainSanRS.AddNew()
-        Common.Database.DaoProc.CopyRecordDefault(gSanRS, gMainSanRS)
+        Common.Database.DaoProcClr.CopyRecordDefault(gSanRS, gMainSanRS)
         Sansik = Formula
         gMainSanRS.Fields("산식").Value = Sansik
         SanDef = gfTextCalc(Sansik, False)
@@ -1015,7 +1015,7 @@ NEXT_CODE:
 
         If gMainSanRS.NoMatch = True Then ' 사전에 없으면
             gMainSanRS.AddNew()
-            Common.Database.DaoProc.CopyRecordDefault(gSanRS, gMainSanRS)
+            Common.Database.DaoProcClr.CopyRecordDefault(gSanRS, gMainSanRS)
             Sansik = Formula
             gMainSanRS.Fields("산식").Value = Sansik
             SanDef = gfTextCalc(Sansik, False)
@@ -1095,8 +1095,8 @@ NEXT_CODE:
         ' Both copies are taken from the pending gMainSanRS buffer, so they must come before
         ' gMainSanRS.Update.
         gDicRS.AddNew()
-        Common.Database.DaoProc.CopyRecordDefault(gMainSanRS, gListRS)
-        Common.Database.DaoProc.CopyRecordDefault(gMainSanRS, gDicRS)
+        Common.Database.DaoProcClr.CopyRecordDefault(gMainSanRS, gListRS)
+        Common.Database.DaoProcClr.CopyRecordDefault(gMainSanRS, gDicRS)
         gListRS.Fields("수량").Value = 0
         gListRS.Fields("경로명").Value = "\"
         gListRS.Fields("화면순서").Value = gListRS.RecordCount + 1
@@ -1119,7 +1119,7 @@ NEXT_CODE:
         gListRS.Seek("=", tCode)
 
         gMainSanRS.AddNew()
-        Common.Database.DaoProc.CopyRecordDefault(gListRS, gMainSanRS)
+        Common.Database.DaoProcClr.CopyRecordDefault(gListRS, gMainSanRS)
         Sansik = sSansik
         gMainSanRS.Fields("산식").Value = Sansik
         SanDef = gfTextCalc(Sansik, False)
@@ -1136,7 +1136,7 @@ NEXT_CODE:
 
         If gMainSanRS.NoMatch = True Then ' 사전에 없으면
             gMainSanRS.AddNew()
-            Common.Database.DaoProc.CopyRecordDefault(gListRS, gMainSanRS)
+            Common.Database.DaoProcClr.CopyRecordDefault(gListRS, gMainSanRS)
             Sansik = sSansik
             gMainSanRS.Fields("산식").Value = Sansik
             SanDef = gfTextCalc(Sansik, False)
@@ -1208,7 +1208,7 @@ NEXT_CODE:
         gMainSanRS.Fields("속성").Value = "-\3\1\1\1\1"
 
         gDicRS.AddNew()
-        Common.Database.DaoProc.CopyRecordDefault(gMainSanRS, gDicRS)
+        Common.Database.DaoProcClr.CopyRecordDefault(gMainSanRS, gDicRS)
         gDicRS.Fields("경로명").Value = "\"
         gDicRS.Fields("화면순서").Value = gDicRS.RecordCount + 1
         gDicRS.Update(1, False)
@@ -1225,7 +1225,7 @@ NEXT_CODE:
         gDicRS.Seek("=", tCode)
 
         gMainSanRS.AddNew()
-        Common.Database.DaoProc.CopyRecordDefault(gDicRS, gMainSanRS)
+        Common.Database.DaoProcClr.CopyRecordDefault(gDicRS, gMainSanRS)
         Sansik = sSansik
         gMainSanRS.Fields("산식").Value = Sansik
         SanDef = gfTextCalc(Sansik, False)
@@ -1242,7 +1242,7 @@ NEXT_CODE:
 
         If gMainSanRS.NoMatch = True Then ' 사전에 없으면
             gMainSanRS.AddNew()
-            Common.Database.DaoProc.CopyRecordDefault(gDicRS, gMainSanRS)
+            Common.Database.DaoProcClr.CopyRecordDefault(gDicRS, gMainSanRS)
             Sansik = sSansik
             gMainSanRS.Fields("산식").Value = Sansik
             SanDef = gfTextCalc(Sansik, False)
@@ -1292,7 +1292,7 @@ NEXT_CODE:
 
             If gDicRS.NoMatch = True Then
                 gDicRS.AddNew()
-                Common.Database.DaoProc.CopyRecordDefault(gSubRS, gDicRS)
+                Common.Database.DaoProcClr.CopyRecordDefault(gSubRS, gDicRS)
                 gDicRS.Fields("경로명").Value = "\"
                 gDicRS.Fields("화면순서").Value = gDicRS.RecordCount + 1
                 gsPrice4Insert(gDicRS)
@@ -1309,7 +1309,7 @@ NEXT_CODE:
                 Pick_Seq = Pick_Seq + 1
 
                 gSanRS.AddNew()
-                Common.Database.DaoProc.CopyRecordDefault(gSubRS, gSanRS)
+                Common.Database.DaoProcClr.CopyRecordDefault(gSubRS, gSanRS)
                 gSanRS.Fields("수량").Value = cDouble
                 gSanRS.Fields("산식").Value = cString
                 gSanRS.Fields("경로명").Value = fPath
@@ -1325,7 +1325,7 @@ NEXT_CODE:
                 If gListRS.NoMatch Then
 
                     gListRS.AddNew()
-                    Common.Database.DaoProc.CopyRecordDefault(gSubRS, gListRS)
+                    Common.Database.DaoProcClr.CopyRecordDefault(gSubRS, gListRS)
                     gListRS.Fields("화면순서").Value = gListRS.RecordCount + 1
                     gListRS.Fields("경로명").Value = "\"
                     gsSetNames(gListRS, NameArray)

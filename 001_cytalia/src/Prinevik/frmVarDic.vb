@@ -21,7 +21,7 @@ Partial Public Class frmVarDic
 
 	Private _DBName As String
 
-	Private _AppPath As String
+	Private _AppPath As String = SolGlobal.gAppPath    'Application경로
 
 	Private _Opened As Boolean
 

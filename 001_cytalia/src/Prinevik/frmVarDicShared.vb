@@ -9,7 +9,7 @@ Partial Public Class frmVarDicShared
 	Private _ListRS As Recordset
 	Private _VarRS As Recordset
 	Private _DBName As String
-	Private _AppPath As String
+	Private _AppPath As String = SolGlobal.gAppPath    'Application경로
 	Private _Opened As Boolean
 
 	Public WithEvents grdVar As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic

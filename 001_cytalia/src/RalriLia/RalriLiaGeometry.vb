@@ -75,6 +75,10 @@ Module RalriLiaGeometry
         Return MinPoint.X <= Point.X AndAlso Point.X <= MaxPoint.X AndAlso MinPoint.Y <= Point.Y AndAlso Point.Y <= MaxPoint.Y
     End Function
 
+    Public Function gfIsContainBoxPoint(ByVal MinPoint As Point3d, ByVal MaxPoint As Point3d, ByVal Points As Point3d()) As Boolean
+        Return Points.All(Function(Point) gfIsContainBoxPoint(MinPoint, MaxPoint, Point))
+    End Function
+
     Public Function gfIsContainBoxPoint_Round(ByVal MinPoint As Point3d, ByVal MaxPoint As Point3d, ByVal Point As Point3d) As Boolean
         Return gfIsContainBoxPoint(gfRound4Point2d(MinPoint), gfRound4Point2d(MaxPoint), gfRound4Point2d(Point))
     End Function

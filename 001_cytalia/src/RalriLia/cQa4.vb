@@ -157,10 +157,10 @@ Namespace RalriLia
                             MainSanRS.CancelUpdate()
                             Continue For
                         Else
-                            Common.Database.DaoProc.CopyRecord(MaterialRS, MainSanRS, Mat_Fld_Count)
+                            Common.Database.DaoProcClr.CopyRecord(MaterialRS, MainSanRS, Mat_Fld_Count)
                         End If
                     Else
-                        Common.Database.DaoProc.CopyRecord(DicRS, MainSanRS, Dic_Fld_Count)
+                        Common.Database.DaoProcClr.CopyRecord(DicRS, MainSanRS, Dic_Fld_Count)
                     End If
                     ' 사용자 정보 넣어준다
                     MainSanRS!수량 = SanRecord.Qty

@@ -78,7 +78,7 @@ Namespace Sol
 				sSourceRS.Index = "sIndex1"
 				sSourceRS.Seek("=", sPath, Row.Key)
 				sTargetRS.AddNew()
-				Common.Database.DaoProc.CopyRecordDefault(sSourceRS, sTargetRS)
+				Common.Database.DaoProcClr.CopyRecordDefault(sSourceRS, sTargetRS)
 				sTargetRS.Fields("경로명").Value = sTargetPath
 				gsSetNames(sTargetRS, Names)
 				sTargetRS.Update()
@@ -92,7 +92,7 @@ Namespace Sol
 							gSubRS.Seek("=", Row.Key)
 							If gSubRS.NoMatch = False Then
 								gDicRS.AddNew()
-								Common.Database.DaoProc.CopyRecordDefault(gSubRS, gDicRS)
+								Common.Database.DaoProcClr.CopyRecordDefault(gSubRS, gDicRS)
 								gDicRS.Fields("경로명").Value = "\"
 								gDicRS.Fields("화면순서").Value = gDicRS.RecordCount + 1
 								gsSetNames(gDicRS, Names)
@@ -115,7 +115,7 @@ Namespace Sol
 			sSourceRS.Seek("=", "\", sCode)
 			If sSourceRS.NoMatch Then Exit Sub
 			sTargetRS.AddNew()
-			Common.Database.DaoProc.CopyRecordDefault(sSourceRS, sTargetRS)
+			Common.Database.DaoProcClr.CopyRecordDefault(sSourceRS, sTargetRS)
 			sTargetRS.Fields("화면순서").Value = sTargetRS.RecordCount + 1
 			sTargetRS.Fields("경로명").Value = "\"
 			gsSetNames(sTargetRS, sNames)

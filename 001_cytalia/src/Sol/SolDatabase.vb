@@ -961,7 +961,7 @@ ExitCode:
 				sSourceLossRS.Index = "sIndex1"
 				sSourceLossRS.Seek("=", fCode)
 				sLossRS.AddNew()
-				Common.Database.DaoProc.CopyRecordDefault(sSourceLossRS, sLossRS)
+				Common.Database.DaoProcClr.CopyRecordDefault(sSourceLossRS, sLossRS)
 				sLossRS.Fields("화면순서").Value = sSourceLossRS.RecordCount + 1
 				sLossRS.Update(DAO.UpdateTypeEnum.dbUpdateRegular, False)
 			End If

@@ -10,7 +10,7 @@ Imports cytalia.Admin.[Structure]
 Imports cytalia.Common
 Imports cytalia.Common.Database
 Imports cytalia.Common.Database.AccessProc
-Imports cytalia.Common.Database.DaoProc
+Imports cytalia.Common.Database.DaoProcClr
 Imports cytalia.Common.StructureCommon
 Imports cytalia.PelroVan
 Imports cytalia.Sol.SolDatabase

@@ -27,7 +27,7 @@ Partial Class CopySolSan
         sRS.Seek("=", Path, Code)
         If sRS.NoMatch Then Return False
         dRS.AddNew()
-        DaoProc.CopyRecord(sRS, dRS, FieldsCount)
+        DaoProcClr.CopyRecord(sRS, dRS, FieldsCount)
         dRS.Update()
         Return True
     End Function
@@ -41,7 +41,7 @@ Partial Class CopySolSan
         _gDicRS.Seek("=", Code)
         If _gDicRS.NoMatch Then Exit Sub
         _DicRS.AddNew()
-        DaoProc.CopyRecord(_gDicRS, _DicRS, _DicFieldsCount)
+        DaoProcClr.CopyRecord(_gDicRS, _DicRS, _DicFieldsCount)
         _DicRS.Fields("화면순서").Value = _DicRS.RecordCount + 1
         _DicRS.Fields("경로명").Value = "\"
         _DicRS.Update()

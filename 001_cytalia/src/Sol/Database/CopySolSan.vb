@@ -235,7 +235,7 @@ Partial Class CopySolSan
         _gLossRS.MoveFirst()
         Do While _gLossRS.EOF = False
             _LossRS.AddNew()
-            DaoProc.CopyRecord(_gLossRS, _LossRS, _LossFieldsCount)
+            DaoProcClr.CopyRecord(_gLossRS, _LossRS, _LossFieldsCount)
             _LossRS.Update()
             _gLossRS.MoveNext()
         Loop
@@ -252,7 +252,7 @@ Partial Class CopySolSan
             ' group's codes go under "\01\", "\02\", and so on.
             Dim _BunNo As String = Format(hangNo, "00")
             _MainRS.AddNew()
-            DaoProc.CopyRecordNull(_MainRS, _MainFieldsCount)
+            DaoProcClr.CopyRecordNull(_MainRS, _MainFieldsCount)
             _MainRS.Fields("자재코드").Value = _BunNo
             _MainRS.Fields("공종코드").Value = _BunNo
             _MainRS.Fields("명칭").Value = in_ColorPerCodeFormula.ColorIndex.ToString
@@ -307,7 +307,7 @@ Partial Class CopySolSan
                 _chVal = CStr(_gSanRS.Fields("속성").Value).Chars(2)
 
                 _MainRS.AddNew()
-                DaoProc.CopyRecord(_gSanRS, _MainRS, _MainFieldsCount)
+                DaoProcClr.CopyRecord(_gSanRS, _MainRS, _MainFieldsCount)
                 _MainRS.Fields("산식").Value = newSan
                 _MainRS.Fields("수량").Value = SanVal
                 _MainRS.Fields("화면순서").Value = ret
@@ -318,7 +318,7 @@ Partial Class CopySolSan
                 ret += 1
                 _chVal = CStr(_gDicRS.Fields("속성").Value).Chars(2)
                 _MainRS.AddNew()
-                DaoProc.CopyRecord(_gDicRS, _MainRS, _MainFieldsCount)
+                DaoProcClr.CopyRecord(_gDicRS, _MainRS, _MainFieldsCount)
                 _MainRS.Fields("산식").Value = newSan
                 _MainRS.Fields("수량").Value = SanVal
                 _MainRS.Fields("화면순서").Value = ret
@@ -333,7 +333,7 @@ Partial Class CopySolSan
                     _DicRS.Seek("=", Code)
                     If _DicRS.NoMatch = True Then
                         _DicRS.AddNew()
-                        DaoProc.CopyRecord(_gDicRS, _DicRS, _DicFieldsCount)
+                        DaoProcClr.CopyRecord(_gDicRS, _DicRS, _DicFieldsCount)
                         ' Dependent rows always go to the root path "\", whatever Path the code
                         ' itself was given.
                         _DicRS.Fields("화면순서").Value = _DicRS.RecordCount + 1
@@ -350,7 +350,7 @@ Partial Class CopySolSan
                     _SanRS.Seek("=", "\", Code)
                     If _SanRS.NoMatch = True Then
                         _SanRS.AddNew()
-                        DaoProc.CopyRecord(_gSanRS, _SanRS, _SanFieldsCount)
+                        DaoProcClr.CopyRecord(_gSanRS, _SanRS, _SanFieldsCount)
                         _SanRS.Fields("화면순서").Value = _SanRS.RecordCount + 1
                         _SanRS.Fields("경로명").Value = "\"
                         _SanRS.Update()
@@ -364,7 +364,7 @@ Partial Class CopySolSan
                     _DicRS.Seek("=", Code)
                     If _DicRS.NoMatch = True Then
                         _DicRS.AddNew()
-                        DaoProc.CopyRecord(_gDicRS, _DicRS, _DicFieldsCount)
+                        DaoProcClr.CopyRecord(_gDicRS, _DicRS, _DicFieldsCount)
                         _DicRS.Fields("화면순서").Value = _DicRS.RecordCount + 1
                         _DicRS.Fields("경로명").Value = "\"
                         _DicRS.Update()
@@ -376,7 +376,7 @@ Partial Class CopySolSan
                     If _ListRS.NoMatch = True Then
                         _ListRS.AddNew()
                         ' The 일목 row is filled from the dictionary record, not from 산목.
-                        DaoProc.CopyRecord(_gDicRS, _ListRS, _ListFieldsCount)
+                        DaoProcClr.CopyRecord(_gDicRS, _ListRS, _ListFieldsCount)
                         _ListRS.Fields("화면순서").Value = _ListRS.RecordCount + 1
                         _ListRS.Fields("경로명").Value = "\"
                         _ListRS.Update()
