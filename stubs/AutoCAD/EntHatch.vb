@@ -16,6 +16,21 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         SelfIntersecting = 64 : TextIsland = 128 : Duplicate = 256
     End Enum
 
+    Public Class BulgeVertex
+        Public Property Vertex As Point2d
+        Public Property Bulge As Double
+        Public Sub New(vertex As Point2d, bulge As Double)
+            Me.Vertex = vertex : Me.Bulge = bulge
+        End Sub
+    End Class
+
+    Public Class HatchLoop
+        Public Property LoopType As HatchLoopTypes
+        Public ReadOnly Property IsPolyline As Boolean = True
+        Public ReadOnly Property Polyline As New List(Of BulgeVertex)
+        Public ReadOnly Property Curves As New List(Of Curve2d)
+    End Class
+
     Public Class Hatch
         Inherits Entity
         Friend _loops As New List(Of List(Of Seg)), _loopTypes As New List(Of HatchLoopTypes)
@@ -28,6 +43,19 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             c._loops = _loops.Select(Function(l) l.Select(Function(s) s.Copy()).ToList()).ToList()
             c._loopTypes = New List(Of HatchLoopTypes)(_loopTypes)
             Return c
+        End Function
+        Public ReadOnly Property NumberOfLoops As Integer
+            Get
+                Return _loops.Count
+            End Get
+        End Property
+        ''' <summary>A loop as vertices with bulges (each segment from its start vertex).</summary>
+        Public Function GetLoopAt(index As Integer) As HatchLoop
+            Dim l As New HatchLoop With {.LoopType = _loopTypes(index)}
+            For Each sg In _loops(index)
+                l.Polyline.Add(New BulgeVertex(New Point2d(sg.X0, sg.Y0), If(sg.IsArc, Math.Tan(sg.Sw / 4), 0)))
+            Next
+            Return l
         End Function
         Public Sub SetHatchPattern(patType As HatchPatternType, name As String)
             _ptype = patType : _name = name
