@@ -112,12 +112,6 @@ Namespace Autodesk.AutoCAD.Colors
                 Return ColorMethod = ColorMethod.ByLayer
             End Get
         End Property
-        ''' <summary>Colour-book name: these colours have none.</summary>
-        Public ReadOnly Property ColorName As String
-            Get
-                Return ""
-            End Get
-        End Property
         Public ReadOnly Property ColorNameForDisplay As String
             Get
                 Select Case ColorMethod

@@ -63,10 +63,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Shared Function Displacement(v As Vector3d) As Matrix3d
             Return New Matrix3d({1, 0, 0, v.X, 0, 1, 0, v.Y, 0, 0, 1, v.Z, 0, 0, 0, 1})
         End Function
-        Public Shared Function Scaling(f As Double, center As Point3d) As Matrix3d
-            Dim t = 1 - f
-            Return New Matrix3d({f, 0, 0, center.X * t, 0, f, 0, center.Y * t, 0, 0, f, center.Z * t, 0, 0, 0, 1})
-        End Function
         ''' <summary>Counter-clockwise rotation (right hand) about an axis through center.</summary>
         Public Shared Function Rotation(angle As Double, axis As Vector3d, center As Point3d) As Matrix3d
             Dim u = axis.GetNormal(), c = Math.Cos(angle), s = Math.Sin(angle), t = 1 - c
@@ -105,11 +101,6 @@ Namespace Autodesk.AutoCAD.Geometry
                                               New Vector3d(Item(0, 0), Item(1, 0), Item(2, 0)), New Vector3d(Item(0, 1), Item(1, 1), Item(2, 1)))
             End Get
         End Property
-        Public Function Determinant() As Double
-            Return Item(0, 0) * (Item(1, 1) * Item(2, 2) - Item(1, 2) * Item(2, 1)) -
-                   Item(0, 1) * (Item(1, 0) * Item(2, 2) - Item(1, 2) * Item(2, 0)) +
-                   Item(0, 2) * (Item(1, 0) * Item(2, 1) - Item(1, 1) * Item(2, 0))
-        End Function
         Public Function IsEqualTo(m As Matrix3d) As Boolean
             For i = 0 To 15
                 If Math.Abs(Item(i \ 4, i Mod 4) - m(i \ 4, i Mod 4)) > Tolerance.Global.EqualVector Then Return False

@@ -226,20 +226,11 @@ Namespace Autodesk.AutoCAD.Geometry
             If CrossProduct(v).DotProduct(reference) < 0 Then a = 2 * Math.PI - a
             Return a
         End Function
-        Public Function GetPerpendicularVector() As Vector3d
-            Return If(Math.Abs(X) < 0.015625 AndAlso Math.Abs(Y) < 0.015625, YAxis.CrossProduct(Me), ZAxis.CrossProduct(Me)).GetNormal()
-        End Function
         Public Function IsEqualTo(v As Vector3d) As Boolean
             Return IsEqualTo(v, Tolerance.Global)
         End Function
         Public Function IsEqualTo(v As Vector3d, tol As Tolerance) As Boolean
             Return (Me - v).Length <= tol.EqualVector
-        End Function
-        Public Function IsParallelTo(v As Vector3d) As Boolean
-            Return IsParallelTo(v, Tolerance.Global)
-        End Function
-        Public Function IsParallelTo(v As Vector3d, tol As Tolerance) As Boolean
-            Return GetNormal().CrossProduct(v.GetNormal()).Length <= tol.EqualVector
         End Function
         Public Function TransformBy(m As Matrix3d) As Vector3d
             Return m * Me
@@ -326,10 +317,6 @@ Namespace Autodesk.AutoCAD.Geometry
         End Function
         Public Function IsEqualTo(v As Vector2d) As Boolean
             Return (Me - v).Length <= Tolerance.Global.EqualVector
-        End Function
-        Public Function IsParallelTo(v As Vector2d) As Boolean
-            Dim a = GetNormal(), b = v.GetNormal()
-            Return Math.Abs(a.X * b.Y - a.Y * b.X) <= Tolerance.Global.EqualVector
         End Function
         Public Function MultiplyBy(f As Double) As Vector2d
             Return New Vector2d(X * f, Y * f)

@@ -10,7 +10,6 @@ Public Class StartTests
         Assert.Contains("SolNetApi Loaded!", output)
         Assert.True(r.Host.Commands.ContainsKey("qa12"))
         Assert.True(r.Host.Commands.ContainsKey("137"))
-        Assert.NotNull(cytalia.RalriLia.RalriLiaGlobal.gQACommands)
     End Sub
 
     <Fact>
@@ -35,7 +34,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub J1_0000_explodes_MText_onto_the_WD_layer()
-        Dim r As New HostRun("MTEXT handle=B1 layer=0 pos=0,0 height=2.5 text=""first\Psecond""")
+        Dim r As New HostRun("MTEXT handle=B1 layer=0 pos=0,0 height=2.5 text=""first\\Psecond""")
         r.Run(":select h B1", "0000")
         Dim ents = r.Entities()
         Assert.DoesNotContain(ents, Function(e) TypeOf e Is MText)

@@ -31,6 +31,8 @@ Friend Class cCmd_SumNe
         Dim Sels As SelectionSet = New Admin.AutoCad.SolSelect().GetSolTypeTextUserSelection(Editor, String.Empty)
         If Sels Is Nothing Then Exit Sub
 
+        ' CalcSum 은 환경파일(gConfigName)을 읽는다
+        Sol.SolDatabase.gsSolPathStandBy()
         Dim Project As New Sol.SolProject
         If Not Project.FileCheck(True) OrElse Not Project.Open() Then Exit Sub
 
