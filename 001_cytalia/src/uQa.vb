@@ -9,7 +9,8 @@ Friend Class uQa
     ''' 팔레트를 보일 때마다: 현재 탭의 목록에 포커스
     ''' </summary>
     Public Sub Init()
-        If tc.SelectedTab IsNot Nothing AndAlso tc.SelectedTab.Controls.Count > 0 Then tc.SelectedTab.Controls(0).Select()
+        If tc.TabCount = 0 OrElse tc.SelectedIndex < 0 Then Exit Sub
+        If tc.SelectedTab.Controls.Count > 0 Then tc.SelectedTab.Controls(0).Select()
     End Sub
 
 End Class

@@ -1,6 +1,6 @@
 ' Stand-in for the AutoCAD host program (not AutoCAD itself): loads a plug-in dll by reflection, calls every
 ' IExtensionApplication.Initialize, registers every CommandMethod, opens a drawing (the stand-in's text format) and runs
-' commands read from text lines; prompts take the following lines as answers. Input forms: /work/notes/HOST_INPUT.md.
+' commands read from text lines; prompts take the following lines as answers. Input forms: see README.md.
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Autodesk.AutoCAD.ApplicationServices

@@ -1,5 +1,5 @@
 ' Stand-in for the AutoCAD .NET API (not AutoCAD itself): the Editor of a document — prompts answered from the host's
-' input lines (see HOST_INPUT in the README), selections computed on the drawing, messages to the host's output,
+' input lines (see README.md), selections computed on the drawing, messages to the host's output,
 ' the current view and UCS kept as plain state.
 Imports System.Globalization
 Imports Autodesk.AutoCAD.ApplicationServices

@@ -32,7 +32,7 @@ Friend Class cCmd_SumNe
         If Sels Is Nothing Then Exit Sub
 
         ' CalcSum 은 환경파일(gConfigName)을 읽는다
-        Sol.SolDatabase.gsSolPathStandBy()
+        Sol.SolDatabase.gsPathReady()
         Dim Project As New Sol.SolProject
         If Not Project.FileCheck(True) OrElse Not Project.Open() Then Exit Sub
 
