@@ -6,11 +6,11 @@ Imports Autodesk.AutoCAD.Geometry
 Namespace Autodesk.AutoCAD.EditorInput
 
     Public Enum PromptStatus
-        None
-        OK
-        Keyword
-        Cancel
-        [Error]
+        None = 5000
+        OK = 5100
+        Keyword = -5005
+        Cancel = -5002
+        [Error] = -5001
     End Enum
 
     Public Enum SamplerStatus

@@ -89,7 +89,6 @@ Partial Friend Class cCmd_Select
                 ' anything.
                 RoopCount = RoopCount + 1
             Next
-            CommonAutoCad.Erase.ObjectIds(Editor, Transaction, DeleteObjectIDCollection)
 
             ' Clone moves and erasures become permanent only here. An exception before this point
             ' is caught, and the dispose in Finally rolls all of them back.
