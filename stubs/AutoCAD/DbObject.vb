@@ -213,7 +213,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub New()
         End Sub
         Public Sub New(ids As ObjectId())
-            For Each i In ids
+            For Each i In If(ids, {})
                 Add(i)
             Next
         End Sub

@@ -133,10 +133,10 @@ Public Class Jobs_SymbolsTakeoffTests
             {"qa9", {"E-0050", "T-0050", "E-0040"}}}
         For Each kv In expect
             Dim r As New HostRun(drawing)
-            r.Run(kv.Key, "-100,-500", "5000,2000", kv.Key, "-100,-500", "5000,2000", kv.Key, "*cancel*")
+            r.Run(kv.Key, "-100,-500", "9000,2000", kv.Key, "-100,-500", "9000,2000", kv.Key, "*cancel*")
             Dim syms = Rows(r, "!솔부호")
             Assert.Equal(kv.Value, syms.Where(Function(x) Not x.StartsWith("L")).ToArray())
-            Assert.Equal(4, syms.Count(Function(x) x.StartsWith("L")))
+            Assert.Equal(5, syms.Count(Function(x) x.StartsWith("L")))
         Next
     End Sub
 

@@ -83,7 +83,6 @@ Public Class cQa440
                         CloneCount += 1
                     End If
                 Next
-                Common.AutoCad.Erase.ObjectIds(Editor, Trans, DeleteIds)
                 Common.AutoCad.Block.Regen(Editor)
                 Trans.Commit()
                 ' Runs after Commit, with the ids of the erased targets.

@@ -1024,7 +1024,7 @@ ExitCode:
 		End Sub
 
 		Public Function gfConfigSeps() As String()
-			Dim cfgName As String = gAppPath & "\config.mdb"
+			Dim cfgName As String = gAppPath & "\Config.mdb"
 			If Not IO.File.Exists(cfgName) Then
 				MessageBox.Show("솔2012 환경파일(Config.mdb)이 없습니다.", "환경읽기")
 				Return Nothing

@@ -21,7 +21,7 @@ Namespace Admin.AutoCad.Util
         Public Sub CopyAtPoint(CommandDescription As String)
             Dim ED As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
             Dim CommandName As String =
-                    RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+                    CommandDescription
             Editor.WriteMessage(ED, CommandName)
 
             Dim OID_Source As ObjectId
@@ -108,7 +108,7 @@ Namespace Admin.AutoCad.Util
         Public Sub CopyAtSelection(CommandDescription As String, IsMove As Boolean)
             Dim ED As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
             Dim CommandName As String =
-                    RalriLia.RalriLiaGlobal.gQACommands.GetCommandText(Me.GetType.Name)
+                    CommandDescription
             Editor.WriteMessage(ED, CommandName)
 
             Dim DB As Database = ED.Document.Database
@@ -198,8 +198,7 @@ Namespace Admin.AutoCad.Util
                         Source2.TransformBy(MoveMatrix)
 
                         ' In move mode, the target is erased inside the transaction and its ID is
-                        ' kept. The same IDs go to Erase.ObjectIds before the commit and to
-                        ' ReclaimMemory only after it.
+                        ' kept. The same IDs go to ReclaimMemory after the commit.
                         If IsMove Then
                             OIDs2Remove.Add(Target.ObjectId)
 
@@ -209,7 +208,6 @@ Namespace Admin.AutoCad.Util
 
                         Count += 1
                     Next
-                    Common.AutoCad.Erase.ObjectIds(ED, T, OIDs2Remove)
                     T.Commit()
 
                     Common.AutoCad.Erase.ReclaimMemory(ED, OIDs2Remove)
