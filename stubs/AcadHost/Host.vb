@@ -58,6 +58,13 @@ Public Class Host
     ''' then every CommandMethod registered. An empty drawing is opened first when none is.</summary>
     Public Sub Load(dllPath As String)
         If Document Is Nothing Then Application.DocumentManager.Add("")
+        ' The plug-in's own references (resource readers, packages) are found in its folder, as AutoCAD finds them.
+        Dim folder = Path.GetDirectoryName(Path.GetFullPath(dllPath))
+        AddHandler AppDomain.CurrentDomain.AssemblyResolve,
+            Function(sender, e)
+                Dim candidate = Path.Combine(folder, New AssemblyName(e.Name).Name & ".dll")
+                Return If(File.Exists(candidate), Assembly.LoadFrom(candidate), Nothing)
+            End Function
         Plugin = Assembly.LoadFrom(Path.GetFullPath(dllPath))
         Dim types As Type()
         Try

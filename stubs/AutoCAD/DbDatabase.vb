@@ -216,6 +216,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend ReadOnly NewObjects As New List(Of DBObject)
         ''' <summary>State of the objects opened for write, as they were before (put back on Abort).</summary>
         Friend ReadOnly Saved As New Dictionary(Of DBObject, Tuple(Of DwgFiler, Boolean))
+        ''' <summary>Entries of the dictionaries opened for write, as they were before (their file lines do not hold them).</summary>
+        Friend ReadOnly SavedEntries As New Dictionary(Of DBDictionary, List(Of DBDictionaryEntry))
         Private ReadOnly _tm As TransactionManager
         Private _done As Boolean
         Friend Sub New(tm As TransactionManager)
@@ -233,6 +235,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Dim f As New DwgFiler With {.Database = o.Database}
             o.WriteFields(f)
             Saved(o) = Tuple.Create(f, o._erased)
+            If TypeOf o Is DBDictionary Then SavedEntries(CType(o, DBDictionary)) = New List(Of DBDictionaryEntry)(CType(o, DBDictionary).Entries)
         End Sub
         Public Overridable Function GetObject(id As ObjectId, mode As OpenMode) As DBObject
             Return OpenObject(id, mode, False)
@@ -258,6 +261,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             For Each kv In Saved
                 If Not outer.Saved.ContainsKey(kv.Key) Then outer.Saved(kv.Key) = kv.Value
             Next
+            For Each kv In SavedEntries
+                If Not outer.SavedEntries.ContainsKey(kv.Key) Then outer.SavedEntries(kv.Key) = kv.Value
+            Next
         End Sub
         Public Overridable Sub Abort()
             If _done Then Return
@@ -273,6 +279,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                     kv.Key.ReadFields(kv.Value.Item1)
                 Catch ex As System.Exception
                 End Try
+            Next
+            For Each kv In SavedEntries
+                kv.Key.Entries = kv.Value
             Next
         End Sub
         Public Overrides Sub Dispose()

@@ -117,7 +117,7 @@ Public Class Jobs_StructuralTests
         ' qa1: a CX x CY box left-up of each known column text (the old outline at C1 is replaced; C9 has no list);
         ' qa35: typed 400 x 3*200 down-right of the pick; qa61/63 the picked corners; qa62/64 lines
         Assert.Equal({"600,1000;600,1600;1000,1600;1000,1000", "4600,1000;4600,1600;5000,1600;5000,1000",
-                      "10000,0;10000,-600;10400,-600;10400,0", "0,0;0,-600;400,-600;400,0"},
+                      "10000,0;10000,-600;10400,-600;10400,0", "0,-600;0,0;400,0;400,-600"},
                      Polys(r, "-0002").Select(AddressOf Pts))
         Assert.Single(Polys(r, "-0004"))
         Assert.Equal("0,-2000;6000,-2000", Pts(Polys(r, "-0003").Single()))
