@@ -359,7 +359,7 @@ Namespace RalriLia
         Private Function GetVarDict(Trans As Transaction, DrawSels As SelectionSet) As Dictionary(Of String, Decimal)
             ' The registry value defaults to 8000 when unset. Val returns 0 for non-numeric text,
             ' and then every length reaches the threshold.
-            Dim Offset = Val(GetSetting("RALVIVAN", "Config", "BeamConnectDistance_Offset", CStr(8000.0)))
+            Dim Offset = Val(GetSetting("SOLNETAPI", "Config", "BeamConnectDistance_Offset", CStr(8000.0)))
             Dim DecCurrent = Admin.AutoCad.Formula.GetDecCurrent()
 
             Dim List As New List(Of _VarNameValue)

@@ -273,27 +273,27 @@ Class cCmd_WriteRoomInfoText
     ''' off.
     ''' </summary>
     Private Sub ReadConfig()
-        _TextHeight = GetSetting("RALVIVAN", "Config", "RoomInfo_TextHeight", "100")
+        _TextHeight = GetSetting("SOLNETAPI", "Config", "RoomInfo_TextHeight", "100")
         ' The stored strings convert implicitly: "1" or "0" become True or False. A value that is
         ' neither a number nor True/False throws to the caller, since ReadConfig runs outside the
         ' commands' Try blocks.
-        _IsArea = GetSetting("RALVIVAN", "Config", "RoomInfo_Area", "1")
-        _IsFence = GetSetting("RALVIVAN", "Config", "RoomInfo_FenceLength", "1")
-        _IsLength = GetSetting("RALVIVAN", "Config", "RoomInfo_Length", "1")
-        _IsShortSide = GetSetting("RALVIVAN", "Config", "RoomInfo_ShortSide", "1")
-        _IsLongSide = GetSetting("RALVIVAN", "Config", "RoomInfo_LongSide", "1")
-        _IsHeight = GetSetting("RALVIVAN", "Config", "RoomInfo_Height", "1")
-        _IsWindow = GetSetting("RALVIVAN", "Config", "RoomInfo_Window", "1")
+        _IsArea = GetSetting("SOLNETAPI", "Config", "RoomInfo_Area", "1")
+        _IsFence = GetSetting("SOLNETAPI", "Config", "RoomInfo_FenceLength", "1")
+        _IsLength = GetSetting("SOLNETAPI", "Config", "RoomInfo_Length", "1")
+        _IsShortSide = GetSetting("SOLNETAPI", "Config", "RoomInfo_ShortSide", "1")
+        _IsLongSide = GetSetting("SOLNETAPI", "Config", "RoomInfo_LongSide", "1")
+        _IsHeight = GetSetting("SOLNETAPI", "Config", "RoomInfo_Height", "1")
+        _IsWindow = GetSetting("SOLNETAPI", "Config", "RoomInfo_Window", "1")
 
-        _IsAreaHeight = GetSetting("RALVIVAN", "Config", "RoomInfo_AreaHeight", "0")
-        _IsFenceHeight = GetSetting("RALVIVAN", "Config", "RoomInfo_FenceLengthHeight", "0")
+        _IsAreaHeight = GetSetting("SOLNETAPI", "Config", "RoomInfo_AreaHeight", "0")
+        _IsFenceHeight = GetSetting("SOLNETAPI", "Config", "RoomInfo_FenceLengthHeight", "0")
 
         Dim Option_Key As Integer
 
         ' A value that does not parse leaves 0, the Default option. An out-of-range number is
         ' still assigned; GetLayerName then keeps the source layer and GetOptionDescription adds
         ' nothing.
-        Int32.TryParse(GetSetting("RALVIVAN", "Config", "RoomInfo_Layer", "0"), Option_Key)
+        Int32.TryParse(GetSetting("SOLNETAPI", "Config", "RoomInfo_Layer", "0"), Option_Key)
         _LayerOption = Option_Key
     End Sub
     ''' <summary>

@@ -11,7 +11,7 @@ Public Class cQa22
     Public Sub New()
         ' Registry text is converted to Double here; a non-numeric setting throws when the command
         ' object is built.
-        _Element_FontHeight = GetSetting("RALVIVAN", "Config", "RoomInfo_TextHeight", "100")
+        _Element_FontHeight = GetSetting("SOLNETAPI", "Config", "RoomInfo_TextHeight", "100")
     End Sub
 
     Public Overrides Sub Run()

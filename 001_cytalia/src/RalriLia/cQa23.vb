@@ -31,7 +31,7 @@ Public Class cQa23
         _Entry_FontHeight = strValue
         ' Val gives 0 for non-numeric text, so an offset of 0 matches only temp texts at exactly
         ' the symbol's position.
-        Dim strOffset As String = GetSetting("RALVIVAN", "Config", "SymbolChange_Offset", 1000)
+        Dim strOffset As String = GetSetting("SOLNETAPI", "Config", "SymbolChange_Offset", 1000)
         If strOffset.Length = 0 Then
             strOffset = 1000
         End If

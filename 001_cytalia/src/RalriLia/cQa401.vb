@@ -43,7 +43,7 @@ Public Class cQa401
             Dim TextStyleId As ObjectId = SolTextStyle.CreateStyleSolArial(Trans, db.TextStyleTableId)
             ' The height comes from the user's VB registry settings and defaults to 100. A
             ' non-numeric stored value makes CDbl throw before anything is drawn.
-            Dim TextHeight As Double = CDbl(GetSetting("RALVIVAN", "Config", "RoomInfo_TextHeight", "100"))
+            Dim TextHeight As Double = CDbl(GetSetting("SOLNETAPI", "Config", "RoomInfo_TextHeight", "100"))
             Dim TextWidth As Double = SolTextStyle.GetWidth(TextHeight, TextStyleId)
 
             Dim ItemList As New List(Of _RowItem)

@@ -370,7 +370,7 @@ Public Class cQa433
             _DecPoint = GetDecCurrent()
             ' Must be read before any items are built, because Add compares lengths against it.
             ' Defaults to 8000 when the setting is absent.
-            _BeamConnectDistance = Val(GetSetting("RALVIVAN", "Config", "BeamConnectDistance_Offset", 8000.0))
+            _BeamConnectDistance = Val(GetSetting("SOLNETAPI", "Config", "BeamConnectDistance_Offset", 8000.0))
 
             '■■■■■■■■■
             '■ 자료리스트
@@ -531,7 +531,7 @@ Public Class cQa433
 
     Private Function GetTextHeight() As Double
         ' Val reads only the leading numeric part, so a non-numeric setting gives 0.
-        Return Val(GetSetting("RALVIVAN", "Config", "RoomInfo_TextHeight", "100"))
+        Return Val(GetSetting("SOLNETAPI", "Config", "RoomInfo_TextHeight", "100"))
     End Function
 
     Private Function GetLineSelection(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor) As SelectionSet

@@ -502,10 +502,10 @@ Partial Public Class frmAnalyze
 #Region " 그리드->도면 연동 "
 
     Private Sub LoadSelectOption()
-        _IsSelectAuto = GetSetting("RALVIVAN", "Config", "SelectAuto", True)
-        _IsSelectMoveCenter = GetSetting("RALVIVAN", "Config", "SelectMoveCenter", True)
+        _IsSelectAuto = GetSetting("SOLNETAPI", "Config", "SelectAuto", True)
+        _IsSelectMoveCenter = GetSetting("SOLNETAPI", "Config", "SelectMoveCenter", True)
         ' Val returns 0 for a non-numeric stored value. The default is 30.
-        _SelectItemPercentAtScreen = Val(GetSetting("RALVIVAN", "Config", "SelectItemPercentAtScreen", "30"))
+        _SelectItemPercentAtScreen = Val(GetSetting("SOLNETAPI", "Config", "SelectItemPercentAtScreen", "30"))
     End Sub
 
     Private Sub tmrSelectItem_Tick(sender As Object, e As EventArgs) Handles tmrSelectItem.Tick

@@ -266,9 +266,9 @@ Public Class frmQAToolBase
         _IsSelectAuto = CBool(GetSetting("RALVIVAN", Me.Name, "SelectAuto", CStr(True)))
         mnuOption_AutoSelect.Checked = _IsSelectAuto
 
-        _IsExcludeOffLayer = GetSetting("RALVIVAN", "Config", "QATool_Exclude_OffLayer", "1") = "1"
-        _IsExcludeFrozenLayer = GetSetting("RALVIVAN", "Config", "QATool_Exclude_FrozenLayer", "1") = "1"
-        _IsExcludeLockedLayer = GetSetting("RALVIVAN", "Config", "QATool_Exclude_LockedLayer", "1") = "1"
+        _IsExcludeOffLayer = GetSetting("SOLNETAPI", "Config", "QATool_Exclude_OffLayer", "1") = "1"
+        _IsExcludeFrozenLayer = GetSetting("SOLNETAPI", "Config", "QATool_Exclude_FrozenLayer", "1") = "1"
+        _IsExcludeLockedLayer = GetSetting("SOLNETAPI", "Config", "QATool_Exclude_LockedLayer", "1") = "1"
 
         RaiseEvent CaseLoadOption(Me, New EventArgs)
     End Sub

@@ -28,8 +28,8 @@ Public Class Rectangle
     Public Sub New()
         ' Defaults apply when the setting is absent: a maximum face distance of 300 and a minimum
         ' of 50. The minimum also limits edge length and centre line length.
-        _LimitMaxLengthParallel = CDbl(GetSetting("RALVIVAN", "Config", "Find_Offset_AutoLine_Max", 300))
-        _LimitMinLengthParallel = CDbl(GetSetting("RALVIVAN", "Config", "Find_Offset_AutoLine_Min", 50))
+        _LimitMaxLengthParallel = CDbl(GetSetting("SOLNETAPI", "Config", "Find_Offset_AutoLine_Max", 300))
+        _LimitMinLengthParallel = CDbl(GetSetting("SOLNETAPI", "Config", "Find_Offset_AutoLine_Min", 50))
     End Sub
 
 #Region "해치기반으로 선 만들기"
