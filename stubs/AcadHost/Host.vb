@@ -262,9 +262,21 @@ Public Class Host
 End Class
 
 Public Module Program
-    ''' <summary>AcadHost.exe plugin.dll [drawing.txt]: opens the drawing, loads the plug-in, runs standard input.</summary>
+    ''' <summary>AcadHost.exe plugin.dll [drawing.txt]: opens the drawing, loads the plug-in, runs standard input.
+    ''' AutoCAD is a native program, so a plug-in sees no managed entry assembly (My.Application.Info then names the
+    ''' plug-in's own folder): the host runs in a second application domain, which has none either.</summary>
     <STAThread>
     Public Function Main(args As String()) As Integer
+        Dim domain = AppDomain.CreateDomain("AutoCAD", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Dim r = CType(domain.CreateInstanceFromAndUnwrap(GetType(Runner).Assembly.Location, GetType(Runner).FullName), Runner)
+        Return r.Run(args)
+    End Function
+End Module
+
+Public Class Runner
+    Inherits MarshalByRefObject
+
+    Public Function Run(args As String()) As Integer
         If args.Length < 1 Then
             Console.Error.WriteLine("usage: AcadHost.exe plugin.dll [drawing.txt] < input")
             Return 2
@@ -284,4 +296,4 @@ Public Module Program
         Console.Out.Flush()
         Return 0
     End Function
-End Module
+End Class

@@ -124,4 +124,92 @@ Public Class Jobs_StructuralTests
         Assert.Equal("0,-5000;0,-9000", Pts(Polys(r, "-0005").Single()))
         Assert.Equal({"C1", "c1", "C9", "C1", "C1", "S1", "G1", "W1"}, Texts(r, "!솔부호"))
     End Sub
+
+    ''' <summary>Two bays of beams on -0003 (top beam first: qa2 traces each split line's right-hand face).</summary>
+    Private Shared ReadOnly TwoBays As String() = {
+        "LWPOLYLINE layer=-0003 pts=1000,7000;9000,7000", "LWPOLYLINE layer=-0003 pts=9000,1000;9000,7000",
+        "LWPOLYLINE layer=-0003 pts=5000,1000;5000,7000", "LWPOLYLINE handle=A1 layer=-0003 pts=1000,1000;9000,1000",
+        "LWPOLYLINE handle=A3 layer=-0003 pts=1000,1000;1000,7000"}
+
+    <Fact>
+    Public Sub J7_Slabs_from_beams_lines_and_grid()
+        Dim r As New HostRun(TwoBays.Concat({"LWPOLYLINE layer=-0004 closed=1 pts=1000,1000;2000,1000;2000,2000"}).ToArray())
+        r.Run("qa2", "all", "qa2", "")
+        ' the old slab in the selection is replaced by one slab per bay
+        Assert.Equal({"1000,1000;1000,7000;5000,7000;5000,1000", "5000,1000;5000,7000;9000,7000;9000,1000"}, Polys(r, "-0004").Select(AddressOf Pts))
+        Assert.Equal({"S1", "S1"}, Texts(r, "!솔부호"))
+
+        Dim m As New HostRun(TwoBays)
+        Dim out = m.Run("qa102", "all", "3000,4000", "3000,4000", "7000,4000", "*cancel*")
+        Assert.Equal(2, Polys(m, "-0004").Count)
+        Assert.Contains("슬래브 그리기(수동) - 중복!", out)
+
+        Dim l As New HostRun("LINE handle=C1 start=0,-100 end=3000,-100", "LINE handle=C2 start=2900,-200 end=2900,2000",
+                             "LINE handle=C3 start=3000,1800 end=-100,1800", "LWPOLYLINE handle=C4 pts=100,2000;100,-200",
+                             "LWPOLYLINE handle=B1 layer=-0003 pts=1000,5000;9000,5000", "LWPOLYLINE handle=B2 layer=-0003 pts=1000,11000;9000,11000",
+                             "LWPOLYLINE handle=B3 layer=-0003 pts=1000,5000;1000,11000", "LWPOLYLINE handle=B4 layer=-0003 pts=9000,5000;9000,11000")
+        ' qa21: the corners where the picked lines (in order) meet; two lines are too few; qa38 the same from beams
+        l.Run("qa21", "h C1 C2 C3 C4", "qa21", "h C1 C2", "qa38", "h B1 B4 B2 B3")
+        Assert.Equal({"100,-100;2900,-100;2900,1800;100,1800", "1000,5000;9000,5000;9000,11000;1000,11000"}, Polys(l, "-0004").Select(AddressOf Pts))
+
+        Dim g As New HostRun(GridWithColumns())
+        g.Run("qa56", "all")
+        Assert.Equal({"1000,1000;1000,7000;5000,7000;5000,1000", "5000,1000;5000,7000;9000,7000;9000,1000"}, Polys(g, "-0004").Select(AddressOf Pts))
+    End Sub
+
+    ''' <summary>Grid lines on -0001 (x = 1000, 5000, 9000; y = 1000, 7000) with a 400 column at each crossing.</summary>
+    Private Shared Function GridWithColumns() As String()
+        Dim xs = {1000, 5000, 9000}, ys = {1000, 7000}
+        Return xs.Select(Function(x) $"LINE layer=-0001 start={x},0 end={x},8000").
+            Concat(ys.Select(Function(y) $"LINE layer=-0001 start=0,{y} end=10000,{y}")).
+            Concat(xs.SelectMany(Function(x) ys.Select(Function(y) $"LWPOLYLINE layer=-0002 closed=1 pts={x - 200},{y - 200};{x + 200},{y - 200};{x + 200},{y + 200};{x - 200},{y + 200}"))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub J8_Beams_walls_and_trays_between_lines_and_on_the_grid()
+        Dim r As New HostRun("LWPOLYLINE layer=-0002 closed=1 pts=800,800;1200,800;1200,1200;800,1200",
+                             "LWPOLYLINE layer=-0002 closed=1 pts=4800,800;5200,800;5200,1200;4800,1200",
+                             "LINE handle=B1 start=1300,900 end=4700,900", "LINE handle=B2 start=1300,1100 end=4600,1100",
+                             "LINE handle=B3 start=1000,3000 end=1000,6000", "LINE handle=B4 start=1200,3000 end=1200,6000")
+        r.Run("qa57", "h B1 B2", "qa390", "h B1 B2", "qa58", "h B3 B4", "qa57", "h B1")
+        ' qa57 runs the centre line to the column faces; qa390 keeps the shorter line's span; one line alone draws nothing
+        Assert.Equal({"1200,1000;4800,1000", "1300,1000;4600,1000"}, Polys(r, "-0003").Select(AddressOf Pts))
+        Assert.Equal({"1100,1200;1100,6000"}, Polys(r, "-0005").Select(AddressOf Pts))
+
+        Dim g As New HostRun(GridWithColumns())
+        Dim out = g.Run("qa55", "all")
+        ' one beam per grid span between column faces
+        Assert.Contains("보 그리기 완료! (보: 7)", out)
+        Assert.Contains("1200,1000;4800,1000", Polys(g, "-0003").Select(AddressOf Pts))
+        Assert.Contains("5000,1200;5000,6800", Polys(g, "-0003").Select(AddressOf Pts))
+    End Sub
+
+    <Fact>
+    Public Sub J12_Windows_in_walls_from_window_symbols_and_texts()
+        Dim r As New HostRun({VarDic("W1 X=1.2 Y=1.5 H=0.9"),
+                              "LWPOLYLINE layer=-0005 pts=1000,1000;9000,1000;9000,5000",
+                              "TEXT layer=-Sol-WD pos=3000,1000 height=200 text=w1", "TEXT layer=-Sol-WD pos=9000,4800 height=200 text=W1",
+                              "TEXT layer=-Sol-WD pos=5000,3000 height=200 text=W1", "LAYER name=!임시텍스트 color=3",
+                              "LWPOLYLINE layer=-0005 pts=0,-5000;10000,-5000",
+                              "TEXT handle=B2 layer=!임시텍스트 pos=5000,-5050 height=100 text=900*2100",
+                              "TEXT handle=B3 layer=!임시텍스트 pos=0,-9000 height=100 text=창문"}.
+                              Concat(WithVars("B1", "TEXT layer=!임시텍스트 pos=1000,-5050 height=100 text=1200x600", "ENTRY=W1")).ToArray())
+        Dim out = r.Run("qa34", "all", "qa34", "all", "qa34", "", "qa344", "h B1 B2 B3", "0,10000", "qa344", "h B3", "0,20000",
+                        "qa410", "all", "0,30000")
+        ' qa34: an X-long window on the wall at each symbol, Y high at elevation H (a second run replaces them)
+        Dim wd = Polys(r, "-Sol-WD")
+        Assert.Equal({"2400,1000;3600,1000", "9000,5000;9000,3800"}, wd.Select(AddressOf Pts))
+        Assert.All(wd, Sub(p) Assert.Equal({1500.0, 900.0}, {p.Thickness, p.Elevation}))
+        ' qa344: a box per window text, smallest first by entry, with the entry above; qa410 only the texts on a wall
+        Assert.Equal({"0,10000;900,10000;900,7900;0,7900", "900,10000;2100,10000;2100,9400;900,9400"}, Polys(r, "!임시텍스트").Select(AddressOf Pts))
+        Assert.Equal({"0,30000;900,30000;900,27900;0,27900", "900,30000;2100,30000;2100,29400;900,29400"},
+                     Polys(r, "-0005").Skip(2).Select(AddressOf Pts))
+        Assert.Contains("창호 그리기 작성 대상 없음", out)
+
+        ' qa349 opens the window-text tool (modeless) when there are -Sol-WD texts
+        r.Run("qa349")
+        Dim fm = System.Windows.Forms.Application.OpenForms.OfType(Of cytalia.Sol.frmWindowText)().Last()
+        Assert.True(fm.Visible)
+        fm.Close()
+    End Sub
 End Class

@@ -156,4 +156,85 @@ Public Class Jobs_SymbolsTakeoffTests
         Assert.Equal({"1", "기둥", "2", "벽체|200"}, Rows(r, "-Sol-BIM").Skip(3).ToArray())
         Assert.Equal({"1", "C-0040", "2", "E-0050"}, Rows(r, "!솔규격"))
     End Sub
+    ''' <summary>A variable dictionary (목록/변수/산식) and an entry dictionary (사전) for the take-off boxes, and a
+    ''' drawing naming them, with one "1층" work area (!솔영역) round the members.</summary>
+    Private Shared Function TakeoffRun(ParamArray members As String()) As HostRun
+        Dim dir = Path.Combine(Path.GetTempPath(), "cytalia-tests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim sqlList = {"INSERT INTO 목록 (키, 명칭) VALUES (1, 'L0101')", "INSERT INTO 목록 (키, 명칭) VALUES (2, 'P0102')",
+                       "INSERT INTO 목록 (키, 명칭) VALUES (3, 'E-0050')", "INSERT INTO 목록 (키, 명칭) VALUES (4, 'T-0050')",
+                       "INSERT INTO 변수 (목록키, 변수, 산식, 화면순서) VALUES (1, 'K', '3', 1)",
+                       "INSERT INTO 산식 (목록키, 요소, 부위, 명칭, 산식, 화면순서) VALUES (1, 'E1', '배관', '관', 'BASE*K', 1)",
+                       "INSERT INTO 산식 (목록키, 요소, 명칭, 산식, 화면순서) VALUES (2, 'E1', '관', 'BASE+1', 1)",
+                       "INSERT INTO 산식 (목록키, 요소, 명칭, 산식, 화면순서) VALUES (3, 'E2', '엘보', '1', 1)",
+                       "INSERT INTO 산식 (목록키, 요소, 명칭, 산식, 화면순서) VALUES (4, 'E2', '티', '2', 1)"}
+        MakeMdb(Path.Combine(dir, "var.mdb"), {"CREATE TABLE 목록 (분류키 INTEGER, 키 INTEGER, 명칭 TEXT, 화면순서 INTEGER)",
+                "CREATE UNIQUE INDEX [목록.명칭] ON 목록 (명칭)",
+                "CREATE TABLE 변수 (키 COUNTER, 목록키 INTEGER, 변수 TEXT, 명칭 TEXT, 함수 TEXT, 산식 TEXT, 화면순서 INTEGER)",
+                "CREATE INDEX [변수.목록키화면순서] ON 변수 (목록키, 화면순서)",
+                "CREATE TABLE 산식 (키 COUNTER, 목록키 INTEGER, 요소 TEXT, 부위 TEXT, 명칭 TEXT, 산식 TEXT, 화면순서 INTEGER)",
+                "CREATE INDEX [산식.목록키화면순서] ON 산식 (목록키, 화면순서)", "CREATE INDEX [산식.요소] ON 산식 (요소)"}.Concat(sqlList))
+        MakeMdb(Path.Combine(dir, "san.mdb"), {"CREATE TABLE 사전 (목록키 INTEGER, 자재코드 TEXT, 명칭 TEXT, 규격 TEXT, 단위 TEXT, 요소 TEXT, 색상 INTEGER, 산식 TEXT, 속성 TEXT, 화면순서 INTEGER)",
+                "CREATE UNIQUE INDEX [사전.요소색상] ON 사전 (요소, 색상)",
+                "INSERT INTO 사전 (자재코드, 명칭, 규격, 단위, 요소, 색상) VALUES ('10001', '강관', '50A', 'm', 'E1', 255)",
+                "INSERT INTO 사전 (자재코드, 명칭, 규격, 단위, 요소, 색상) VALUES ('10002', '엘보', '50A', 'EA', 'E2', 255)"})
+        Return New HostRun(members.Concat({"LWPOLYLINE layer=!솔영역 color=170 closed=1 pts=-500,-1000;9000,-1000;9000,4000;-500,4000",
+                "TEXT layer=!솔영역 pos=0,3950 height=200 text=1층",
+                "XRECORD handle=FF1 entry=SOLCAD_MDBFILE_VARDIC 1=""" & Path.Combine(dir, "var.mdb") & """",
+                "XRECORD handle=FF2 entry=SOLCAD_MDBFILE_ENTRYDIC 1=""" & Path.Combine(dir, "san.mdb") & """"}).ToArray())
+    End Function
+
+    Private Shared Sub MakeMdb(file As String, sql As IEnumerable(Of String))
+        Dim db = cytalia.Common.Database.MDB.DaoDBEngine.CreateDatabase(file, ";LANGID=0x0412;CP=949;COUNTRY=0")
+        For Each q In sql
+            db.Execute(q)
+        Next
+        db.Close()
+    End Sub
+
+    ''' <summary>The formula texts of the take-off boxes (-Sol-BIM), left to right.</summary>
+    Private Shared Function Boxes(r As HostRun) As String()
+        Return r.Entities().OfType(Of DBText)().Where(Function(t) t.Layer = "-Sol-BIM").OrderBy(Function(t) t.Position.X).
+            Select(Function(t) t.TextString).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub J32_J37_Layer_method_symbols_and_take_off_boxes()
+        Dim r = TakeoffRun("LINE layer=-0101 start=0,0 end=1000,0", "LWPOLYLINE layer=-0102 pts=0,1000;1000,1000;1000,2500",
+                           "LINE layer=0 start=0,3000 end=1000,3000", "TEXT handle=A5 layer=-0105 pos=5000,0 height=200 text=abc")
+        Dim out = r.Run("qa133", "-600,-600", "8900,3000", "qa133", "-600,-600", "8900,3000", "qa74", "h A5", "qa133", "*cancel*")
+        Assert.Contains("레이어 방식 산출하기(전기/건축: QA51+QA52) 완료! (2)", out)
+        Assert.Equal({"L0101", "P0102", "T0105"}, Rows(r, "!솔부호").OrderBy(Function(x) x).ToArray())
+        Assert.Equal({"<L0101^배관>E1[1*3]", "<P0102^(없음)>E1[2.5+1]"}, Boxes(r))
+        Assert.Equal({"3", "3.5"}, r.Entities().OfType(Of DBText)().Where(Function(t) t.Layer = "!솔박스" AndAlso t.ColorIndex = 2).
+                     OrderBy(Function(t) t.Position.X).Select(Function(t) t.TextString).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub J34_Take_off_boxes_per_area_and_per_polyline_segment()
+        Dim r = TakeoffRun("LINE layer=-0101 start=0,0 end=1000,0", "LWPOLYLINE layer=-0102 pts=0,1000;1000,1000;1000,2500")
+        r.Run("qa51", "-600,-600", "8900,3000", "qa52", "-600,-600", "8900,3000")
+        Assert.Equal({"<L0101^배관>E1[1*3]", "<P0102^(없음)>E1[2.5+1]"}, Boxes(r))
+        r.Run("qa180", "-600,-600", "8900,3000", "qa52", "*cancel*")
+        Assert.Equal({"<L0101^배관>E1[1*3]", "<P0102^(없음)>E1[(1+1.5)+1]"}, Boxes(r))
+        r.Run("qa144", "-600,-600", "8900,3000")
+        Assert.Equal(2, Boxes(r).Length)
+        Assert.Equal(2, r.Entities().OfType(Of Polyline)().Count(Function(p) p.Layer = "!솔박스"))
+    End Sub
+
+    <Fact>
+    Public Sub J34_J37_Pipe_fitting_take_off_boxes()
+        Dim fittings = {"BLOCK_RECORD handle=C0 name=-Sol-E1", "LWPOLYLINE owner=C0 closed=1 pts=-50,-50;50,-50;50,50;-50,50",
+                       "INSERT layer=-Sol-E1 block=-Sol-E1 pos=1000,0", "LINE layer=-0050 start=0,0 end=1000,0",
+                       "LINE layer=-0050 start=1000,0 end=1000,1000", "INSERT layer=-Sol-E1 block=-Sol-E1 pos=3000,0",
+                       "LINE layer=-0050 start=2000,0 end=3000,0", "LINE layer=-0040 start=3000,0 end=4000,0",
+                       "LINE layer=-0040 start=3000,0 end=3000,1000"}
+        For Each cmd In {"qa150", "qa211", "qa98|qa13"}
+            Dim r = TakeoffRun(fittings)
+            For Each c In cmd.Split("|"c)
+                r.Run(c, "-600,-600", "8900,3000")
+            Next
+            Assert.Equal({"<E-0050-0050^(없음)>E2[1]", "<T-0050-0050-0040^(없음)>E2[2]"}, Boxes(r))
+        Next
+    End Sub
 End Class

@@ -264,12 +264,12 @@ Module RalriLiaGeometry
     End Function
 
     ''' <summary>
-    ''' Point2 에서 본 Point1 방향으로부터 Point3 방향까지 시계방향으로 잰 각도(Degree, 0 초과 360 미만: 가장 작은 값이 왼쪽으로 꺾는 선).
+    ''' Point2 에서 본 Point1 방향으로부터 Point3 방향까지 반시계방향으로 잰 각도(Degree, 0 초과 360 미만).
     ''' 같은 방향으로 되돌아가거나 점이 겹치면 NaN
     ''' </summary>
     Public Function gfGetAngleArrow(ByVal Point1 As Point3d, ByVal Point2 As Point3d, ByVal Point3 As Point3d) As Double
         If CGeometry.EqualPoint2d(Point1, Point2) OrElse CGeometry.EqualPoint2d(Point2, Point3) Then Return Double.NaN
-        Dim Angle As Double = CGeometry.GetAngleCAD(Point2, Point1) - CGeometry.GetAngleCAD(Point2, Point3)
+        Dim Angle As Double = CGeometry.GetAngleCAD(Point2, Point3) - CGeometry.GetAngleCAD(Point2, Point1)
         Angle = gfRound4((Angle + 360) Mod 360)
         If Angle = 0 OrElse Angle = 360 Then Return Double.NaN
         Return Angle
