@@ -1,3 +1,4 @@
+Imports System.Windows.Forms
 Imports Autodesk.AutoCAD.DatabaseServices
 
 ''' <summary>J91–J112: MEP piping and electrical, run through the host.</summary>
@@ -35,6 +36,28 @@ Public Class Jobs_MepElectricalTests
 
     Private Shared Function Sorted(items As IEnumerable(Of String)) As String()
         Return items.OrderBy(Function(s) s, StringComparer.Ordinal).ToArray()
+    End Function
+
+    ''' <summary>The modeless form a command left open, after its Load and Shown handlers ran.</summary>
+    Private Shared Function Modeless(typeName As String) As Form
+        System.Windows.Forms.Application.DoEvents()
+        Return System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Last(Function(f) f.GetType().Name = typeName)
+    End Function
+
+    ''' <summary>Clicks a tool-strip or menu item of a form, as a user's click does.</summary>
+    Private Shared Sub ClickItem(f As Form, name As String)
+        Dim items = Descendants(f).OfType(Of ToolStrip)().SelectMany(Function(ts) ts.Items.Find(name, True)).ToList()
+        items(0).PerformClick()
+        System.Windows.Forms.Application.DoEvents()
+    End Sub
+
+    Private Shared Function Descendants(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Descendants(x)))
+    End Function
+
+    ''' <summary>The form's grid (a stand-in C1 grid, reached late-bound).</summary>
+    Private Shared Function Grid(f As Form) As Object
+        Return f.Controls.Find("grdList", True)(0)
     End Function
 
     Private Const E1 As String = "BLOCK_RECORD handle=C0 name=-Sol-E1"
@@ -208,6 +231,20 @@ Public Class Jobs_MepElectricalTests
         Assert.Contains("변경할 블록이 없습니다", out)
         Dim s = Shapes(r)
         Assert.Equal({"-0050", "-0050", "-0040", "-1203", "-Sol-E1"}, {s("A4"), s("A5"), s("A6"), s("B2"), s("B4")}.Select(Function(v) v.Split("|"c)(0)).ToArray())
+        ' qa437: the pipes picked, in order from the start pipe, listed in frmQA437; a number typed in a row becomes its layer
+        r.Run("qa437", "h A5 A4 A2", "h A2")
+        Dim f = Modeless("frmQA437")
+        Dim g = Grid(f)
+        Assert.Equal(4, g.Rows)
+        g.TextMatrix(1, 2) = "65" : g.TextMatrix(3, 2) = "abc"
+        ClickItem(f, "tsbRun")
+        g.TextMatrix(3, 2) = "" : g.TextMatrix(2, 2) = "80"
+        ClickItem(f, "tsbRun")
+        f.Close()
+        s = Shapes(r)
+        Assert.Equal({"-0065", "-0080", "-0050"}, {s("A2"), s("A4"), s("A5")}.Select(Function(v) v.Split("|"c)(0)).ToArray())
+        r.Run("qa437", "h A1", "*cancel*")
+        Assert.DoesNotContain(System.Windows.Forms.Application.OpenForms.Cast(Of Form)(), Function(x) x.GetType().Name = "frmQA437")
     End Sub
 
     <Fact>
