@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 ''' check), opens a drawing written for the test and reads typed commands and answers.
 ''' </summary>
 Public Class HostRun
-    Public ReadOnly Host As New AcadHost.Host With {.Output = New StringWriter(), .Echo = True}
+    Public ReadOnly Host As New AcadHost.Host With {.Output = New StringWriter(), .Echo = True, .CloseFormsAtEnd = True}
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "cytalia-tests", Guid.NewGuid().ToString("N"))
 
     Public Sub New(ParamArray drawingLines As String())
