@@ -130,6 +130,8 @@ Public Class Host
             Dim line = HostIO.ReadLine()
             If line Is Nothing Then Exit Do
             RunLine(line)
+            ' between commands the host's message loop runs: a modeless form a command showed gets its Load/Shown events
+            If watching Then System.Windows.Forms.Application.DoEvents()
         Loop
         If watching Then _watch.Stop()
     End Sub
@@ -138,7 +140,10 @@ Public Class Host
         For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
             If f.Modal AndAlso f.Visible AndAlso _driven.Add(f) Then
                 AddHandler f.FormClosed, Sub() _driven.Remove(f)
+                ' this timer is busy until the form is done: a fresh one drives a message box the form opens
+                _watch = New Timer With {.Interval = 100} : _watch.Start()
                 DriveForm(f)
+                CType(sender, Timer).Dispose()
             End If
         Next
     End Sub

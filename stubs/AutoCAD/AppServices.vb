@@ -211,18 +211,27 @@ Namespace Autodesk.AutoCAD.ApplicationServices.Core
         Public Shared ReadOnly Property MainWindow As IWin32Window = New NativeWindow()
 
         Public Shared Function ShowModalDialog(formToShow As Form) As DialogResult
+            AddHandler formToShow.Load, AddressOf ActivateLoaded
             Return formToShow.ShowDialog()
         End Function
 
         Public Shared Function ShowModalDialog(owner As IWin32Window, formToShow As Form) As DialogResult
+            AddHandler formToShow.Load, AddressOf ActivateLoaded
             Return formToShow.ShowDialog(owner)
         End Function
+
+        ' the loaded modal dialog becomes the active window (no window manager under Xvfb activates it): its Activated event runs, after Load as in Windows
+        Private Shared Sub ActivateLoaded(sender As Object, e As EventArgs)
+            GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(sender, {EventArgs.Empty})
+        End Sub
 
         Public Shared Sub UpdateScreen()
         End Sub
 
         Public Shared Sub ShowModelessDialog(formToShow As Form)
             formToShow.Show()
+            ' the shown dialog is the active window (no window manager under Xvfb activates it): its Activated event runs
+            GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(formToShow, {EventArgs.Empty})
         End Sub
 
         Public Shared Sub ShowModelessDialog(owner As IWin32Window, formToShow As Form)

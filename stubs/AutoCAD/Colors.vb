@@ -6,19 +6,9 @@ Namespace Autodesk.AutoCAD.Colors
         ByLayer = 192
         ByColor = 194
         ByAci = 195
-        ByPen = 196
-        Foreground = 197
-        LayerOff = 198
-        LayerFrozen = 199
-        None = 200
     End Enum
 
     Public Structure EntityColor
-        Public ReadOnly ColorMethod As ColorMethod
-        Public ReadOnly ColorIndex As Short
-        Public Sub New(method As ColorMethod, index As Short)
-            ColorMethod = method : ColorIndex = index
-        End Sub
         Private Shared _table As Integer()
         ''' <summary>RGB (alpha 255) of an index colour: 1-9 basic, 10-249 in 24 hues x 10 shades, 250-255 greys.</summary>
         Public Shared Function LookUpRgb(index As Byte) As Integer
@@ -100,11 +90,6 @@ Namespace Autodesk.AutoCAD.Colors
         Public ReadOnly Property ColorValue As System.Drawing.Color
             Get
                 Return System.Drawing.Color.FromArgb(255, Red, Green, Blue)
-            End Get
-        End Property
-        Public ReadOnly Property EntityColor As EntityColor
-            Get
-                Return New EntityColor(ColorMethod, _index)
             End Get
         End Property
         Public ReadOnly Property IsByLayer As Boolean

@@ -116,10 +116,11 @@ Namespace Autodesk.AutoCAD.EditorInput
             Return False
         End Function
 
-        ''' <summary>Whole entity inside the polygon (window / window polygon).</summary>
+        ''' <summary>Whole entity inside the polygon (window / window polygon); one lying wholly on the edge (the polygon's own outline) is not.</summary>
         Friend Function Inside(e As Entity, poly As Point2d()) As Boolean
             Dim chains = Outline(e)
-            Return chains.Count > 0 AndAlso chains.All(Function(ch) ch.All(Function(p) InPolygon(p, poly) OrElse OnBoundary(p, poly)))
+            Return chains.Count > 0 AndAlso chains.All(Function(ch) ch.All(Function(p) InPolygon(p, poly) OrElse OnBoundary(p, poly))) AndAlso
+                chains.Any(Function(ch) ch.Any(Function(p) Not OnBoundary(p, poly)))
         End Function
 
         ''' <summary>Entity inside the polygon or crossing its edges (crossing window / crossing polygon).</summary>

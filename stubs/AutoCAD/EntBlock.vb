@@ -27,7 +27,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return _rot
             End Get
             Set(value As Double)
-                _rot = value
+                _rot = value - Math.Floor(value / (2 * Math.PI)) * 2 * Math.PI ' kept within [0, 2π)
             End Set
         End Property
         Public Property ScaleFactors As Scale3d

@@ -95,11 +95,6 @@ Namespace Autodesk.AutoCAD.Geometry
                 Return _c
             End Get
         End Property
-        Public ReadOnly Property Normal As Vector3d
-            Get
-                Return _n
-            End Get
-        End Property
         Public ReadOnly Property Radius As Double
             Get
                 Return _r
@@ -156,11 +151,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public ReadOnly Property Length As Double
             Get
                 Return StartPoint.DistanceTo(EndPoint)
-            End Get
-        End Property
-        Public ReadOnly Property Direction As Vector2d
-            Get
-                Return (EndPoint - StartPoint).GetNormal()
             End Get
         End Property
     End Class

@@ -16,14 +16,8 @@ Namespace Autodesk.AutoCAD.Geometry
     Public Class Plane
         Public ReadOnly Property PointOnPlane As Point3d
         Public ReadOnly Property Normal As Vector3d
-        Public Sub New()
-            Me.New(Point3d.Origin, Vector3d.ZAxis)
-        End Sub
         Public Sub New(origin As Point3d, normal As Vector3d)
             PointOnPlane = origin : Me.Normal = normal.GetNormal()
-        End Sub
-        Public Sub New(origin As Point3d, uAxis As Vector3d, vAxis As Vector3d)
-            Me.New(origin, uAxis.CrossProduct(vAxis))
         End Sub
         ''' <summary>Plane axes by the arbitrary axis rule (X axis from the normal).</summary>
         Public Function GetCoordinateSystem() As CoordinateSystem3d
@@ -82,9 +76,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Shared Function PlaneToWorld(pl As Plane) As Matrix3d
             Dim cs = pl.GetCoordinateSystem()
             Return FromAxes(cs.Origin, cs.Xaxis, cs.Yaxis, cs.Zaxis)
-        End Function
-        Public Shared Function WorldToPlane(normal As Vector3d) As Matrix3d
-            Return PlaneToWorld(normal).Inverse()
         End Function
         Public Shared Function WorldToPlane(pl As Plane) As Matrix3d
             Return PlaneToWorld(pl).Inverse()

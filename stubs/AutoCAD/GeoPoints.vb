@@ -24,9 +24,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Sub New(x As Double, y As Double, z As Double)
             Me.X = x : Me.Y = y : Me.Z = z
         End Sub
-        Public Sub New(xyz As Double())
-            Me.New(xyz(0), xyz(1), If(xyz.Length > 2, xyz(2), 0.0))
-        End Sub
         Public Shared ReadOnly Property Origin As Point3d
             Get
                 Return New Point3d(0, 0, 0)
@@ -58,18 +55,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Function RotateBy(angle As Double, axis As Vector3d, center As Point3d) As Point3d
             Return Matrix3d.Rotation(angle, axis, center) * Me
         End Function
-        Public Function Add(v As Vector3d) As Point3d
-            Return Me + v
-        End Function
-        Public Function MultiplyBy(f As Double) As Point3d
-            Return New Point3d(X * f, Y * f, Z * f)
-        End Function
-        Public Function DivideBy(f As Double) As Point3d
-            Return New Point3d(X / f, Y / f, Z / f)
-        End Function
-        Public Function ToArray() As Double()
-            Return {X, Y, Z}
-        End Function
         Public Shared Operator +(p As Point3d, v As Vector3d) As Point3d
             Return New Point3d(p.X + v.X, p.Y + v.Y, p.Z + v.Z)
         End Operator
@@ -78,15 +63,6 @@ Namespace Autodesk.AutoCAD.Geometry
         End Operator
         Public Shared Operator -(a As Point3d, b As Point3d) As Vector3d
             Return New Vector3d(a.X - b.X, a.Y - b.Y, a.Z - b.Z)
-        End Operator
-        Public Shared Operator *(f As Double, p As Point3d) As Point3d
-            Return p.MultiplyBy(f)
-        End Operator
-        Public Shared Operator *(p As Point3d, f As Double) As Point3d
-            Return p.MultiplyBy(f)
-        End Operator
-        Public Shared Operator /(p As Point3d, f As Double) As Point3d
-            Return p.DivideBy(f)
         End Operator
         Public Shared Operator =(a As Point3d, b As Point3d) As Boolean
             Return a.IsEqualTo(b)
@@ -110,46 +86,17 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Sub New(x As Double, y As Double)
             Me.X = x : Me.Y = y
         End Sub
-        Public Sub New(xy As Double())
-            Me.New(xy(0), xy(1))
-        End Sub
-        Public Shared ReadOnly Property Origin As Point2d
-            Get
-                Return New Point2d(0, 0)
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(i As Integer) As Double
-            Get
-                Return If(i = 0, X, Y)
-            End Get
-        End Property
         Public Function DistanceTo(p As Point2d) As Double
             Return (p - Me).Length
         End Function
         Public Function GetDistanceTo(p As Point2d) As Double
             Return (p - Me).Length
         End Function
-        Public Function GetVectorTo(p As Point2d) As Vector2d
-            Return p - Me
-        End Function
-        Public Function GetAsVector() As Vector2d
-            Return New Vector2d(X, Y)
-        End Function
         Public Function IsEqualTo(p As Point2d) As Boolean
             Return IsEqualTo(p, Tolerance.Global)
         End Function
         Public Function IsEqualTo(p As Point2d, tol As Tolerance) As Boolean
             Return DistanceTo(p) <= tol.EqualPoint
-        End Function
-        Public Function RotateBy(angle As Double, center As Point2d) As Point2d
-            Dim c = Math.Cos(angle), s = Math.Sin(angle), dx = X - center.X, dy = Y - center.Y
-            Return New Point2d(center.X + dx * c - dy * s, center.Y + dx * s + dy * c)
-        End Function
-        Public Function Add(v As Vector2d) As Point2d
-            Return Me + v
-        End Function
-        Public Function ToArray() As Double()
-            Return {X, Y}
         End Function
         Public Shared Operator +(p As Point2d, v As Vector2d) As Point2d
             Return New Point2d(p.X + v.X, p.Y + v.Y)
@@ -182,17 +129,9 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Sub New(x As Double, y As Double, z As Double)
             Me.X = x : Me.Y = y : Me.Z = z
         End Sub
-        Public Sub New(xyz As Double())
-            Me.New(xyz(0), xyz(1), If(xyz.Length > 2, xyz(2), 0.0))
-        End Sub
         Public Shared ReadOnly Property XAxis As New Vector3d(1, 0, 0)
         Public Shared ReadOnly Property YAxis As New Vector3d(0, 1, 0)
         Public Shared ReadOnly Property ZAxis As New Vector3d(0, 0, 1)
-        Default Public ReadOnly Property Item(i As Integer) As Double
-            Get
-                Return If(i = 0, X, If(i = 1, Y, Z))
-            End Get
-        End Property
         Public ReadOnly Property Length As Double
             Get
                 Return Math.Sqrt(X * X + Y * Y + Z * Z)
@@ -216,16 +155,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Function CrossProduct(v As Vector3d) As Vector3d
             Return New Vector3d(Y * v.Z - Z * v.Y, Z * v.X - X * v.Z, X * v.Y - Y * v.X)
         End Function
-        ''' <summary>0..PI</summary>
-        Public Function GetAngleTo(v As Vector3d) As Double
-            Return Math.Atan2(CrossProduct(v).Length, DotProduct(v))
-        End Function
-        ''' <summary>0..2PI, counter-clockwise seen from reference</summary>
-        Public Function GetAngleTo(v As Vector3d, reference As Vector3d) As Double
-            Dim a = GetAngleTo(v)
-            If CrossProduct(v).DotProduct(reference) < 0 Then a = 2 * Math.PI - a
-            Return a
-        End Function
         Public Function IsEqualTo(v As Vector3d) As Boolean
             Return IsEqualTo(v, Tolerance.Global)
         End Function
@@ -235,20 +164,11 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Function TransformBy(m As Matrix3d) As Vector3d
             Return m * Me
         End Function
-        Public Function RotateBy(angle As Double, axis As Vector3d) As Vector3d
-            Return Matrix3d.Rotation(angle, axis, Point3d.Origin) * Me
-        End Function
         Public Function MultiplyBy(f As Double) As Vector3d
             Return New Vector3d(X * f, Y * f, Z * f)
         End Function
         Public Function DivideBy(f As Double) As Vector3d
             Return New Vector3d(X / f, Y / f, Z / f)
-        End Function
-        Public Function Add(v As Vector3d) As Vector3d
-            Return Me + v
-        End Function
-        Public Function ToArray() As Double()
-            Return {X, Y, Z}
         End Function
         Public Shared Operator +(a As Vector3d, b As Vector3d) As Vector3d
             Return New Vector3d(a.X + b.X, a.Y + b.Y, a.Z + b.Z)
@@ -256,13 +176,7 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Shared Operator -(a As Vector3d, b As Vector3d) As Vector3d
             Return New Vector3d(a.X - b.X, a.Y - b.Y, a.Z - b.Z)
         End Operator
-        Public Shared Operator -(a As Vector3d) As Vector3d
-            Return a.Negate()
-        End Operator
         Public Shared Operator *(a As Vector3d, f As Double) As Vector3d
-            Return a.MultiplyBy(f)
-        End Operator
-        Public Shared Operator *(f As Double, a As Vector3d) As Vector3d
             Return a.MultiplyBy(f)
         End Operator
         Public Shared Operator /(a As Vector3d, f As Double) As Vector3d
@@ -306,9 +220,6 @@ Namespace Autodesk.AutoCAD.Geometry
             Dim l = Length
             Return If(l = 0, Me, New Vector2d(X / l, Y / l))
         End Function
-        Public Function Negate() As Vector2d
-            Return New Vector2d(-X, -Y)
-        End Function
         Public Function DotProduct(v As Vector2d) As Double
             Return X * v.X + Y * v.Y
         End Function
@@ -321,22 +232,10 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Function MultiplyBy(f As Double) As Vector2d
             Return New Vector2d(X * f, Y * f)
         End Function
-        Public Function ToArray() As Double()
-            Return {X, Y}
-        End Function
-        Public Shared Operator +(a As Vector2d, b As Vector2d) As Vector2d
-            Return New Vector2d(a.X + b.X, a.Y + b.Y)
-        End Operator
         Public Shared Operator -(a As Vector2d, b As Vector2d) As Vector2d
             Return New Vector2d(a.X - b.X, a.Y - b.Y)
         End Operator
-        Public Shared Operator -(a As Vector2d) As Vector2d
-            Return a.Negate()
-        End Operator
         Public Shared Operator *(a As Vector2d, f As Double) As Vector2d
-            Return a.MultiplyBy(f)
-        End Operator
-        Public Shared Operator *(f As Double, a As Vector2d) As Vector2d
             Return a.MultiplyBy(f)
         End Operator
         Public Shared Operator /(a As Vector2d, f As Double) As Vector2d

@@ -20,7 +20,7 @@ Namespace Autodesk.AutoCAD.GraphicsInterface
         End Function
     End Class
 
-    ''' <summary>Geometry sink of a draw context: keeps what was drawn last, shows nothing.</summary>
+    ''' <summary>Geometry sink of a draw context: keeps what was drawn, shows nothing.</summary>
     Public Class Geometry
         Friend ReadOnly Drawn As New List(Of Drawable)
         Public Function Draw(value As Drawable) As Boolean
@@ -30,12 +30,7 @@ Namespace Autodesk.AutoCAD.GraphicsInterface
     End Class
 
     Public Enum TransientDrawingMode
-        DirectShortTerm = 0
         DirectTopmost = 1
-        Highlight = 2
-        Main = 3
-        Sprite = 4
-        Contrast = 5
     End Enum
 
     ''' <summary>Keeps the list of transients shown; there is no screen, so nothing is drawn.</summary>

@@ -2,10 +2,6 @@
 Namespace Autodesk.AutoCAD.Interop
 
     Public Class AcadApplication
-        Friend ReadOnly Host As Object
-        Friend Sub New(host As Object)
-            Me.Host = host
-        End Sub
     End Class
 
     ''' <summary>COM document over a host Document (late-bound).</summary>
@@ -19,13 +15,28 @@ Namespace Autodesk.AutoCAD.Interop
         Public Sub SendCommand(command As String)
             Document.SendStringToExecute(command, True, False, False)
         End Sub
-        ''' <summary>Writes the selected entities to fileName.extension, one line each: type and handle.</summary>
+        ''' <summary>Writes a picture of the selected entities to fileName.extension (PNG data: Mono's GDI+ writes no WMF), one
+        ''' pixel per drawing unit over their extents (scaled down to 2000 pixels at most); curves are drawn through points along them, other entities as their extents box.</summary>
         Public Sub Export(fileName As String, extension As String, selectionSet As Common.AcadSelectionSet)
-            Dim lines As New List(Of String)
-            For Each e In selectionSet.Items
-                lines.Add(e.ObjectName & " " & e.Handle)
-            Next
-            System.IO.File.WriteAllLines(fileName & "." & extension, lines)
+            Dim ents = selectionSet.Items.Select(Function(e) CType(e.Entity, DatabaseServices.Entity)).ToList()
+            Dim ext = ents(0).GeometricExtents
+            For Each en In ents : ext.AddExtents(en.GeometricExtents) : Next
+            Dim x0 = ext.MinPoint.X, y1 = ext.MaxPoint.Y, w = ext.MaxPoint.X - x0, h = y1 - ext.MinPoint.Y, k = Math.Min(1.0, 2000 / Math.Max(1, Math.Max(w, h)))
+            Dim pt = Function(p As Geometry.Point3d) New System.Drawing.PointF(CSng((p.X - x0) * k), CSng((y1 - p.Y) * k))
+            Using bmp As New System.Drawing.Bitmap(Math.Max(1, CInt(Math.Ceiling(w * k))), Math.Max(1, CInt(Math.Ceiling(h * k)))),
+                  g = System.Drawing.Graphics.FromImage(bmp), fs = System.IO.File.Create(fileName & "." & extension)
+                g.Clear(System.Drawing.Color.White)
+                For Each en In ents
+                    Dim c = TryCast(en, DatabaseServices.Curve)
+                    If c IsNot Nothing Then
+                        g.DrawLines(System.Drawing.Pens.Black, Enumerable.Range(0, 65).Select(Function(i) pt(c.GetPointAtParameter(c.StartParam + (c.EndParam - c.StartParam) * i / 64))).ToArray())
+                    Else
+                        Dim a = pt(en.GeometricExtents.MinPoint), z = pt(en.GeometricExtents.MaxPoint)
+                        g.DrawRectangle(System.Drawing.Pens.Black, a.X, z.Y, z.X - a.X, a.Y - z.Y)
+                    End If
+                Next
+                bmp.Save(fs, System.Drawing.Imaging.ImageFormat.Png)
+            End Using
         End Sub
     End Class
 
@@ -61,11 +72,6 @@ Namespace Autodesk.AutoCAD.Interop.Common
         Public Sub AddItems(items As AcadEntity())
             Me.Items.AddRange(items)
         End Sub
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
         Public Sub Delete()
             _owner.Sets.Remove(Me)
         End Sub
@@ -82,11 +88,6 @@ Namespace Autodesk.AutoCAD.Interop.Common
             Sets.Add(s)
             Return s
         End Function
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Sets.Count
-            End Get
-        End Property
     End Class
 
 End Namespace

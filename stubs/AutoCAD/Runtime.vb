@@ -4,29 +4,9 @@ Namespace Autodesk.AutoCAD.Runtime
     <Flags>
     Public Enum CommandFlags
         Modal = 0
-        Transparent = 1
         UsePickSet = 2
         Redraw = 4
-        NoPerspective = 8
-        NoMultiple = 16
-        NoTileMode = 32
-        NoPaperSpace = 64
-        NoOem = 256
-        Undefined = 512
-        InProgress = 1024
-        Defun = 2048
-        NoNewStack = 65536
-        NoInternalLock = 131072
-        DocReadLock = 524288
-        DocExclusiveLock = 1048576
         Session = 2097152
-        Interruptible = 4194304
-        NoHistory = 8388608
-        NoUndoMarker = 16777216
-        NoBlockEditor = 33554432
-        NoActionRecording = 67108864
-        ActionMacro = 134217728
-        NoInferConstraint = 1073741824
     End Enum
 
     <AttributeUsage(AttributeTargets.Method, AllowMultiple:=True)>
@@ -49,50 +29,25 @@ Namespace Autodesk.AutoCAD.Runtime
 
     Public Enum ErrorStatus
         OK = 0
-        NotImplementedYet = 1
         NotApplicable = 2
         InvalidInput = 3
-        OutOfMemory = 5
         InvalidIndex = 6
         KeyNotFound = 7
-        DuplicateKey = 8
-        InvalidKey = 9
         NullObjectId = 10
-        NullEntityPointer = 11
-        InvalidDxfCode = 16
         InvalidExtents = 19
         DegenerateGeometry = 25
-        WrongDatabase = 29
-        NotOpenForRead = 74
-        NotOpenForWrite = 75
         WasErased = 85
-        WasOpenForWrite = 80
-        NoInputFiles = 117
-        InvalidPlane = 130
-        InvalidSymbolTableName = 137
         DuplicateRecordName = 139
-        NotInDatabase = 165
         FileNotFound = 196
         NoDatabase = 257
-        LockViolation = 298
-        NotInitializedYet = 300
         NotThatKindOfClass = 324
-        InvalidContext = 2500
-        NonCoplanarGeometry = 2501
-        UserBreak = 3000
     End Enum
 
     Public Class Exception
         Inherits System.Exception
         Public ReadOnly Property ErrorStatus As ErrorStatus
-        Public Sub New()
-            Me.New(ErrorStatus.OK, "")
-        End Sub
         Public Sub New(message As String)
             MyBase.New(message)
-        End Sub
-        Public Sub New(message As String, innerException As System.Exception)
-            MyBase.New(message, innerException)
         End Sub
         Public Sub New(status As ErrorStatus)
             Me.New(status, "e" & status.ToString())
@@ -162,19 +117,18 @@ Namespace Autodesk.AutoCAD.Runtime
     ''' <summary>Progress meter of a long job: shows nothing, keeps its count.</summary>
     Public Class ProgressMeter
         Inherits DisposableWrapper
-        Public Property Limit As Integer
-        Public Property Position As Integer
+        Private _limit As Integer, _position As Integer
         Public Sub Start()
-            Position = 0
+            _position = 0
         End Sub
         Public Sub Start(displayString As String)
-            Position = 0
+            _position = 0
         End Sub
         Public Sub SetLimit(max As Integer)
-            Limit = max
+            _limit = max
         End Sub
         Public Sub MeterProgress()
-            Position += 1
+            _position += 1
         End Sub
         Public Sub [Stop]()
         End Sub

@@ -497,6 +497,14 @@ Namespace Microsoft.Office.Interop.Access.Dao
                 Dim x As [Property] = Nothing
                 If TypeOf Index Is String Then
                     x = _items.Find(Function(p) String.Equals(p.Name, CStr(Index), StringComparison.OrdinalIgnoreCase))
+                    ' one object in the file: a property appended through another handle of the same table/field is seen here too
+                    If x Is Nothing AndAlso _db IsNot Nothing Then
+                        For Each r As Object() In _db.Conn.Rows("SELECT name, type, value FROM __dao_props WHERE tbl=@p0 AND fld=@p1 AND name=@p2 COLLATE NOCASE", _tbl, _fld, CStr(Index))
+                            x = New [Property](CStr(r(0)), CType(CInt(r(1)), DataTypeEnum), DaoCore.FromDb(r(2), CInt(r(1))))
+                            x.Bind(_db, _tbl, _fld)
+                            _items.Add(x)
+                        Next
+                    End If
                 ElseIf CInt(Index) >= 0 AndAlso CInt(Index) < _items.Count Then
                     x = _items(CInt(Index))
                 End If

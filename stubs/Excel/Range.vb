@@ -331,6 +331,14 @@ Namespace Microsoft.Office.Interop.Excel
                 _R.SetF("Font.Size", value)
             End Set
         End Property
+        Public Property Color As Object
+            Get
+                Return _R.GetF("Font.Color", 0)
+            End Get
+            Set(value As Object)
+                _R.SetF("Font.Color", value)
+            End Set
+        End Property
     End Class
 
     Public Class Interior

@@ -152,7 +152,7 @@ Namespace Microsoft.Office.Interop.Excel
         Public Function AddPicture(Filename As String, LinkToFile As Integer, SaveWithDocument As Integer,
                                    Left As Single, Top As Single, Width As Single, Height As Single) As Shape
             If Width = -1 OrElse Height = -1 Then
-                Using Img = System.Drawing.Image.FromFile(Filename)
+                Using Fs = IO.File.OpenRead(Filename), Img = System.Drawing.Image.FromStream(Fs)
                     If Width = -1 Then Width = CSng(Img.Width * 72 / Img.HorizontalResolution)
                     If Height = -1 Then Height = CSng(Img.Height * 72 / Img.VerticalResolution)
                 End Using

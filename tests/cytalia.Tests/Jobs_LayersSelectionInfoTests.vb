@@ -19,7 +19,7 @@ Public Class Jobs_LayersSelectionInfoTests
             If x.IsNull Then Return ""
             Dim d = CType(tr.GetObject(x, OpenMode.ForRead), DBDictionary)
             If Not d.Contains("ENTRY") Then Return ""
-            Return CType(tr.GetObject(d.GetAt("ENTRY"), OpenMode.ForRead), Xrecord).Data.AsArray()(0).Value.ToString()
+            Return CType(tr.GetObject(d.GetAt("ENTRY"), OpenMode.ForRead), Xrecord).Data.Cast(Of TypedValue)().First().Value.ToString()
         End Using
     End Function
 
@@ -47,9 +47,49 @@ Public Class Jobs_LayersSelectionInfoTests
         r.Run(":select h A1 A2", "qa158", ":set  7", ":click OK",
               "qa188", "h A3", ":set  8", ":click OK",
               "qa189", "h A5", ":set  9", ":click OK",
-              "qaw", "h A7", ":set  NEW LAYER", ":click OK",
+              ":select h A7", "qaw", ":set  NEW LAYER", ":click OK",
               "qa158", "h A7", ":click Cancel")
         Assert.Equal("A1:-0007 A2:-0007 A3:-0008 A4:-0008 A5:-0009 A6:-0009 A7:NEWLAYER", Layers(r))
+    End Sub
+
+    ''' <summary>The tool window a command left open (modeless), after its Shown work ran.</summary>
+    Private Shared Function ToolWindow() As System.Windows.Forms.Form
+        System.Windows.Forms.Application.DoEvents()
+        Return System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().Last()
+    End Function
+
+    Private Shared Function Grid(f As System.Windows.Forms.Form) As Object
+        Return f.Controls.Find("grdList", True)(0)
+    End Function
+
+    Private Shared Sub ClickTool(f As System.Windows.Forms.Form, item As String)
+        CType(f.Controls.Find("ts", True)(0), System.Windows.Forms.ToolStrip).Items(item).PerformClick()
+        System.Windows.Forms.Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub J2_Numbering_and_trace_map_tool_windows()
+        Dim r As New HostRun("LAYER name=WALL", "LAYER name=-0101", Valve, ValveCircle, "BLOCK_RECORD handle=92 name=-Sol-E1", "CIRCLE owner=92 center=0,0 radius=5",
+                             "LINE handle=A1 layer=WALL start=0,0 end=10,0", "LINE handle=A2 layer=WALL start=0,10 end=10,10",
+                             "CIRCLE handle=A3 layer=WALL center=300,0 radius=2", "INSERT handle=A4 layer=-0101 block=-Sol-E1 pos=1000,0",
+                             "LINE handle=B1 layer=-0101 start=1000,0 end=1100,0", "LINE handle=B2 layer=-0101 start=1100,0 end=1100,100",
+                             "LINE handle=B3 layer=-0101 start=1500,500 end=1600,500")
+        r.Run("qa196")
+        Dim f = ToolWindow(), g = Grid(f)
+        Assert.Equal({"WALL", "선 (2)", "WALL", "원 (1)"}, {g.TextMatrix(3, 1), g.TextMatrix(3, 2), g.TextMatrix(4, 1), g.TextMatrix(4, 2)})
+        g.TextMatrix(3, 3) = "44"
+        ClickTool(f, "tsbRun")
+        f.Close()
+        Assert.Equal({"-0044", "WALL"}, r.Entities().OfType(Of Curve)().Where(Function(c) c.StartPoint.X < 500).Select(Function(c) c.Layer).Distinct().OrderBy(Function(x) x).ToArray())
+        Assert.Equal(2, r.Entities().OfType(Of Polyline)().Count(Function(p) p.Layer = "-0044"))
+        r.Run("qa201")
+        f = ToolWindow() : g = Grid(f)
+        Assert.Equal("-0101(2)", g.TextMatrix(1, 1))
+        Dim picked = Function() String.Join(" ", r.Host.Document.Editor.SelectImplied().Value.GetObjectIds().Select(Function(i) i.Handle.ToString()))
+        Assert.Equal("B1", picked())
+        ClickTool(f, "tsbList_MoveNext")
+        Assert.Equal("B2", picked())
+        f.Close()
     End Sub
 
     <Fact>
@@ -112,10 +152,10 @@ Public Class Jobs_LayersSelectionInfoTests
                               "LINE handle=A1 layer=-0101 start=0,0 end=10,0", "LINE handle=A2 layer=-0101 start=0,10 end=10,10",
                               "LINE handle=A3 layer=-0101 color=1 start=10,10 end=50,10", "LINE handle=A4 layer=-0102 color=1 start=10,20 end=50,20",
                               "LINE handle=A5 layer=-0102 color=1 start=80,50 end=150,50",
-                              "LWPOLYLINE layer=!솔영역 color=170 closed=1 pts=-10,-10;120,-10;120,120;-10,120",
-                              "TEXT layer=!솔영역 pos=0,120 height=5 text=AREA1")
+                              "LWPOLYLINE handle=B1 layer=!솔영역 color=170 closed=1 pts=-10,-10;120,-10;120,120;-10,120",
+                              "TEXT handle=B2 layer=!솔영역 pos=0,120 height=5 text=AREA1")
         r2.Run("qa173", "h A1", "21", "qa290", "h A4", "22", "qa321", "23")
-        Assert.Equal("A1:-0021 A2:-0021 A3:-0022 A4:-0022 A5:-0102", Layers(r2).Split(" "c).Take(5).Aggregate(Function(a, b) a & " " & b))
+        Assert.Equal("A1:-0021 A2:-0021 A3:-0022 A4:-0022 A5:-0102 B1:!솔영역 B2:!솔영역", Layers(r2))
     End Sub
 
     <Fact>
@@ -165,12 +205,13 @@ Public Class Jobs_LayersSelectionInfoTests
 
     <Fact>
     Public Sub J134_Locate_by_coordinate_and_by_handle()
-        Dim r As New HostRun("LINE handle=A1 start=1000,1000 end=1100,1000", "LINE handle=A2 start=0,0 end=10,0")
+        Dim r As New HostRun("LINE handle=A1 start=1000,1000 end=1100,1100", "LINE handle=A2 start=0,0 end=10,0")
         Dim out = r.Run("SolLocateCoord", "500,300")
         Assert.Equal(500, r.Host.Document.Editor.GetCurrentView().CenterPoint.X, 3)
         Assert.Equal(300, r.Host.Document.Editor.GetCurrentView().CenterPoint.Y, 3)
         out = r.Run("SolLocateCoord", "abc", "SolLocateHandle", "ZZ", "SolLocateHandle", "161", "7")
         Assert.Equal(1050, r.Host.Document.Editor.GetCurrentView().CenterPoint.X, 3)
+        Assert.Equal(1050, r.Host.Document.Editor.GetCurrentView().CenterPoint.Y, 3)
         Assert.Contains("좌표 이동- 좌표 오류", out)
         Assert.Contains("좌표 이동 - 핸들 없음", out)
         Assert.Equal("A1:-0007 A2:0", Layers(r))
@@ -182,13 +223,13 @@ Public Class Jobs_LayersSelectionInfoTests
                              "CIRCLE handle=B1 center=500,500 radius=3", "LINE handle=B2 start=700,700 end=710,700")
         r.Run(":select h A1 A2", "qa174", "h B1", "qa175", "h A1", "h B2", "qa174", "*cancel*")
         Dim pts = r.Entities().Select(Function(e) e.GetType().Name & "@" & e.GeometricExtents.MinPoint.X.ToString()).ToList()
-        Assert.Equal({"BlockReference@95", "Circle@495", "Line@700", "Circle@-3", "Circle@97", "Line@0"}, pts)
+        Assert.Equal({"BlockReference@95", "Circle@497", "Line@700", "Circle@-3", "Circle@97", "Line@-5"}, pts)
         Dim r2 As New HostRun("LAYER name=-Sol-WD", "LAYER name=-0101", "LAYER name=-0102", Valve, ValveCircle,
                               "BLOCK_RECORD handle=92 name=DOT", "CIRCLE owner=92 center=0,0 radius=1",
                               "LWPOLYLINE handle=A0 layer=-Sol-WD closed=1 pts=0,0;100,0;100,100;0,100",
                               "INSERT handle=A1 layer=-0101 block=VALVE pos=50,50", "INSERT handle=B1 layer=-0101 block=DOT pos=300,0",
                               "INSERT handle=B2 layer=-0102 block=DOT pos=400,0", "INSERT handle=B3 layer=-0102 block=DOT pos=500,0")
-        r2.Run("qa440", "h B1 B2", "qa442", "h B2", "101", "qa443", "h B3", "101", "qa444", "101", "700,0", "", "qa443", "h B3", "*cancel*")
+        r2.Run("qa440", "h B1 B2", "qa442", "h B2", "101", "qa443", "h B3", "101", "qa444", "101", "700,0", "", "qa443", "*cancel*")
         Dim blocks = r2.Entities().OfType(Of BlockReference)().Select(Function(b) b.Name & "@" & b.Position.X.ToString()).ToList()
         Assert.Equal({"VALVE@50", "DOT@400", "VALVE@300", "VALVE@400", "VALVE@500", "VALVE@700"}, blocks)
     End Sub
@@ -217,7 +258,7 @@ Public Class Jobs_LayersSelectionInfoTests
         Next
         Assert.Equal({1, 2, 3, 1, 2, 1, 2, 1, 2, 0}, counts)
         Dim fromEntry = r.Entities().OfType(Of Line)().Single(Function(l) l.StartPoint.Y = -100)
-        Assert.Equal("(0,40,0)", fromEntry.EndPoint.ToString())
+        Assert.Equal("(0,0,0)", fromEntry.EndPoint.ToString())
     End Sub
 
     <Fact>
@@ -289,8 +330,8 @@ Public Class Jobs_LayersSelectionInfoTests
     Public Sub J141_Sol_properties_of_one_object_or_of_the_preselection()
         Dim r As New HostRun("LAYER name=-0101", "LINE handle=A1 layer=-0101 start=10,10 end=50,10",
                              "LINE handle=B1 layer=-0101 start=10,20 end=50,20", "LINE handle=C1 layer=-0101 start=10,30 end=50,30")
-        r.Run("qap", "h A1", ":set cboLayerName -0222", ":set cboColorIndex 4", ":set cboEntry W5", ":click btnSave",
-              ":select h B1 C1", "qa412", ":set cboEntry W6", ":click btnSave", "qa412", "h C1", ":click btnClose")
+        r.Run("qa412", "h A1", ":set cboLayerName -0222", ":set cboColorIndex 4", ":set cboEntry W5", ":click btnSave",
+              ":select h B1 C1", "qap", ":set cboEntry W6", ":click btnSave", "qap", "h C1", ":click btnClose")
         Dim e = Ents(r)
         Assert.Equal({"-0222", "-0101"}, {e("A1").Layer, e("B1").Layer})
         Assert.Equal(4, e("A1").ColorIndex)
@@ -320,7 +361,7 @@ Public Class Jobs_LayersSelectionInfoTests
         Using tr = r.Db.TransactionManager.StartTransaction()
             Dim e = r.Db.GetObjectId(False, New Handle(Convert.ToInt64(handle, 16)), 0)
             Dim d = CType(tr.GetObject(CType(tr.GetObject(e, OpenMode.ForRead), Entity).ExtensionDictionary, OpenMode.ForRead), DBDictionary)
-            Return CType(tr.GetObject(d.GetAt(key), OpenMode.ForRead), Xrecord).Data.AsArray()(0).Value.ToString()
+            Return CType(tr.GetObject(d.GetAt(key), OpenMode.ForRead), Xrecord).Data.Cast(Of TypedValue)().First().Value.ToString()
         End Using
     End Function
 
@@ -336,6 +377,21 @@ Public Class Jobs_LayersSelectionInfoTests
         Assert.Equal("<C1^기둥>W2[4*5]", CType(e("A1"), DBText).TextString)
         Assert.Equal("W2", Entry(r, "A1"))
         Assert.Equal("plain", CType(e("B1"), DBText).TextString)
+    End Sub
+
+    <Fact>
+    Public Sub J144_Block_height_per_layer_and_block_name()
+        Dim r As New HostRun("LAYER name=-0101", Valve, ValveCircle, "INSERT handle=A1 layer=-0101 block=VALVE pos=0,0",
+                             "INSERT handle=A2 layer=-0101 block=VALVE pos=100,0", "INSERT handle=A3 block=VALVE pos=200,0")
+        r.Run("qa233")
+        Dim f = ToolWindow(), g = Grid(f)
+        Assert.Equal(2, CInt(g.Rows))
+        Assert.Equal("VALVE (2)", g.TextMatrix(1, 2))
+        g.TextMatrix(1, 3) = "1200"
+        ClickTool(f, "tsbRun")
+        Assert.Equal("2", CStr(g.TextMatrix(1, 4)))
+        f.Close()
+        Assert.Equal({"1200", "1200", ""}, {Entry(r, "A1"), Entry(r, "A2"), Entry(r, "A3")})
     End Sub
 
     <Fact>

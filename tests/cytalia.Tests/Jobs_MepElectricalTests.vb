@@ -278,4 +278,205 @@ Public Class Jobs_MepElectricalTests
                       "!솔부호|L0032@493,0", "!솔부호|T-0032-0032-0025@1000,0", "-1203|1@3960,0", "-4403|1@3760,0"}), Made(r, keep))
         Assert.Contains("관부속 문자 쓰기 (T+E) 완료! (7 개)", r.Run("qa279"))
     End Sub
+
+    <Fact>
+    Public Sub J112_Power_trunk_tool_saves_trunks_and_branches()
+        Dim r As New HostRun("LAYER name=-0001 color=1", "LAYER name=-0010 color=3", "BLOCK_RECORD handle=C0 name=PANEL",
+                             "LWPOLYLINE owner=C0 closed=1 pts=-50,-50;50,-50;50,50;-50,50", "LWPOLYLINE handle=A1 layer=-0001 pts=0,0;2000,0;2000,2000",
+                             "INSERT handle=B1 layer=-0010 block=PANEL pos=500,1000 rotation=270", "INSERT handle=B2 layer=-0010 block=PANEL pos=1500,-1000 rotation=90",
+                             "INSERT handle=B3 layer=-0010 block=PANEL pos=3000,1000 rotation=180")
+        ' the viewer form is modal: once it has drawn, its own save button is pressed (the save closes it)
+        Dim ticks = 0
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim f = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = "frmDraw_PowerTruncAuto" AndAlso x.Visible)
+                               If f Is Nothing Then Return
+                               ticks += 1
+                               If ticks = 3 Then ClickItem(f, "tsbSave")
+                               If ticks > 100 Then f.Close()
+                           End Sub
+        t.Start()
+        Dim out = r.Run("qaa", "all")
+        t.Stop()
+        Assert.Contains("전력간선 저장", out)
+        ' each panel's branch runs along its arrow to the base line; its trunk follows the base line on the panel's side
+        Assert.Equal(Sorted({"-0002|0,-10;1500,-10", "-0002|0,0;2000,0;2000,1000", "-0002|0,10;500,10",
+                             "-0003|1500,-1000;1500,-10", "-0003|3000,1000;2000,1000", "-0003|500,1000;500,10"}), Made(r, "A1", "B1", "B2", "B3"))
+        r.Run("qaa", "*cancel*")
+        Assert.Equal(6, Made(r, "A1", "B1", "B2", "B3").Length)
+    End Sub
+
+    <Fact>
+    Public Sub J104_Sprinkler_pipe_sizes_by_head_count()
+        Dim lines = {"LAYER name=-0001 color=1", E1, E1c, "LINE handle=A0 layer=-9999 start=0,-500 end=0,0"}.Concat(
+            Enumerable.Range(1, 5).SelectMany(Function(i) {$"LINE handle=A{i} layer=-0001 start={(i - 1) * 1000},0 end={i * 1000},0",
+                                                           $"INSERT handle=B{i} layer=-0001 block=-Sol-E1 pos={i * 1000},0"})).ToArray()
+        Dim sizes = Function(x As HostRun) String.Join(" ", Enumerable.Range(1, 5).Select(Function(i) Shapes(x)("A" & i).Split("|"c)(0)))
+        Dim r As New HostRun(lines)
+        Assert.Contains("스프링클러 레이어 번호 만들기 완료! (5 개)", r.Run("qa465", "all"))
+        Assert.Equal("-0050 -0050 -0040 -0032 -0025", sizes(r))
+        r = New HostRun(lines)
+        r.Run("qa467", "all", "qa467", "*cancel*")
+        Assert.Equal("-0040 -0040 -0040 -0032 -0025", sizes(r))
+        r = New HostRun(lines)
+        r.Run("qa214", "all")
+        Assert.Equal("-0040 -0040 -0032 -0025 -0025", sizes(r))
+    End Sub
+
+    <Fact>
+    Public Sub J105_Head_cap_lines()
+        Dim r As New HostRun("LAYER name=-0025 color=3", "BLOCK_RECORD handle=C0 name=HEAD", "CIRCLE owner=C0 center=0,0 radius=20",
+                             "BLOCK_RECORD handle=C1 name=KKK", "CIRCLE owner=C1 center=0,0 radius=100", "INSERT handle=B1 layer=-9999 block=KKK pos=0,0",
+                             "INSERT handle=B2 layer=-0025 block=HEAD pos=800,0", "INSERT handle=B3 layer=-0025 block=HEAD pos=0,600",
+                             "INSERT handle=B4 layer=-0025 block=HEAD pos=500,500", "INSERT handle=B5 layer=-0025 block=HEAD pos=3000,0",
+                             "CIRCLE handle=E1 layer=-0025 center=0,-900 radius=50", "LINE handle=A1 layer=-0001 start=0,0 end=0,600")
+        Dim out = r.Run("qa222", "all", "qa222", "h B2", "qa222", "*cancel*")
+        Assert.Contains("헤드 캡 선 그리기 완료! (2 개)", out)
+        Assert.Contains("헤드 캡 선 그리기 완료! (0 개)", out)
+        Assert.Equal(Sorted({"-0001|0,0-0,-900", "-0001|0,0-800,0"}), Made(r, "A1", "B1", "B2", "B3", "B4", "B5", "E1"))
+    End Sub
+
+    <Fact>
+    Public Sub J106_Equipment_layer_and_entry()
+        Dim r As New HostRun("BLOCK_RECORD handle=C0 name=LAMP", "CIRCLE owner=C0 center=0,0 radius=100", "INSERT handle=B1 block=LAMP pos=0,0",
+                             "INSERT handle=B2 block=LAMP pos=1000,0", "INSERT handle=B3 block=LAMP pos=2000,0")
+        Dim out = r.Run("qa219", "h B1 B2", ":set txtLayerNumber 7", ":set txtEntry 등기구A", ":click btnOk", "h B3", ":click btnClose", "*cancel*",
+                        "qa220", "h B3", ":set txtLayerNumber *", ":set txtEntry 등기구B", ":click btnOk", "h B1", ":click btnEnd")
+        Assert.Contains("[frmInputLayerEntry] 기구 정보 설정: BlockReference(2)", out)
+        Dim s = Shapes(r)
+        Assert.Equal({"-0007", "-0007", "0"}, {s("B1"), s("B2"), s("B3")}.Select(Function(v) v.Split("|"c)(0)).ToArray())
+        Using tr = r.Db.TransactionManager.StartTransaction()
+            Assert.Equal({"등기구A", "등기구A", "등기구B"}, r.Entities().Select(Function(e) cytalia.Admin.AutoCad.ExtDict.GetEntityValue_Entry(tr, e)).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J107_Duct_polylines_texts_and_equipment_info()
+        Dim r As New HostRun("LAYER name=-0005 color=5", Area, AreaTitle, "BLOCK_RECORD handle=C0 name=FAN",
+                             "LWPOLYLINE owner=C0 closed=1 pts=-100,-100;100,-100;100,100;-100,100", "INSERT handle=B1 layer=-0005 block=FAN pos=5000,5000",
+                             "INSERT handle=B2 layer=-0005 block=FAN pos=6000,5000", "LWPOLYLINE handle=A1 layer=0 pts=0,0;3000,0;3000,2000",
+                             "LWPOLYLINE handle=A2 layer=0 pts=0,4000;1000,4000", "TEXT handle=F1 layer=0 pos=0,500 height=100 text=600x400",
+                             "TEXT handle=F2 layer=0 pos=0,4500 height=100 text=300x200")
+        Dim keep = {"9A", "9B", "A1", "A2", "B1", "B2", "F1", "F2"}
+        Dim out = r.Run("qa282", "h A1 B1 B2 F1", "*cancel*", ":select h A2 F2", "qa282", "*cancel*")
+        Assert.Contains("덕트 그리기 완료 (덕트 1 개, 덕트기구 2 개)", out)
+        Dim a1 = r.Entities().OfType(Of Polyline)().First(Function(p) p.Handle.ToString() = "A1")
+        Assert.Equal({"-0001", "600", "400"}, {a1.Layer, a1.ConstantWidth.ToString(), a1.Thickness.ToString()})
+        out = r.Run("qa89", "h A1", "qa284", "qa89", "*cancel*")
+        Assert.Contains("덕트문자 만들기 완료! (2 개)", out)
+        Assert.Equal(Sorted({"-0011|(0.3+0.2)*2*1@500,4000", "-0012|(0.6+0.4)*2*2@3000,1000", "-0012|(0.6+0.4)*2*3@1500,0"}), Made(r, keep))
+        Assert.Equal({"-0002", "-0001"}, {Shapes(r)("A1"), Shapes(r)("A2")}.Select(Function(v) v.Split("|"c)(0)).ToArray())
+        r.Run("qa283", "5500,6000", "qa283", "*cancel*")
+        Assert.Contains("!솔규격|0005-400x600@5500,5800", Made(r, keep))
+        Assert.Contains("!솔규격|2@5180,5800", Made(r, keep))
+    End Sub
+
+    <Fact>
+    Public Sub J108_Riser_diagram_from_a_level_table()
+        Dim lines As New List(Of String) From {"LAYER name=-0020 color=2"}
+        For y = 0 To 1500 Step 500
+            lines.Add($"LINE layer=-0001 start=0,{y} end=2000,{y}")
+        Next
+        For x = 0 To 2000 Step 1000
+            lines.Add($"LINE layer=-0001 start={x},0 end={x},1500")
+        Next
+        lines.AddRange({"TEXT handle=F1 pos=100,1100 height=200 text=3F", "TEXT handle=F2 layer=-0020 pos=1100,1100 height=200 text=3.5",
+                        "TEXT handle=F3 pos=100,600 height=200 text=2F", "TEXT handle=F4 layer=-0020 pos=1100,600 height=200 text=4",
+                        "TEXT handle=F5 pos=100,100 height=200 text=1F", "TEXT handle=F6 color=1 pos=1100,100 height=200 text=4.5"})
+        Dim r As New HostRun(lines.ToArray())
+        Dim before = Shapes(r).Keys.ToArray()
+        Dim out = r.Run("qa236", "all", ":click btnCancel", "qa236", "h F1 F2", "qa236", "all", ":set cboInput -5", ":click btnOk")
+        Assert.Contains("계통도 만들기 선이 부족합니다", out)
+        Assert.Contains("계통도 만들기 완료! (3 개 계층)", out)
+        Dim drawn = Made(r, before)
+        Assert.Equal(19, drawn.Length)
+        Assert.Contains("-0020|5000,4500;5000,8500", drawn)
+        Assert.Contains("-0015|Feeder@6000,12000", drawn)
+        Assert.Contains("0|4.5@5000,4500", drawn)
+    End Sub
+
+    <Fact>
+    Public Sub J109_Panel_board_texts_and_lines()
+        Dim r As New HostRun("LAYER name=-0010 color=3", "BLOCK_RECORD handle=C0 name=PB", "LWPOLYLINE owner=C0 closed=1 pts=-100,-50;100,-50;100,50;-100,50",
+                             "INSERT handle=B1 layer=-0010 block=PB pos=0,0 xdict=D1", "DICTIONARY handle=D1 owner=B1", "XRECORD handle=D2 owner=D1 entry=ENTRY 1=P-1",
+                             "LINE handle=A1 layer=-0010 start=3000,0 end=8000,0", "LWPOLYLINE handle=A2 layer=-0010 pts=9000,4000;0,4000")
+        Dim out = r.Run("qa76", "h B1", "h A1 A2", "*cancel*", "qa77", "h B1", "h A1 A2", "*cancel*", "qa273", "h A1", "h B1", "h A2", "*cancel*", "qa76", "*cancel*")
+        Assert.Contains("솔타입 블록만 선택할 수 있습니다.", out)
+        Assert.Equal(Sorted({"-0010|0,0;0,4000", "-0010|0+4+P-1@0,4000", "-0010|3+0+P-1@3000,0", "-0010|3+P-1@3000,0", "-0010|4+P-1@0,4000"}),
+                     Made(r, "A1", "A2", "B1"))
+    End Sub
+
+    <Fact>
+    Public Sub J110_Circuit_label_texts()
+        Dim r As New HostRun("LAYER name=-0001 color=3", Area, AreaTitle, "LINE handle=A1 layer=-0001 color=1 start=100,100 end=2000,100",
+                             "LINE handle=A2 layer=-0001 color=3 start=100,500 end=2000,500", "LINE handle=A3 layer=-0001 start=100,900 end=2000,900",
+                             "TEXT handle=F1 color=5 pos=20000,0 height=100 text=A", "TEXT handle=F2 color=2 pos=20000,500 height=100 text=B",
+                             "TEXT handle=F3 pos=3000,3000 height=100 text=A", "TEXT handle=F4 pos=3000,4000 height=100 text=B")
+        Dim out = r.Run("qa227", "5000,100", "5000,600", "*cancel*", "qa288", "6000,6000", "qa288", "30000,30000", "qa292", "h F1 F2", "7000,7000")
+        Assert.Contains("회로문자 자동 만들기 - 작업 영역이 없습니다.", out)
+        Dim t = r.Entities().OfType(Of DBText)().Where(Function(x) x.Layer = "-Sol-E1").Select(Function(x) x.TextString & ":" & x.ColorIndex).ToArray()
+        Assert.Equal({"L1:1", "L2:2", "L1:1", "L3:3", "A:5", "B:2"}, t)
+        Assert.Equal({5, 2}, r.Entities().OfType(Of DBText)().Where(Function(x) x.Position.X = 3000).Select(Function(x) x.ColorIndex).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub J111_Riser_texts_and_crossing_values()
+        Dim r As New HostRun("LAYER name=-0002 color=2", "LAYER name=-0005 color=5", "LAYER name=-0003 color=3",
+                             "LWPOLYLINE handle=9A layer=!솔영역 color=170 closed=1 pts=0,0;10000,0;10000,10000;0,10000 xdict=9C", "DICTIONARY handle=9C owner=9A",
+                             "XRECORD owner=9C entry=ENTRY 1=3.2", "TEXT handle=9B layer=!솔영역 pos=100,9950 height=200 text=1F",
+                             "BLOCK_RECORD handle=C0 name=SW", "LWPOLYLINE owner=C0 closed=1 pts=-100,-100;100,-100;100,100;-100,100",
+                             "INSERT handle=B1 layer=-0003 block=SW pos=1000,1000 xdict=D1", "DICTIONARY handle=D1 owner=B1",
+                             "XRECORD owner=D1 entry=ENTRY 1=1.2", "XRECORD owner=D1 entry=입상 1=2+1.5",
+                             "LWPOLYLINE handle=A1 layer=-0002 pts=1050,1000;5000,1000", "LWPOLYLINE handle=A2 layer=-0005 pts=1000,5000;1000,1050",
+                             "LWPOLYLINE handle=A3 layer=-0005 pts=3000,3000;4000,3000")
+        Dim keep = {"9A", "9B", "A1", "A2", "A3", "B1"}
+        Assert.Contains("입상 문자 쓰기(전등) 완료 (2 개)", r.Run("qa274"))
+        Assert.Equal(Sorted({"-0002|2@1000,950", "-0005|2@1000,850"}), Made(r, keep))
+        r.Run("qa275")
+        Assert.Equal(Sorted({"-0002|1.2@1000,950", "-0005|1.2@1000,850"}), Made(r, keep))
+        Dim out = r.Run("qa384", "h B1 A1 A2 A3", "qa384", "h A3")
+        Assert.Contains("전기 산출 근거 만들기 완료 (확장 속성 2 개)", out)
+        Assert.Contains("전기 산출 근거 만들기 - 작업 대상 없음", out)
+        Using tr = r.Db.TransactionManager.StartTransaction()
+            Dim b1 = r.Entities().First(Function(e) e.Handle.ToString() = "B1")
+            Assert.Equal({"3.5", "3.5", "B 3"}, {"X2", "X5", "ENTRY"}.Select(Function(k) cytalia.Admin.AutoCad.ExtDict.GetEntityValue(tr, b1, k).Value).ToArray())
+            Assert.Equal("x 5", cytalia.Admin.AutoCad.ExtDict.GetEntityValue_Entry(tr, r.Entities().First(Function(e) e.Handle.ToString() = "A3")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J103_Piping_tool_forms()
+        Dim r As New HostRun("LAYER name=-0025 color=3", "LAYER name=-Sol-E1 color=2", E1, E1c, "BLOCK_RECORD handle=C1 name=V1", "CIRCLE owner=C1 center=0,0 radius=50",
+                             "INSERT handle=B1 block=V1 pos=0,0", "LINE handle=A1 start=0,0 end=1000,0", "CIRCLE handle=E2 center=6000,0 radius=100",
+                             "LINE handle=A3 layer=-0025 start=0,3000 end=8000,3000", "INSERT handle=B5 layer=-Sol-E1 block=-Sol-E1 pos=8000,3000",
+                             "INSERT handle=B6 layer=-Sol-E1 block=-Sol-E1 pos=9000,9000")
+        ' each form lists what it works on; a number typed in a row (and the run button) moves those objects to that layer
+        Dim inputs As New Dictionary(Of String, String()) From {{"qa195", {"", "1 | 2 | 5 | 1.5"}}, {"qa198", {"2 | 3 | 40"}},
+                                                             {"qa202", {"1 | 2 | 1201"}}, {"qa203", {"1 | 2 | 7"}}, {"qa199", {}}, {"qa200", {}}}
+        Dim listed As New List(Of String), status As New List(Of String)
+        For Each kv In inputs
+            r.Run(kv.Key)
+            Dim f = Modeless("frmQA" & kv.Key.Substring(2))
+            Dim g = Grid(f)
+            listed.Add(String.Join(",", Enumerable.Range(1, g.Rows - 1).Select(Function(i) CStr(g.TextMatrix(i, 1)))))
+            For Each cell In kv.Value.DefaultIfEmpty("")
+                If cell <> "" Then
+                    Dim w = cell.Split("|"c).Select(Function(x) x.Trim()).ToArray()
+                    g.TextMatrix(CInt(w(0)), CInt(w(1))) = w(2)
+                    If w.Length > 3 Then g.TextMatrix(CInt(w(0)), CInt(w(1)) + 1) = w(3)
+                End If
+                ClickItem(f, "tsbRun")
+                status.Add(Descendants(f).OfType(Of StatusStrip)().SelectMany(Function(ss) ss.Items.Cast(Of ToolStripItem)()).First(Function(it) it.Text <> "").Text)
+            Next
+            f.Close()
+        Next
+        Assert.Equal({"-Sol-E1 (2),V1 (1)", "0,-0005,반지름(100),-Sol-E1,V1", "-Sol-E1", "-Sol-E1", "True,False,False,True,True,False",
+                      "False,True,True,True,True,False,True"}, listed)
+        Assert.Equal({"작업 내용이 없습니다", "완료!", "완료!", "완료! (1 개)", "완료! (1 개)", "완료", "완료"}, status)
+        Assert.Equal(Sorted({"-0007|-Sol-E1@9000,9000", "-0040|0,3000-6000,3000", "-0040|6000,3000-8000,3000", "-1201|-Sol-E1@8000,3000",
+                             "-Sol-E1|-Sol-E1@0,3000", "-Sol-E1|-Sol-E1@6000,3000"}), Made(r, "B1", "A1", "E2"))
+        Using tr = r.Db.TransactionManager.StartTransaction()
+            Assert.Equal({"1.5", "1.5"}, r.Entities().Where(Function(e) {"B5", "B6"}.Contains(e.Handle.ToString())).Select(Function(e) cytalia.Admin.AutoCad.ExtDict.GetEntityValue_Entry(tr, e)).ToArray())
+        End Using
+    End Sub
 End Class

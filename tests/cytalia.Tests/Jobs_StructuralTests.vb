@@ -4,17 +4,17 @@ Imports Dao = Microsoft.Office.Interop.Access.Dao
 ''' <summary>J6–J23: structural drawing (columns, beams, slabs, walls, windows) through the host.</summary>
 Public Class Jobs_StructuralTests
 
-    ''' <summary>A variable dictionary (목록/변수), one list a string: "W1 X=1.2 Y=1.5"; returns the drawing line naming it.</summary>
+    ''' <summary>A variable dictionary (목록/변수/산식), one list a string: "W1 X=1.2 Y=1.5"; returns the drawing line naming it.</summary>
     Private Shared Function VarDic(ParamArray lists As String()) As String
         Dim file = Path.Combine(Path.GetTempPath(), "cytalia-tests", Guid.NewGuid().ToString("N") & ".mdb")
         Directory.CreateDirectory(Path.GetDirectoryName(file))
         Dim db = New Dao.DBEngine().CreateDatabase(file, "")
-        For Each t In {"목록:키,명칭:명칭", "변수:목록키,변수,함수,산식:목록키;변수"}
+        For Each t In {"목록:분류키,키,명칭,화면순서:명칭", "변수:목록키,키,변수,명칭,함수,산식,화면순서:목록키;변수", "산식:목록키,키,요소,부위,명칭,산식,화면순서:"}
             Dim p = t.Split(":"c), td = db.CreateTableDef(p(0))
             For Each f In p(1).Split(","c)
-                td.Fields.Append(td.CreateField(f, If(f.EndsWith("키"), Dao.DataTypeEnum.dbLong, Dao.DataTypeEnum.dbText)))
+                td.Fields.Append(td.CreateField(f, If(f.EndsWith("키") OrElse f = "화면순서", Dao.DataTypeEnum.dbLong, Dao.DataTypeEnum.dbText)))
             Next
-            Dim ix = td.CreateIndex(If(p(0) = "목록", "명칭", "목록키변수")) : ix.Fields = p(2) : td.Indexes.Append(ix)
+            If p(2) <> "" Then Dim ix = td.CreateIndex(If(p(0) = "목록", "명칭", "목록키변수")) : ix.Fields = p(2) : td.Indexes.Append(ix)
             db.TableDefs.Append(td)
         Next
         For i = 0 To lists.Length - 1
@@ -211,5 +211,210 @@ Public Class Jobs_StructuralTests
         Dim fm = System.Windows.Forms.Application.OpenForms.OfType(Of cytalia.Sol.frmWindowText)().Last()
         Assert.True(fm.Visible)
         fm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub J10_Centre_lines_between_lines_in_rectangles_and_hatches()
+        Dim r As New HostRun("LINE handle=B1 start=1300,900 end=4700,900", "LINE handle=B2 start=1300,1100 end=4600,1100",
+                             "LINE handle=B3 start=1000,0 end=1000,2000", "LINE handle=B4 start=5000,0 end=5000,2000",
+                             "LWPOLYLINE handle=A1 layer=-0005 closed=1 pts=0,3000;4000,3000;4000,3200;0,3200",
+                             "LWPOLYLINE handle=A2 layer=-0005 closed=1 pts=6000,3000;6200,3000;6200,6000;6000,6000",
+                             "LWPOLYLINE handle=A3 layer=-0005 pts=0,7000;100,7000",
+                             "HATCH handle=A4 layer=-0003 pattern=SOLID ptype=1 loop=0,8000,0;5000,8000,0;5000,8200,0;0,8200,0")
+        Dim out = r.Run("qa209", "h B1 B2 B3 B4", "qa209", "h B1 B2", "qa281", "h A1 A2 A3", "qa281", "h A3", "qa333", "h A4")
+        ' qa209: between the two parallels, from end line to end line, on DEFPOINTS
+        Assert.Equal({"1000,1000;5000,1000"}, Polys(r, "DEFPOINTS").Select(AddressOf Pts))
+        ' qa281: the long-side centre line of each rectangle (outlines move to !임시텍스트); qa333 the hatch's
+        Assert.Equal({"0,7000;100,7000", "4000,3100;0,3100", "6100,3000;6100,6000", "0,8100;5000,8100"}, Polys(r, "-0005").Select(AddressOf Pts))
+        Assert.Equal(2, Polys(r, "!임시텍스트").Count)
+        Assert.Equal({"0,8000;0,8200;5000,8200;5000,8000"}, Polys(r, "-0006").Select(AddressOf Pts))
+        Assert.Contains("옹벽 그리기 - 닫힌 폴리선이 없습니다", out)
+    End Sub
+
+    Private Shared ReadOnly FourLines As String() = {"LINE handle=C1 start=0,-100 end=3000,-100", "LINE handle=C2 start=2900,-200 end=2900,2000",
+                                                     "LINE handle=C3 start=3000,1800 end=-100,1800", "LWPOLYLINE handle=C4 pts=100,2000;100,-200"}
+
+    <Fact>
+    Public Sub J9_Closed_outline_from_lines_on_DEFPOINTS_or_the_current_layer()
+        Dim r As New HostRun({"HEADER clayer=-0009", "LAYER name=-0009 color=9"}.Concat(FourLines).ToArray())
+        r.Run("qa208", "h C1 C2 C3 C4", "qa375", "h C4 C1 C2 C3", "qa375", "*cancel*")
+        Assert.Equal({"100,-100;2900,-100;2900,1800;100,1800"}, Polys(r, "DEFPOINTS").Select(AddressOf Pts))
+        Assert.Equal({"100,1800;100,-100;2900,-100;2900,1800"}, Polys(r, "-0009").Select(AddressOf Pts))
+        Assert.True(Polys(r, "DEFPOINTS").Single().Closed)
+        ' layer 0 is off only while the command works
+        Using tr = r.Db.TransactionManager.StartTransaction()
+            Dim lt = CType(tr.GetObject(r.Db.LayerTableId, OpenMode.ForRead), LayerTable)
+            Assert.False(CType(tr.GetObject(lt("0"), OpenMode.ForRead), LayerTableRecord).IsOff)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J13_Window_mark_table_and_window_info_delete()
+        Dim r As New HostRun({"TEXT handle=B3 layer=-Sol-WD pos=0,900 height=100 text=900*2100", "TEXT handle=B4 layer=0 pos=0,1900 height=100 text=900*2100"}.
+                             Concat(WithVars("B1", "TEXT layer=-Sol-WD pos=0,0 height=100 text=1200x600", "ENTRY=W1")).
+                             Concat(WithVars("B2", "TEXT layer=-Sol-WD pos=0,500 height=100 text=1200x600", "ENTRY=W1")).ToArray())
+        r.Run("qa123", "all", "0,10000", "qa123", "", "qa124", "h B3 B4")
+        ' one row per mark and window text with its size and count, under the header
+        Dim cells = Texts(r, "!임시텍스트")
+        Assert.Equal({"창호부호", "창호문자", "가로", "세로", "개소", "900*2100", "0.9", "2.1", "1", "W1", "1200x600", "1.2", "0.6", "2"}, cells)
+        ' qa124 erases the picked -Sol-WD text only
+        Assert.Equal({"1200x600", "1200x600"}, Texts(r, "-Sol-WD"))
+        Assert.Equal({"900*2100"}, Texts(r, "0"))
+    End Sub
+
+    <Fact>
+    Public Sub J14_Lines_to_walls_and_wall_entry_from_thickness()
+        Dim r As New HostRun("LINE handle=B1 start=0,0 end=4000,0", "LWPOLYLINE handle=B2 pts=0,1000;0,3000;2000,3000", "CIRCLE handle=B3 center=0,0 radius=10",
+                             "LWPOLYLINE handle=A1 layer=-0005 pts=0,5000;3000,5000", "LWPOLYLINE handle=A2 layer=-0006 thickness=250 pts=0,6000;3000,6000")
+        Dim out = r.Run("qa39", "h A1 A2", "qa39", "h A2", "qa33", "h B1 B2 B3")
+        ' qa33: lines become -0005 polylines (circles are not taken), each labelled W1 at its middle
+        Assert.Equal({"0,0;4000,0", "0,1000;0,3000;2000,3000", "0,5000;3000,5000"}, Polys(r, "-0005").Select(AddressOf Pts).OrderBy(Function(x) x))
+        Assert.Empty(r.Entities().OfType(Of Line)())
+        Assert.Equal({"W1", "W1"}, Texts(r, "!솔부호"))
+        Assert.Contains("라인을 옹벽으로 만들기 완료! (2 개)", out)
+        ' qa39: the wall's entry is T + the thickness of the -0006 polyline
+        Using tr = r.Db.TransactionManager.StartTransaction()
+            Assert.Equal("T250", cytalia.Admin.AutoCad.ExtDict.GetEntityValue_Entry(tr, Polys(r, "-0005").Single(Function(p) p.StartPoint.Y = 5000)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J15_Beam_ends_snap_to_beams_and_columns()
+        Dim r As New HostRun("LWPOLYLINE handle=A1 layer=-0003 pts=1000,1000;8980,1000", "LWPOLYLINE handle=A2 layer=-0003 pts=9000,0;9000,6000",
+                             "LWPOLYLINE handle=A3 layer=-0003 pts=1000,3000;7500,3000", "LWPOLYLINE handle=A4 layer=-0003 pts=1000,5000;5000,5000",
+                             "LWPOLYLINE handle=A5 layer=-0003 pts=1000,4000;6000,4000",
+                             "LWPOLYLINE handle=A6 layer=-0002 closed=1 pts=0,4800;980,4800;980,5200;0,5200")
+        Dim out = r.Run("qa107", "h A3", "qa107", "h A5", "qa101", "h A1 A2 A4 A6", "qa107", "")
+        ' qa107 extends a beam to a crossing beam within 2000; qa101 snaps ends within 30 to beams and column faces
+        Assert.Equal({"1000,1000;9000,1000", "9000,0;9000,6000", "1000,3000;9000,3000", "980,5000;5000,5000", "1000,4000;6000,4000"},
+                     Polys(r, "-0003").Select(AddressOf Pts))
+        Assert.Contains("(수정 없음)", out)
+    End Sub
+
+    <Fact>
+    Public Sub J17_Section_boxes_of_walls_and_finishes()
+        Dim r As New HostRun("LINE handle=B1 layer=-0005 start=0,0 end=4000,0 thickness=3000",
+                             "LWPOLYLINE handle=B2 layer=-0005 thickness=2500 pts=0,1000;0,3000;2000,3000",
+                             "LWPOLYLINE handle=B4 layer=-0001 closed=1 thickness=2800 pts=10000,0;16000,0;16000,4000;10000,4000")
+        Dim out = r.Run("qa299", "h B1 B2", "0,10000", "qa301", "h B4", "0,20000", "qa299", "")
+        ' qa299: a length x thickness box per member, side by side on its layer
+        Assert.Equal({"0,10000;0,13000;4000,13000;4000,10000", "4000,10000;4000,12500;8000,12500;8000,10000"},
+                     Polys(r, "-0005").Where(Function(p) p.Closed).Select(AddressOf Pts))
+        ' qa301: long x short side on -0001, then one edge length x thickness box per side on -0002
+        Assert.Equal("0,20000;0,24000;6000,24000;6000,20000", Pts(Polys(r, "-0001").Last()))
+        Assert.Equal({"6000,20000;6000,22800;12000,22800;12000,20000", "12000,20000;12000,22800;16000,22800;16000,20000",
+                      "16000,20000;16000,22800;20000,22800;20000,20000", "20000,20000;20000,22800;26000,22800;26000,20000"},
+                     Polys(r, "-0002").Select(AddressOf Pts))
+        Assert.Contains("마감 만들기 완료 (5 개)", out)
+    End Sub
+
+    <Fact>
+    Public Sub J23_Boxes_with_their_texts_laid_in_a_row()
+        Dim r As New HostRun("LWPOLYLINE handle=A1 closed=1 pts=0,0;1000,0;1000,3000;0,3000", "TEXT handle=B1 pos=100,100 height=100 text=A",
+                             "LWPOLYLINE handle=A2 closed=1 pts=0,4000;2000,4000;2000,5000;0,5000", "TEXT handle=B2 pos=100,4100 height=100 text=B",
+                             "LWPOLYLINE handle=A3 pts=0,6000;500,6000")
+        Dim out = r.Run("qa469", "all", "10000,0", "qa468", "h A1 A2 B1 B2", "qa468", "h A3")
+        Dim closed = r.Entities().OfType(Of Polyline)().Where(Function(p) p.Closed).Select(AddressOf Pts).ToList()
+        ' qa468: the lower box goes to the right of the top one, its text with it; qa469 copies the row to the point
+        Assert.Equal({"2000,2000;3000,2000;3000,5000;2000,5000", "0,4000;2000,4000;2000,5000;0,5000",
+                      "12000,-3000;13000,-3000;13000,0;12000,0", "10000,-1000;12000,-1000;12000,0;10000,0"}, closed)
+        Assert.Equal({"2100,2100", "100,4100", "12100,-2900", "10100,-900"},
+                     r.Entities().OfType(Of DBText)().Select(Function(t) t.Position.X & "," & t.Position.Y))
+        Assert.Contains("박스 폴리선이 선택되지 않았습니다.", out)
+    End Sub
+
+    <Fact>
+    Public Sub J16_Columns_turned_a_quarter()
+        Dim r As New HostRun("LWPOLYLINE layer=-0002 closed=1 pts=0,0;400,0;400,600;0,600", "LWPOLYLINE layer=-0002 closed=1 pts=1000,0;1800,0;1800,200;1000,200",
+                             "LWPOLYLINE layer=-0002 closed=1 pts=3000,0;3200,0;3100,200")
+        Dim out = r.Run("qa25", "all", "qa25", "")
+        ' width and depth swap about the lower-right corner; a three-corner outline is left alone
+        Assert.Equal({"-200,400;400,400;400,0;-200,0", "1600,800;1800,800;1800,0;1600,0", "3000,0;3200,0;3100,200"}, Polys(r, "-0002").Select(AddressOf Pts))
+        Assert.Contains("기둥 돌리기 완료! (2 개)", out)
+    End Sub
+
+    <Fact>
+    Public Sub J18_Deck_beam_spacing_lines_from_LX_and_its_increment()
+        Dim r As New HostRun(VarDic("G1 LX=0.3 LY=0.6"), "XRECORD entry=LXDEFLECT 1=0.1",
+                             "LWPOLYLINE handle=A1 layer=-0003 pts=0,0;6000,0", "LWPOLYLINE handle=A2 layer=-0003 pts=0,3000;6000,3000",
+                             "LWPOLYLINE handle=A3 layer=-0006 pts=0,5000;6000,5000",
+                             "TEXT layer=!솔부호 color=3 pos=3000,0 height=200 text=G1", "TEXT layer=!솔부호 color=3 pos=3000,3000 height=200 text=G9")
+        r.Run("qa24", "all", "qa24", "")
+        ' (LX + LXDEFLECT) apart about the beam marked G1, LY high; the old -0006 line is replaced
+        Dim lines = Polys(r, "-0006")
+        Assert.Equal({200.0, -200.0}, lines.Select(Function(p) p.StartPoint.Y))
+        Assert.All(lines, Sub(p) Assert.Equal({6000.0, 600.0}, {Math.Round(p.Length), p.Thickness}))
+    End Sub
+
+    <Fact>
+    Public Sub J20_Member_heights_widths_and_levels_from_symbol_variables()
+        Dim r As New HostRun(VarDic("C1 LH=3.2 FH=0.1", "G1 LH=0.7 LW=0.4"),
+                             "LWPOLYLINE handle=A1 layer=-0002 closed=1 pts=600,1000;600,1600;1000,1600;1000,1000",
+                             "LWPOLYLINE handle=A2 layer=-0003 pts=1000,1300;7000,1300",
+                             "TEXT layer=!솔부호 color=2 pos=1000,1000 height=200 text=C1", "TEXT layer=!솔부호 color=3 pos=4000,1300 height=200 text=g1",
+                             "TEXT layer=!솔부호 color=3 pos=4000,5000 height=200 text=G1")
+        Dim out = r.Run("qa30", "all", "qa30", "")
+        Dim col = Polys(r, "-0002").Single(), beam = Polys(r, "-0003").Single()
+        Assert.Equal({3200.0, 100.0}, {col.Thickness, col.Elevation})
+        Assert.Equal({700.0, 400.0}, {beam.Thickness, beam.ConstantWidth})
+        Assert.Contains("완료! (1,1,0,0 개)", out)
+    End Sub
+
+    <Fact>
+    Public Sub J22_Closed_shapes_stood_on_their_longest_edge()
+        Dim r As New HostRun("LWPOLYLINE closed=1 pts=0,0;1000,1000;0,2000;-1000,1000", "LWPOLYLINE closed=1 pts=3000,0;5000,500;5000,1500;3000,1000",
+                             "LWPOLYLINE pts=0,6000;500,6000")
+        Dim out = r.Run("qa424", "all", "qa424", "")
+        Dim ps = r.Entities().OfType(Of Polyline)().ToList()
+        ' the longest edge turns horizontal about the centroid; open polylines stay
+        Dim diamond = ps(0)
+        Assert.Equal(diamond.GetPoint2dAt(0).Y, diamond.GetPoint2dAt(1).Y, 6)
+        Assert.Equal(diamond.GetPoint2dAt(1).X, diamond.GetPoint2dAt(2).X, 6)
+        Assert.Equal(ps(1).GetPoint2dAt(0).Y, ps(1).GetPoint2dAt(1).Y, 6)
+        Assert.Equal("0,6000;500,6000", Pts(ps(2)))
+        Assert.Contains("도형 바로 세우기 완료! (2 개)", out)
+    End Sub
+
+    ''' <summary>Runs a member-composition command, types into its grid (the user's cell edits) and clicks Run; returns the loaded grid rows.</summary>
+    Private Shared Function ComposeForm(r As HostRun, cmd As String, ParamArray cells As String()) As List(Of String)
+        r.Run(cmd)
+        For k = 1 To 10 : System.Windows.Forms.Application.DoEvents() : Next
+        Dim fm = System.Windows.Forms.Application.OpenForms.OfType(Of System.Windows.Forms.Form)().Last()
+        Dim grid = CType(fm.Controls.Find("grdList", True).Single(), C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)
+        Dim rows = Enumerable.Range(1, grid.Rows - 1).Select(Function(i) String.Join("|", Enumerable.Range(1, grid.Cols - 1).Select(Function(c) grid.TextMatrix(i, c)))).ToList()
+        For Each c In cells   ' "row,col=value"
+            Dim rc = c.Split("="c)(0).Split(","c)
+            grid.TextMatrix(CInt(rc(0)), CInt(rc(1))) = c.Split("="c)(1)
+        Next
+        CType(fm.Controls.Find("ts", True).Single(), System.Windows.Forms.ToolStrip).Items("tsbRun").PerformClick()
+        fm.Close()
+        Return rows
+    End Function
+
+    <Fact>
+    Public Sub J19_Member_composition_forms_write_labels_thickness_and_entry()
+        Dim r As New HostRun(VarDic("C1 CX=0.4", "G1 X=1", "S1 X=1", "W1 X=1"), "LAYER name=-0002 color=2", "LAYER name=-0003 color=3",
+                             "LAYER name=-0004 color=4", "LAYER name=-0005 color=5", "LAYER name=!솔부호 color=7",
+                             "LWPOLYLINE handle=A1 layer=-0002 closed=1 pts=600,1000;600,1600;1000,1600;1000,1000",
+                             "LWPOLYLINE handle=A2 layer=-0002 closed=1 pts=5600,1000;5600,1600;6000,1600;6000,1000",
+                             "LWPOLYLINE handle=A3 layer=-0003 pts=1000,-1000;7000,-1000",
+                             "LWPOLYLINE handle=A4 layer=-0004 closed=1 pts=0,2000;4000,2000;4000,5000;0,5000",
+                             "LWPOLYLINE handle=A5 layer=-0005 pts=0,8000;5000,8000", "LWPOLYLINE handle=A6 layer=-0005 pts=0,9000;5000,9000",
+                             "TEXT handle=B1 layer=!솔부호 color=2 pos=1000,1000 height=200 text=C1",
+                             "TEXT handle=B2 layer=!솔부호 color=3 pos=4000,-1000 height=200 text=G1",
+                             "TEXT handle=B3 layer=!솔부호 color=4 pos=2000,3500 height=200 text=S1",
+                             "TEXT handle=B4 layer=!솔부호 color=5 pos=2500,8000 height=200 text=W1")
+        ' each form lists its members (top-left first) with the label found on them
+        Assert.Equal({"C1|0|", "|0|"}, ComposeForm(r, "qa204", "1,2=3.2", "2,1=C2", "2,2=2.8", "2,3=5"))
+        Assert.Equal({"G1|"}, ComposeForm(r, "qa205", "1,2=7"))
+        Assert.Equal({"S1|"}, ComposeForm(r, "qa206", "1,2=8"))
+        ' a wall row without a label is left alone even with a thickness typed
+        Assert.Equal({"|0|", "W1|0|"}, ComposeForm(r, "qa207", "1,2=0.2", "2,1=W2", "2,2=0.25"))
+        Dim byHandle = r.Entities().ToDictionary(Function(e) e.Handle.Value)
+        Assert.Equal({3200.0, 2800.0, 250.0, 0.0}, {&HA1, &HA2, &HA5, &HA6}.Select(Function(h) CType(byHandle(h), Polyline).Thickness))
+        Using tr = r.Db.TransactionManager.StartTransaction()
+            Assert.Equal({"5", "7", "8"}, {&HA2, &HA3, &HA4}.Select(Function(h) cytalia.Admin.AutoCad.ExtDict.GetEntityValue_Entry(tr, byHandle(h))))
+        End Using
+        Assert.Equal({"C1", "C2", "G1", "S1", "W2"}, Texts(r, "!솔부호").OrderBy(Function(t) t))
     End Sub
 End Class

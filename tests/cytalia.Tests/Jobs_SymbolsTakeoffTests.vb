@@ -167,21 +167,43 @@ Public Class Jobs_SymbolsTakeoffTests
                        "INSERT INTO 산식 (목록키, 요소, 부위, 명칭, 산식, 화면순서) VALUES (1, 'E1', '배관', '관', 'BASE*K', 1)",
                        "INSERT INTO 산식 (목록키, 요소, 명칭, 산식, 화면순서) VALUES (2, 'E1', '관', 'BASE+1', 1)",
                        "INSERT INTO 산식 (목록키, 요소, 명칭, 산식, 화면순서) VALUES (3, 'E2', '엘보', '1', 1)",
-                       "INSERT INTO 산식 (목록키, 요소, 명칭, 산식, 화면순서) VALUES (4, 'E2', '티', '2', 1)"}
-        MakeMdb(Path.Combine(dir, "var.mdb"), {"CREATE TABLE 목록 (분류키 INTEGER, 키 INTEGER, 명칭 TEXT, 화면순서 INTEGER)",
+                       "INSERT INTO 산식 (목록키, 요소, 명칭, 산식, 화면순서) VALUES (4, 'E2', '티', '2', 1)",
+                       "INSERT INTO 목록 (키, 명칭) VALUES (5, 'C1')", "INSERT INTO 목록 (키, 명칭) VALUES (6, 'G1')",
+                       "INSERT INTO 목록 (키, 명칭) VALUES (7, 'S1')", "INSERT INTO 목록 (키, 명칭) VALUES (8, 'W1')",
+                       "INSERT INTO 산식 (목록키, 요소, 명칭, 산식, 화면순서) VALUES (5, 'E1', '콘크리트', '2', 1)",
+                       "INSERT INTO 산식 (목록키, 요소, 명칭, 산식, 화면순서) VALUES (6, 'E1', '콘크리트', 'ENTRY*2', 1)",
+                       "INSERT INTO 산식 (목록키, 요소, 명칭, 산식, 화면순서) VALUES (7, 'E1', '콘크리트', '4', 1)",
+                       "INSERT INTO 산식 (목록키, 요소, 명칭, 산식, 화면순서) VALUES (8, 'E1', '콘크리트', '5', 1)"}
+        Const groups = "CREATE TABLE 분류 (키 COUNTER, 명칭 TEXT, 화면순서 INTEGER)"
+        Const lists = "CREATE TABLE 목록 (분류키 INTEGER, 키 INTEGER, 명칭 TEXT, 화면순서 INTEGER)"
+        MakeMdb(Path.Combine(dir, "var.mdb"), {groups, lists,
                 "CREATE UNIQUE INDEX [목록.명칭] ON 목록 (명칭)",
                 "CREATE TABLE 변수 (키 COUNTER, 목록키 INTEGER, 변수 TEXT, 명칭 TEXT, 함수 TEXT, 산식 TEXT, 화면순서 INTEGER)",
                 "CREATE INDEX [변수.목록키화면순서] ON 변수 (목록키, 화면순서)",
                 "CREATE TABLE 산식 (키 COUNTER, 목록키 INTEGER, 요소 TEXT, 부위 TEXT, 명칭 TEXT, 산식 TEXT, 화면순서 INTEGER)",
                 "CREATE INDEX [산식.목록키화면순서] ON 산식 (목록키, 화면순서)", "CREATE INDEX [산식.요소] ON 산식 (요소)"}.Concat(sqlList))
-        MakeMdb(Path.Combine(dir, "san.mdb"), {"CREATE TABLE 사전 (목록키 INTEGER, 자재코드 TEXT, 명칭 TEXT, 규격 TEXT, 단위 TEXT, 요소 TEXT, 색상 INTEGER, 산식 TEXT, 속성 TEXT, 화면순서 INTEGER)",
+        MakeMdb(Path.Combine(dir, "san.mdb"), {groups, lists, "CREATE TABLE 사전 (목록키 INTEGER, 자재코드 TEXT, 명칭 TEXT, 규격 TEXT, 단위 TEXT, 요소 TEXT, 색상 INTEGER, 산식 TEXT, 속성 TEXT, 화면순서 INTEGER)",
                 "CREATE UNIQUE INDEX [사전.요소색상] ON 사전 (요소, 색상)",
                 "INSERT INTO 사전 (자재코드, 명칭, 규격, 단위, 요소, 색상) VALUES ('10001', '강관', '50A', 'm', 'E1', 255)",
-                "INSERT INTO 사전 (자재코드, 명칭, 규격, 단위, 요소, 색상) VALUES ('10002', '엘보', '50A', 'EA', 'E2', 255)"})
+                "INSERT INTO 사전 (자재코드, 명칭, 규격, 단위, 요소, 색상) VALUES ('10002', '엘보', '50A', 'EA', 'E2', 255)",
+                "INSERT INTO 사전 (자재코드, 요소, 색상) VALUES ('P1', 'E-0050', 256)", "INSERT INTO 사전 (자재코드, 요소, 색상) VALUES ('P2', 'L0050', 256)",
+                "INSERT INTO 사전 (자재코드, 요소, 색상) VALUES ('P1', 'L0050', 255)"})
+        ' The project file: the shipped template with a fitting P1 (2 welds M1 each) and a pipe P2.
+        Dim work = Path.Combine(dir, "work.mdb")
+        File.Copy(Path.Combine(Path.GetDirectoryName(GetType(cytalia.InitCad.AppInitialize).Assembly.Location), "공사", "공사.mdb"), work)
+        Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(work)
+        For Each q In {"INSERT INTO 산목 (경로명, 자재코드, 명칭, 규격, 단위, 화면순서) VALUES ('', 'P1', '엘보', '50A', 'EA', 1)",
+                       "INSERT INTO 산목 (경로명, 자재코드, 명칭, 규격, 단위, 화면순서) VALUES ('', 'P2', '강관', '50A', 'm', 2)",
+                       "INSERT INTO 산목 (경로명, 자재코드, 수량, 화면순서) VALUES ('\P1\', 'M1', 2, 1)",
+                       "INSERT INTO 사전 (자재코드, 명칭, 규격, 단위) VALUES ('M1', '용접', '50A', '개소')"}
+            db.Execute(q)
+        Next
+        db.Close()
         Return New HostRun(members.Concat({"LWPOLYLINE layer=!솔영역 color=170 closed=1 pts=-500,-1000;9000,-1000;9000,4000;-500,4000",
                 "TEXT layer=!솔영역 pos=0,3950 height=200 text=1층",
                 "XRECORD handle=FF1 entry=SOLCAD_MDBFILE_VARDIC 1=""" & Path.Combine(dir, "var.mdb") & """",
-                "XRECORD handle=FF2 entry=SOLCAD_MDBFILE_ENTRYDIC 1=""" & Path.Combine(dir, "san.mdb") & """"}).ToArray())
+                "XRECORD handle=FF2 entry=SOLCAD_MDBFILE_ENTRYDIC 1=""" & Path.Combine(dir, "san.mdb") & """",
+                "XRECORD handle=FF3 entry=SOLCAD_FILE_WORK 1=""" & work & """"}).ToArray())
     End Function
 
     Private Shared Sub MakeMdb(file As String, sql As IEnumerable(Of String))
@@ -222,19 +244,97 @@ Public Class Jobs_SymbolsTakeoffTests
         Assert.Equal(2, r.Entities().OfType(Of Polyline)().Count(Function(p) p.Layer = "!솔박스"))
     End Sub
 
-    <Fact>
-    Public Sub J34_J37_Pipe_fitting_take_off_boxes()
-        Dim fittings = {"BLOCK_RECORD handle=C0 name=-Sol-E1", "LWPOLYLINE owner=C0 closed=1 pts=-50,-50;50,-50;50,50;-50,50",
+    Private Shared ReadOnly Fittings As String() = {"BLOCK_RECORD handle=C0 name=-Sol-E1", "LWPOLYLINE owner=C0 closed=1 pts=-50,-50;50,-50;50,50;-50,50",
                        "INSERT layer=-Sol-E1 block=-Sol-E1 pos=1000,0", "LINE layer=-0050 start=0,0 end=1000,0",
                        "LINE layer=-0050 start=1000,0 end=1000,1000", "INSERT layer=-Sol-E1 block=-Sol-E1 pos=3000,0",
                        "LINE layer=-0050 start=2000,0 end=3000,0", "LINE layer=-0040 start=3000,0 end=4000,0",
                        "LINE layer=-0040 start=3000,0 end=3000,1000"}
+
+    <Fact>
+    Public Sub J34_J37_Pipe_fitting_take_off_boxes()
         For Each cmd In {"qa150", "qa211", "qa98|qa13"}
-            Dim r = TakeoffRun(fittings)
+            Dim r = TakeoffRun(Fittings)
             For Each c In cmd.Split("|"c)
                 r.Run(c, "-600,-600", "8900,3000")
             Next
             Assert.Equal({"<E-0050-0050^(없음)>E2[1]", "<T-0050-0050-0040^(없음)>E2[2]"}, Boxes(r))
         Next
+    End Sub
+    <Fact>
+    Public Sub J36_Pipe_fitting_boxes_from_the_project_items()
+        Dim r = TakeoffRun(Fittings)
+        r.Run("qa98", "-600,-600", "8900,3000", "qa99", "", "qa99", "all")
+        Assert.Equal({"<E-0050-0050^엘보>E-0050-0050[1]", "<L0050^강관>L0050[1]", "<L0050^강관>L0050[1]", "<L0050^강관>L0050[1]"},
+                     Boxes(r).OrderBy(Function(x) x, StringComparer.Ordinal))
+        r.Run("qa100", "all")
+        Assert.Equal({"<E-0050-0050^용접>M1[2]"}, Boxes(r))
+        r.Run("qa108", "all")
+        Assert.Equal({"<E-0050-0050^엘보>E-0050-0050[1]"}, Boxes(r))
+    End Sub
+
+    <Fact>
+    Public Sub J35_Take_off_boxes_by_symbol_and_colour()
+        Dim r = TakeoffRun("LINE layer=-0050 start=0,0 end=1000,0", "LINE layer=-0050 start=0,500 end=2000,500")
+        r.Run("qa51", "-600,-600", "8900,3000", "qa54", "", "qa54", "all")
+        Assert.Equal({"<L0050^엘보>L0050[1]", "<L0050^엘보>L0050[2]"}, Boxes(r))
+        r.Run("qa78", "all")
+        Assert.Equal({"<L0050^용접>M1[2]", "<L0050^용접>M1[2*2]"}, Boxes(r))
+    End Sub
+
+    <Fact>
+    Public Sub J31_Structural_take_off_texts_for_members()
+        Dim r = TakeoffRun("LWPOLYLINE layer=-0002 closed=1 pts=0,0;400,0;400,400;0,400",
+                           "LWPOLYLINE handle=A2 layer=-0003 pts=1000,0;5000,0 xdict=C2", "DICTIONARY handle=C2 owner=A2",
+                           "XRECORD handle=D2 owner=C2 entry=ENTRY 1=3",
+                           "LWPOLYLINE layer=-0004 closed=1 pts=0,1000;2000,1000;2000,3000;0,3000",
+                           "LWPOLYLINE layer=-0005 pts=6000,0;6000,4000")
+        r.Run("qa8", "all", "qa7", "all", "qa11", "all")
+        Assert.Equal({"<S1^(없음)>E1[4]", "<G1^(없음)>E1[3*2]"}, Boxes(r))
+        r.Run("qa12", "all", "qa10", "")
+        Assert.Equal({"<C1^(없음)>E1[2]", "<S1^(없음)>E1[4]", "<G1^(없음)>E1[3*2]", "<W1^(없음)>E1[5]"}, Boxes(r))
+        Dim out = r.Run("qa10", "all")
+        Assert.EndsWith("구조통합부재(기둥/보/슬래브) 산출텍스트 뿌리기 완료! (4)", out.TrimEnd())
+        Assert.Equal(4, Boxes(r).Length)
+        Assert.Equal(4, r.Entities().OfType(Of Polyline)().Count(Function(p) p.Layer = "!솔박스"))
+    End Sub
+
+    <Fact>
+    Public Sub J44_Length_and_area_list()
+        Dim r As New HostRun("LINE layer=-0101 start=0,0 end=1000,0", "LWPOLYLINE layer=-0102 closed=1 pts=0,1000;2000,1000;2000,2000;0,2000",
+                             "CIRCLE layer=0 center=5000,0 radius=1000", "TEXT layer=0 pos=0,0 height=200 text=x")
+        r.Run("qa134", "", "qa134", "all", "*cancel*", "qa134", "all", "0,-2000")
+        Dim table = Rows(r, "!임시텍스트")
+        Assert.Equal({"번호", "레이어", "객체", "길이", "면적", "1", "-0101", "LINE", "1", "2", "-0102", "LWPOLYLINE", "6", "2",
+                      "3", "0", "CIRCLE", "6.283", "3.142", "합계", "13.283", "5.142"}, table)
+    End Sub
+
+    <Fact>
+    Public Sub J38_Whole_drawing_take_off_over_all_work_areas()
+        Dim layers = {"LAYER name=-0101", "LAYER name=-0102", "LAYER name=-0050", "LAYER name=-0040", "LAYER name=-Sol-E1", "LAYER name=!솔영역"}
+        Dim r = TakeoffRun(layers.Concat({"LINE layer=-0101 start=0,0 end=1000,0", "LWPOLYLINE layer=-0102 pts=0,1000;1000,1000;1000,2500"}).ToArray())
+        r.Run("qa267", "qa267")
+        Assert.Equal({"L0101", "P0102"}, Rows(r, "!솔부호").OrderBy(Function(x) x).ToArray())
+        Assert.Equal({"<L0101^배관>E1[1*3]", "<P0102^(없음)>E1[2.5+1]"}, Boxes(r))
+        r = TakeoffRun(layers.Concat(Fittings).ToArray())
+        r.Run("qa268", "qa269")
+        Assert.Equal({"<E-0050-0050^(없음)>E2[1]", "<T-0050-0050-0040^(없음)>E2[2]"}, Boxes(r))
+        Assert.Equal(8, Rows(r, "!솔부호").Length)
+        r = TakeoffRun(layers.Concat({"LAYER name=-0003", "LWPOLYLINE layer=-0003 pts=1000,0;5000,0"}).ToArray())
+        r.Run("qa5", "all", "qa270", "qa270")
+        Assert.Equal({"<G1^(없음)>E1[0*2]"}, Boxes(r))
+        Dim out = New HostRun("LINE layer=0 start=0,0 end=10,0").Run("qa270")
+        Assert.Contains("솔영역이 없습니다", out)
+    End Sub
+
+    <Fact>
+    Public Sub J30_Check_symbols_in_the_variable_dictionary()
+        Dim r = TakeoffRun("TEXT handle=A1 layer=!솔부호 color=3 pos=0,0 height=200 text=G1",
+                           "TEXT handle=A2 layer=!솔부호 color=3 pos=1000,0 height=200 text=g9",
+                           "TEXT handle=A3 layer=!솔부호 color=2 pos=2000,0 height=200 text=C7",
+                           "TEXT handle=A4 layer=!솔부호 color=2 pos=3000,0 height=200 text=C1")
+        Dim out = r.Run(":select h A1 A4", "qa36", "qa36", "", "qa36", "all", ":click OK")
+        Assert.Contains("부호 변수사전 확인 (전부 존재합니다)", out)
+        Assert.Contains("부호 변수사전 확인 (2 개가 존재하지 않습니다)", out)
+        Assert.Contains("C7,G9 (OK)", out)
     End Sub
 End Class

@@ -1,4 +1,4 @@
-Imports System.Math
+﻿Imports System.Math
 Imports System.Runtime.InteropServices
 Imports cytalia.RalriLia.CADApp
 Imports cytalia.Common.Extensions
@@ -330,6 +330,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             ElseIf SanItem.Hash.ContainsKey(Row.Item1) Then
                 SanItem.List(SanItem.Hash(Row.Item1)).SanQty += Qty
             Else
+                If Not _MasterDicHash.ContainsKey(Row.Item1) Then SetMasterDicAdd(Row.Item1)
                 SanItem.List.Add(New _SanCodeSet With {.Code = Row.Item1, .SanQty = Qty})
                 SanItem.Hash.Add(Row.Item1, SanItem.List.Count - 1)
             End If

@@ -1,4 +1,4 @@
-Imports Microsoft.Office.Interop
+﻿Imports Microsoft.Office.Interop
 Imports ICSharpCode.SharpZipLib
 Imports cytalia.RalriLia.GlobalSolCAD
 Imports cytalia.Admin
@@ -30,7 +30,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
     Private _SymBolList As List(Of _SymbolText)
     Private _SymbolBoxList As List(Of _SymbolBox)
     Private _SumMaxLevel As Integer = -1
-    Private _LevelHash As Dictionary(Of Integer, Integer) '칼라*-1 => 레벨
+    Private _LevelHash As Dictionary(Of Object, Integer) '칼라*-1 => 레벨
     Private _LevelList As List(Of _Level)
 
     Private _MasterSanCodeHash As Dictionary(Of String, String) '산출부호 => 산출목표부호
@@ -316,15 +316,16 @@ Partial Friend Class cCmd_AreaBoxNordatoText
     ''' </summary>
     Private Sub ReadySymbolList(ByVal Trans As Transaction,
                                 ByVal SolSizeTextSels As SelectionSet)
-        _LevelHash = New Dictionary(Of Integer, Integer)
+        _LevelHash = New Dictionary(Of Object, Integer)
         For Each Sym As SelectedObject In SolSizeTextSels
             Dim SolSizeText As DBText = DirectCast(Trans.GetObject(Sym.ObjectId, OpenMode.ForRead), DBText)
             ' Color 256 (ByLayer) shares the 255 slot, so both count as one color level.
             Dim ColorIndex As Integer = If(SolSizeText.ColorIndex = 256, 255, SolSizeText.ColorIndex) '램덤칼라처리
-            If Not _LevelHash.ContainsKey(ColorIndex) Then
-                _LevelHash.Add(ColorIndex, -1)
-            End If
             Dim SymbolText As New _SymbolText(SolSizeText, Trans, _ExcelOption)
+            Dim Key As Object = If(_ExcelOption = ExcelOption.ComplexPerEntry, CObj(SymbolText.Entry), ColorIndex)
+            If Not _LevelHash.ContainsKey(Key) Then
+                _LevelHash.Add(Key, -1)
+            End If
             _SymBolList.Add(SymbolText)
         Next
     End Sub

@@ -150,7 +150,7 @@ Namespace RalriLia
 
             End Select
 
-            If RectInfo Is Nothing = True Then Exit Sub
+            If RectList Is Nothing AndAlso RectInfo Is Nothing = True Then Exit Sub
 
 
             If RectList Is Nothing Then
@@ -1304,7 +1304,10 @@ Namespace RalriLia
             ' With no ids, the hatch is left appended to the space with no pattern and no loops.
             If HatchObjects Is Nothing = True Then Exit Sub
 
+            ' SetDatabaseDefaults puts the hatch on the current layer; the layer the caller chose is kept.
+            Dim HatchLayer As String = sHatch.Layer
             sHatch.SetDatabaseDefaults()
+            sHatch.Layer = HatchLayer
 
             sHatch.SetHatchPattern(sHatchPatternType, sHatchPatternTypeString)
 
@@ -1326,7 +1329,10 @@ Namespace RalriLia
 
             If HatchObjects Is Nothing = True Then Exit Sub
 
+            ' SetDatabaseDefaults puts the hatch on the current layer; the layer the caller chose is kept.
+            Dim HatchLayer As String = sHatch.Layer
             sHatch.SetDatabaseDefaults()
+            sHatch.Layer = HatchLayer
 
             sHatch.SetHatchPattern(sHatchPatternType, sHatchPatternTypeString)
 

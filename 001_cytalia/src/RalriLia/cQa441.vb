@@ -113,7 +113,6 @@ Public Class cQa441
                 Next
 
                 '### 삭제
-                Common.AutoCad.Erase.ObjectIds(mEditor, mTransaction, mRemoveObjectIds)
                 ' Any exception before this point skips Commit, and the transaction is discarded
                 ' on dispose, so no block, layer or erase is kept.
                 mTransaction.Commit()

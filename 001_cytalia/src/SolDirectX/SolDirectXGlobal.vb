@@ -87,9 +87,9 @@ Module SolDirectXGlobal
         Return New Vector3(CSng(Point.X + Length * Math.Cos(Radian)), CSng(Point.Y + Length * Math.Sin(Radian)), Point.Z)
     End Function
 
-    ''' <summary>Point1 → Point2 → Point3 이 시계방향으로 꺾이면 True</summary>
+    ''' <summary>Point1 → Point2 → Point3 이 (화면 좌표, Y 아래로) 시계방향으로 꺾이면 True: 도면 좌표로는 Point3 이 진행 방향의 왼쪽</summary>
     Public Function gfClockWiseCheck(ByVal Point1 As Vector3, ByVal Point2 As Vector3, ByVal Point3 As Vector3) As Boolean
-        Return (Point2.X - Point1.X) * (Point3.Y - Point1.Y) - (Point2.Y - Point1.Y) * (Point3.X - Point1.X) < 0
+        Return (Point2.X - Point1.X) * (Point3.Y - Point1.Y) - (Point2.Y - Point1.Y) * (Point3.X - Point1.X) > 0
     End Function
 
     ' 두 선분의 교점 매개변수 (선분 A 위, 평행이면 NaN)

@@ -1,0 +1,231 @@
+Imports System.Windows.Forms
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.AutoCAD.Windows
+
+''' <summary>J145–J164: geometry repair, blocks, dialogs and menus, and the commands another program calls, through the host.</summary>
+Public Class Jobs_ToolsDialogsTests
+
+    Private Shared ReadOnly AppDir As String = Path.GetDirectoryName(GetType(cytalia.InitCad.AppInitialize).Assembly.Location)
+
+    Private Shared Function Lines(r As HostRun, file As String) As String()
+        r.Run(":save " & Path.Combine(r.Folder, file))
+        Return IO.File.ReadAllLines(Path.Combine(r.Folder, file)).Where(Function(l) Not l.StartsWith("LAYER") AndAlso Not l.StartsWith("STYLE") AndAlso Not l.StartsWith("LTYPE") AndAlso Not l.StartsWith("DICTIONARY") AndAlso Not l.StartsWith("HEADER")).ToArray()
+    End Function
+
+    Private Shared Function T(ParamArray v As String()) As String
+        Return String.Join(vbTab, v)
+    End Function
+
+    Private Shared Function Palette(name As String) As PaletteSet
+        Return Application.OpenForms.OfType(Of PaletteSet)().Last(Function(p) p.Name = name)
+    End Function
+
+    <Fact>
+    Public Sub J154_QA_menu_and_user_button_palettes_run_their_commands()
+        File.WriteAllText(Path.Combine(AppDir, "SolNetApiUserMenu.txt"), "|그리기" & vbCrLf & "qa393:닫기" & vbCrLf & "qa394" & vbCrLf, Text.Encoding.GetEncoding(949))
+        File.WriteAllText(Path.Combine(AppDir, "SolNetApiUserButton2.txt"), "|탭A" & vbCrLf & "qa393,qa394" & vbCrLf & "|탭B" & vbCrLf & "qa186" & vbCrLf, Text.Encoding.GetEncoding(949))
+        File.Delete(Path.Combine(AppDir, "SolNetApiUserButton3.txt"))
+        Dim r As New HostRun("LWPOLYLINE handle=A1 layer=-0004 pts=0,0;10,0;10,10;0,0")
+        r.Run("qa", "qav2", "qav3", "qa221", "qamenu", ":click btnCancel")
+        Dim menu = Palette("QA").Controls(0)
+        Dim list = CType(menu.Controls.Find("tc", True)(0), TabControl).TabPages(0).Controls.OfType(Of ListView)().Single()
+        Assert.Equal({"qa393", "qa394"}, list.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        Assert.Equal("닫기", list.Items(0).SubItems(1).Text)
+        Dim qav2 = Palette("QAV2")
+        Assert.Equal(2, qav2.Count)
+        Assert.Equal(0, Palette("QAV3").Count)
+        Assert.Equal(6, Palette("QA221").Count)
+        ' a user button hands its command to the command line: qa393 then closes the picked polyline
+        Dim btn = qav2.Controls.Find("btn1", True).OfType(Of Button)().Single()
+        Assert.Equal("qa393", btn.Tag)
+        btn.PerformClick()
+        r.Run("h A1")
+        Assert.True(CType(r.Entities()(0), Polyline).Closed)
+    End Sub
+
+    <Fact>
+    Public Sub J145_Polyline_repair_elevation_width_close_open_convert_and_overlaps()
+        Dim r As New HostRun("LWPOLYLINE handle=A1 layer=-0004 elevation=5 swidths=2,2,2,2,2 ewidths=2,2,2,2,2 pts=0,0;100,0;100,50;0,50;0,0",
+                             "LWPOLYLINE handle=A2 layer=-0004 closed=1 pts=200,0;300,0;300,50;200,50",
+                             "LWPOLYLINE handle=B0 layer=0 elevation=7 pts=0,500;10,500", "LWPOLYLINE handle=B1 layer=0 pts=5,5;5,5",
+                             "POLYLINE2D handle=A3 layer=-0005 pts=0,100;50,100;50,150",
+                             "LINE handle=A6 layer=-0003 start=700,0 end=800,0", "LINE handle=A7 layer=-0003 start=800,0 end=700,0",
+                             "LINE handle=AA layer=-0003 start=720,0 end=750,0")
+        Dim out = r.Run("qa186", "h A1 A2 B0", "qau", "h A1", "qaerrip", "qa451", "h A3", "qa393", "", "qa393", "h A1 A2", "qa394", "h A2", "qa360", "h A6 A7 AA")
+        Assert.Contains("고도 0 값으로 수정 완료! (2 개)", out)
+        Assert.Contains(" - 삭제 1 개: 선(또는 호)가 없음,", out)
+        Assert.Contains("폴리선 닫기 완료! (1 개)", out)
+        Assert.Equal({"LWPOLYLINE handle=A1 owner=B layer=-0004 pts=0,0;100,0;100,50;0,50;0,0 closed=1",
+                      "LWPOLYLINE handle=A2 owner=B layer=-0004 pts=200,0;300,0;300,50;200,50;200,0",
+                      "LWPOLYLINE handle=A3 owner=B layer=-0005 pts=0,100;50,100;50,150",
+                      "LINE handle=A6 owner=B layer=-0003 start=700,0,0 end=800,0,0",
+                      "LINE handle=AA owner=B layer=-0003 start=720,0,0 end=750,0,0",
+                      "LWPOLYLINE handle=B0 owner=B pts=0,500;10,500 elevation=7"}, Lines(r, "o.txt").Where(Function(l) Not l.StartsWith("BLOCK")))
+    End Sub
+
+    <Fact>
+    Public Sub J146_Circles_arcs_ellipses_and_lines_become_polylines()
+        Dim r As New HostRun("CIRCLE handle=A4 layer=-0003 center=500,500 radius=50", "CIRCLE handle=A1 layer=0 center=0,0 radius=5",
+                             "ARC handle=A5 layer=-0003 center=600,500 radius=50 startangle=0 endangle=90",
+                             "ELLIPSE handle=A9 layer=-0003 center=900,500 major=100,0,0 ratio=0.5",
+                             "LINE handle=A6 layer=-0003 start=700,0 end=800,0", "ARC handle=A7 layer=-0003 center=800,50 radius=50 startangle=270 endangle=90")
+        Dim out = r.Run("qa111", "h A1", "qa111", "h A4 A5", "qa149", "h A9", "qa185", "h A6 A7")
+        Assert.Contains("0 found", out)
+        Dim pl = r.Entities().OfType(Of Polyline)().ToList()
+        Assert.Equal({"A1"}, r.Entities().Where(Function(e) Not TypeOf e Is Polyline).Select(Function(e) e.Handle.ToString()))
+        Assert.True(pl(0).Closed) : Assert.Equal(Math.PI * 100, pl(0).Length, 6)
+        Assert.Equal(Math.PI * 25, pl(1).Length, 6)
+        Assert.True(pl(2).Closed) : Assert.True(pl(2).NumberOfVertices > 8)
+        Assert.Equal({100.0, Math.Round(Math.PI * 50, 6)}, pl.Skip(3).Select(Function(p) Math.Round(p.Length, 6)))
+        Assert.All(pl, Sub(p) Assert.Equal("-0003", p.Layer))
+    End Sub
+
+    <Fact>
+    Public Sub J148_J149_Cross_lines_in_boxes_and_lines_switching_layer_number()
+        Dim r As New HostRun("LWPOLYLINE handle=A2 layer=-0004 closed=1 pts=200,0;300,0;300,50;200,50",
+                             "LWPOLYLINE handle=A3 layer=-0009 closed=1 pts=0,0;0,40;60,40;60,0")
+        r.Run("qa324", "h A2 A3", "qa325", "h A2", "qa326", "h A3", "qa326", "")
+        Assert.Equal({"-0004 200,25 300,25", "-0004 0,20 60,20", "-0005 250,50 250,0", "-0004 0,20 60,20", "-0005 30,40 30,0"},
+                     r.Entities().OfType(Of Line)().Select(Function(l) $"{l.Layer} {l.StartPoint.X},{l.StartPoint.Y} {l.EndPoint.X},{l.EndPoint.Y}"))
+        Dim out = r.Run("qa383", "0,1000", "3", "100,1000", "12345", "100,1100", "")
+        Assert.Contains("현재 도면층은 '-0003' 입니다", out)
+        Assert.Contains("선 그리기 - 번호 레이어 범위 초과!", out)
+        Assert.Equal(2, r.Entities().OfType(Of Line)().Count(Function(l) l.StartPoint.Y >= 1000))
+        Assert.Equal("-0003", CType(r.Db.Clayer.GetObject(OpenMode.ForRead), LayerTableRecord).Name)
+    End Sub
+
+    <Fact>
+    Public Sub J150_Blocks_create_circle_block_insertion_point_byblock_rotate_and_icons()
+        Dim r As New HostRun("BLOCK_RECORD handle=B1 name=BK origin=0,0,0", "CIRCLE owner=B1 layer=-0003 color=1 center=10,10 radius=5",
+                             "INSERT handle=E1 layer=-0003 block=BK pos=100,100", "CIRCLE handle=A4 layer=-0003 center=500,500 radius=50",
+                             "LINE handle=A6 layer=-0003 start=400,0 end=600,0", "TEXT handle=A8 layer=-0003 pos=0,300 height=10 text=T",
+                             "CIRCLE handle=C4 layer=-0009 center=2000,500 radius=50", "TEXT handle=C8 layer=0 pos=2000,500 halign=4 align=2000,500 height=10 text=3",
+                             "LWPOLYLINE handle=C2 layer=-0009 closed=1 pts=1950,-50;2050,-50;2050,50;1950,50", "TEXT handle=C9 layer=0 pos=2000,0 halign=4 align=2000,0 height=10 text=7")
+        Dim out = r.Run("qa230", "", "qa230", "h A4 A6", ":click OK", "qa387", "0,1000", "*cancel*", "qa218", "h E1", "qa405",
+                        "qa238", "h A8", "h A8", "", "qa441", "h C4 C8 C2 C9")
+        Assert.Contains("블록 만들기 작성에 참여할 객체가 없습니다", out)
+        Assert.Contains("블록 만들기(sol0001) 완료!", out)
+        Assert.Contains("270˚", out)
+        Dim ins = r.Entities().OfType(Of BlockReference)().ToDictionary(Function(b) b.Name)
+        Assert.Equal("-Sol-E1", ins("sol0001").Layer)
+        Assert.Equal(New Point3d(0, 1000, 0), ins("solcircleblock").Position)
+        Assert.Equal(New Point3d(110, 110, 0), ins("BK").Position)
+        Assert.Equal({"-0003", "-0004"}, {ins("sol0002").Layer, ins("sol0003").Layer})
+        Assert.Equal(Math.PI * 1.5, r.Entities().OfType(Of DBText)().Single().Rotation, 9)
+        Assert.Equal({"E1", "A8"}, r.Entities().Where(Function(e) "A4 A6 A8 E1 C2 C4 C8 C9".Contains(e.Handle.ToString())).Select(Function(e) e.Handle.ToString()))
+        Using tr = r.Db.TransactionManager.StartTransaction()
+            Dim bk = CType(tr.GetObject(ins("BK").BlockTableRecord, OpenMode.ForRead), BlockTableRecord)
+            Dim c = CType(tr.GetObject(bk.Cast(Of ObjectId)().Single(), OpenMode.ForRead), Circle)
+            Assert.Equal({"0", "0,0", "0"}, {c.Layer, c.Center.X & "," & c.Center.Y, c.ColorIndex.ToString()})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J151_Colour_by_index_and_ByLayer()
+        Dim r As New HostRun("LINE handle=A6 layer=-0003 color=3 start=700,0 end=800,0", "LINE handle=A7 layer=-0004 color=5 start=800,0 end=800,100",
+                             "LINE handle=A8 layer=-0004 color=5 start=900,0 end=900,100", "LINE handle=A9 layer=-0004 color=5 start=1000,0 end=1000,100")
+        Dim out = r.Run("qa294", "h A6 A7", "4", "h A8", "", "", ":select h A9", "qa323")
+        Assert.Contains("색상 수정 (cyan 4, 2 개)", out)
+        Assert.Equal({4, 4, 4, 256}, r.Entities().Select(Function(e) e.ColorIndex))
+    End Sub
+
+    <Fact>
+    Public Sub J162_Grid_tables_from_the_grid_file_in_seven_layouts()
+        Dim grid = Path.Combine(Path.GetTempPath(), "cytalia-tests", Guid.NewGuid().ToString("N") & ".grd")
+        Directory.CreateDirectory(Path.GetDirectoryName(grid))
+        File.WriteAllLines(grid, {"1.0", "11", "0", "2", "0", "Arial", "9", "집계", T("6", "4", "8", "8", "6", "4", "4", "10", "6", "6", "6"), T("1", "4", "1", "1", "1", "4", "7", "1", "7", "7", "7"),
+            T("비고", "공종", "자재코드", "명칭", "규격", "단위", "수량", "산식", "재료비", "노무비", "경비"),
+            T("0012", "01", "A01", "전선", "2.5SQ", "M", "12", "3+9", "100", "50", "5"), T("0013", "02", "A02", "배관", "16C", "M", "5", "2+3", "70", "30", "3")})
+        SaveSetting("SOLNETAPI", "WriteGrid", "GridFile", grid)
+        Dim r As New HostRun()
+        r.Run("WriteGrid", "0,0", "WriteGridOfRemarkFormula", "0,-1000", "WriteGridOfRemarkFormulaSanList", "0,-2000", "WriteGridOfRemarkFormulaSanListEx", "0,-3000",
+              "WriteGridOfConstKindRemarkFormula", "0,-4000", "WriteGrid", "*cancel*")
+        Dim texts = r.Entities().OfType(Of DBText)().ToList()
+        Assert.Equal(4, texts.Where(Function(x) x.TextString = "전선" AndAlso x.Layer = "!임시텍스트").Count())
+        Assert.Equal(3, texts.Where(Function(x) x.TextString = "3+9" AndAlso x.Layer = "-0012").Count())
+        Assert.Equal(3, texts.Where(Function(x) x.TextString = "2+3" AndAlso x.Layer = "-0013").Count())
+        ' the positional layouts (sum loop, dictionary) read a grid whose columns stand in their own order
+        File.WriteAllLines(grid, {"1.0", "12", "0", "1", "0", "Arial", "9", "", T("6", "6", "6", "6", "6", "6", "6", "6", "6", "6", "6", "6"), T("1", "1", "1", "1", "1", "1", "1", "1", "1", "1", "1", "1"),
+            T("비고", "자재코드", "명칭", "규격", "단위", "수량", "재료비", "노무비", "경비", "공종", "레이어", "산출"), T("0021", "B01", "전등", "LED", "EA", "4", "10", "20", "1", "03", "", "")})
+        r.Run("WriteGridOfConstKindRemarkFormulaSumLoop", "0,-6000", "WriteGridOfDic", "0,-7000")
+        texts = r.Entities().OfType(Of DBText)().ToList()
+        Assert.Equal({"0021", "B01", "전등", "LED", "EA", "4", "10", "20", "1"}, texts.Where(Function(x) x.Position.Y = -7325).Select(Function(x) x.TextString))
+        Assert.Equal({"B01", "전등", "LED", "EA", "20", "1", "03"}, texts.Where(Function(x) x.Position.Y = -6325 AndAlso x.Layer = "!임시텍스트").Select(Function(x) x.TextString))
+        Assert.Equal(2, texts.Where(Function(x) x.Layer = "-0021").Count())
+    End Sub
+
+
+    <Fact>
+    Public Sub J160_Screen_saved_as_a_pelrovan_file_named_in_the_registry()
+        Dim r As New HostRun("LAYER name=-0003 color=3", "LAYER name=-0004 color=4", "LINE layer=-0003 start=0,0 end=100,0",
+                             "TEXT layer=-0003 pos=0,50 height=10 text=가나", "CIRCLE layer=-0004 center=50,50 radius=10", "ELLIPSE layer=0 center=0,0 major=5,0,0 ratio=0.5")
+        Dim out = r.Run("SaveAsSolCadByScreen")
+        Assert.Contains("솔산출: AutoCad 화면을 솔캐드로 저장 완료!", out)
+        Dim file = GetSetting("RALVIVAN", "SaveAsSolCad", "PelroVanFile", "")
+        Assert.Equal(Path.Combine(AppDir, "임시", "SaveAsPelroVan.pelrovan"), file.Replace("\", "/"))
+        Dim bytes = IO.File.ReadAllBytes(file)
+        Dim s = System.Text.Encoding.Unicode.GetString(bytes)
+        Assert.StartsWith("2026.03.03", s)
+        Assert.Contains("-0003", s) : Assert.Contains("-0004", s) : Assert.Contains("가나", s)
+    End Sub
+
+    <Fact>
+    Public Sub J163_J164_Project_files_into_the_drawing_and_values_written_for_the_outside_program()
+        Dim r As New HostRun("LAYER name=-0012", "LAYER name=-0013", "LAYER name=!임시텍스트",
+                             "TEXT handle=A1 layer=!임시텍스트 pos=0,0 height=10 text=전선", "TEXT handle=A2 layer=-0012 pos=500,0 height=10 text=3+9",
+                             "TEXT handle=A3 layer=!임시텍스트 pos=0,-500 height=10 text=배관", "TEXT handle=A4 layer=-0013 pos=500,-500 height=10 text=2+3",
+                             "LINE handle=B1 layer=-0012 start=0,1000 end=3000,1000", "TEXT handle=B2 layer=!임시텍스트 pos=0,2000 height=10 text=2*3")
+        Dim out = r.Run("WriteConfigSetProjectAndDicFile")
+        Assert.Contains("현재 도면 공사/사전 파일 환경 저장 - 설정 파일이 없습니다", out)
+        SaveSetting("SOLNETAPI", "WriteConfig", "DicFile", "c:\a\공사.mdb") : SaveSetting("SOLNETAPI", "WriteConfig", "SubDicFile", "c:\a\사전.mdb")
+        r.Run("WriteConfigSetProjectAndDicFile", "KindSanFormulaGetVarDict", "h A1 A2 A3 A4", "MMFGetVarDict", "h B1 B2")
+        Assert.Equal("", GetSetting("SOLNETAPI", "WriteConfig", "DicFile", "x"))
+        Using tr = r.Db.TransactionManager.StartTransaction()
+            Dim nod = CType(tr.GetObject(r.Db.NamedObjectsDictionaryId, OpenMode.ForRead), DBDictionary)
+            Assert.Equal("c:\a\공사.mdb", CType(tr.GetObject(nod.GetAt("SOLCAD_FILE_MAIN"), OpenMode.ForRead), Xrecord).Data.Cast(Of TypedValue)().First().Value)
+        End Using
+        Assert.Equal("전선" & vbTab & "-0012" & vbTab & "3+9" & vbLf & "배관" & vbTab & "-0013" & vbTab & "2+3",
+                     IO.File.ReadAllText(GetSetting("SOLNETAPI", "SanKindAndFormula", "File", "")))
+        Assert.Equal("길이[12],3" & vbTab & "높이[12],0" & vbTab & "정착[12],2" & vbTab & "면적[0],6" & vbTab & "둘레[0],10" & vbTab & "가로[0],2" & vbTab & "세로[0],3",
+                     IO.File.ReadAllText(GetSetting("RALVIVAN", "ReplaceTextVar", "File", "")))
+    End Sub
+
+    <Fact>
+    Public Sub J155_Environment_and_decimal_options_are_saved()
+        Dim r As New HostRun("LINE start=0,0 end=1,0")
+        Dim out = r.Run("qac", ":set txtEntryFontHeight abc", ":click btnOk", ":click OK", ":set txtEntryFontHeight 300", ":click btnOk",
+                        "qa306", ":set optElectric 1", ":set cboElectric 3", ":click btnApply", "qa306", ":set cboElectric 5", ":set optDecStandard 1", ":click btnClose")
+        Assert.Contains("[MessageBox]", out)
+        Using tr = r.Db.TransactionManager.StartTransaction()
+            Dim nod = CType(tr.GetObject(r.Db.NamedObjectsDictionaryId, OpenMode.ForRead), DBDictionary)
+            Assert.Equal("300", CType(tr.GetObject(nod.GetAt("SOLCAD_ENTRY_FONTHEIGHT"), OpenMode.ForRead), Xrecord).Data.Cast(Of TypedValue)().First().Value)
+        End Using
+        Assert.Equal({"3", "3"}, {GetSetting("SOLNETAPI", "DecConfig", "CurrentDecOption", ""), GetSetting("SOLNETAPI", "DecConfig", "Electric", "")})
+    End Sub
+
+    <Fact>
+    Public Sub J157_Layer_list_dialog_keeps_the_saved_list()
+        SaveSetting("SOLNETAPI", "Config", "LayerList", "-0003")
+        Dim r As New HostRun()
+        r.Run("qal", ":click btnOk")
+        Assert.Equal("-0003", GetSetting("SOLNETAPI", "Config", "LayerList", ""))
+        r.Run("qal", ":set rtbLayerList -0004", ":click btnOk", "qal", ":set rtbLayerList -0009", ":click btnCancel")
+        Assert.Equal("-0004", GetSetting("SOLNETAPI", "Config", "LayerList", ""))
+    End Sub
+
+    <Fact>
+    Public Sub J147_Box_of_typed_size_on_the_temporary_text_layer()
+        Dim r As New HostRun()
+        r.Run("qa297", "*cancel*", "qa295", "100,1000")
+        Dim f = Application.OpenForms.OfType(Of Form)().Last(Function(x) x.Name = "frmDrawBox")
+        f.Controls.Find("txtHoriLength", True)(0).Text = "300"
+        f.Controls.Find("txtVertLength", True)(0).Text = "120"
+        CType(f.Controls.Find("btnOk", True)(0), Button).PerformClick()
+        Dim p = r.Entities().OfType(Of Polyline)().Single()
+        Assert.Equal({"!임시텍스트", "100,1000;400,1000;400,880;100,880"}, {p.Layer, String.Join(";", Enumerable.Range(0, 4).Select(Function(i) p.GetPoint2dAt(i).X & "," & p.GetPoint2dAt(i).Y))})
+        Assert.True(p.Closed)
+        Assert.Equal("300", GetSetting("SOLNETAPI", "frmDrawBox", "HoriLength", ""))
+    End Sub
+
+End Class
