@@ -215,6 +215,10 @@ Public Class Jobs_LayersSelectionInfoTests
         Assert.Contains("좌표 이동- 좌표 오류", out)
         Assert.Contains("좌표 이동 - 핸들 없음", out)
         Assert.Equal("A1:-0007 A2:0", Layers(r))
+        Dim r2 As New HostRun("LWPOLYLINE layer=!솔박스 closed=1 pts=0,0;200,0;200,-100;0,-100", "LINE start=5000,5000 end=6000,6000")
+        r2.Run("qa66")
+        Dim v = r2.Host.Document.Editor.GetCurrentView()
+        Assert.Equal({100.0, -50.0, 200.0}, {v.CenterPoint.X, v.CenterPoint.Y, v.Width})
     End Sub
 
     <Fact>
@@ -370,10 +374,12 @@ Public Class Jobs_LayersSelectionInfoTests
         Dim r As New HostRun("LAYER name=-Sol-BIM",
                              "TEXT handle=A1 layer=-Sol-BIM xdict=A2 pos=0,0 height=2.5 text=<C1^기둥>W1[2*3]",
                              "DICTIONARY handle=A2 owner=A1", "XRECORD handle=A3 owner=A2 entry=ENTRY 1=W1",
-                             "TEXT handle=B1 pos=0,20 height=2.5 text=plain")
-        r.Run("qa28", "h A1", ":set txtFormula 4*5", ":set txtEntry w2", ":click btnOk",
-              ":select h B1", "qa28", "qa28", "*cancel*")
+                             "TEXT handle=B1 pos=0,20 height=2.5 text=plain", "TEXT handle=B2 layer=-Sol-BIM pos=0,40 height=2.5 text=bare")
+        Dim out = r.Run("qa28", "h A1", ":set txtFormula 4*5", ":set txtEntry w2", ":click btnOk",
+                        ":select h B1", "qa28", "qa28", "*cancel*", "qa28", "h B2", ":click btnOk", ":click OK", ":click btnCancel")
+        Assert.Contains("부호^부위가 없습니다.", out)
         Dim e = Ents(r)
+        Assert.Equal("bare", CType(e("B2"), DBText).TextString)
         Assert.Equal("<C1^기둥>W2[4*5]", CType(e("A1"), DBText).TextString)
         Assert.Equal("W2", Entry(r, "A1"))
         Assert.Equal("plain", CType(e("B1"), DBText).TextString)
@@ -392,6 +398,19 @@ Public Class Jobs_LayersSelectionInfoTests
         Assert.Equal("2", CStr(g.TextMatrix(1, 4)))
         f.Close()
         Assert.Equal({"1200", "1200", ""}, {Entry(r, "A1"), Entry(r, "A2"), Entry(r, "A3")})
+    End Sub
+
+    <Fact>
+    Public Sub Trace_lines_switch_their_layer_back_on_and_thawed()
+        Dim r As New HostRun("LAYER name=!추적선 off=1 frozen=1 locked=1", "LAYER name=!솔부호",
+                             "TEXT handle=A1 layer=!솔부호 pos=0,0 height=2.5 text=P1", "TEXT handle=A2 layer=!솔부호 pos=50,0 height=2.5 text=P1")
+        r.Run("qa19", "h A1")
+        Using tr = r.Db.TransactionManager.StartTransaction()
+            Dim lt = CType(tr.GetObject(r.Db.LayerTableId, OpenMode.ForRead), LayerTable)
+            Dim l = CType(tr.GetObject(lt("!추적선"), OpenMode.ForRead), LayerTableRecord)
+            Assert.Equal({False, False, False}, {l.IsOff, l.IsFrozen, l.IsLocked})
+        End Using
+        Assert.Equal(2, r.Entities().OfType(Of Line)().Count(Function(e) e.Layer = "!추적선"))
     End Sub
 
     <Fact>

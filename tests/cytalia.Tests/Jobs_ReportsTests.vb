@@ -26,9 +26,9 @@ Public Class Jobs_ReportsTests
         db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(work)
         db.Execute("INSERT INTO 사전 (자재코드, 명칭, 규격, 단위, 재료비, 노무비, 경비, 속성) VALUES ('10001', '전선', '2.5SQ', 'M', 100, 50, 0, '114')")
         db.Execute("INSERT INTO 사전 (자재코드, 명칭, 규격, 단위, 재료비, 노무비, 경비, 속성) VALUES ('10002', '배관', '16C', 'M', 200, 0, 10, '114')")
-        db.Execute("INSERT INTO 사전 (자재코드, 명칭, 규격, 단위, 재료비, 노무비, 경비, 속성) VALUES ('20001', '동선', '1.5SQ', 'M', 30, 0, 0, '111')")
+        db.Execute("INSERT INTO 사전 (자재코드, 명칭, 규격, 단위, 재료비, 노무비, 경비, 속성) VALUES ('20001', '동선', '1.5SQ', 'M', 30, 0, 0, '113')")
         db.Execute("INSERT INTO 산목 (경로명, 자재코드, 명칭, 규격, 단위, 속성, 화면순서) VALUES ('\', '10001', '전선', '2.5SQ', 'M', '114', 1)")
-        db.Execute("INSERT INTO 산목 (경로명, 자재코드, 수량, 속성, 화면순서) VALUES ('\10001\', '20001', 2, '111', 1)")
+        db.Execute("INSERT INTO 산목 (경로명, 자재코드, 명칭, 규격, 단위, 수량, 속성, 화면순서) VALUES ('\10001\', '20001', '동선', '1.5SQ', 'M', 2, '113', 1)")
         db.Close()
         Dim r As New HostRun(members.Concat({"LWPOLYLINE layer=!솔영역 color=170 closed=1 pts=0,0;1000,0;1000,1000;0,1000",
                 "TEXT layer=!솔영역 pos=10,995 height=20 text=1층",
@@ -286,5 +286,13 @@ Public Class Jobs_ReportsTests
         Dim out = r.Run("qa300", ":click btnCancel", "qa300", ":click btnOk", "0,-500")
         Assert.Equal(1, Split(out, "산출을지 정보 쓰기 완료!").Length - 1)
         Assert.Equal("비고|코드|명칭|규격|단위|수량" & vbLf & "|10001|전선|2.5SQ|M|10" & vbLf & "|10002|배관|16C|M|5", Table(r, "!임시텍스트"))
+    End Sub
+    <Fact>
+    Public Sub J52_BoQ_aggregation()
+        Dim r = ReportRun(SolTexts)
+        Dim n = ExcelApps().Count
+        Dim out = r.Run("qa59", "*cancel*", "qa408", "all", "qa407", "all", "0,-500", "qa428", "all", "0,-3000", "qa419", "all")
+        File.WriteAllText("/tmp/jobd/J52.txt", out & vbLf & Books(r, n) & Table(r, "!임시텍스트"))
+        File.WriteAllText("/tmp/jobd/J52b.txt", Rows(DbFile(r, "SOLCAD_FILE_WORK"), "Select * From 산목"))
     End Sub
 End Class

@@ -102,7 +102,7 @@ Public Class Jobs_ToolsDialogsTests
                              "LINE handle=A6 layer=-0003 start=400,0 end=600,0", "TEXT handle=A8 layer=-0003 pos=0,300 height=10 text=T",
                              "CIRCLE handle=C4 layer=-0009 center=2000,500 radius=50", "TEXT handle=C8 layer=0 pos=2000,500 halign=4 align=2000,500 height=10 text=3",
                              "LWPOLYLINE handle=C2 layer=-0009 closed=1 pts=1950,-50;2050,-50;2050,50;1950,50", "TEXT handle=C9 layer=0 pos=2000,0 halign=4 align=2000,0 height=10 text=7")
-        Dim out = r.Run("qa230", "", "qa230", "h A4 A6", ":click OK", "qa387", "0,1000", "*cancel*", "qa218", "h E1", "qa405",
+        Dim out = r.Run("qa230", "", "qa230", "h A4 A6", ":click OK", "qa387", "0,1000", "*cancel*", "qa218", "h E1", "qa356", "h E1", "200,200", "qa405",
                         "qa238", "h A8", "h A8", "", "qa441", "h C4 C8 C2 C9")
         Assert.Contains("블록 만들기 작성에 참여할 객체가 없습니다", out)
         Assert.Contains("블록 만들기(sol0001) 완료!", out)
@@ -110,14 +110,14 @@ Public Class Jobs_ToolsDialogsTests
         Dim ins = r.Entities().OfType(Of BlockReference)().ToDictionary(Function(b) b.Name)
         Assert.Equal("-Sol-E1", ins("sol0001").Layer)
         Assert.Equal(New Point3d(0, 1000, 0), ins("solcircleblock").Position)
-        Assert.Equal(New Point3d(110, 110, 0), ins("BK").Position)
+        Assert.Equal(New Point3d(200, 200, 0), ins("BK").Position)
         Assert.Equal({"-0003", "-0004"}, {ins("sol0002").Layer, ins("sol0003").Layer})
         Assert.Equal(Math.PI * 1.5, r.Entities().OfType(Of DBText)().Single().Rotation, 9)
         Assert.Equal({"E1", "A8"}, r.Entities().Where(Function(e) "A4 A6 A8 E1 C2 C4 C8 C9".Contains(e.Handle.ToString())).Select(Function(e) e.Handle.ToString()))
         Using tr = r.Db.TransactionManager.StartTransaction()
             Dim bk = CType(tr.GetObject(ins("BK").BlockTableRecord, OpenMode.ForRead), BlockTableRecord)
             Dim c = CType(tr.GetObject(bk.Cast(Of ObjectId)().Single(), OpenMode.ForRead), Circle)
-            Assert.Equal({"0", "0,0", "0"}, {c.Layer, c.Center.X & "," & c.Center.Y, c.ColorIndex.ToString()})
+            Assert.Equal({"0", "-90,-90", "0"}, {c.Layer, c.Center.X & "," & c.Center.Y, c.ColorIndex.ToString()})
         End Using
     End Sub
 
@@ -226,6 +226,38 @@ Public Class Jobs_ToolsDialogsTests
         Assert.Equal({"!임시텍스트", "100,1000;400,1000;400,880;100,880"}, {p.Layer, String.Join(";", Enumerable.Range(0, 4).Select(Function(i) p.GetPoint2dAt(i).X & "," & p.GetPoint2dAt(i).Y))})
         Assert.True(p.Closed)
         Assert.Equal("300", GetSetting("SOLNETAPI", "frmDrawBox", "HoriLength", ""))
+    End Sub
+
+    <Fact>
+    Public Sub J153_Schedule_entries_and_their_values_for_the_variable_dictionary()
+        Dim r As New HostRun("TEXT handle=A1 layer=0 pos=0,0 height=10 text=""c 1""", "TEXT handle=A2 layer=0 pos=0,-20 height=10 text=400x600",
+                             "TEXT handle=A3 layer=0 pos=0,-40 height=10 text=""8-D22""", "TEXT handle=B1 layer=0 pos=100,0 height=10 text=C2",
+                             "TEXT handle=B2 layer=0 pos=100,-20 height=10 text=500x700")
+        ' the dialog the values go to is read by the test while it is up
+        Dim rows As New List(Of String)
+        Dim read As EventHandler = Sub()
+                                       Dim f = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(x) x.Name = "frmVarDicWrite" AndAlso x.Visible)
+                                       If f Is Nothing OrElse rows.Count > 0 Then Return
+                                       Dim g As Object = f.Controls.Find("grdWriteList", True)(0)
+                                       For i = 1 To g.Rows - 1
+                                           rows.Add(String.Join(" ", Enumerable.Range(0, g.Cols).Select(Function(c) CStr(g.TextMatrix(i, c))).Where(Function(x) x <> "")))
+                                       Next
+                                   End Sub
+        AddHandler Application.Idle, read
+        Dim out = r.Run("QA85", "", "QA85", "h A1 A2 A3", "QA85", "h B1 B2", "QA86", "h A1 A2 A3 B1 B2", ":click btnCancel")
+        RemoveHandler Application.Idle, read
+        Assert.Equal({"C1 0.4 0.6 8 22", "C2 0.5 0.7"}, rows)
+        Assert.Equal({1, 2, 3, 1, 2}, r.Entities().Select(Function(e) e.ColorIndex))
+    End Sub
+
+    <Fact>
+    Public Sub J159_Electrical_takeoff_counts_blocks_and_lengths_per_layer()
+        Dim r As New HostRun("LAYER name=-0003", "LAYER name=-0012", "BLOCK_RECORD handle=B1 name=LAMP origin=0,0,0", "CIRCLE owner=B1 center=0,0 radius=5",
+                             "INSERT handle=E1 layer=-0003 block=LAMP pos=100,100", "INSERT handle=E2 layer=-0003 block=LAMP pos=200,100",
+                             "LINE handle=A6 layer=-0012 start=0,0 end=3000,0", "LWPOLYLINE handle=A7 layer=-0012 pts=0,500;1000,500;1000,1500")
+        Dim out = r.Run("qa378", "", "qa378", "h E1 E2 A6 A7", "0,-5000")
+        Assert.Contains("솔신 전기 산출 완료!", out)
+        Assert.Equal({"구분", "명칭", "수량", "블록", "LAMP", "2", "길이", "-0012", "5"}, r.Entities().OfType(Of DBText)().Where(Function(t) t.Layer = "!임시텍스트").Select(Function(t) t.TextString))
     End Sub
 
 End Class
