@@ -4,7 +4,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Public Class Jobs_ReportsTests
 
     ''' <summary>A drawing bound to a take-off dictionary (산출사전: 요소 C100/C200 at colour 255) and a copy of the
-    ''' shipped project file (공사.mdb, its 사전 holding the two codes), with one "1층" work area round the rest.</summary>
+    ''' shipped project file (공사.mdb: 사전 prices, 10001 a 산목 package of 2 × material 20001), with one "1층" work area round the rest.</summary>
     Private Shared Function ReportRun(ParamArray members As String()) As HostRun
         Dim dir = Path.Combine(Path.GetTempPath(), "cytalia-tests", Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
@@ -245,7 +245,7 @@ Public Class Jobs_ReportsTests
         Dim out = r.Run("QA79", "", "QA79", "all")
         Assert.Contains("솔산출 자료로 복사 완료! (2개)", out)
         Assert.Equal("\|10001|전선|16|2*3+10" & vbLf & "\|10002|배관|5|1+4" & vbLf, Rows(copy, "Select 경로명, 자재코드, 명칭, 수량, 산식 From 산출"))
-        Assert.Equal("\|10001|전선|0" & vbLf & "\10001\|20001||2" & vbLf & "\|20001||2" & vbLf, Rows(copy, "Select 경로명, 자재코드, 명칭, 수량 From 산목"))
+        Assert.Equal("\|10001|전선|0" & vbLf & "\10001\|20001|동선|2" & vbLf & "\|20001|동선|2" & vbLf, Rows(copy, "Select 경로명, 자재코드, 명칭, 수량 From 산목"))
         Assert.Contains("솔산출 자료로 복사(부호색상별) 완료! (3개)", r.Run("QA90", "all"))
         Assert.Equal("\|01|1|1|" & vbLf & "\01\|10001|전선|6|2*3" & vbLf & "\01\|10002|배관|5|1+4" & vbLf & "\|02|3|1|" & vbLf & "\02\|10001|전선|10|10" & vbLf,
                      Rows(copy, "Select 경로명, 자재코드, 명칭, 수량, 산식 From 산출"))
@@ -291,8 +291,29 @@ Public Class Jobs_ReportsTests
     Public Sub J52_BoQ_aggregation()
         Dim r = ReportRun(SolTexts)
         Dim n = ExcelApps().Count
-        Dim out = r.Run("qa59", "*cancel*", "qa408", "all", "qa407", "all", "0,-500", "qa428", "all", "0,-3000", "qa419", "all")
-        File.WriteAllText("/tmp/jobd/J52.txt", out & vbLf & Books(r, n) & Table(r, "!임시텍스트"))
-        File.WriteAllText("/tmp/jobd/J52b.txt", Rows(DbFile(r, "SOLCAD_FILE_WORK"), "Select * From 산목"))
+        Dim out = r.Run("qa59", "*cancel*", "qa408", "all", "qa407", "all", "0,-500", "qa428", "all", "0,-3000", "qa419", "all", "qa407", "all", "*cancel*")
+        ' 10001 (2*3 + 4) holds 2 of the material 20001 at 30: 20 and 600; 10002 holds nothing, 10003 is 0.
+        Dim row = "20001" & vbTab & "동선" & vbTab & "1.5SQ" & vbTab & "M" & vbTab & "20" & vbTab & "30" & vbTab & "600" & vbTab & "0" & vbTab & "0" & vbTab & "0" & vbTab & "0" & vbTab & "30" & vbTab & "600"
+        Assert.Equal(2, Split(Books(r, n), row & vbLf & vbTab & vbTab & "계").Length - 1)
+        Assert.Equal("공종|자재코드|명칭|규격|단위|수량|재료비|재료비 금액|노무비|노무비 금액|경비|경비 금액|단가|금액" & vbLf & row.Replace(vbTab, "|") & vbLf &
+                     "계|600|0|0|600" & vbLf & "합계|600|0|0|600" & vbLf & "예상인원|재료비|노무비|경비|금액" & vbLf & "0|600|0|0|600", Table(r, "!임시텍스트"))
+    End Sub
+    <Fact>
+    Public Sub J53_BoQ_from_clipboard_rows()
+        Dim r = ReportRun()
+        Dim n = ExcelApps().Count
+        Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(DbFile(r, "SOLCAD_FILE_MAIN"))
+        db.Execute("INSERT INTO 산목 (경로명, 자재코드, 명칭, 속성, 화면순서) VALUES ('\', '10001000001', '배선', '114', 2)")
+        db.Execute("INSERT INTO 산목 (경로명, 자재코드, 명칭, 규격, 단위, 수량, 속성, 화면순서) VALUES ('\10001000001\', '20001', '동선', '1.5SQ', 'M', 2, '113', 1)")
+        db.Close()
+        Dim rows = {"10001000001", "배선", "", "식", "4"}
+        Windows.Forms.Clipboard.SetText(String.Join(vbTab, rows) & vbCrLf & String.Join(vbTab, rows).Replace(vbTab & "4", vbTab & "2*3") & vbCrLf & "10003000001" & vbTab & "x" & vbTab & vbTab & vbTab & "9" & vbCrLf & "메모" & vbCrLf)
+        Dim out = r.Run("qa59", "*cancel*", "qa417", "0,-500", "qa418")
+        ' 10001000001 (4 + 2*3) holds 2 of 20001: 20; the unknown code and the line without tabs are left out.
+        Dim row = "20001|동선|1.5SQ|M|20|30|600|0|0|0|0|30|600"
+        Assert.Equal("공종|자재코드|명칭|규격|단위|수량|재료비|재료비 금액|노무비|노무비 금액|경비|경비 금액|단가|금액" & vbLf & row & vbLf & "계|600|0|0|600" & vbLf & "합계|600|0|0|600", Table(r, "!임시텍스트"))
+        Assert.Contains(vbTab & row.Replace("|", vbTab) & vbLf & vbTab & vbTab & "계", Books(r, n))
+        Windows.Forms.Clipboard.SetText("메모")
+        Assert.Contains("[MessageBox] 클립보드 내역 집계 계산: 작성할 내용이 없습니다", r.Run("qa417"))
     End Sub
 End Class

@@ -260,4 +260,12 @@ Public Class Jobs_ToolsDialogsTests
         Assert.Equal({"구분", "명칭", "수량", "블록", "LAMP", "2", "길이", "-0012", "5"}, r.Entities().OfType(Of DBText)().Where(Function(t) t.Layer = "!임시텍스트").Select(Function(t) t.TextString))
     End Sub
 
+    <Fact>
+    Public Sub J156_Variable_dictionary_dialogs_locate_the_list_of_the_picked_text()
+        Dim r As New HostRun("TEXT handle=A1 layer=0 pos=0,0 height=10 text=D1")
+        Dim out0 = r.Run("qadd", ":close")
+        Console.WriteLine(out0)
+        Assert.True(False)
+    End Sub
+
 End Class

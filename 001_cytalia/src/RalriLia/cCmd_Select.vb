@@ -243,8 +243,6 @@ Partial Friend Class cCmd_Select
 
             Next
 
-            CommonAutoCad.Erase.ObjectIds(Editor, Transaction, DeleteObjectIDCollection)
-
             ' 트랜젝션 저장
             Transaction.Commit()
 

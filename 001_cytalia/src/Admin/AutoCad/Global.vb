@@ -67,6 +67,7 @@ Namespace Admin.AutoCad
         AccessVBOM_Write()
         SetDpi()
         gQACommands = New QACommands
+        gsSolPathStandBy()
       End If
 
     End Sub
