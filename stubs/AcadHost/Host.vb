@@ -161,35 +161,40 @@ Public Class Host
                 Return
             End If
             If Echo Then HostIO.Write(line & vbLf)
-            Dim w = line.Trim().Split(New Char() {" "c}, 3)
-            Dim name = If(w.Length > 1, w(1), "")
-            Dim c = AllControls(form).FirstOrDefault(Function(x) x.Name = name)
-            If c Is Nothing Then c = AllControls(form).FirstOrDefault(Function(x) String.Equals(x.Text.Replace("&", ""), name, StringComparison.OrdinalIgnoreCase))
-            Dim v = If(w.Length > 2, w(2), "")
-            Select Case w(0).ToLowerInvariant()
-                Case ":close", "*cancel*" : form.Close()
-                Case ":click", ":set"
-                    If c Is Nothing Then
-                        Say("no control " & name)
-                    ElseIf TypeOf c Is Button AndAlso w(0) = ":click" Then
-                        CType(c, Button).PerformClick()
-                    ElseIf TypeOf c Is CheckBox Then
-                        CType(c, CheckBox).Checked = If(w(0) = ":click", Not CType(c, CheckBox).Checked, v = "1" OrElse v.ToLowerInvariant() = "true")
-                    ElseIf TypeOf c Is RadioButton Then
-                        CType(c, RadioButton).Checked = True
-                    ElseIf TypeOf c Is NumericUpDown Then
-                        CType(c, NumericUpDown).Value = CDec(Val(v))
-                    ElseIf TypeOf c Is ComboBox AndAlso CType(c, ComboBox).FindStringExact(v) >= 0 Then
-                        CType(c, ComboBox).SelectedIndex = CType(c, ComboBox).FindStringExact(v)
-                    ElseIf TypeOf c Is ListBox AndAlso CType(c, ListBox).FindStringExact(v) >= 0 Then
-                        CType(c, ListBox).SelectedIndex = CType(c, ListBox).FindStringExact(v)
-                    Else
-                        c.Text = v
-                    End If
-                Case Else : Say("a form is open: :set <control> <value> | :click <control> | :close")
-            End Select
+            FormLine(form, line)
             System.Windows.Forms.Application.DoEvents()
         Loop
+    End Sub
+
+    ''' <summary>One line acting on a form: ":set control value", ":click control", ":close".</summary>
+    Private Sub FormLine(form As Form, line As String)
+        Dim w = line.Trim().Split(New Char() {" "c}, 3)
+        Dim name = If(w.Length > 1, w(1), "")
+        Dim c = AllControls(form).FirstOrDefault(Function(x) x.Name = name)
+        If c Is Nothing Then c = AllControls(form).FirstOrDefault(Function(x) String.Equals(x.Text.Replace("&", ""), name, StringComparison.OrdinalIgnoreCase))
+        Dim v = If(w.Length > 2, w(2), "")
+        Select Case w(0).ToLowerInvariant()
+            Case ":close", "*cancel*" : form.Close()
+            Case ":click", ":set"
+                If c Is Nothing Then
+                    Say("no control " & name)
+                ElseIf TypeOf c Is Button AndAlso w(0) = ":click" Then
+                    CType(c, Button).PerformClick()
+                ElseIf TypeOf c Is CheckBox Then
+                    CType(c, CheckBox).Checked = If(w(0) = ":click", Not CType(c, CheckBox).Checked, v = "1" OrElse v.ToLowerInvariant() = "true")
+                ElseIf TypeOf c Is RadioButton Then
+                    CType(c, RadioButton).Checked = True
+                ElseIf TypeOf c Is NumericUpDown Then
+                    CType(c, NumericUpDown).Value = CDec(Val(v))
+                ElseIf TypeOf c Is ComboBox AndAlso CType(c, ComboBox).FindStringExact(v) >= 0 Then
+                    CType(c, ComboBox).SelectedIndex = CType(c, ComboBox).FindStringExact(v)
+                ElseIf TypeOf c Is ListBox AndAlso CType(c, ListBox).FindStringExact(v) >= 0 Then
+                    CType(c, ListBox).SelectedIndex = CType(c, ListBox).FindStringExact(v)
+                Else
+                    c.Text = v
+                End If
+            Case Else : Say("a form is open: :set <control> <value> | :click <control> | :close")
+        End Select
     End Sub
 
     Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
@@ -225,6 +230,10 @@ Public Class Host
                 Say("Saved " & rest)
             Case "open"
                 Open(rest)
+            Case "set", "click", "close"
+                ' no modal form is up: the line acts on the modeless form a command left open (the last shown)
+                Dim form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso Not f.Modal)
+                If form Is Nothing Then Say("no form is open") Else FormLine(form, ":" & t) : System.Windows.Forms.Application.DoEvents()
             Case Else
                 Say("Unknown host line "":" & t & """")
         End Select

@@ -192,11 +192,11 @@ Public Class Jobs_TextToolsTests
     Public Sub J126_Clipboard_lines_are_written_at_a_point_and_over_selected_texts_top_down()
         Dim r As New HostRun("TEXT handle=C1 pos=0,0 height=10 text=A1", "TEXT handle=C2 pos=0,100 height=10 text=B1",
                              "TEXT handle=C3 pos=0,200 height=10 text=C1")
-        System.Windows.Forms.Clipboard.SetText("X1" & vbTab & "X2" & vbCrLf & "X3")
+        System.Windows.Forms.Clipboard.SetText("X1" & vbTab & "X2" & vbCrLf & "X3" & vbTab & "X4" & vbCrLf)
         r.Run("qa53", "*cancel*", "qa53", "500,500")
-        Assert.Equal({"X1", "X2", "X3"}, Texts(r, "!임시텍스트"))
+        Assert.Equal({"X1", "X2", "X3", "X4"}, Texts(r, "!임시텍스트"))
         r.Run("qa430", "", "qa430", "h C1 C3")
-        Assert.Equal({"X3", "B1", "X1" & vbTab & "X2"}, {"C1", "C2", "C3"}.Select(Function(h) TextOf(r, h).TextString).ToArray())
+        Assert.Equal({"X2", "B1", "X1"}, {"C1", "C2", "C3"}.Select(Function(h) TextOf(r, h).TextString).ToArray())
     End Sub
 
     <Fact>
@@ -204,7 +204,7 @@ Public Class Jobs_TextToolsTests
         Dim r As New HostRun("TEXT handle=C1 pos=0,100 height=10 text=A1", "TEXT handle=C2 pos=50,100 height=10 text=B11",
                              "TEXT handle=C3 pos=0,0 height=10 text=C1")
         r.Run(":select all", "qaq")
-        Assert.Equal("A1" & vbTab & "B11" & vbCrLf & "C1", System.Windows.Forms.Clipboard.GetText())
+        Assert.Equal("A1" & vbTab & "B11" & vbCrLf & "C1" & vbTab, System.Windows.Forms.Clipboard.GetText())
         r.Run("qar", "h C1 C2 C3")
         Assert.Equal("A1 B11" & vbCrLf & "C1    ", System.Windows.Forms.Clipboard.GetText())
     End Sub

@@ -263,6 +263,7 @@ Public Class Jobs_ToolsDialogsTests
     <Fact>
     Public Sub J156_Variable_dictionary_dialogs_locate_the_list_of_the_picked_text()
         Dim r As New HostRun("TEXT handle=A1 layer=0 pos=0,0 height=10 text=D1")
+        AddHandler Application.ThreadException, Sub(o, e) Console.WriteLine("TE: " & e.Exception.ToString())
         Dim out0 = r.Run("qadd", ":close")
         Console.WriteLine(out0)
         Assert.True(False)
