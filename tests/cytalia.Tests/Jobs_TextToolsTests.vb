@@ -210,6 +210,65 @@ Public Class Jobs_TextToolsTests
     End Sub
 
     <Fact>
+    Public Sub J120_Selected_source_texts_replace_the_target_texts_in_reading_order()
+        Dim r As New HostRun("TEXT handle=C1 pos=0,100 height=10 text=T1", "TEXT handle=C2 pos=0,0 height=10 text=T2",
+                             "TEXT handle=C3 pos=500,100 height=10 text=S1", "TEXT handle=C4 pos=500,0 height=10 text=S2")
+        Assert.Contains("선택된 원본 문자가 없습니다", r.Run("qa453", "h C3", "h C3"))
+        Assert.Contains("(2 개)", r.Run("qa453", "h C2 C1", "h C4 C3"))
+        Dim moved = r.Entities().OfType(Of DBText)().Where(Function(t) t.Position.X = 0.0).OrderByDescending(Function(t) t.Position.Y)
+        Assert.Equal({"S1", "S2"}, moved.Select(Function(t) t.TextString).ToArray())
+        Assert.Equal(4, r.Entities().Count)
+    End Sub
+
+    <Fact>
+    Public Sub J122_Underline_codes_are_removed_from_Sol_E1_texts_only()
+        Dim r As New HostRun("LAYER name=-Sol-E1",
+                             "TEXT handle=C1 layer=-Sol-E1 pos=0,100 height=10 text=%%UAB", "TEXT handle=C2 layer=-Sol-E1 pos=0,0 height=10 text=x%%uCD",
+                             "TEXT handle=C3 layer=-Sol-E1 pos=0,50 height=10 text=EF", "TEXT handle=C4 pos=0,80 height=10 text=%%UGH")
+        r.Run("qa40", "")
+        Assert.Contains("완료! (2)", r.Run("qa40", "all"))
+        Assert.Equal({"AB", "xCD", "EF", "%%UGH"}, {"C1", "C2", "C3", "C4"}.Select(Function(h) TextOf(r, h).TextString).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub J123_Only_length_labels_of_the_set_height_are_deleted()
+        Dim r As New HostRun("LAYER name=!솔규격", "TEXT handle=D1 layer=!솔규격 pos=500,100 height=100 text=L1",
+                             "TEXT handle=D2 layer=!솔규격 pos=500,0 height=50 text=L2", "TEXT handle=D3 layer=!솔규격 pos=0,0 height=100 text=L3")
+        r.Run("qa22", "")
+        Assert.Equal(3, Texts(r, "!솔규격").Length)
+        Assert.Contains("(2 개)", r.Run("qa22", "all"))
+        Assert.Equal({"L2"}, Texts(r, "!솔규격"))
+    End Sub
+
+    <Fact>
+    Public Sub J128_Block_and_text_are_copied_to_the_centres_of_closed_boxes_on_their_layers()
+        Dim r As New HostRun("LAYER name=-0101", "LAYER name=-0102", "BLOCK_RECORD handle=50 name=MARK", "LINE owner=50 start=0,0 end=10,0",
+                             "INSERT handle=B1 layer=-0101 block=MARK pos=5000,5000", "TEXT handle=B2 layer=-0102 pos=6000,5000 height=10 text=R",
+                             "TEXT handle=B3 layer=-0102 pos=6000,5200 height=10 text=R2",
+                             "LWPOLYLINE handle=C1 layer=-0101 closed=1 pts=0,0;100,0;100,100;0,100",
+                             "LWPOLYLINE handle=C2 layer=-0102 closed=1 pts=200,0;400,0;400,100;200,100",
+                             "LWPOLYLINE handle=C3 layer=-0102 pts=500,0;600,0;600,100")
+        Assert.Contains("레이어 중복(-0102)", r.Run("qa373", "h B2 B3"))
+        Assert.Equal(6, r.Entities().Count)
+        r.Run("qa373", "h B1 B2", "h C1 C2 C3")
+        Dim added = r.Entities().Skip(6).ToList()
+        Assert.Equal(2, added.Count)
+        Assert.Equal(New Autodesk.AutoCAD.Geometry.Point3d(50, 50, 0), CType(added(0), BlockReference).Position)
+        Assert.Equal(New Autodesk.AutoCAD.Geometry.Point3d(300, 50, 0), CType(added(1), DBText).Position)
+    End Sub
+
+    <Fact>
+    Public Sub J129_Texts_naming_a_block_get_its_exploded_copy_with_the_top_left_at_the_text()
+        Dim r As New HostRun("BLOCK_RECORD handle=50 name=DOOR", "LINE owner=50 start=10,20 end=110,20", "LINE owner=50 start=10,-30 end=110,-30",
+                             "TEXT handle=C1 pos=1000,1000 height=10 text=DOOR", "TEXT handle=C2 pos=2000,1000 height=10 text=NONE",
+                             "TEXT handle=C3 pos=3000,0 height=10 text=DOOR")
+        r.Run("qa319", "")
+        Assert.Contains("(2개)", r.Run("qa319", "all"))
+        Dim lines = r.Entities().OfType(Of Line)().Select(Function(l) (l.StartPoint.X, l.StartPoint.Y, l.EndPoint.X)).ToArray()
+        Assert.Equal({(1000.0, 1000.0, 1100.0), (1000.0, 950.0, 1100.0), (3000.0, 0.0, 3100.0), (3000.0, -50.0, 3100.0)}, lines)
+    End Sub
+
+    <Fact>
     Public Sub J121_Bracket_numbers_count_up_down_a_column_and_a_cancel_changes_nothing()
         Dim lines = {"TEXT handle=C1 pos=0,100 height=10 text=""벽[1]""",
                      "TEXT handle=C2 pos=0,80 height=10 text=""벽[1]""",

@@ -17,6 +17,19 @@ Public Class Jobs_ToolsDialogsTests
         Return String.Join(vbTab, v)
     End Function
 
+    ''' <summary>The settings of these SOLNETAPI sections as they are now; the returned action puts them back (tests share one registry).</summary>
+    Private Shared Function KeepSettings(ParamArray sections As String()) As Action
+        Dim kept = sections.ToDictionary(Function(x) x, Function(x) TryCast(GetAllSettings("SOLNETAPI", x), String(,)))
+        Return Sub()
+                   For Each k In kept
+                       Try : DeleteSetting("SOLNETAPI", k.Key) : Catch : End Try
+                       For i = 0 To If(k.Value Is Nothing, -1, k.Value.GetUpperBound(0))
+                           SaveSetting("SOLNETAPI", k.Key, k.Value(i, 0), k.Value(i, 1))
+                       Next
+                   Next
+               End Sub
+    End Function
+
     Private Shared Function Palette(name As String) As PaletteSet
         Return Application.OpenForms.OfType(Of PaletteSet)().Last(Function(p) p.Name = name)
     End Function
@@ -193,6 +206,7 @@ Public Class Jobs_ToolsDialogsTests
 
     <Fact>
     Public Sub J155_Environment_and_decimal_options_are_saved()
+        Dim restore = KeepSettings("Config", "DecConfig")
         Dim r As New HostRun("LINE start=0,0 end=1,0")
         Dim out = r.Run("qac", ":set txtEntryFontHeight abc", ":click btnOk", ":click OK", ":set txtEntryFontHeight 300", ":click btnOk",
                         "qa306", ":set optElectric 1", ":set cboElectric 3", ":click btnApply", "qa306", ":set cboElectric 5", ":set optDecStandard 1", ":click btnClose")
@@ -202,16 +216,19 @@ Public Class Jobs_ToolsDialogsTests
             Assert.Equal("300", CType(tr.GetObject(nod.GetAt("SOLCAD_ENTRY_FONTHEIGHT"), OpenMode.ForRead), Xrecord).Data.Cast(Of TypedValue)().First().Value)
         End Using
         Assert.Equal({"3", "3"}, {GetSetting("SOLNETAPI", "DecConfig", "CurrentDecOption", ""), GetSetting("SOLNETAPI", "DecConfig", "Electric", "")})
+        restore()
     End Sub
 
     <Fact>
     Public Sub J157_Layer_list_dialog_keeps_the_saved_list()
+        Dim restore = KeepSettings("Config")
         SaveSetting("SOLNETAPI", "Config", "LayerList", "-0003")
         Dim r As New HostRun()
         r.Run("qal", ":click btnOk")
         Assert.Equal("-0003", GetSetting("SOLNETAPI", "Config", "LayerList", ""))
         r.Run("qal", ":set rtbLayerList -0004", ":click btnOk", "qal", ":set rtbLayerList -0009", ":click btnCancel")
         Assert.Equal("-0004", GetSetting("SOLNETAPI", "Config", "LayerList", ""))
+        restore()
     End Sub
 
     <Fact>
@@ -261,12 +278,16 @@ Public Class Jobs_ToolsDialogsTests
     End Sub
 
     <Fact>
-    Public Sub J156_Variable_dictionary_dialogs_locate_the_list_of_the_picked_text()
-        Dim r As New HostRun("TEXT handle=A1 layer=0 pos=0,0 height=10 text=D1")
-        AddHandler Application.ThreadException, Sub(o, e) Console.WriteLine("TE: " & e.Exception.ToString())
-        Dim out0 = r.Run("qadd", ":close")
-        Console.WriteLine(out0)
-        Assert.True(False)
+    Public Sub J158_Project_dialog_lists_the_sol_layers_of_the_drawing()
+        Dim pm = Path.Combine(Path.GetTempPath(), "cytalia-tests", Guid.NewGuid().ToString("N") & ".mdb")
+        File.Copy(Path.Combine(AppDir, "공사", "공사.mdb"), pm)
+        Dim r As New HostRun("XRECORD entry=SOLCAD_FILE_MAIN 1=""" & pm & """", "LAYER name=-0003", "LAYER name=-0012",
+                             "LINE layer=-0003 start=0,0 end=100,0", "LINE layer=-0003 start=0,10 end=100,10", "LWPOLYLINE layer=-0012 pts=0,0;10,0;10,10")
+        r.Run("qas")
+        Dim f = Application.OpenForms.OfType(Of Form)().Last(Function(x) x.Name = "frmQAS")
+        Dim g As Object = f.Controls.Find("grdList", True)(0)
+        Assert.Equal({"-0003 선 (2)", "-0012 다각선 (1)"}, Enumerable.Range(1, g.Rows - 1).Select(Function(i) g.TextMatrix(i, 1) & " " & g.TextMatrix(i, 2)))
+        f.Close()
     End Sub
 
 End Class
