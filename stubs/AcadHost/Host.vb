@@ -158,12 +158,20 @@ Public Class Host
             Dim line = HostIO.ReadLine()
             If line Is Nothing Then
                 If CloseFormsAtEnd Then form.Close()
-                Return
+                Exit Do
             End If
             If Echo Then HostIO.Write(line & vbLf)
             FormLine(form, line)
             System.Windows.Forms.Application.DoEvents()
         Loop
+        ' Mono only: a modal form that disposes itself while closing (Dispose in its FormClosed) leaves ShowDialog waiting
+        ' for a quit message (.NET ends the dialog): one is posted to the toolkit's hidden window.
+        Dim x11 = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11")
+        If form.IsDisposed AndAlso x11 IsNot Nothing Then
+            Dim bf = BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+            GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethods(bf).First(Function(p) p.Name = "PostMessage" AndAlso p.GetParameters().Length = 4).Invoke(Nothing,
+                {x11.GetField("FosterParent", bf).GetValue(Nothing), [Enum].ToObject(GetType(Form).Assembly.GetType("System.Windows.Forms.Msg"), &H12), IntPtr.Zero, IntPtr.Zero})
+        End If
     End Sub
 
     ''' <summary>One line acting on a form: ":set control value", ":click control", ":close".</summary>
@@ -173,10 +181,14 @@ Public Class Host
         Dim c = AllControls(form).FirstOrDefault(Function(x) x.Name = name)
         If c Is Nothing Then c = AllControls(form).FirstOrDefault(Function(x) String.Equals(x.Text.Replace("&", ""), name, StringComparison.OrdinalIgnoreCase))
         Dim v = If(w.Length > 2, w(2), "")
+        ' tool-bar and menu items are no controls: found by Name in the form's tool strips (":click" presses them)
+        Dim item = If(c Is Nothing, AllControls(form).OfType(Of ToolStrip)().SelectMany(Function(ts) ts.Items.Find(name, True)).FirstOrDefault(), Nothing)
         Select Case w(0).ToLowerInvariant()
             Case ":close", "*cancel*" : form.Close()
             Case ":click", ":set"
-                If c Is Nothing Then
+                If item IsNot Nothing Then
+                    item.PerformClick()
+                ElseIf c Is Nothing Then
                     Say("no control " & name)
                 ElseIf TypeOf c Is Button AndAlso w(0) = ":click" Then
                     CType(c, Button).PerformClick()
@@ -245,6 +257,7 @@ Public Class Host
         Say("Command: " & name)
         Dim m As MethodInfo = Nothing
         If Not Commands.TryGetValue(name.TrimStart("_"c, "."c, "'"c), m) Then
+            If BuiltIn(name.TrimStart("_"c, "."c, "'"c)) Then Return
             Say("Unknown command """ & name.ToUpperInvariant() & """.")
             Return
         End If
@@ -273,6 +286,43 @@ Public Class Host
         End Try
         Output.Flush()
     End Sub
+
+    ''' <summary>AutoCAD's own COPY and MOVE, which plug-ins send (SendStringToExecute); kept small, the stand-in has no other
+    ''' built-in commands: select objects, base point, second point (COPY repeats it until Enter), through the Editor.</summary>
+    Private Function BuiltIn(name As String) As Boolean
+        Dim copy = name.Equals("COPY", StringComparison.OrdinalIgnoreCase)
+        If Not copy AndAlso Not name.Equals("MOVE", StringComparison.OrdinalIgnoreCase) Then Return False
+        Dim ed = Document.Editor
+        HostIO.CommandActive += 1
+        Try
+            Dim sel = ed.GetSelection()
+            If sel.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then Return True
+            Dim bp = ed.GetPoint(vbLf & "Specify base point: ")
+            If bp.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then Return True
+            Do
+                Dim sp = ed.GetPoint(New Autodesk.AutoCAD.EditorInput.PromptPointOptions(vbLf & "Specify second point: ") With {.UseBasePoint = True, .BasePoint = bp.Value})
+                If sp.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then Return True
+                Dim move = Autodesk.AutoCAD.Geometry.Matrix3d.Displacement(sp.Value - bp.Value)
+                Using doc = Document.LockDocument(), tr = Document.Database.TransactionManager.StartTransaction()
+                    For Each id In sel.Value.GetObjectIds()
+                        Dim e = CType(tr.GetObject(id, OpenMode.ForWrite), Entity)
+                        If copy Then
+                            Dim owner = CType(tr.GetObject(e.OwnerId, OpenMode.ForWrite), BlockTableRecord)
+                            e = CType(e.Clone(), Entity)
+                            owner.AppendEntity(e)
+                            tr.AddNewlyCreatedDBObject(e, True)
+                        End If
+                        e.TransformBy(move)
+                    Next
+                    tr.Commit()
+                End Using
+            Loop While copy
+        Finally
+            HostIO.CommandActive -= 1
+            HostIO.CommandEnded()
+        End Try
+        Return True
+    End Function
 End Class
 
 Public Module Program

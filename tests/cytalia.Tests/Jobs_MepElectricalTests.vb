@@ -285,19 +285,8 @@ Public Class Jobs_MepElectricalTests
                              "LWPOLYLINE owner=C0 closed=1 pts=-50,-50;50,-50;50,50;-50,50", "LWPOLYLINE handle=A1 layer=-0001 pts=0,0;2000,0;2000,2000",
                              "INSERT handle=B1 layer=-0010 block=PANEL pos=500,1000 rotation=270", "INSERT handle=B2 layer=-0010 block=PANEL pos=1500,-1000 rotation=90",
                              "INSERT handle=B3 layer=-0010 block=PANEL pos=3000,1000 rotation=180")
-        ' the viewer form is modal: once it has drawn, its own save button is pressed (the save closes it)
-        Dim ticks = 0
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = "frmDraw_PowerTruncAuto" AndAlso x.Visible)
-                               If f Is Nothing Then Return
-                               ticks += 1
-                               If ticks = 3 Then ClickItem(f, "tsbSave")
-                               If ticks > 100 Then f.Close()
-                           End Sub
-        t.Start()
-        Dim out = r.Run("qaa", "all")
-        t.Stop()
+        ' the viewer form is modal: its own save button (a tool-bar item) saves and closes it
+        Dim out = r.Run("qaa", "all", ":click tsbSave")
         Assert.Contains("전력간선 저장", out)
         ' each panel's branch runs along its arrow to the base line; its trunk follows the base line on the panel's side
         Assert.Equal(Sorted({"-0002|0,-10;1500,-10", "-0002|0,0;2000,0;2000,1000", "-0002|0,10;500,10",
