@@ -1,0 +1,171 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports cytalia.Sol
+
+''' <summary>J156 (dictionary dialogs), J55 (NordaTo code form), J152 (COPY / MOVE), J160 (qass), J161 (solbimtmpsan), through the host.</summary>
+Public Class Jobs_DictionaryDialogsTests
+
+    Private Shared Function Member(o As Object, name As String, ParamArray args As Object()) As Object
+        Dim f = o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        If f IsNot Nothing Then Return f.GetValue(o)
+        Return o.GetType().GetMethods(BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).
+            First(Function(x) x.Name = name AndAlso x.GetParameters().Length = args.Length).Invoke(o, args)
+    End Function
+
+    ''' <summary>A variable dictionary made by the plug-in's own form: one class, list "새목록" with two variables.</summary>
+    Private Shared Function MakeDictionary(folder As String) As String
+        Using f As New frmVarDic()
+            GetType(frmVarDic).GetField("_AppPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, folder)
+            Member(f, "pfCreateNewDB", "시험")
+            Member(f, "psLoad")
+            Member(f, "psAddClass")
+            Member(f, "psAddList")
+            Member(f, "psAddVar")
+            Member(f, "psAddVar")
+            Member(f, "psCloseDB")
+            Return CStr(Member(f, "_DBName"))
+        End Using
+    End Function
+
+    ''' <summary>A drawing naming the dictionary (SOLCAD_MDBFILE_VARDIC) and texts with an ENTRY value.</summary>
+    Private Shared Function Drawing(dic As String, ParamArray texts As String()) As String()
+        Dim l As New List(Of String) From {"LAYER name=!임시텍스트", "XRECORD handle=F0 owner=5 entry=SOLCAD_MDBFILE_VARDIC 1=""" & dic.Replace("\", "\\") & """"}
+        For i = 0 To texts.Length - 1
+            Dim kv = texts(i).Split("="c)
+            l.Add("TEXT handle=B" & i & " layer=!임시텍스트 pos=0," & i * 10 & " height=2.5 text=" & kv(0) & " xdict=C" & i)
+            l.Add("DICTIONARY handle=C" & i & " owner=B" & i)
+            l.Add("XRECORD handle=D" & i & " owner=C" & i & " entry=ENTRY 1=""" & kv(1) & """")
+        Next
+        Return l.ToArray()
+    End Function
+
+    Private Shared Function Lists(file As String) As Dictionary(Of String, Integer)
+        Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(file)
+        Dim d As New Dictionary(Of String, Integer), keys As New Dictionary(Of Integer, String)
+        Try
+            Dim rs = db.OpenRecordset("목록")
+            Do Until rs.EOF
+                keys(CInt(rs.Fields("키").Value)) = CStr(rs.Fields("명칭").Value) : d(CStr(rs.Fields("명칭").Value)) = 0
+                rs.MoveNext()
+            Loop
+            rs = db.OpenRecordset("변수")
+            Do Until rs.EOF
+                d(keys(CInt(rs.Fields("목록키").Value))) += 1
+                rs.MoveNext()
+            Loop
+        Finally
+            db.Close()
+        End Try
+        Return d
+    End Function
+
+    <Fact>
+    Public Sub J156_Qam_copies_the_entry_list_under_each_text_name()
+        Dim r0 As New HostRun()
+        Dim dic = MakeDictionary(r0.Folder)
+        Dim r As New HostRun(Drawing(dic, "복사목록=새목록", "없는목록=없음", "둘째=새목록"))
+        Dim out = r.Run("qam", "all", "qam", "")
+        Assert.Contains("완료! (2 개)", out)
+        Dim l = Lists(dic)
+        Assert.Equal(2, l("새목록"))
+        Assert.Equal(2, l("복사목록"))
+        Assert.Equal(2, l("둘째"))
+        Assert.False(l.ContainsKey("없는목록"))
+        ' the second run had no selection: nothing more was copied
+        Assert.Equal(3, l.Count)
+    End Sub
+
+    <Fact>
+    Public Sub J156_Qad_opens_the_dictionary_at_the_picked_list_and_qadd_closes_the_shared_one()
+        Dim r0 As New HostRun()
+        Dim dic = MakeDictionary(r0.Folder)
+        Dim r As New HostRun(Drawing(dic, "새목록=x"))
+        r.Run(":select h B0", "qad")
+        Dim f = Application.OpenForms.OfType(Of frmVarDic)().Last()
+        Assert.Equal("새목록", f.grdList.TextMatrix(f.grdList.Row, 2))
+        r.Run(":close")
+        Assert.True(f.IsDisposed)
+        ' the shared dictionary: made and loaded, then closed by :close, and the host goes on with the next command
+        Dim out = r.Run("qadd", ":close", "qa131", "없는목록")
+        Assert.Contains("목록 명칭: 없는목록", out)
+        Assert.True(IO.File.Exists(Path.Combine(Path.GetDirectoryName(GetType(frmVarDic).Assembly.Location), "공용변수사전", "공용변수사전.mdb")))
+        Assert.Empty(Application.OpenForms.OfType(Of frmVarDicShared)())
+        f = Application.OpenForms.OfType(Of frmVarDic)().Last()
+        ' a name not in the dictionary: all lists are shown
+        Assert.Equal("새목록", f.grdList.TextMatrix(1, 2))
+        r.Run(":close")
+    End Sub
+
+    <Fact>
+    Public Sub J152_Copy_and_move_go_to_the_AutoCAD_commands()
+        Dim r As New HostRun("LINE handle=A1 layer=0 start=0,0 end=100,0", "CIRCLE handle=A2 layer=0 center=50,50 radius=5")
+        Dim out = r.Run("qa231", "h A1 A2", "0,0", "10,0", "20,0", "", "qa232", "h A1", "0,0", "0,5", "qa232", "")
+        Assert.Contains("Command: Copy", out)
+        Dim lines = r.Entities().OfType(Of Line)().Select(Function(x) x.StartPoint.X & "," & x.StartPoint.Y).ToArray()
+        Dim circles = r.Entities().OfType(Of Circle)().Select(Function(x) x.Center.X).ToArray()
+        Assert.Equal({"0,5", "10,0", "20,0"}, lines)
+        Assert.Equal({50.0, 60.0, 70.0}, circles)
+    End Sub
+
+    <Fact>
+    Public Sub J160_Qass_saves_the_selection_as_pelrovan_files_named_beside_the_drawing()
+        Dim r As New HostRun("LAYER name=-0003", "LAYER name=-0004", "TEXT handle=A1 layer=-0003 pos=0,50 height=10 text=가나",
+                             "CIRCLE handle=A2 layer=-0004 center=50,50 radius=10")
+        Dim out = r.Run("qass", "h A1", ":click Save", "qass", "all", ":click Save", "qass", "", "qass", "all", ":close")
+        Dim first = Text.Encoding.Unicode.GetString(IO.File.ReadAllBytes(Path.Combine(r.Folder, "drawing.pelrovan")))
+        Dim second = Text.Encoding.Unicode.GetString(IO.File.ReadAllBytes(Path.Combine(r.Folder, "drawing (1).pelrovan")))
+        Assert.Contains("가나", first) : Assert.DoesNotContain("-0004", first)
+        Assert.Contains("가나", second) : Assert.Contains("-0004", second)
+        ' an empty selection and a cancelled dialog write nothing more
+        Assert.Equal(2, Directory.GetFiles(r.Folder, "*.pelrovan").Length)
+        Assert.Equal(2, out.Split({"도면 파일로 저장 완료!"}, StringSplitOptions.None).Length - 1)
+    End Sub
+
+    <Fact>
+    Public Sub J55_Qa152_form_asks_for_both_files_and_stays_open_when_no_drawing_is_picked()
+        Dim r As New HostRun()
+        Dim out = r.Run("qa152", ":set txtMainFile ", ":click btnRun", ":click OK")
+        Assert.Contains("공사파일과 메인사전파일이 지정되어야 합니다.", out)
+        out = r.Run(":set txtMainFile " & Path.Combine(r.Folder, "공사.mdb"), ":set txtMainSubFile " & Path.Combine(r.Folder, "사전.mdb"), ":click btnRun", ":close")
+        Assert.Contains("[] 캐드파일 열기", out)
+        Dim f = Application.OpenForms.OfType(Of cytalia.Prinevik.frmAutoCadNordaToCode)().Last()
+        Assert.True(f.Visible)
+        r.Run(":click btnClose")
+        Assert.True(f.IsDisposed OrElse Not f.Visible)
+    End Sub
+    <Fact>
+    Public Sub J161_Solbimtmpsan_sums_the_BIM_formula_texts_of_each_area_box_into_the_temp_database()
+        Dim r0 As New HostRun()
+        Using f As New frmSanEntryDic()
+            GetType(frmSanEntryDic).GetField("_AppPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, r0.Folder)
+            Member(f, "pfCreateNewDB", "시험")
+        End Using
+        Dim tmp = Path.Combine(Path.GetDirectoryName(GetType(frmVarDic).Assembly.Location), "임시산출")
+        If Directory.Exists(tmp) Then Directory.Delete(tmp, True)
+        Dim r As New HostRun("LAYER name=!솔영역", "LAYER name=-Sol-BIM", "TEXT handle=A1 layer=!솔영역 pos=10,998 height=5 text=1층바닥",
+            "XRECORD handle=F0 owner=5 entry=SOLCAD_MDBFILE_ENTRYDIC 1=""" & Path.Combine(r0.Folder, "산출사전", "시험.mdb") & """",
+            "LWPOLYLINE handle=A2 layer=!솔영역 color=70 closed=1 pts=0,0;1000,0;1000,1000;0,1000",
+            "TEXT handle=A3 layer=-Sol-BIM pos=100,100 height=5 text=X<기둥>C1[2*3]", "TEXT handle=A4 layer=-Sol-BIM pos=200,100 height=5 text=X<기둥>C1[2*3]",
+            "TEXT handle=A5 layer=-Sol-BIM pos=300,100 height=5 text=X<보>B1[4]", "TEXT handle=A6 layer=-Sol-BIM pos=400,100 height=5 text=X<보>B2[]",
+            "TEXT handle=A7 layer=-Sol-BIM pos=3000,100 height=5 text=X<보>B3[9]")
+        r.Run("solbimtmpsan")
+        Assert.Equal("1", GetSetting("SOLNETAPI", "NordatoTmpSan", "Result", ""))
+        Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(Path.Combine(tmp, "임시산출.mdb"))
+        Dim rows As New List(Of String)
+        For Each t In {"목록", "사전"}
+            Dim rs = db.OpenRecordset(t)
+            Do Until rs.EOF
+                rows.Add(If(t = "목록", CStr(rs.Fields("명칭").Value), rs.Fields("요소").Value & " " & rs.Fields("색상").Value & " " & rs.Fields("산식").Value))
+                rs.MoveNext()
+            Loop
+        Next
+        db.Close()
+        ' the empty formula (B2) and the text outside every area box (B3) are left out
+        Assert.Equal({"1층바닥", "B1 256 4", "C1 256 2*(2*3)"}, rows.ToArray())
+        ' a drawing without area boxes: the run reports failure
+        Dim r2 As New HostRun("LAYER name=-Sol-BIM", "TEXT handle=A3 layer=-Sol-BIM pos=100,100 height=5 text=X<기둥>C1[2*3]")
+        r2.Run("solbimtmpsan")
+        Assert.Equal("0", GetSetting("SOLNETAPI", "NordatoTmpSan", "Result", ""))
+    End Sub
+End Class
