@@ -185,6 +185,11 @@ Public Class Host
         Dim item = If(c Is Nothing, AllControls(form).OfType(Of ToolStrip)().SelectMany(Function(ts) ts.Items.Find(name, True)).FirstOrDefault(), Nothing)
         Select Case w(0).ToLowerInvariant()
             Case ":close", "*cancel*" : form.Close()
+            Case ":file"
+                ' host behaviour: a file dialog answered as a user types a file name: its file-name box (Mono: a nameless
+                ' editable ComboBox) takes the path, then its OK/Open button (the form's AcceptButton) is pressed
+                AllControls(form).First(Function(x) x.GetType() Is GetType(ComboBox) AndAlso CType(x, ComboBox).DropDownStyle = ComboBoxStyle.DropDown).Text = line.Trim().Substring(5).Trim()
+                CType(form.AcceptButton, Button).PerformClick()
             Case ":click", ":set"
                 If item IsNot Nothing Then
                     item.PerformClick()

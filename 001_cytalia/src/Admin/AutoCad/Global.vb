@@ -68,6 +68,8 @@ Namespace Admin.AutoCad
         SetDpi()
         gQACommands = New QACommands
         gsSolPathStandBy()
+        gsKindCountListInit()
+        gfItemAddRuleRead()
       End If
 
     End Sub
