@@ -250,7 +250,16 @@ Public Class Host
             Case "set", "click", "close"
                 ' no modal form is up: the line acts on the modeless form a command left open (the last shown)
                 Dim form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso Not f.Modal)
-                If form Is Nothing Then Say("no form is open") Else FormLine(form, ":" & t) : System.Windows.Forms.Application.DoEvents()
+                If form Is Nothing Then
+                    Say("no form is open")
+                Else
+                    ' an exception in the form's handler is reported as the host program's event loop would, and input goes on
+                    Try
+                        FormLine(form, ":" & t) : System.Windows.Forms.Application.DoEvents()
+                    Catch ex As System.Exception
+                        Say("Unhandled exception in " & form.Name & ": " & Unwrap(ex).ToString())
+                    End Try
+                End If
             Case Else
                 Say("Unknown host line "":" & t & """")
         End Select

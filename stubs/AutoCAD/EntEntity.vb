@@ -79,6 +79,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend _linetype As String = "ByLayer", _lineWeight As LineWeight = LineWeight.ByLayer
         Friend _visible As Boolean = True
 
+        ''' <summary>A new entity starts on the current layer of the working database, as in the host program.</summary>
+        Protected Sub New()
+            Dim w = HostApplicationServices.WorkingDatabase
+            If w IsNot Nothing AndAlso Not w.Clayer.IsNull Then _layer = RecName(w.Clayer)
+        End Sub
+
         ''' <summary>Outline pieces in world XY: used for extents and intersections.</summary>
         Friend MustOverride Function Segs() As List(Of Seg)
         ''' <summary>Moves, rotates, scales or mirrors the geometry itself.</summary>
