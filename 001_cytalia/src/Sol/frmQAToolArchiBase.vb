@@ -261,8 +261,8 @@ Public Class frmQAToolArchiBase
     End Sub
 
     ''' <summary>
-    ''' A layer is skipped when its state equals the matching exclude flag. With all three flags
-    ''' True (the stored default), the result keeps only layers that are on, thawed and unlocked.
+    ''' A layer is skipped when its exclude flag is set and the layer is in that state. With all
+    ''' three flags True (the stored default), the result keeps only layers that are on, thawed and unlocked.
     ''' Layer names are the keys and map to True.
     ''' </summary>
     Protected Function FilterLayerList(ByVal Trans As Transaction, ByVal LayerTable As LayerTable) As Dictionary(Of String, Boolean)
@@ -272,9 +272,9 @@ Public Class frmQAToolArchiBase
 
         For Each layerId As ObjectId In LayerTable
             Using layerRecord As LayerTableRecord = Trans.GetObject(layerId, OpenMode.ForRead)
-                If layerRecord.IsOff = _IsExcludeOffLayer Then Continue For
-                If layerRecord.IsFrozen = _IsExcludeFrozenLayer Then Continue For
-                If layerRecord.IsLocked = _IsExcludeLockedLayer Then Continue For
+                If _IsExcludeOffLayer AndAlso layerRecord.IsOff Then Continue For
+                If _IsExcludeFrozenLayer AndAlso layerRecord.IsFrozen Then Continue For
+                If _IsExcludeLockedLayer AndAlso layerRecord.IsLocked Then Continue For
                 FilterLayerList.Add(layerRecord.Name, True)
             End Using
         Next

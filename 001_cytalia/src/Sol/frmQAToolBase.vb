@@ -138,9 +138,9 @@ Public Class frmQAToolBase
         Dim LayerList As New Dictionary(Of String, Boolean)
         For Each ID As Autodesk.AutoCAD.DatabaseServices.ObjectId In LayerTable
             Using LayerTableRec As LayerTableRecord = Trans.GetObject(ID, OpenMode.ForRead)
-                If LayerTableRec.IsOff = _IsExcludeOffLayer Then Continue For
-                If LayerTableRec.IsFrozen = _IsExcludeFrozenLayer Then Continue For
-                If LayerTableRec.IsLocked = _IsExcludeLockedLayer Then Continue For
+                If _IsExcludeOffLayer AndAlso LayerTableRec.IsOff Then Continue For
+                If _IsExcludeFrozenLayer AndAlso LayerTableRec.IsFrozen Then Continue For
+                If _IsExcludeLockedLayer AndAlso LayerTableRec.IsLocked Then Continue For
                 LayerList.Add(LayerTableRec.Name, True)
             End Using
         Next

@@ -607,12 +607,12 @@ Public Class frmQAToolTraceMap
 
         For Each LayerObjectId As ObjectId In LayerTable
             Using LayerTableRecord As LayerTableRecord = Trans.GetObject(LayerObjectId, OpenMode.ForRead)
-                ' A layer is left out when its state equals the flag. With the stored defaults of
-                ' "1", this drops off, frozen and locked layers, and objects on them are never
-                ' traced or listed.
-                If LayerTableRecord.IsOff = _IsExcludeOffLayer Then Continue For
-                If LayerTableRecord.IsFrozen = _IsExcludeFrozenLayer Then Continue For
-                If LayerTableRecord.IsLocked = _IsExcludeLockedLayer Then Continue For
+                ' A layer is left out when its flag is set and the layer is in that state. With the
+                ' stored defaults of "1", this drops off, frozen and locked layers, and objects on
+                ' them are never traced or listed.
+                If _IsExcludeOffLayer AndAlso LayerTableRecord.IsOff Then Continue For
+                If _IsExcludeFrozenLayer AndAlso LayerTableRecord.IsFrozen Then Continue For
+                If _IsExcludeLockedLayer AndAlso LayerTableRecord.IsLocked Then Continue For
                 LayerList.Add(LayerTableRecord.Name, True)
             End Using
         Next
