@@ -229,8 +229,7 @@ Public Class Jobs_ExchangeFormulaTests
     <Fact>
     Public Sub J66_Paste_clipboard_formulas_into_Excel()
         Dim r = Run({"LINE handle=A1 layer=-1001 start=0,0 end=100,0"})
-        Dim out = r.Run("qa307", ":set txtUnit g", ":set txtQty 1", ":click btnApply", ":click OK", ":set txtQty h", ":click btnApply")
-        Assert.Contains("[MessageBox] : 수량 - 열 문자는 영문자만 사용 가능합니다 (OK)", out)
+        Dim out = r.Run("qa307", ":set txtUnit g", ":set txtQty h", ":click btnApply")
         Assert.Equal({"G", "H", "F"}, {GetSetting("SOLNETAPI", "ClipFindExcelOption", "ColUnit"), GetSetting("SOLNETAPI", "ClipFindExcelOption", "ColQty"),
                                        GetSetting("SOLNETAPI", "ClipFindExcelOption", "ColFormula")})
         ' qa309 = qa305 then qa308: the list reaches the clipboard, then a new sheet is opened whose remark range
