@@ -1,5 +1,5 @@
 ' Stand-in for the AutoCAD .NET API (not AutoCAD itself): the drawing file of the stand-in — plain UTF-8 text, one object a
-' line (TYPE key=value key="quoted value" ...); Database.ReadDwgFile and SaveAs. Format: /work/notes/DRAWING_FORMAT.md.
+' line (TYPE key=value key="quoted value" ...); Database.ReadDwgFile and SaveAs. Format: README.md, "Drawing files".
 Imports System.IO
 Imports System.Text
 Imports Autodesk.AutoCAD.Runtime
@@ -23,6 +23,15 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
 
         ' ---------- writing ----------
+        ''' <summary>True when the object's owner, or an owner of that owner, is erased (the object goes with it).</summary>
+        Private Shared Function OwnerErased(o As DBObject) As Boolean
+            Dim id = o._ownerId
+            While Not id.IsNull AndAlso id.Obj IsNot Nothing
+                If id.IsErased Then Return True
+                id = id.Obj._ownerId
+            End While
+            Return False
+        End Function
         Friend Function SaveText() As List(Of String)
             Dim lines As New List(Of String)
             Dim h As New DwgFiler With {.Database = Me}
@@ -33,7 +42,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             For Each o In Objects.Values
                 If TypeOf o Is SymbolTable OrElse o.IsErased Then Continue For
                 If o._ownerId.IsNull AndAlso o.ObjectId <> NamedObjectsDictionaryId Then Continue For
-                If Not o._ownerId.IsNull AndAlso o._ownerId.IsErased Then Continue For
+                If OwnerErased(o) Then Continue For
                 Dim f As New DwgFiler With {.Database = Me}
                 f.Write("handle", o.Handle.ToString())
                 Dim owner = o._ownerId.Obj
@@ -156,9 +165,13 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                     If table IsNot Nothing AndAlso table.Has(f.Str("name")) Then o = table(f.Str("name")).Obj
                 End If
                 Dim isNew = o Is Nothing
-                If isNew Then o = rec : AddObject(o, ObjectId.Null, h)
+                If isNew Then o = rec : If h > 0 AndAlso Not Objects.ContainsKey(h) Then AddObject(o, ObjectId.Null, h)
                 If h > 0 Then map(h) = o
                 items.Add(Tuple.Create(o, f, isNew))
+            Next
+            ' objects without a (free) handle= take a new one only now, when every handle the file asks for is taken
+            For Each it In items
+                If it.Item3 AndAlso it.Item1._db Is Nothing Then AddObject(it.Item1, ObjectId.Null)
             Next
             For Each it In items
                 Dim o = it.Item1, f = it.Item2

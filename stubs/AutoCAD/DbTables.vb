@@ -54,14 +54,27 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public MustInherit Class SymbolTableRecord
         Inherits DBObject
-        Public Property Name As String = ""
+        Private _name As String = ""
+        ''' <summary>A name holding one of &lt;&gt;/\":;?*|,=` is refused (eInvalidInput), as AutoCAD does; a block's may start
+        ''' with * (*Model_Space, *Paper_Space, anonymous *U…). A drawing file's names are taken as they are.</summary>
+        Public Property Name As String
+            Get
+                Return _name
+            End Get
+            Set(value As String)
+                Dim n = If(value, "")
+                If TypeOf Me Is BlockTableRecord AndAlso n.StartsWith("*") Then n = n.Substring(1)
+                If n.IndexOfAny("<>/\"":;?*|,=`".ToCharArray()) >= 0 Then Throw New Runtime.Exception(ErrorStatus.InvalidInput)
+                _name = value
+            End Set
+        End Property
         Friend Overrides Sub WriteFields(f As DwgFiler)
             f.Write("name", Name)
             MyBase.WriteFields(f)
         End Sub
         Friend Overrides Sub ReadFields(f As DwgFiler)
             MyBase.ReadFields(f)
-            Name = f.Str("name", Name)
+            _name = f.Str("name", _name)
         End Sub
         Friend Overrides Function DefaultOwnerId(db As Database) As ObjectId
             Return db.TableIdFor(Me)

@@ -65,17 +65,20 @@ Namespace Autodesk.AutoCAD.EditorInput
             Return True
         End Function
 
-        ''' <summary>A typed point is where the cursor went: PointMonitor handlers see it, with the entity under it.</summary>
+        ''' <summary>A typed point is where the cursor went: PointMonitor handlers see it, with the entity under it; the
+        ''' tool-tip text they append is printed.</summary>
         Private Sub Hover(p As Point3d)
             If PointMonitorEvent Is Nothing Then Return
             Dim hit = PickAt(Db.CurrentSpaceId, p)
             Dim paths = If(hit Is Nothing, New FullSubentityPath() {}, {New FullSubentityPath({hit.ObjectId}, New SubentityId(SubentityType.Null, IntPtr.Zero))})
             Dim ctx As New InputPointContext(p, paths)
             ctx.DrawContext.Viewport.PixelsPerUnit = ScreenSize.Y / ViewHeight
+            Dim args As New PointMonitorEventArgs(ctx)
             Try
-                RaiseEvent PointMonitor(Me, New PointMonitorEventArgs(ctx))
+                RaiseEvent PointMonitor(Me, args)
             Catch ex As System.Exception
             End Try
+            If args.ToolTip.Length > 0 Then HostIO.Write(vbLf & "[ToolTip] " & args.ToolTip.ToString() & vbLf)
         End Sub
 
         ' ---------------- point prompts ----------------

@@ -333,10 +333,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             MyBase.WriteFields(f)
             f.Write("center", _c) : f.Write("radius", _r)
             f.Write("startangle", _a0 * 180 / Math.PI) : f.Write("endangle", _a1 * 180 / Math.PI)
+            If _thickness <> 0 Then f.Write("thickness", _thickness)
         End Sub
         Friend Overrides Sub ReadFields(f As DwgFiler)
             MyBase.ReadFields(f)
-            _c = f.Pt3("center") : _r = f.Dbl("radius")
+            _c = f.Pt3("center") : _r = f.Dbl("radius") : _thickness = f.Dbl("thickness")
             StartAngle = f.Dbl("startangle") * Math.PI / 180 : EndAngle = f.Dbl("endangle") * Math.PI / 180
         End Sub
     End Class
@@ -420,10 +421,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend Overrides Sub WriteFields(f As DwgFiler)
             MyBase.WriteFields(f)
             f.Write("center", _c) : f.Write("radius", _r)
+            If _thickness <> 0 Then f.Write("thickness", _thickness)
         End Sub
         Friend Overrides Sub ReadFields(f As DwgFiler)
             MyBase.ReadFields(f)
-            _c = f.Pt3("center") : _r = f.Dbl("radius")
+            _c = f.Pt3("center") : _r = f.Dbl("radius") : _thickness = f.Dbl("thickness")
         End Sub
     End Class
 

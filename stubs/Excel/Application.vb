@@ -72,18 +72,23 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
 
         ''' <summary>
-        ''' With Type 8 the answer is a cell range. No one sits at this Excel, so the box is answered as if OK
-        ''' were pressed at once: the range named by Default, else the current selection.
+        ''' The user answers in a modal input box (the host drives it like any dialog), which shows Default.
+        ''' With Type 8 the answer is a cell address of the active sheet and gives that Range (a bad address asks
+        ''' again); cancel or an empty answer gives False. Other types give the typed text, or Default when empty.
         ''' </summary>
         Public Function InputBox(Prompt As String, Optional Title As Object = Nothing, Optional [Default] As Object = Nothing,
                                  Optional Left As Object = Nothing, Optional Top As Object = Nothing, Optional HelpFile As Object = Nothing,
                                  Optional HelpContextID As Object = Nothing, Optional Type As Object = Nothing) As Object
             Dim D As String = If(TypeOf [Default] Is String, CStr([Default]), "")
-            If Type IsNot Nothing AndAlso CInt(Type) = 8 Then
-                If ActiveSheet Is Nothing Then Return False
-                Return If(D.Length > 0, ActiveSheet.Range(D), Selection)
-            End If
-            Return D
+            Do
+                Dim A = Interaction.InputBox(Prompt, If(Title Is Nothing, "Microsoft Excel", CStr(Title)), D).Trim()
+                If Type Is Nothing OrElse CInt(Type) <> 8 Then Return If(A.Length > 0, A, D)
+                If A.Length = 0 OrElse ActiveSheet Is Nothing Then Return False
+                Try
+                    Return ActiveSheet.Range(A)
+                Catch ex As Exception
+                End Try
+            Loop
         End Function
 
         Public Sub Quit()

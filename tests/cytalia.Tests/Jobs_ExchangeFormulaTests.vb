@@ -165,6 +165,27 @@ Public Class Jobs_ExchangeFormulaTests
         Assert.Contains("엑셀을 활성화 할 수 없습니다", out)
     End Sub
 
+    <Fact>
+    Public Sub J68_Height_is_the_first_of_a_layer_not_the_sum()
+        Dim drawing = {"LINE handle=A1 layer=-1001 start=0,0 end=2000,0 thickness=3000", "LINE handle=A2 layer=-1001 start=0,10 end=1500,10 thickness=3000",
+                       "LWPOLYLINE handle=E6 layer=0 closed=1 pts=-100,-100;2100,-100;2100,1100;-100,1100",
+                       "LWPOLYLINE handle=E7 layer=0 closed=1 pts=2900,-100;4500,-100;4500,600;2900,600",
+                       "TEXT handle=B1 layer=-1009 pos=3000,0 height=100 text=길이[1001]*높이[1001]"}
+        Dim r = Run(drawing)
+        r.Run("qa409", "w -10,-10 2100,1100", "w 2900,-50 4500,600")
+        Assert.Equal("3.5*3", Texts(r)("B1"))
+        r = Run(drawing)
+        r.Run("qa459", "h E6", "h E7")
+        Assert.Equal("3.5*3", Texts(r)("B1"))
+    End Sub
+
+    <Fact>
+    Public Sub J68_Circle_thickness_is_the_height_variable()
+        Dim r = Run({"CIRCLE handle=A1 layer=-1001 center=0,0 radius=500 thickness=3000", "TEXT handle=B1 layer=0 pos=3000,0 height=100 text=H1001*2"})
+        r.Run("qa314", "w -600,-600 600,600", "w 2900,-50 4500,600")
+        Assert.Equal("3*2", Texts(r)("B1"))
+    End Sub
+
     ' ---------------- J69 (4 commands) and the formula engine ----------------
 
     Private Shared ReadOnly Formulas As String() = {"TEXT handle=B1 layer=-1009 pos=0,0 height=100 text=2*(3+4)",
@@ -233,9 +254,9 @@ Public Class Jobs_ExchangeFormulaTests
         Assert.Equal({"G", "H", "F"}, {GetSetting("SOLNETAPI", "ClipFindExcelOption", "ColUnit"), GetSetting("SOLNETAPI", "ClipFindExcelOption", "ColQty"),
                                        GetSetting("SOLNETAPI", "ClipFindExcelOption", "ColFormula")})
         ' qa309 = qa305 then qa308: the list reaches the clipboard, then a new sheet is opened whose remark range
-        ' (the selected cell) names no layer
+        ' (A1, typed into Excel's input box) names no layer
         Dim n = ExcelApps().Count
-        out = r.Run("qa309", "all", ":click OK")
+        out = r.Run("qa309", "all", ":set  A1", ":click OK", ":click OK")
         Assert.Equal("-1001|길이|0.1", Clip())
         Assert.Contains("[MessageBox] 클립보드 산식 엑셀 붙이기: 수정할 내용이 없습니다. (OK)", out)
         Assert.Equal(n + 1, ExcelApps().Count)
@@ -254,7 +275,7 @@ Public Class Jobs_ExchangeFormulaTests
                     Concat(Sol("TEXT layer=-1001 pos=1000,-300 height=100 text=D", "B4", "ENTRY=C3")).
                     Concat(Sol("TEXT layer=-1002 pos=0,-600 height=100 text=12.5", "B5", "ENTRY=B2")))
         Dim n = ExcelApps().Count
-        Dim out = r.Run("qa0", "all", "qa429", "h B1 B3 B5", "qa434", "all", "qa0", "*cancel*")
+        Dim out = r.Run("qa0", "all", ":click OK", "qa429", "h B1 B3 B5", ":click OK", "qa434", "all", "qa0", "*cancel*")
         Assert.Contains("캐드 객체를 엑셀로 내보내기 취소", out)
         Assert.Equal("[Sheet1]" & vbLf & "A|B" & vbLf & "C|D" & vbLf & "12.5|" & vbLf & vbLf &
                      "[Sheet1]" & vbLf & "A" & vbLf & "C" & vbLf & "12.5" & vbLf & vbLf &
@@ -289,7 +310,7 @@ Public Class Jobs_ExchangeFormulaTests
                                                                                    " pos=" & (i * 1000) & "," & y & " height=100 text=""" & s & """")
         Dim r = Run(row(0, {"1", "벽", "12.5", "M2", "2*3"}).Concat(row(-300, {"2", "바닥", "4", "M2", "문자[1001]*2+1"})))
         Dim n = ExcelApps().Count
-        Dim out = r.Run("qa413", "all", "qa414", "all", "qa413", "w -10,-50 2500,150")
+        Dim out = r.Run("qa413", "all", ":click OK", "qa414", "all", ":click OK", "qa413", "w -10,-50 2500,150")
         Assert.Contains("수식 문자(엑셀) - 5개의 열만 가능합니다", out)
         Assert.Equal("[Sheet1]" & vbLf & "1|벽|12.5|M2|2*3" & vbLf & "2|바닥|4|M2|=C1*2+1" & vbLf & vbLf &
                      "[Sheet1]" & vbLf & "1|벽|12.5|||||=ROUNDDOWN(2*3,4)" & vbLf & "2|바닥|4|||||=ROUNDDOWN(C1*2+1,4)" & vbLf & vbLf, Books(r, n))

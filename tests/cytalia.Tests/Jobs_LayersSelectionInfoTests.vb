@@ -216,7 +216,7 @@ Public Class Jobs_LayersSelectionInfoTests
         Assert.Contains("좌표 이동 - 핸들 없음", out)
         Assert.Equal("A1:-0007 A2:0", Layers(r))
         Dim r2 As New HostRun("LWPOLYLINE layer=!솔박스 closed=1 pts=0,0;200,0;200,-100;0,-100", "LINE start=5000,5000 end=6000,6000")
-        r2.Run("qa66")
+        r2.Run("qa66", ":set  A1", ":click OK")
         Dim v = r2.Host.Document.Editor.GetCurrentView()
         Assert.Equal({100.0, -50.0, 200.0}, {v.CenterPoint.X, v.CenterPoint.Y, v.Width})
     End Sub

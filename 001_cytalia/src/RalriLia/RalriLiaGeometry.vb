@@ -491,14 +491,32 @@ Module RalriLiaGeometry
         Return Curve.GetClosestPointTo(Point, False).DistanceTo(Point) <= Tolerance
     End Function
 
+    ''' <summary>호/원/타원을 직선 폴리선으로 (매개변수 5.625도(22.5/4) 마다 한 직선, cPolyline 의 호 나누기와 같음)</summary>
     Public Function gfGetConvertToPolylineOld(ByVal Arc As Arc) As Polyline
-        Return CGeometry.ConvertToPolyline(Arc)
+        Dim Polyline As Polyline = GetChordPolyline(Arc)
+        Polyline.Thickness = Arc.Thickness
+        Return Polyline
     End Function
     Public Function gfGetConvertToPolylineOld(ByVal Circle As Circle) As Polyline
-        Return CGeometry.ConvertToPolyline(Circle)
+        Dim Polyline As Polyline = GetChordPolyline(Circle)
+        Polyline.Thickness = Circle.Thickness
+        Return Polyline
     End Function
     Public Function gfGetConvertToPolylineOld(ByVal Ellipse As Ellipse) As Polyline
-        Return CGeometry.ConvertToPolyline(Ellipse)
+        Return GetChordPolyline(Ellipse)
+    End Function
+    Private Function GetChordPolyline(ByVal Curve As Curve) As Polyline
+        Dim Sweep As Double = Curve.EndParam - Curve.StartParam
+        Dim Count As Integer = Math.Max(1, Convert.ToInt32(Sweep / CGeometry.GetRadianFromDegree(22.5 / 4)))
+        Dim Polyline As New Polyline
+        Polyline.SetDatabaseDefaults()
+        For i As Integer = 0 To If(Curve.Closed, Count - 1, Count)
+            Dim P As Point3d = Curve.GetPointAtParameter(Curve.StartParam + Sweep * i / Count)
+            Polyline.AddVertexAt(i, New Point2d(P.X, P.Y), 0, 0, 0)
+        Next
+        Polyline.Closed = Curve.Closed
+        Polyline.Layer = Curve.Layer
+        Return Polyline
     End Function
 
     ''' <summary>점과 Bulge 로 된 폴리선(닫힌 것은 끝에 첫 점이 한 번 더 있음)의 길이. 호 구간은 호 길이</summary>

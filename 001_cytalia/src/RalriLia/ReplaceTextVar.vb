@@ -568,7 +568,7 @@ Namespace RalriLia
                 If VarDict.ContainsKey(valuename) Then
                     ' Entries with the same name are summed. Height is the exception: the first
                     ' value seen for that layer is kept.
-                    If valuename <> NameHeight Then
+                    If Not valuename.StartsWith(NameHeight & "[") Then
                         VarDict(valuename) = VarDict(valuename) + valueValue
                     End If
                 Else

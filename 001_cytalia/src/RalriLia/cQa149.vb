@@ -44,11 +44,11 @@ Public Class cQa149
                 ' The polyline is added to the current space before the source is erased.
                 btr.AppendEntity(pl)
                 Tr.AddNewlyCreatedDBObject(pl, True)
-                ' A non-empty entry value is written back upper-cased; an empty one is left as it
-                ' is.
+                ' A non-empty entry value is written upper-cased onto the new polyline; an empty one
+                ' is not written.
                 EntryValue = Admin.AutoCad.ExtDict.GetEntityValue_Entry(Tr, ent).ToUpper()
                 If EntryValue.Length > 0 Then
-                    Admin.AutoCad.ExtDict.SetEntityEntryValue(Tr, ent, EntryValue)
+                    Admin.AutoCad.ExtDict.SetEntityEntryValue(Tr, pl, EntryValue)
                 End If
                 cnt = cnt + 1
                 ' The entity was opened ForRead, so it must be upgraded before Erase.

@@ -444,7 +444,7 @@ Namespace RalriLia
                     iBlockTableRecord.AppendEntity(iPolyline)
                     iTrans.AddNewlyCreatedDBObject(iPolyline, True)
                     Dim iEntry As String = Admin.AutoCad.ExtDict.GetEntityValue_Entry(iTrans, iEntity).ToUpper
-                    If iEntry.Length > 0 Then Admin.AutoCad.ExtDict.SetEntityEntryValue(iTrans, iEntity, iEntry)
+                    If iEntry.Length > 0 Then Admin.AutoCad.ExtDict.SetEntityEntryValue(iTrans, iPolyline, iEntry)
                     iCount += 1
                     ' The entity was opened for read, so it must be upgraded before Erase.
                     iEntity.UpgradeOpen()
