@@ -130,6 +130,15 @@ Public Class Jobs_ReportsTests
                         "바닥" & vbTab & "10001" & vbTab & "전선" & vbTab & "2.5SQ" & vbTab & "M" & vbTab & "10" & vbTab, x)
         Assert.Contains("벽" & vbTab & "10002" & vbTab & "배관" & vbTab & "16C" & vbTab & "M" & vbTab & "5" & vbTab, x)
     End Sub
+
+    <Fact>
+    Public Sub J50_Symbol_colour_sheets_are_named_by_the_Sol_E1_legend()
+        Dim r = ReportRun(Symbols.Concat({"TEXT layer=-Sol-E1 pos=2000,0 height=200 text=전등설비"}).ToArray())
+        Dim n = ExcelApps().Count
+        Assert.Contains("-Sol-E1(크기 200)", r.Run("qa148", "all"))
+        ' Both symbols are ByLayer (256), the legend's colour: grouped under its name, not "256".
+        Assert.Contains("부위" & vbTab & "재료비" & vbTab & "노무비" & vbTab & "경비" & vbTab & "합계" & vbLf & "전등설비" & vbTab & "=SUMIF(", Books(r, n))
+    End Sub
     ''' <summary>A Sol-type take-off text (layer -####, a formula) whose extension dictionary names its code, name, size,
     ''' unit and work type (공종).</summary>
     Private Shared Function SolText(h As Integer, layer As String, pos As String, text As String, code As String, name As String, kind As String) As String()

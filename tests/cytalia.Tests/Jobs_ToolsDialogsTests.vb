@@ -87,11 +87,22 @@ Public Class Jobs_ToolsDialogsTests
         Assert.Contains("0 found", out)
         Dim pl = r.Entities().OfType(Of Polyline)().ToList()
         Assert.Equal({"A1"}, r.Entities().Where(Function(e) Not TypeOf e Is Polyline).Select(Function(e) e.Handle.ToString()))
-        Assert.True(pl(0).Closed) : Assert.Equal(Math.PI * 100, pl(0).Length, 6)
-        Assert.Equal(Math.PI * 25, pl(1).Length, 6)
+        ' qa111 draws straight chords of 5.625 degrees: 64 round a circle, 16 along a quarter arc
+        Assert.True(pl(0).Closed) : Assert.Equal(64, pl(0).NumberOfVertices) : Assert.Equal(6400 * Math.Sin(Math.PI / 64), pl(0).Length, 6)
+        Assert.Equal(17, pl(1).NumberOfVertices) : Assert.Equal(1600 * Math.Sin(Math.PI / 64), pl(1).Length, 6)
         Assert.True(pl(2).Closed) : Assert.True(pl(2).NumberOfVertices > 8)
         Assert.Equal({100.0, Math.Round(Math.PI * 50, 6)}, pl.Skip(3).Select(Function(p) Math.Round(p.Length, 6)))
         Assert.All(pl, Sub(p) Assert.Equal("-0003", p.Layer))
+    End Sub
+
+    <Fact>
+    Public Sub J146_qa111_and_qa149_give_the_new_polyline_the_entry_upper_cased()
+        Dim r As New HostRun("CIRCLE handle=A4 layer=-0003 center=500,500 radius=50 xdict=A4D", "DICTIONARY handle=A4D owner=A4", "XRECORD owner=A4D entry=ENTRY 1=ab",
+                             "ARC handle=A5 layer=-0003 center=600,500 radius=50 startangle=0 endangle=90 xdict=A5D", "DICTIONARY handle=A5D owner=A5", "XRECORD owner=A5D entry=ENTRY 1=cd")
+        r.Run("qa111", "h A4", "qa149", "h A5")
+        Using tr = r.Db.TransactionManager.StartTransaction()
+            Assert.Equal({"AB", "CD"}, r.Entities().OfType(Of Polyline)().Select(Function(p) cytalia.Admin.AutoCad.ExtDict.GetEntityValue_Entry(tr, p)).ToArray())
+        End Using
     End Sub
 
     <Fact>
@@ -132,6 +143,17 @@ Public Class Jobs_ToolsDialogsTests
             Dim c = CType(tr.GetObject(bk.Cast(Of ObjectId)().Single(), OpenMode.ForRead), Circle)
             Assert.Equal({"0", "-90,-90", "0"}, {c.Layer, c.Center.X & "," & c.Center.Y, c.ColorIndex.ToString()})
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub J150_A_new_block_keeps_its_objects_in_place_with_the_base_point_at_their_centre()
+        Dim r As New HostRun("LINE start=0,0 end=100,0", "CIRCLE center=100,50 radius=10")
+        r.Run("qa230", "all", ":click OK")
+        Dim b = r.Entities().OfType(Of BlockReference)().Single(), parts As New DBObjectCollection
+        b.Explode(parts)
+        Assert.Equal(New Point3d(55, 30, 0), b.Position)
+        Assert.Equal({New Point3d(0, 0, 0), New Point3d(100, 0, 0), New Point3d(100, 50, 0)},
+                     {parts.OfType(Of Line)().Single().StartPoint, parts.OfType(Of Line)().Single().EndPoint, parts.OfType(Of Circle)().Single().Center})
     End Sub
 
     <Fact>

@@ -257,7 +257,7 @@ Public Class frmTextEditor
         ' objects of the other selected rows.
         Dim Index As Integer = CInt(Grid.Cell(CellPropertySettings.flexcpData, e.Row, e.Col))
         Dim TargetObjectId As ObjectId = _TextList(Index).ObjectId
-        For rIndex As Integer = 0 To Grid.Rows - 1
+        For rIndex As Integer = 1 To Grid.Rows - 1
             For cIndex As Integer = 0 To Grid.Cols - 1
                 If Not Grid.Cell(CellPropertySettings.flexcpData, rIndex, cIndex) Is Nothing Then
                     Dim TestIndex As Integer = CInt(Grid.Cell(CellPropertySettings.flexcpData, rIndex, cIndex))
@@ -407,6 +407,7 @@ Public Class frmTextEditor
                     grdList.FixedAlignment(0) = AlignmentSettings.flexAlignCenterCenter
                     For Index As Integer = 1 To grdList.Cols - 1
                         grdList.TextMatrix(0, Index) = CStr(Index)
+                        grdList.Cell(CellPropertySettings.flexcpData, 0, Index) = CStr(Index)
                         grdList.ColAlignment(Index) = AlignmentSettings.flexAlignLeftCenter
                         grdList.FixedAlignment(Index) = AlignmentSettings.flexAlignLeftCenter
                     Next

@@ -121,6 +121,12 @@ Partial Friend Class cCmd_AreaNordatoTextItem
 
 #Region "변수"
     Private _ColorText_TextHeight As Double
+
+    Public Sub New()
+        Dim sValue As String = ExtDict.GetFileValue("BLOCKANDLINE_TEXTHEIGHT")
+        If sValue.Length = 0 Then sValue = 200
+        _ColorText_TextHeight = Val(sValue)
+    End Sub
 #End Region
 
     ''' <summary>
@@ -308,7 +314,7 @@ Partial Friend Class cCmd_AreaNordatoTextItem
     Public Function GetNordaToTextAndColorE1Text(ByRef Editor As Editor) As SelectionSet
 
         ' A text matches if it is any text on "!솔부호", or a text on "-Sol-E1" whose height exactly
-        ' equals _ColorText_TextHeight. _ColorText_TextHeight must be set before this call.
+        ' equals _ColorText_TextHeight, which the constructor reads from BLOCKANDLINE_TEXTHEIGHT.
         Dim filList As TypedValue() = {
             New TypedValue(DxfCode.Operator, "<or"),
                 New TypedValue(DxfCode.Operator, "<and"),

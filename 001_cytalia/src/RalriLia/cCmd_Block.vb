@@ -67,6 +67,8 @@ Namespace RalriLia
 
                 ' The centre is taken from the originals before they are erased.
                 Dim P = GetCenterPointAtEntitys(es)
+                ' The clones keep their world coordinates, so P is made the definition's base point.
+                BlockTableRecord.Origin = P
 
                 Dim BTR = CType(Tran.GetObject(DB.CurrentSpaceId, OpenMode.ForWrite),
                                 BlockTableRecord)
