@@ -181,8 +181,9 @@ Public Class Host
         Dim c = AllControls(form).FirstOrDefault(Function(x) x.Name = name)
         If c Is Nothing Then c = AllControls(form).FirstOrDefault(Function(x) String.Equals(x.Text.Replace("&", ""), name, StringComparison.OrdinalIgnoreCase))
         Dim v = If(w.Length > 2, w(2), "")
-        ' tool-bar and menu items are no controls: found by Name in the form's tool strips (":click" presses them)
-        Dim item = If(c Is Nothing, AllControls(form).OfType(Of ToolStrip)().SelectMany(Function(ts) ts.Items.Find(name, True)).FirstOrDefault(), Nothing)
+        ' tool-bar and menu items are no controls: found by Name in the form's tool strips and their drop-downs (":click"
+        ' presses them; Mono's Items.Find does not look into drop-down items)
+        Dim item = If(c Is Nothing, AllControls(form).OfType(Of ToolStrip)().SelectMany(Function(ts) AllItems(ts.Items)).FirstOrDefault(Function(x) x.Name = name), Nothing)
         Select Case w(0).ToLowerInvariant()
             Case ":close", "*cancel*" : form.Close()
             Case ":file"
@@ -195,6 +196,20 @@ Public Class Host
                     item.PerformClick()
                 ElseIf c Is Nothing Then
                     Say("no control " & name)
+                ElseIf TypeName(c) = "C1FlexGridClassic" AndAlso w(0) = ":set" AndAlso Text.RegularExpressions.Regex.IsMatch(v, "^\d+,\d+( |$)") Then
+                    ' a grid cell "row,col value" is typed into as a user does: the cursor moves there, F2 opens its editor,
+                    ' each character is typed into it and Enter ends the edit, so the grid raises its edit events
+                    Dim at = v.Split(" "c)(0).Split(","c)
+                    CObj(c).Select(CInt(at(0)), CInt(at(1)))
+                    Key(c, Keys.F2)
+                    Dim editor = c.Controls.OfType(Of TextBox)().FirstOrDefault(Function(x) x.Visible)
+                    If editor IsNot Nothing Then
+                        If Not v.Contains(" ") Then Key(editor, Keys.Delete)
+                        For Each ch In If(v.Contains(" "), v.Substring(v.IndexOf(" "c) + 1), "")
+                            Key(editor, If(AscW(ch) < 128 AndAlso (Char.IsLetterOrDigit(ch) OrElse ch = " "c), CType(AscW(Char.ToUpperInvariant(ch)), Keys), Keys.ProcessKey), ch)
+                        Next
+                        Key(editor, Keys.Enter)
+                    End If
                 ElseIf TypeOf c Is Button AndAlso w(0) = ":click" Then
                     CType(c, Button).PerformClick()
                 ElseIf TypeOf c Is CheckBox Then
@@ -216,6 +231,18 @@ Public Class Host
 
     Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    ''' <summary>A key pressed on the control, as its window procedure gets it: WM_KEYDOWN, WM_CHAR with the character it types
+    ''' (if any), WM_KEYUP. (Mono drops every WM_CHAR after a key-down whose handler suppressed its key press.)</summary>
+    Private Shared Sub Key(c As Control, k As Keys, Optional ch As Char = Nothing)
+        For Each m In {Message.Create(c.Handle, &H100, New IntPtr(k), IntPtr.Zero), Message.Create(c.Handle, &H102, New IntPtr(AscW(ch)), IntPtr.Zero), Message.Create(c.Handle, &H101, New IntPtr(k), IntPtr.Zero)}
+            If m.Msg <> &H102 OrElse ch <> Nothing Then c.WindowTarget.OnMessage(m)
+        Next
+    End Sub
+
+    Private Shared Function AllItems(items As ToolStripItemCollection) As IEnumerable(Of ToolStripItem)
+        Return items.Cast(Of ToolStripItem)().SelectMany(Function(x) {x}.Concat(If(TypeOf x Is ToolStripDropDownItem, AllItems(CType(x, ToolStripDropDownItem).DropDownItems), {})))
     End Function
 
     ''' <summary>One command-level line: a command name, a host line (":select …", ":save …", ":open …"), "#" comment or empty.</summary>
@@ -302,8 +329,10 @@ Public Class Host
     End Sub
 
     ''' <summary>AutoCAD's own COPY and MOVE, which plug-ins send (SendStringToExecute); kept small, the stand-in has no other
-    ''' built-in commands: select objects, base point, second point (COPY repeats it until Enter), through the Editor.</summary>
+    ''' built-in commands: select objects, base point, second point (COPY repeats it until Enter), through the Editor.
+    ''' BLOCKICON (preview pictures of blocks) takes its block names and draws nothing: the host has no renderer.</summary>
     Private Function BuiltIn(name As String) As Boolean
+        If name.Equals("BLOCKICON", StringComparison.OrdinalIgnoreCase) Then Document.Editor.GetString(vbLf & "Enter block names <*>: ") : Return True
         Dim copy = name.Equals("COPY", StringComparison.OrdinalIgnoreCase)
         If Not copy AndAlso Not name.Equals("MOVE", StringComparison.OrdinalIgnoreCase) Then Return False
         Dim ed = Document.Editor

@@ -329,11 +329,9 @@ Public Class Jobs_ExchangeFormulaTests
         Assert.Equal({"체적", "레이어", "개소", "값", "산식", "-1001", "2", "7", "6+1", "-1002", "1", "1", "1",
                       "표면적", "레이어", "개소", "값", "산식", "-1001", "2", "28", "22+6"}, t.Take(22).ToArray())
         ' qa432: the cursor over a solid tells its layer, whole area and the area of the face under it
-        Dim seen As New List(Of PointMonitorEventArgs)
-        AddHandler r.Host.Document.Editor.PointMonitor, Sub(s, e) seen.Add(e)
-        r.Run("qa432", "500,1000", "qa432", "5500,500")
-        Dim tip = Function(e As PointMonitorEventArgs) GetType(PointMonitorEventArgs).GetField("ToolTip", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(e).ToString()
-        Assert.Equal({"레이어: -1001" & vbLf & "전체 면적: 22" & vbLf & "면적2", "레이어: -1001" & vbLf & "전체 면적: 6" & vbLf & "면적1"}, seen.Select(tip).ToArray())
+        out = r.Run("qa432", "500,1000", "qa432", "5500,500")
+        Assert.Contains("[ToolTip] 레이어: -1001" & vbLf & "전체 면적: 22" & vbLf & "면적2", out)
+        Assert.Contains("[ToolTip] 레이어: -1001" & vbLf & "전체 면적: 6" & vbLf & "면적1", out)
     End Sub
 
     ' ---------------- one-command jobs ----------------

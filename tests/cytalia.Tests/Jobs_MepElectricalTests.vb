@@ -248,6 +248,15 @@ Public Class Jobs_MepElectricalTests
     End Sub
 
     <Fact>
+    Public Sub J100_Pipe_size_typed_in_the_second_row_of_qa437()
+        Dim r As New HostRun("LAYER name=-0050 color=4", "LINE handle=A2 layer=-0050 start=1000,0 end=2000,0",
+                             "LINE handle=A4 layer=-0050 start=2000,0 end=3000,0")
+        r.Run("qa437", "h A4 A2", "h A2", ":set grdList 2,2 80", ":click tsbRun", ":close")
+        Dim s = Shapes(r)
+        Assert.Equal({"-0050", "-0080"}, {s("A2"), s("A4")}.Select(Function(v) v.Split("|"c)(0)).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub J101_Number_pipe_fittings()
         Dim r As New HostRun("LAYER name=-0025 color=3", "LAYER name=-0032 color=4", E1, E1c,
                              "LINE handle=A1 layer=-0032 start=0,0 end=1000,0", "LINE handle=A2 layer=-0025 start=1000,0 end=2000,0",

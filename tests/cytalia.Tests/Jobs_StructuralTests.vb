@@ -214,6 +214,14 @@ Public Class Jobs_StructuralTests
     End Sub
 
     <Fact>
+    Public Sub J12_Window_text_copied_to_an_insertion_point_from_the_tool_menu()
+        Dim r As New HostRun("TEXT layer=-Sol-WD pos=3000,1000 height=200 text=W1")
+        r.Run("qa349", ":click mnuToolCopyToInsertPoint", "500,500", "", ":close")
+        Dim t = r.Entities().OfType(Of DBText)().Single(Function(x) x.Layer = "!임시텍스트")
+        Assert.Equal({"W1", "500,500"}, {t.TextString, t.AlignmentPoint.X & "," & t.AlignmentPoint.Y})
+    End Sub
+
+    <Fact>
     Public Sub J10_Centre_lines_between_lines_in_rectangles_and_hatches()
         Dim r As New HostRun("LINE handle=B1 start=1300,900 end=4700,900", "LINE handle=B2 start=1300,1100 end=4600,1100",
                              "LINE handle=B3 start=1000,0 end=1000,2000", "LINE handle=B4 start=5000,0 end=5000,2000",

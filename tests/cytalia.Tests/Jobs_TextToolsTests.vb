@@ -189,6 +189,22 @@ Public Class Jobs_TextToolsTests
     End Sub
 
     <Fact>
+    Public Sub J119_A_piece_replaced_in_the_replace_list_changes_every_text_holding_it()
+        Dim r As New HostRun("TEXT handle=C1 pos=0,0 height=10 text=A1+B2", "TEXT handle=C2 pos=100,0 height=10 text=B2*3")
+        ' the replace list is 3, A1, B2 (sorted): B2's replacement cell is typed over
+        r.Run("qa311", "all", ":set grdEdit 3,2 C5", ":click btnOk")
+        Assert.Equal({"A1+C5", "C5*3"}, {"C1", "C2"}.Select(Function(h) TextOf(r, h).TextString).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub J119_New_table_is_drawn_from_the_editor_grid()
+        Dim r As New HostRun("TEXT pos=0,100 height=10 text=A1", "TEXT pos=50,100 height=10 text=B1", "TEXT pos=0,0 height=10 text=A2")
+        Dim out = r.Run("qa310", "all", ":click btnNewTable", "500,500")
+        Assert.Contains("새 테이블 만들기 완료!", out)
+        Assert.Equal({"A1", "B1", "A2"}, Texts(r, "!임시텍스트"))
+    End Sub
+
+    <Fact>
     Public Sub J126_Clipboard_lines_are_written_at_a_point_and_over_selected_texts_top_down()
         Dim r As New HostRun("TEXT handle=C1 pos=0,0 height=10 text=A1", "TEXT handle=C2 pos=0,100 height=10 text=B1",
                              "TEXT handle=C3 pos=0,200 height=10 text=C1")
