@@ -199,13 +199,13 @@ Public Class Host
                 ElseIf TypeName(c) = "C1FlexGridClassic" AndAlso w(0) = ":set" AndAlso Text.RegularExpressions.Regex.IsMatch(v, "^\d+,\d+( |$)") Then
                     ' a grid cell "row,col value" is typed into as a user does: the cursor moves there, F2 opens its editor,
                     ' each character is typed into it and Enter ends the edit, so the grid raises its edit events
-                    Dim at = v.Split(" "c)(0).Split(","c)
+                    Dim parts = v.Split({" "c}, 2), at = parts(0).Split(","c)
                     CObj(c).Select(CInt(at(0)), CInt(at(1)))
                     Key(c, Keys.F2)
                     Dim editor = c.Controls.OfType(Of TextBox)().FirstOrDefault(Function(x) x.Visible)
                     If editor IsNot Nothing Then
-                        If Not v.Contains(" ") Then Key(editor, Keys.Delete)
-                        For Each ch In If(v.Contains(" "), v.Substring(v.IndexOf(" "c) + 1), "")
+                        If parts.Length = 1 Then Key(editor, Keys.Delete)
+                        For Each ch In If(parts.Length = 2, parts(1), "")
                             Key(editor, If(AscW(ch) < 128 AndAlso (Char.IsLetterOrDigit(ch) OrElse ch = " "c), CType(AscW(Char.ToUpperInvariant(ch)), Keys), Keys.ProcessKey), ch)
                         Next
                         Key(editor, Keys.Enter)

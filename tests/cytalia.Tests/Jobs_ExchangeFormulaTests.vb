@@ -1,7 +1,6 @@
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Autodesk.AutoCAD.DatabaseServices
-Imports Autodesk.AutoCAD.EditorInput
 
 ''' <summary>J60–J77: quantity reports part 2 (clipboard, Excel exchange, formula evaluation, lists), run through the host.</summary>
 Public Class Jobs_ExchangeFormulaTests
