@@ -101,6 +101,29 @@ namespace AcadIntegration.Tests
         }
 
         [Fact]
+        public void K2_KeepsEveryOtherStartupEntryWhenTheirNumbersHaveAGap()
+        {
+            using (var f = new FakeInstall())
+            {
+                string startup = f.StartupRegStr(f.Profiles[0]);
+                using (RegistryKey k = Registry.CurrentUser.CreateSubKey(startup))
+                {
+                    k.SetValue(Numbered(1), "D:\\Keep\\a.lsp");
+                    k.SetValue(Numbered(2), "D:\\Keep\\b.lsp");
+                    k.SetValue(Numbered(4), "D:\\Keep\\c.lsp");
+                }
+                GetAcadReg reg = f.Read();
+                reg.ISCheckPrinevikVLX = true;
+
+                new AcadRegistryManager().RemoveRegistrations(reg);
+
+                var values = Enumerable.Range(1, 4).Select(n => FakeInstall.Value(startup, Numbered(n))).ToList();
+                Assert.Equal(new object[] { "D:\\Keep\\a.lsp", "D:\\Keep\\b.lsp", "D:\\Keep\\c.lsp", AcadRegistryManager.BimVlxPath }.OrderBy(v => v), values.OrderBy(v => v));
+                Assert.Equal(string.Format(StringTable.GetString28(), 4), FakeInstall.Value(startup, StringTable.GetString46()));
+            }
+        }
+
+        [Fact]
         public void K2_SetsThePrimaryLoaderAndRepairsTheSecondAddIn()
         {
             using (var f = new FakeInstall())

@@ -495,10 +495,15 @@ namespace AcadIntegration
                     }
                     if (!flag2)
                     {
-                        // The new name uses the count of existing numbered names plus one. For
-                        // example, 3 numbered entries give the number 4. Gaps can collide with an
-                        // existing name, which is why RenumberVlxEntries runs afterwards.
-                        registryKey.SetValue(string.Format(StringTable.GetString45(), num + 1), (object)vlxFile);
+                        // The new name starts at the count of existing numbered names plus one. For
+                        // example, 3 numbered entries give the number 4. If a gap makes that name
+                        // taken, the next free number is used; RenumberVlxEntries closes gaps afterwards.
+                        int next = num + 1;
+                        while (registryKey.GetValue(string.Format(StringTable.GetString45(), next)) != null)
+                        {
+                            next++;
+                        }
+                        registryKey.SetValue(string.Format(StringTable.GetString45(), next), (object)vlxFile);
                         flag = true;
                     }
                 }
@@ -536,6 +541,7 @@ namespace AcadIntegration
                     }
                     string[] valueNames = registryKey.GetValueNames();
                     int num = 0;
+                    List<object> values = new List<object>();
                     string[] array = valueNames;
                     foreach (string text in array)
                     {
@@ -543,11 +549,15 @@ namespace AcadIntegration
                         {
                             num++;
                             object value = registryKey.GetValue(text);
-                            // The value is deleted before it is written under its new number. When
-                            // the number is unchanged, the same name is simply written back.
+                            // Every numbered value is read and deleted first, then all are written
+                            // back under their new numbers, so no name is overwritten before it is read.
                             registryKey.DeleteValue(text);
-                            registryKey.SetValue(string.Format(StringTable.GetString45(), num), value);
+                            values.Add(value);
                         }
+                    }
+                    for (int j = 0; j < values.Count; j++)
+                    {
+                        registryKey.SetValue(string.Format(StringTable.GetString45(), j + 1), values[j]);
                     }
                     registryKey.SetValue(StringTable.GetString46(), (object)string.Format(StringTable.GetString28(), num));
                 }
