@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports cytalia.Sol
 Imports System.Collections
 
-''' <summary>The data rules of issues 5, 8 and 9: the variable dictionary form's own file, the project file's
+''' <summary>The data rules: the variable dictionary form's own file, the project file's
 ''' take-off sums and path loops, and the .grd settings grids, called through the plug-in's own classes.</summary>
 Public Class DataRulesTests
 

@@ -1,6 +1,6 @@
 Imports Autodesk.AutoCAD.DatabaseServices
 
-''' <summary>Room information, finish and text tools of issue 19 (J113–J129).</summary>
+''' <summary>J113–J129: room information, finish and text tools, run through the host.</summary>
 Public Class Jobs_TextToolsTests
 
     Private Shared Function TextOf(r As HostRun, handle As String) As DBText
