@@ -85,30 +85,30 @@ namespace AcadIntegration
         /// </summary>
         public static List<GetAcadReg> ReadAcadRegistrations()
         {
-            List<GetAcadReg> list = new List<GetAcadReg>();
-            string text = StringTable.GetString24();
-            using (RegistryKey registryKey = Registry.CurrentUser.OpenSubKey(text))
+            List<GetAcadReg> registrations = new List<GetAcadReg>();
+            string rootKeyPath = StringTable.GetString24();
+            using (RegistryKey rootKey = Registry.CurrentUser.OpenSubKey(rootKeyPath))
             {
                 try
                 {
-                    if (registryKey != null)
+                    if (rootKey != null)
                     {
-                        foreach (string subKeyName in registryKey.GetSubKeyNames())
+                        foreach (string productName in rootKey.GetSubKeyNames())
                         {
                             // Only subkeys with the expected name prefix are treated as products;
                             // others are skipped.
-                            if (!subKeyName.StartsWith(StringTable.GetString25(), StringComparison.CurrentCultureIgnoreCase))
+                            if (!productName.StartsWith(StringTable.GetString25(), StringComparison.CurrentCultureIgnoreCase))
                             {
                                 continue;
                             }
-                            RegistryKey registryKey2 = registryKey.OpenSubKey(subKeyName);
-                            // registryKey2 is disposed in the finally block, so the inner loops
+                            RegistryKey productKey = rootKey.OpenSubKey(productName);
+                            // productKey is disposed in the finally block, so the inner loops
                             // may continue or fail without leaking it.
                             try
                             {
-                                foreach (string subKeyName2 in registryKey2.GetSubKeyNames())
+                                foreach (string releaseName in productKey.GetSubKeyNames())
                                 {
-                                    if (!subKeyName2.StartsWith(StringTable.GetString26(), StringComparison.CurrentCultureIgnoreCase))
+                                    if (!releaseName.StartsWith(StringTable.GetString26(), StringComparison.CurrentCultureIgnoreCase))
                                     {
                                         continue;
                                     }
@@ -136,30 +136,30 @@ namespace AcadIntegration
                                     // using the same relative path as the CurrentUser scan. A
                                     // release with no LocalMachine key is skipped entirely and
                                     // never added to the list.
-                                    using (RegistryKey registryKey3 = Registry.LocalMachine.OpenSubKey(text + StringTable.GetString27() + subKeyName + StringTable.GetString27() + subKeyName2))
+                                    using (RegistryKey machineReleaseKey = Registry.LocalMachine.OpenSubKey(rootKeyPath + StringTable.GetString27() + productName + StringTable.GetString27() + releaseName))
                                     {
                                         try
                                         {
-                                            if (registryKey3 != null)
+                                            if (machineReleaseKey != null)
                                             {
                                                 // Formatting through the shared format string turns
                                                 // a missing value into text rather than null, so the
                                                 // empty check below is what decides whether the
                                                 // field stays null.
-                                                string text2 = string.Format(StringTable.GetString28(), registryKey3.GetValue(StringTable.GetString29()));
-                                                if (!string.IsNullOrEmpty(text2))
+                                                string value = string.Format(StringTable.GetString28(), machineReleaseKey.GetValue(StringTable.GetString29()));
+                                                if (!string.IsNullOrEmpty(value))
                                                 {
-                                                    entry.Version = text2;
+                                                    entry.Version = value;
                                                 }
-                                                text2 = string.Format(StringTable.GetString28(), registryKey3.GetValue(StringTable.GetString30()));
-                                                if (!string.IsNullOrEmpty(text2))
+                                                value = string.Format(StringTable.GetString28(), machineReleaseKey.GetValue(StringTable.GetString30()));
+                                                if (!string.IsNullOrEmpty(value))
                                                 {
-                                                    entry.Language = text2;
+                                                    entry.Language = value;
                                                 }
-                                                text2 = string.Format(StringTable.GetString28(), registryKey3.GetValue(StringTable.GetString31()));
-                                                if (!string.IsNullOrEmpty(text2))
+                                                value = string.Format(StringTable.GetString28(), machineReleaseKey.GetValue(StringTable.GetString31()));
+                                                if (!string.IsNullOrEmpty(value))
                                                 {
-                                                    entry.AcadPath = text2;
+                                                    entry.AcadPath = value;
                                                 }
                                             }
                                             else
@@ -171,29 +171,28 @@ namespace AcadIntegration
                                         {
                                         }
                                     }
-                                    entry.AcadProductRegStr = text + StringTable.GetString27() + subKeyName + StringTable.GetString27() + subKeyName2;
+                                    entry.AcadProductRegStr = rootKeyPath + StringTable.GetString27() + productName + StringTable.GetString27() + releaseName;
                                     // LISPSYS is read once here. Later changes made through
                                     // LispSysRegistry are not reflected until the list is read
                                     // again.
                                     entry.LISPSYS = LispSysRegistry.GetLispSys(entry.AcadProductRegStr);
-                                    using (RegistryKey registryKey4 = registryKey2.OpenSubKey(subKeyName2 + StringTable.GetString32()))
+                                    using (RegistryKey addInsKey = productKey.OpenSubKey(releaseName + StringTable.GetString32()))
                                     {
-                                        if (registryKey4 != null)
+                                        if (addInsKey != null)
                                         {
-                                            entry.AcadAPIRegStr = text + StringTable.GetString27() + subKeyName + StringTable.GetString27() + subKeyName2 + StringTable.GetString32();
+                                            entry.AcadAPIRegStr = rootKeyPath + StringTable.GetString27() + productName + StringTable.GetString27() + releaseName + StringTable.GetString32();
                                             // Both subkey names are probed. Only a matching file
                                             // name inside the loader value marks the entry as
                                             // present, not the mere existence of the subkey.
-                                            string[] array = new string[2] { BimApiRegKey, ElecApiRegKey };
-                                            foreach (string text3 in array)
+                                            foreach (string apiKeyName in new string[2] { BimApiRegKey, ElecApiRegKey })
                                             {
-                                                using RegistryKey registryKey6 = registryKey4.OpenSubKey(text3);
+                                                using RegistryKey apiKey = addInsKey.OpenSubKey(apiKeyName);
                                                 try
                                                 {
-                                                    if (registryKey6 != null)
+                                                    if (apiKey != null)
                                                     {
-                                                        string arg = string.Format(StringTable.GetString28(), registryKey6.GetValue(StringTable.GetString33()));
-                                                        if (string.IsNullOrEmpty(arg))
+                                                        string loaderPath = string.Format(StringTable.GetString28(), apiKey.GetValue(StringTable.GetString33()));
+                                                        if (string.IsNullOrEmpty(loaderPath))
                                                         {
                                                             continue;
                                                         }
@@ -201,18 +200,18 @@ namespace AcadIntegration
                                                         // name, while the else branch takes every other key
                                                         // as Electric and matches it by the Electric API
                                                         // file name.
-                                                        if (text3 == StringTable.GetString34())
+                                                        if (apiKeyName == StringTable.GetString34())
                                                         {
-                                                            if (arg.IndexOf(text3, StringComparison.CurrentCultureIgnoreCase) >= 0)
+                                                            if (loaderPath.IndexOf(apiKeyName, StringComparison.CurrentCultureIgnoreCase) >= 0)
                                                             {
                                                                 entry.ISPrinevikAPI = true;
-                                                                entry.PrinevikAPISubkey = text3;
+                                                                entry.PrinevikAPISubkey = apiKeyName;
                                                             }
                                                         }
-                                                        else if (arg.IndexOf(Path.GetFileName(ElecApiPath), StringComparison.CurrentCultureIgnoreCase) >= 0)
+                                                        else if (loaderPath.IndexOf(Path.GetFileName(ElecApiPath), StringComparison.CurrentCultureIgnoreCase) >= 0)
                                                         {
                                                             entry.ISPrinevikEAPI = true;
-                                                            entry.PrinevikEAPISubkey = text3;
+                                                            entry.PrinevikEAPISubkey = apiKeyName;
                                                         }
                                                     }
                                                 }
@@ -222,14 +221,14 @@ namespace AcadIntegration
                                             }
                                         }
                                     }
-                                    using (RegistryKey registryKey5 = registryKey2.OpenSubKey(subKeyName2 + StringTable.GetString35()))
+                                    using (RegistryKey profilesKey = productKey.OpenSubKey(releaseName + StringTable.GetString35()))
                                     {
-                                        if (registryKey5 != null)
+                                        if (profilesKey != null)
                                         {
-                                            foreach (string subKeyName3 in registryKey5.GetSubKeyNames())
+                                            foreach (string profileName in profilesKey.GetSubKeyNames())
                                             {
-                                                using RegistryKey registryKey7 = registryKey5.OpenSubKey(subKeyName3 + StringTable.GetString36());
-                                                if (registryKey7 == null)
+                                                using RegistryKey startupParentKey = profilesKey.OpenSubKey(profileName + StringTable.GetString36());
+                                                if (startupParentKey == null)
                                                 {
                                                     continue;
                                                 }
@@ -237,42 +236,41 @@ namespace AcadIntegration
                                                 // path built below is created so that its values can
                                                 // still be enumerated. Reading the list therefore
                                                 // writes to the registry as a side effect.
-                                                RegistryKey registryKey8 = registryKey7.OpenSubKey(StringTable.GetString37());
+                                                RegistryKey startupKey = startupParentKey.OpenSubKey(StringTable.GetString37());
                                                 try
                                                 {
-                                                    string item = text + StringTable.GetString27() + subKeyName + StringTable.GetString27() + subKeyName2 + StringTable.GetString38() + subKeyName3 + StringTable.GetString39();
+                                                    string startupKeyPath = rootKeyPath + StringTable.GetString27() + productName + StringTable.GetString27() + releaseName + StringTable.GetString38() + profileName + StringTable.GetString39();
                                                     // Every profile's path is recorded once. The first
                                                     // one found becomes AcadVLXRegStr, which the
                                                     // single-path repair methods use.
-                                                    if (!entry.AcadVLXRegStrList.Contains(item))
+                                                    if (!entry.AcadVLXRegStrList.Contains(startupKeyPath))
                                                     {
-                                                        entry.AcadVLXRegStrList.Add(item);
+                                                        entry.AcadVLXRegStrList.Add(startupKeyPath);
                                                     }
                                                     if (entry.AcadVLXRegStr == null)
                                                     {
-                                                        entry.AcadVLXRegStr = item;
+                                                        entry.AcadVLXRegStr = startupKeyPath;
                                                     }
-                                                    if (registryKey8 == null)
+                                                    if (startupKey == null)
                                                     {
-                                                        registryKey8 = Registry.CurrentUser.CreateSubKey(item);
+                                                        startupKey = Registry.CurrentUser.CreateSubKey(startupKeyPath);
                                                     }
-                                                    string[] valueNames = registryKey8.GetValueNames();
-                                                    foreach (string text4 in valueNames)
+                                                    foreach (string valueName in startupKey.GetValueNames())
                                                     {
-                                                        string arg2 = string.Format(StringTable.GetString28(), registryKey8.GetValue(text4));
-                                                        if (!string.IsNullOrEmpty(arg2))
+                                                        string startupValue = string.Format(StringTable.GetString28(), startupKey.GetValue(valueName));
+                                                        if (!string.IsNullOrEmpty(startupValue))
                                                         {
                                                             // Matching is on a trailing separator plus the file
                                                             // name, so a startup entry pointing at the same VLX
                                                             // in another folder still counts as registered.
-                                                            if (arg2.EndsWith(StringTable.GetString27() + Path.GetFileName(BimVlxPath), StringComparison.CurrentCultureIgnoreCase))
+                                                            if (startupValue.EndsWith(StringTable.GetString27() + Path.GetFileName(BimVlxPath), StringComparison.CurrentCultureIgnoreCase))
                                                             {
-                                                                entry.PrinevikVLXValue = text4;
+                                                                entry.PrinevikVLXValue = valueName;
                                                                 entry.ISPrinevikVLX = true;
                                                             }
-                                                            else if (arg2.EndsWith(StringTable.GetString27() + Path.GetFileName(ElecVlxPath), StringComparison.CurrentCultureIgnoreCase))
+                                                            else if (startupValue.EndsWith(StringTable.GetString27() + Path.GetFileName(ElecVlxPath), StringComparison.CurrentCultureIgnoreCase))
                                                             {
-                                                                entry.PrinevikEVLXValue = text4;
+                                                                entry.PrinevikEVLXValue = valueName;
                                                                 entry.ISPrinevikEVLX = true;
                                                             }
                                                         }
@@ -286,17 +284,17 @@ namespace AcadIntegration
                                                     // Closed in finally because this key is opened
                                                     // without a using and may be replaced by
                                                     // CreateSubKey.
-                                                    registryKey8?.Close();
+                                                    startupKey?.Close();
                                                 }
                                             }
                                         }
                                     }
-                                    list.Add(entry);
+                                    registrations.Add(entry);
                                 }
                             }
                             finally
                             {
-                                registryKey2?.Dispose();
+                                productKey?.Dispose();
                             }
                         }
                     }
@@ -305,7 +303,7 @@ namespace AcadIntegration
                 {
                 }
             }
-            return list;
+            return registrations;
         }
 
         /// <summary>
@@ -316,26 +314,26 @@ namespace AcadIntegration
         /// </summary>
         public bool RemoveRegistrations(GetAcadReg data)
         {
-            bool[] array = new bool[4] { data.ISCheckPrinevikAPI, data.ISCheckPrinevikEAPI, data.ISCheckPrinevikVLX, data.ISCheckPrinevikEVLX };
-            for (int i = 0; i < array.Length; i++)
+            bool[] checkedItems = new bool[4] { data.ISCheckPrinevikAPI, data.ISCheckPrinevikEAPI, data.ISCheckPrinevikVLX, data.ISCheckPrinevikEVLX };
+            for (int i = 0; i < checkedItems.Length; i++)
             {
                 switch (i)
                 {
                     case 0:
-                        if (!array[i])
+                        if (!checkedItems[i])
                         {
                             continue;
                         }
                         break;
                     case 1:
-                        if (!array[i])
+                        if (!checkedItems[i])
                         {
                             continue;
                         }
                         break;
                     case 2:
                     case 3:
-                        if (!array[i])
+                        if (!checkedItems[i])
                         {
                             continue;
                         }
@@ -362,12 +360,12 @@ namespace AcadIntegration
             string existingSubkey;
             string filepath;
             string apiPath;
-            bool flag;
+            bool registered;
             if (idx == 0)
             {
                 subkeyname = BimApiRegKey;
                 existingSubkey = reg.PrinevikAPISubkey;
-                flag = reg.ISPrinevikAPI;
+                registered = reg.ISPrinevikAPI;
                 filepath = StringTable.GetString40();
                 // The BIM loader path has the release version inserted between two fixed parts, so
                 // each release loads its own DLL build.
@@ -377,22 +375,22 @@ namespace AcadIntegration
             {
                 subkeyname = ElecApiRegKey;
                 existingSubkey = reg.PrinevikEAPISubkey;
-                flag = reg.ISPrinevikEAPI;
+                registered = reg.ISPrinevikEAPI;
                 filepath = StringTable.GetString41();
                 apiPath = ElecApiPath;
             }
             if (acadAPIRegStr != null)
             {
-                using RegistryKey registryKey = Registry.CurrentUser.OpenSubKey(acadAPIRegStr, writable: true);
-                if (registryKey != null)
+                using RegistryKey addInsKey = Registry.CurrentUser.OpenSubKey(acadAPIRegStr, writable: true);
+                if (addInsKey != null)
                 {
-                    if (flag)
+                    if (registered)
                     {
                         try
                         {
                             // Deletes by the subkey name recorded during the scan. If that name is
                             // null, DeleteSubKey throws and the catch returns false.
-                            registryKey.DeleteSubKey(existingSubkey);
+                            addInsKey.DeleteSubKey(existingSubkey);
                             return true;
                         }
                         catch
@@ -400,15 +398,15 @@ namespace AcadIntegration
                             return false;
                         }
                     }
-                    using RegistryKey registryKey2 = registryKey.CreateSubKey(subkeyname, writable: true);
-                    if (registryKey2 != null)
+                    using RegistryKey apiKey = addInsKey.CreateSubKey(subkeyname, writable: true);
+                    if (apiKey != null)
                     {
                         try
                         {
-                            registryKey2.SetValue(StringTable.GetString42(), filepath);
-                            registryKey2.SetValue(StringTable.GetString43(), 2, RegistryValueKind.DWord);
-                            registryKey2.SetValue(StringTable.GetString44(), 1, RegistryValueKind.DWord);
-                            registryKey2.SetValue(StringTable.GetString33(), apiPath);
+                            apiKey.SetValue(StringTable.GetString42(), filepath);
+                            apiKey.SetValue(StringTable.GetString43(), 2, RegistryValueKind.DWord);
+                            apiKey.SetValue(StringTable.GetString44(), 1, RegistryValueKind.DWord);
+                            apiKey.SetValue(StringTable.GetString33(), apiPath);
                             return true;
                         }
                         catch
@@ -429,48 +427,47 @@ namespace AcadIntegration
         private bool ToggleVlxRegistration(int idx, ref GetAcadReg reg)
         {
             string vlxFile;
-            bool bEnabled;
+            bool registered;
             if (idx == 2)
             {
-                bEnabled = reg.ISPrinevikVLX;
+                registered = reg.ISPrinevikVLX;
                 vlxFile = BimVlxPath;
             }
             else
             {
-                bEnabled = reg.ISPrinevikEVLX;
+                registered = reg.ISPrinevikEVLX;
                 vlxFile = ElecVlxPath;
             }
-            List<string> list = reg.AcadVLXRegStrList;
-            if (list == null || list.Count == 0)
+            List<string> startupKeyPaths = reg.AcadVLXRegStrList;
+            if (startupKeyPaths == null || startupKeyPaths.Count == 0)
             {
                 if (reg.AcadVLXRegStr == null)
                 {
                     return false;
                 }
-                list = new List<string> { reg.AcadVLXRegStr };
+                startupKeyPaths = new List<string> { reg.AcadVLXRegStr };
             }
             string suffix = StringTable.GetString27() + Path.GetFileName(vlxFile);
-            bool flag = false;
-            foreach (string item in list)
+            bool changed = false;
+            foreach (string startupKeyPath in startupKeyPaths)
             {
                 try
                 {
-                    using RegistryKey registryKey = Registry.CurrentUser.OpenSubKey(item, writable: true) ?? Registry.CurrentUser.CreateSubKey(item);
-                    if (registryKey == null)
+                    using RegistryKey startupKey = Registry.CurrentUser.OpenSubKey(startupKeyPath, writable: true) ?? Registry.CurrentUser.CreateSubKey(startupKeyPath);
+                    if (startupKey == null)
                     {
                         continue;
                     }
-                    if (bEnabled)
+                    if (registered)
                     {
-                        string[] valueNames = registryKey.GetValueNames();
-                        foreach (string text in valueNames)
+                        foreach (string valueName in startupKey.GetValueNames())
                         {
-                            if (string.Format(StringTable.GetString28(), registryKey.GetValue(text)).EndsWith(suffix, StringComparison.CurrentCultureIgnoreCase))
+                            if (string.Format(StringTable.GetString28(), startupKey.GetValue(valueName)).EndsWith(suffix, StringComparison.CurrentCultureIgnoreCase))
                             {
                                 try
                                 {
-                                    registryKey.DeleteValue(text);
-                                    flag = true;
+                                    startupKey.DeleteValue(valueName);
+                                    changed = true;
                                 }
                                 catch
                                 {
@@ -479,39 +476,38 @@ namespace AcadIntegration
                         }
                         continue;
                     }
-                    bool flag2 = false;
-                    int num = 0;
-                    string[] valueNames2 = registryKey.GetValueNames();
-                    foreach (string text2 in valueNames2)
+                    bool alreadyListed = false;
+                    int numberedCount = 0;
+                    foreach (string valueName in startupKey.GetValueNames())
                     {
-                        if (IsNumberedStartupName(text2))
+                        if (IsNumberedStartupName(valueName))
                         {
-                            num++;
+                            numberedCount++;
                         }
-                        if (string.Format(StringTable.GetString28(), registryKey.GetValue(text2)).EndsWith(suffix, StringComparison.CurrentCultureIgnoreCase))
+                        if (string.Format(StringTable.GetString28(), startupKey.GetValue(valueName)).EndsWith(suffix, StringComparison.CurrentCultureIgnoreCase))
                         {
-                            flag2 = true;
+                            alreadyListed = true;
                         }
                     }
-                    if (!flag2)
+                    if (!alreadyListed)
                     {
                         // The new name starts at the count of existing numbered names plus one. For
                         // example, 3 numbered entries give the number 4. If a gap makes that name
                         // taken, the next free number is used; RenumberVlxEntries closes gaps afterwards.
-                        int next = num + 1;
-                        while (registryKey.GetValue(string.Format(StringTable.GetString45(), next)) != null)
+                        int next = numberedCount + 1;
+                        while (startupKey.GetValue(string.Format(StringTable.GetString45(), next)) != null)
                         {
                             next++;
                         }
-                        registryKey.SetValue(string.Format(StringTable.GetString45(), next), (object)vlxFile);
-                        flag = true;
+                        startupKey.SetValue(string.Format(StringTable.GetString45(), next), vlxFile);
+                        changed = true;
                     }
                 }
                 catch
                 {
                 }
             }
-            return flag;
+            return changed;
         }
 
         /// <summary>
@@ -520,53 +516,51 @@ namespace AcadIntegration
         /// </summary>
         private void RenumberVlxEntries(GetAcadReg reg)
         {
-            List<string> list = reg.AcadVLXRegStrList;
-            if (list == null || list.Count == 0)
+            List<string> startupKeyPaths = reg.AcadVLXRegStrList;
+            if (startupKeyPaths == null || startupKeyPaths.Count == 0)
             {
                 if (reg.AcadVLXRegStr == null)
                 {
                     return;
                 }
-                list = new List<string> { reg.AcadVLXRegStr };
+                startupKeyPaths = new List<string> { reg.AcadVLXRegStr };
             }
-            foreach (string item in list)
+            foreach (string startupKeyPath in startupKeyPaths)
             {
-                RegistryKey registryKey = null;
+                RegistryKey startupKey = null;
                 try
                 {
-                    registryKey = Registry.CurrentUser.OpenSubKey(item, writable: true) ?? Registry.CurrentUser.CreateSubKey(item);
-                    if (registryKey == null)
+                    startupKey = Registry.CurrentUser.OpenSubKey(startupKeyPath, writable: true) ?? Registry.CurrentUser.CreateSubKey(startupKeyPath);
+                    if (startupKey == null)
                     {
                         continue;
                     }
-                    string[] valueNames = registryKey.GetValueNames();
-                    int num = 0;
+                    int numberedCount = 0;
                     List<object> values = new List<object>();
-                    string[] array = valueNames;
-                    foreach (string text in array)
+                    foreach (string valueName in startupKey.GetValueNames())
                     {
-                        if (IsNumberedStartupName(text))
+                        if (IsNumberedStartupName(valueName))
                         {
-                            num++;
-                            object value = registryKey.GetValue(text);
+                            numberedCount++;
+                            object value = startupKey.GetValue(valueName);
                             // Every numbered value is read and deleted first, then all are written
                             // back under their new numbers, so no name is overwritten before it is read.
-                            registryKey.DeleteValue(text);
+                            startupKey.DeleteValue(valueName);
                             values.Add(value);
                         }
                     }
                     for (int j = 0; j < values.Count; j++)
                     {
-                        registryKey.SetValue(string.Format(StringTable.GetString45(), j + 1), values[j]);
+                        startupKey.SetValue(string.Format(StringTable.GetString45(), j + 1), values[j]);
                     }
-                    registryKey.SetValue(StringTable.GetString46(), (object)string.Format(StringTable.GetString28(), num));
+                    startupKey.SetValue(StringTable.GetString46(), string.Format(StringTable.GetString28(), numberedCount));
                 }
                 catch
                 {
                 }
                 finally
                 {
-                    registryKey?.Close();
+                    startupKey?.Close();
                 }
             }
         }
@@ -599,14 +593,14 @@ namespace AcadIntegration
             string acadAPIRegStr = reg.AcadAPIRegStr;
             if (acadAPIRegStr != null)
             {
-                using RegistryKey registryKey = Registry.CurrentUser.OpenSubKey(acadAPIRegStr + StringTable.GetString48(), writable: true);
-                if (registryKey != null)
+                using RegistryKey primaryKey = Registry.CurrentUser.OpenSubKey(acadAPIRegStr + StringTable.GetString48(), writable: true);
+                if (primaryKey != null)
                 {
                     try
                     {
-                        registryKey.SetValue(StringTable.GetString42(), StringTable.GetString49());
-                        registryKey.SetValue(StringTable.GetString43(), 15, RegistryValueKind.DWord);
-                        registryKey.SetValue(StringTable.GetString33(), reg.AcadPath + StringTable.GetString50());
+                        primaryKey.SetValue(StringTable.GetString42(), StringTable.GetString49());
+                        primaryKey.SetValue(StringTable.GetString43(), 15, RegistryValueKind.DWord);
+                        primaryKey.SetValue(StringTable.GetString33(), reg.AcadPath + StringTable.GetString50());
                     }
                     catch
                     {
@@ -626,35 +620,34 @@ namespace AcadIntegration
             {
                 return;
             }
-            List<string> list = new List<string>();
+            List<string> paths = new List<string>();
             if (includeBimApi)
             {
-                AddDistinctPath(list, BimApiPath);
+                AddDistinctPath(paths, BimApiPath);
             }
             if (includeBimVlx)
             {
-                AddDistinctPath(list, GetDirectorySafe(BimVlxPath));
+                AddDistinctPath(paths, GetDirectorySafe(BimVlxPath));
             }
             if (includeElecApi)
             {
-                AddDistinctPath(list, GetDirectorySafe(ElecApiPath));
+                AddDistinctPath(paths, GetDirectorySafe(ElecApiPath));
             }
             if (includeElecVlx)
             {
-                AddDistinctPath(list, GetDirectorySafe(ElecVlxPath));
+                AddDistinctPath(paths, GetDirectorySafe(ElecVlxPath));
             }
-            if (list.Count > 0)
+            if (paths.Count > 0)
             {
-                TrustedPaths.AddTrustedPaths(reg.AcadProductRegStr, list);
+                TrustedPaths.AddTrustedPaths(reg.AcadProductRegStr, paths);
             }
         }
 
-        private static void AddDistinctPath(List<string> destList, string rawPath)
+        private static void AddDistinctPath(List<string> destList, string path)
         {
-            string value = rawPath;
-            if (!string.IsNullOrWhiteSpace(value) && !destList.Exists(x => x.Equals(value, StringComparison.OrdinalIgnoreCase)))
+            if (!string.IsNullOrWhiteSpace(path) && !destList.Exists(x => x.Equals(path, StringComparison.OrdinalIgnoreCase)))
             {
-                destList.Add(value);
+                destList.Add(path);
             }
         }
 
@@ -685,14 +678,14 @@ namespace AcadIntegration
             {
                 try
                 {
-                    using RegistryKey registryKey = Registry.CurrentUser.OpenSubKey(reg.AcadAPIRegStr, writable: true);
-                    using RegistryKey registryKey2 = registryKey?.CreateSubKey(ElecApiRegKey, writable: true);
-                    if (registryKey2 != null)
+                    using RegistryKey addInsKey = Registry.CurrentUser.OpenSubKey(reg.AcadAPIRegStr, writable: true);
+                    using RegistryKey elecApiKey = addInsKey?.CreateSubKey(ElecApiRegKey, writable: true);
+                    if (elecApiKey != null)
                     {
-                        registryKey2.SetValue(StringTable.GetString42(), StringTable.GetString41());
-                        registryKey2.SetValue(StringTable.GetString43(), 2, RegistryValueKind.DWord);
-                        registryKey2.SetValue(StringTable.GetString44(), 1, RegistryValueKind.DWord);
-                        registryKey2.SetValue(StringTable.GetString33(), ElecApiPath);
+                        elecApiKey.SetValue(StringTable.GetString42(), StringTable.GetString41());
+                        elecApiKey.SetValue(StringTable.GetString43(), 2, RegistryValueKind.DWord);
+                        elecApiKey.SetValue(StringTable.GetString44(), 1, RegistryValueKind.DWord);
+                        elecApiKey.SetValue(StringTable.GetString33(), ElecApiPath);
                     }
                 }
                 catch
@@ -705,17 +698,16 @@ namespace AcadIntegration
             }
             try
             {
-                using RegistryKey registryKey3 = Registry.CurrentUser.OpenSubKey(reg.AcadVLXRegStr, writable: true);
-                if (registryKey3 != null)
+                using RegistryKey startupKey = Registry.CurrentUser.OpenSubKey(reg.AcadVLXRegStr, writable: true);
+                if (startupKey != null)
                 {
                     string suffix = StringTable.GetString27() + Path.GetFileName(ElecVlxPath);
-                    string[] valueNames = registryKey3.GetValueNames();
-                    foreach (string text in valueNames)
+                    foreach (string valueName in startupKey.GetValueNames())
                     {
-                        string value = string.Format(StringTable.GetString28(), registryKey3.GetValue(text));
+                        string value = string.Format(StringTable.GetString28(), startupKey.GetValue(valueName));
                         if (value.EndsWith(suffix, StringComparison.CurrentCultureIgnoreCase) && !value.Equals(ElecVlxPath, StringComparison.CurrentCultureIgnoreCase))
                         {
-                            registryKey3.SetValue(text, ElecVlxPath);
+                            startupKey.SetValue(valueName, ElecVlxPath);
                         }
                     }
                 }
