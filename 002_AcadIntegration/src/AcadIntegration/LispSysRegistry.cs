@@ -20,18 +20,17 @@ namespace AcadIntegration
             }
             try
             {
-                using RegistryKey registryKey = Registry.CurrentUser.OpenSubKey(productRegStr + StringTable.GetString35());
-                if (registryKey == null)
+                using RegistryKey profilesKey = Registry.CurrentUser.OpenSubKey(productRegStr + StringTable.GetString35());
+                if (profilesKey == null)
                 {
                     return null;
                 }
-                string[] subKeyNames = registryKey.GetSubKeyNames();
-                foreach (string name in subKeyNames)
+                foreach (string profileName in profilesKey.GetSubKeyNames())
                 {
-                    using RegistryKey registryKey2 = registryKey.OpenSubKey(name + StringTable.GetString70());
-                    if (registryKey2?.GetValue(StringTable.GetString71()) is string result)
+                    using RegistryKey variablesKey = profilesKey.OpenSubKey(profileName + StringTable.GetString70());
+                    if (variablesKey?.GetValue(StringTable.GetString71()) is string lispSys)
                     {
-                        return result;
+                        return lispSys;
                     }
                 }
             }
@@ -53,16 +52,15 @@ namespace AcadIntegration
             }
             try
             {
-                using RegistryKey registryKey = Registry.CurrentUser.OpenSubKey(productRegStr + StringTable.GetString35());
-                if (registryKey == null)
+                using RegistryKey profilesKey = Registry.CurrentUser.OpenSubKey(productRegStr + StringTable.GetString35());
+                if (profilesKey == null)
                 {
                     return;
                 }
-                string[] subKeyNames = registryKey.GetSubKeyNames();
-                foreach (string name in subKeyNames)
+                foreach (string profileName in profilesKey.GetSubKeyNames())
                 {
-                    using RegistryKey registryKey2 = Registry.CurrentUser.CreateSubKey(productRegStr + StringTable.GetString38() + name + StringTable.GetString70());
-                    registryKey2?.SetValue(StringTable.GetString71(), lispSysValue, RegistryValueKind.String);
+                    using RegistryKey variablesKey = Registry.CurrentUser.CreateSubKey(productRegStr + StringTable.GetString38() + profileName + StringTable.GetString70());
+                    variablesKey?.SetValue(StringTable.GetString71(), lispSysValue, RegistryValueKind.String);
                 }
             }
             catch
