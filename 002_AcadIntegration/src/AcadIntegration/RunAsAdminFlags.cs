@@ -29,16 +29,15 @@ namespace AcadIntegration
         {
             try
             {
-                using RegistryKey registryKey = root.OpenSubKey(StringTable.GetString55());
-                string value = registryKey?.GetValue(filePath) as string;
+                using RegistryKey layersKey = root.OpenSubKey(StringTable.GetString55());
+                string value = layersKey?.GetValue(filePath) as string;
                 if (string.IsNullOrEmpty(value))
                 {
                     return false;
                 }
-                string[] array = value.Split(new char[1] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
-                foreach (string text in array)
+                foreach (string token in value.Split(new char[1] { ' ' }, StringSplitOptions.RemoveEmptyEntries))
                 {
-                    if (text.Equals(StringTable.GetString56(), StringComparison.OrdinalIgnoreCase))
+                    if (token.Equals(StringTable.GetString56(), StringComparison.OrdinalIgnoreCase))
                     {
                         return true;
                     }
@@ -76,29 +75,29 @@ namespace AcadIntegration
         {
             try
             {
-                using (RegistryKey registryKey = allowed ? root.CreateSubKey(StringTable.GetString55()) : root.OpenSubKey(StringTable.GetString55(), writable: true))
+                using (RegistryKey layersKey = allowed ? root.CreateSubKey(StringTable.GetString55()) : root.OpenSubKey(StringTable.GetString55(), writable: true))
                 {
-                    if (registryKey == null)
+                    if (layersKey == null)
                     {
                         return;
                     }
-                    string value = registryKey.GetValue(filePath) as string ?? StringTable.GetString12();
-                    List<string> list = new List<string>(value.Split(new char[1] { ' ' }, StringSplitOptions.RemoveEmptyEntries));
-                    list.RemoveAll((string t) => t.Equals(StringTable.GetString56(), StringComparison.OrdinalIgnoreCase) || t == StringTable.GetString86());
+                    string value = layersKey.GetValue(filePath) as string ?? StringTable.GetString12();
+                    List<string> tokens = new List<string>(value.Split(new char[1] { ' ' }, StringSplitOptions.RemoveEmptyEntries));
+                    tokens.RemoveAll((string t) => t.Equals(StringTable.GetString56(), StringComparison.OrdinalIgnoreCase) || t == StringTable.GetString86());
                     if (allowed)
                     {
-                        list.Insert(0, StringTable.GetString56());
+                        tokens.Insert(0, StringTable.GetString56());
                     }
-                    if (list.Count == 0)
+                    if (tokens.Count == 0)
                     {
-                        if (registryKey.GetValue(filePath) != null)
+                        if (layersKey.GetValue(filePath) != null)
                         {
-                            registryKey.DeleteValue(filePath, throwOnMissingValue: false);
+                            layersKey.DeleteValue(filePath, throwOnMissingValue: false);
                         }
                     }
                     else
                     {
-                        registryKey.SetValue(filePath, (object)(StringTable.GetString57() + string.Join(StringTable.GetString58(), list)));
+                        layersKey.SetValue(filePath, StringTable.GetString57() + string.Join(StringTable.GetString58(), tokens));
                     }
                 }
             }
