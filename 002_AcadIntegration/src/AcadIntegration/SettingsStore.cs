@@ -34,26 +34,25 @@ namespace AcadIntegration
             {
                 return cache;
             }
-            Dictionary<string, string> dictionary = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+            Dictionary<string, string> settings = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
             try
             {
                 string filePath = FilePath;
                 if (File.Exists(filePath))
                 {
-                    string[] array = File.ReadAllLines(filePath, Encoding.UTF8);
-                    foreach (string text in array)
+                    foreach (string rawLine in File.ReadAllLines(filePath, Encoding.UTF8))
                     {
-                        string text2 = text.Trim();
-                        if (text2.Length == 0 || text2[0] == '#')
+                        string line = rawLine.Trim();
+                        if (line.Length == 0 || line[0] == '#')
                         {
                             continue;
                         }
-                        int num = text2.IndexOf('=');
-                        if (num > 0)
+                        int separatorIndex = line.IndexOf('=');
+                        if (separatorIndex > 0)
                         {
-                            string key = text2.Substring(0, num).Trim();
-                            string value = text2.Substring(num + 1).Trim();
-                            dictionary[key] = value;
+                            string key = line.Substring(0, separatorIndex).Trim();
+                            string value = line.Substring(separatorIndex + 1).Trim();
+                            settings[key] = value;
                         }
                     }
                 }
@@ -61,7 +60,7 @@ namespace AcadIntegration
             catch
             {
             }
-            cache = dictionary;
+            cache = settings;
             return cache;
         }
 
@@ -101,12 +100,12 @@ namespace AcadIntegration
         {
             try
             {
-                Dictionary<string, string> dictionary = LoadSettings();
+                Dictionary<string, string> settings = LoadSettings();
                 StringBuilder stringBuilder = new StringBuilder();
                 stringBuilder.AppendLine(StringTable.GetString53());
-                foreach (KeyValuePair<string, string> item in dictionary)
+                foreach (KeyValuePair<string, string> setting in settings)
                 {
-                    stringBuilder.AppendLine(item.Key + StringTable.GetString54() + item.Value);
+                    stringBuilder.AppendLine(setting.Key + StringTable.GetString54() + setting.Value);
                 }
                 // UTF-8 without a BOM. The header line is written first, and in-memory values
                 // replace the whole file, so comments in the file are lost.
