@@ -19,8 +19,8 @@ namespace AcadIntegration
 		/// </summary>
 		private static string GetProgId(string classExtension)
 		{
-			string text = (classExtension.StartsWith(StringTable.GetString60()) ? classExtension.Substring(1) : classExtension);
-			return StringTable.GetString61() + text.ToLowerInvariant();
+			string extension = (classExtension.StartsWith(StringTable.GetString60()) ? classExtension.Substring(1) : classExtension);
+			return StringTable.GetString61() + extension.ToLowerInvariant();
 		}
 
 		/// <summary>
@@ -33,45 +33,45 @@ namespace AcadIntegration
 			{
 				return false;
 			}
-			string text = StringTable.GetString00();
-			if (!System.IO.File.Exists(text))
+			string launcherPath = StringTable.GetString00();
+			if (!System.IO.File.Exists(launcherPath))
 			{
 				return false;
 			}
-			string text2 = GetProgId(classExtension);
-			string value = StringTable.GetString62() + text + StringTable.GetString63();
+			string progId = GetProgId(classExtension);
+			string command = StringTable.GetString62() + launcherPath + StringTable.GetString63();
 			try
 			{
-				using (RegistryKey registryKey = Registry.CurrentUser.CreateSubKey(StringTable.GetString64() + text2 + StringTable.GetString65()))
+				using (RegistryKey commandKey = Registry.CurrentUser.CreateSubKey(StringTable.GetString64() + progId + StringTable.GetString65()))
 				{
-					if (registryKey == null)
+					if (commandKey == null)
 					{
 						return false;
 					}
-					registryKey.SetValue(null, value);
+					commandKey.SetValue(null, command);
 				}
-				using (RegistryKey registryKey2 = Registry.CurrentUser.CreateSubKey(StringTable.GetString64() + text2))
+				using (RegistryKey progIdKey = Registry.CurrentUser.CreateSubKey(StringTable.GetString64() + progId))
 				{
-					registryKey2?.SetValue(null, StringTable.GetString66());
+					progIdKey?.SetValue(null, StringTable.GetString66());
 				}
-				using (RegistryKey registryKey3 = Registry.CurrentUser.CreateSubKey(StringTable.GetString64() + text2 + StringTable.GetString67()))
+				using (RegistryKey iconKey = Registry.CurrentUser.CreateSubKey(StringTable.GetString64() + progId + StringTable.GetString67()))
 				{
-					registryKey3?.SetValue(null, StringTable.GetString62() + text + StringTable.GetString68());
+					iconKey?.SetValue(null, StringTable.GetString62() + launcherPath + StringTable.GetString68());
 				}
-				using (RegistryKey registryKey4 = Registry.CurrentUser.CreateSubKey(StringTable.GetString64() + classExtension.ToLowerInvariant()))
+				using (RegistryKey extensionKey = Registry.CurrentUser.CreateSubKey(StringTable.GetString64() + classExtension.ToLowerInvariant()))
 				{
-					if (registryKey4 == null)
+					if (extensionKey == null)
 					{
 						return false;
 					}
-					registryKey4.SetValue(null, text2);
+					extensionKey.SetValue(null, progId);
 				}
 				if (!string.IsNullOrEmpty(verb))
 				{
 					try
 					{
-						using RegistryKey registryKey5 = Registry.CurrentUser.CreateSubKey(StringTable.GetString69());
-						registryKey5?.SetValue(null, verb);
+						using RegistryKey verbKey = Registry.CurrentUser.CreateSubKey(StringTable.GetString69());
+						verbKey?.SetValue(null, verb);
 					}
 					catch
 					{
@@ -92,21 +92,21 @@ namespace AcadIntegration
 			{
 				return false;
 			}
-			string text = GetProgId(classExtension);
+			string progId = GetProgId(classExtension);
 			bool result = false;
 			try
 			{
-				using (RegistryKey registryKey = Registry.CurrentUser.OpenSubKey(StringTable.GetString64() + classExtension.ToLowerInvariant(), writable: true))
+				using (RegistryKey extensionKey = Registry.CurrentUser.OpenSubKey(StringTable.GetString64() + classExtension.ToLowerInvariant(), writable: true))
 				{
 					// The extension's default value is cleared only if it still points at this
 					// tool's ProgID, so another program's association is left alone.
-					if (registryKey != null && registryKey.GetValue(null) as string == text)
+					if (extensionKey != null && extensionKey.GetValue(null) as string == progId)
 					{
-						registryKey.DeleteValue(string.Empty, throwOnMissingValue: false);
+						extensionKey.DeleteValue(string.Empty, throwOnMissingValue: false);
 						result = true;
 					}
 				}
-				Registry.CurrentUser.DeleteSubKeyTree(StringTable.GetString64() + text, throwOnMissingSubKey: false);
+				Registry.CurrentUser.DeleteSubKeyTree(StringTable.GetString64() + progId, throwOnMissingSubKey: false);
 				NotifyShell();
 			}
 			catch
@@ -123,8 +123,8 @@ namespace AcadIntegration
 			}
 			try
 			{
-				using RegistryKey registryKey = Registry.CurrentUser.OpenSubKey(StringTable.GetString64() + classExtension.ToLowerInvariant());
-				return registryKey != null && (registryKey.GetValue(null) as string) == GetProgId(classExtension);
+				using RegistryKey extensionKey = Registry.CurrentUser.OpenSubKey(StringTable.GetString64() + classExtension.ToLowerInvariant());
+				return extensionKey != null && (extensionKey.GetValue(null) as string) == GetProgId(classExtension);
 			}
 			catch
 			{
