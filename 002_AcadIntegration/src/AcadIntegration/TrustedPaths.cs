@@ -22,36 +22,35 @@ namespace AcadIntegration
             }
             try
             {
-                using RegistryKey registryKey = Registry.CurrentUser.OpenSubKey(productRegStr + StringTable.GetString35());
-                if (registryKey == null)
+                using RegistryKey profilesKey = Registry.CurrentUser.OpenSubKey(productRegStr + StringTable.GetString35());
+                if (profilesKey == null)
                 {
                     return;
                 }
-                string[] subKeyNames = registryKey.GetSubKeyNames();
-                foreach (string subkeyname in subKeyNames)
+                foreach (string profileName in profilesKey.GetSubKeyNames())
                 {
-                    using RegistryKey registryKey2 = Registry.CurrentUser.CreateSubKey(productRegStr + StringTable.GetString38() + subkeyname + StringTable.GetString70());
-                    if (registryKey2 == null)
+                    using RegistryKey variablesKey = Registry.CurrentUser.CreateSubKey(productRegStr + StringTable.GetString38() + profileName + StringTable.GetString70());
+                    if (variablesKey == null)
                     {
                         continue;
                     }
-                    List<string> list = new List<string>((registryKey2.GetValue(StringTable.GetString72()) as string ?? StringTable.GetString12()).Split(new char[1] { ';' }, StringSplitOptions.RemoveEmptyEntries));
-                    bool flag = false;
+                    List<string> trustedPaths = new List<string>((variablesKey.GetValue(StringTable.GetString72()) as string ?? StringTable.GetString12()).Split(new char[1] { ';' }, StringSplitOptions.RemoveEmptyEntries));
+                    bool changed = false;
                     foreach (string path in pathsToAdd)
                     {
                         if (!string.IsNullOrWhiteSpace(path))
                         {
                             string target = path.TrimEnd(new char[1] { '\\' });
-                            if (!list.Exists((string x) => x.TrimEnd(new char[1] { '\\' }).Equals(target, StringComparison.OrdinalIgnoreCase)))
+                            if (!trustedPaths.Exists((string x) => x.TrimEnd(new char[1] { '\\' }).Equals(target, StringComparison.OrdinalIgnoreCase)))
                             {
-                                list.Add(path);
-                                flag = true;
+                                trustedPaths.Add(path);
+                                changed = true;
                             }
                         }
                     }
-                    if (flag)
+                    if (changed)
                     {
-                        registryKey2.SetValue(StringTable.GetString72(), string.Join(StringTable.GetString73(), list), RegistryValueKind.String);
+                        variablesKey.SetValue(StringTable.GetString72(), string.Join(StringTable.GetString73(), trustedPaths), RegistryValueKind.String);
                     }
                 }
             }
