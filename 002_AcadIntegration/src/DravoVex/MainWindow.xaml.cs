@@ -431,13 +431,13 @@ namespace DravoVex
         /// </summary>
         private void CheckBoxEvt(object sender, System.Windows.RoutedEventArgs e)
         {
-            AcadRegistryManager syscause = new AcadRegistryManager();
+            AcadRegistryManager manager = new AcadRegistryManager();
             int Index = -1;
-            foreach (GetAcadReg cl in GetAcadRegList)
+            foreach (GetAcadReg reg in GetAcadRegList)
             {
                 Index++;
-                syscause.RemoveRegistrations(cl);
-                syscause.SetPrimaryAcadValues(cl);
+                manager.RemoveRegistrations(reg);
+                manager.SetPrimaryAcadValues(reg);
 
                 System.Windows.Controls.CheckBox api = this.GetApiCheckBox(Index);
                 System.Windows.Controls.CheckBox vlx = this.GetVlxCheckBox(Index);
@@ -446,20 +446,20 @@ namespace DravoVex
 
                 // The elec repair runs before RegisterTrustedPaths for the same row. Keep this
                 // order when adding steps.
-                syscause.RepairElecRegistration(cl, apiE != null && apiE.IsChecked.GetValueOrDefault(), 
+                manager.RepairElecRegistration(reg, apiE != null && apiE.IsChecked.GetValueOrDefault(), 
                                         vlxE != null && vlxE.IsChecked.GetValueOrDefault());
-                syscause.RegisterTrustedPaths(cl, api != null && api.IsChecked.GetValueOrDefault(),
+                manager.RegisterTrustedPaths(reg, api != null && api.IsChecked.GetValueOrDefault(),
                                         vlx != null && vlx.IsChecked.GetValueOrDefault(),
                                         apiE != null && apiE.IsChecked.GetValueOrDefault(),
                                         vlxE != null && vlxE.IsChecked.GetValueOrDefault());
 
-                System.Windows.Controls.CheckBox bg = this.GetBgCheckBox(Index);
-                string startUpPath = RunAsAdminFlags.CombineWithLauncher(cl.AcadPath);
+                System.Windows.Controls.CheckBox runAsAdminBox = this.GetBgCheckBox(Index);
+                string startUpPath = RunAsAdminFlags.CombineWithLauncher(reg.AcadPath);
                 // The run-as-admin flag is written only when the launcher file exists. This
                 // matches LoadCb, which only shows the box in that case.
-                if (bg != null && startUpPath != null && System.IO.File.Exists(startUpPath))
+                if (runAsAdminBox != null && startUpPath != null && System.IO.File.Exists(startUpPath))
                 {
-                    RunAsAdminFlags.SetRunAsAdmin(startUpPath, bg.IsChecked.GetValueOrDefault());
+                    RunAsAdminFlags.SetRunAsAdmin(startUpPath, runAsAdminBox.IsChecked.GetValueOrDefault());
                 }
 
                 System.Windows.Controls.ComboBox comboBox = this.GetComboBox(Index);
@@ -467,9 +467,9 @@ namespace DravoVex
                 // selection. The stored value is the selected index, 0 to 2.
                 if (comboBox != null && comboBox.Visibility == System.Windows.Visibility.Visible && comboBox.SelectedIndex >= 0)
                 {
-                    if (cl.AcadProductRegStr != null)
+                    if (reg.AcadProductRegStr != null)
                     {
-                        LispSysRegistry.SetLispSys(cl.AcadProductRegStr, comboBox.SelectedIndex.ToString());
+                        LispSysRegistry.SetLispSys(reg.AcadProductRegStr, comboBox.SelectedIndex.ToString());
                     }
                 }
             }
@@ -522,11 +522,11 @@ namespace DravoVex
 
         private void SettingBtn_Click(object sender, System.Windows.RoutedEventArgs e)
         {
-            SettingsWindow setwindow = new SettingsWindow();
-            setwindow.Owner = this;
+            SettingsWindow settingsWindow = new SettingsWindow();
+            settingsWindow.Owner = this;
             // Reload only when the dialog returns true. Cancel or close leaves the current screen
             // unchanged.
-            if (setwindow.ShowDialog().GetValueOrDefault())
+            if (settingsWindow.ShowDialog().GetValueOrDefault())
             {
                 this.Initialize();
             }
@@ -544,10 +544,10 @@ namespace DravoVex
             double maxNum = double.MinValue;
             for (int i = 0; i < GetAcadRegList.Count && i < 4; i++)
             {
-                double num = VersionToComparableNum(GetAcadRegList[i].Version);
-                if (num > maxNum)
+                double versionNum = VersionToComparableNum(GetAcadRegList[i].Version);
+                if (versionNum > maxNum)
                 {
-                    maxNum = num;
+                    maxNum = versionNum;
                     maxIndex = i;
                 }
             }
@@ -561,18 +561,18 @@ namespace DravoVex
         {
             if (string.IsNullOrEmpty(version))
                 return double.MinValue;
-            string num = StringTable.GetString12();
+            string digits = StringTable.GetString12();
             foreach (char c in version)
             {
                 // Stops at the first other character once something has been collected, so later
                 // numbers in the string are ignored.
                 if (char.IsDigit(c) || c == '.')
-                    num += c;
-                else if (num.Length > 0)
+                    digits += c;
+                else if (digits.Length > 0)
                     break;
             }
             double d;
-            return double.TryParse(num, System.Globalization.NumberStyles.Any,
+            return double.TryParse(digits, System.Globalization.NumberStyles.Any,
                                   System.Globalization.CultureInfo.InvariantCulture, out d)
                 ? d
                 : double.MinValue;
@@ -606,21 +606,21 @@ namespace DravoVex
             // Skips two characters from the start of the match, then takes the digits that follow
             // up to the first non-digit.
             string afterR = productReg.Substring(rIdx + 2);
-            string num = StringTable.GetString12();
+            string releaseDigits = StringTable.GetString12();
             foreach (char c in afterR)
             {
                 if (!char.IsDigit(c))
                     break;
-                num += c;
+                releaseDigits += c;
             }
-            if (!string.IsNullOrEmpty(num))
+            if (!string.IsNullOrEmpty(releaseDigits))
             {
-                return StringTable.GetString14() + num;
+                return StringTable.GetString14() + releaseDigits;
             }
             return null;
         }
         #region check list method
-        private void DicGet(int Index, GetAcadReg cl,
+        private void DicGet(int Index, GetAcadReg reg,
                             System.Windows.Controls.CheckBox api,
                             System.Windows.Controls.CheckBox vlx,
                             System.Windows.Controls.CheckBox apiE,
@@ -628,10 +628,10 @@ namespace DravoVex
         {
             // The VLX box is enabled exactly when the stored API value is true, matching the rule
             // enforced by CheckDicStr.
-            api.IsChecked = (vlx.IsEnabled = cl.ISPrinevikAPI);
-            vlx.IsChecked = cl.ISPrinevikVLX;
-            apiE.IsChecked = (vlxE.IsEnabled = cl.ISPrinevikEAPI);
-            vlxE.IsChecked = cl.ISPrinevikEVLX;
+            api.IsChecked = (vlx.IsEnabled = reg.ISPrinevikAPI);
+            vlx.IsChecked = reg.ISPrinevikVLX;
+            apiE.IsChecked = (vlxE.IsEnabled = reg.ISPrinevikEAPI);
+            vlxE.IsChecked = reg.ISPrinevikEVLX;
         }
         /// <summary>
         /// The admin checkbox stays hidden unless the combined launcher path exists. Hidden boxes
@@ -777,10 +777,10 @@ namespace DravoVex
                 return;
 
             GetAcadReg reg = this.GetAcadRegList[index];
-            System.Windows.Controls.CheckBox cbMaster = this.GetCheckboxCB(index);
-            if (cbMaster != null)
+            System.Windows.Controls.CheckBox rowToggle = this.GetCheckboxCB(index);
+            if (rowToggle != null)
             {
-                cbMaster.IsChecked = isChecked;
+                rowToggle.IsChecked = isChecked;
             }
             System.Windows.Controls.CheckBox api = this.GetApiCheckBox(index);
             System.Windows.Controls.CheckBox vlx = this.GetVlxCheckBox(index);
@@ -808,9 +808,9 @@ namespace DravoVex
             if (vlxE != null && vlxE.Visibility == System.Windows.Visibility.Visible)
                 reg.ISCheckPrinevikEVLX = !(vlxE.IsChecked.GetValueOrDefault() == reg.ISPrinevikEVLX);
 
-            System.Windows.Controls.CheckBox bg = this.GetBgCheckBox(index);
-            if (bg != null && bg.Visibility == System.Windows.Visibility.Visible)
-                bg.IsChecked = isChecked;
+            System.Windows.Controls.CheckBox runAsAdminBox = this.GetBgCheckBox(index);
+            if (runAsAdminBox != null && runAsAdminBox.Visibility == System.Windows.Visibility.Visible)
+                runAsAdminBox.IsChecked = isChecked;
 
             // Only checking the row selects LISP system 0. Unchecking leaves the current selection
             // unchanged.
