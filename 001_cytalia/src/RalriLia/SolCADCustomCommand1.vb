@@ -51,7 +51,7 @@ Namespace RalriLia
         txt.Layer = "!솔규격"
         txt.Height = dHeight
         ' Colour 256 is ByLayer, so the text takes the layer's colour.
-        txt.ColorIndex = 256
+        txt.ColorIndex = gCAD_COLOR_BYLAYER
         txt.Position = startPt
 
         'Add the newly created text to the block table record and the transaction

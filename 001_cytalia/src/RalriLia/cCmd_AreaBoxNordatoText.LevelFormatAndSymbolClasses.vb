@@ -230,7 +230,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             Text = DBText.TextString
             ' ByLayer (256) is stored as 255, so ByLayer text and text colored 255 end up with the
             ' same index.
-            ColorIndex = If(DBText.ColorIndex = 256, 255, DBText.ColorIndex)
+            ColorIndex = If(DBText.ColorIndex = gCAD_COLOR_BYLAYER, 255, DBText.ColorIndex)
 
             If ExcelOption = ExcelOption.ComplexPerEntry Then
                 ' Entry is read only for ComplexPerEntry and stays Nothing for the other options.

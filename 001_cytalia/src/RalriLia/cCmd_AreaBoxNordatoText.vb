@@ -320,7 +320,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
         For Each Sym As SelectedObject In SolSizeTextSels
             Dim SolSizeText As DBText = DirectCast(Trans.GetObject(Sym.ObjectId, OpenMode.ForRead), DBText)
             ' Color 256 (ByLayer) shares the 255 slot, so both count as one color level.
-            Dim ColorIndex As Integer = If(SolSizeText.ColorIndex = 256, 255, SolSizeText.ColorIndex) '램덤칼라처리
+            Dim ColorIndex As Integer = If(SolSizeText.ColorIndex = gCAD_COLOR_BYLAYER, 255, SolSizeText.ColorIndex) '램덤칼라처리
             Dim SymbolText As New _SymbolText(SolSizeText, Trans, _ExcelOption)
             Dim Key As Object = If(_ExcelOption = ExcelOption.ComplexPerEntry, CObj(SymbolText.Entry), ColorIndex)
             If Not _LevelHash.ContainsKey(Key) Then

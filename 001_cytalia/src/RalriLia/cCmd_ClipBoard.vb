@@ -113,7 +113,7 @@ Skip:
                     Version.SetTextStyleId(oTexts, oTextStyleId)
                     With oTexts
                         ' Colour 256 is ByLayer, so the text takes the colour of "!임시텍스트".
-                        .ColorIndex = 256
+                        .ColorIndex = gCAD_COLOR_BYLAYER
                         .Position = New Point3d(nX, nY, 0)
                     End With
                     btr.AppendEntity(oTexts)

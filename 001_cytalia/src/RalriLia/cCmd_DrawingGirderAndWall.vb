@@ -556,7 +556,7 @@ Friend Class cCmd_DrawingGirderAndWall
                         tEntryText.Height = tEntryTextFontHeight
                         ' Colour 256 is ByLayer, so each label takes the colour of its numbered
                         ' layer.
-                        tEntryText.ColorIndex = 256
+                        tEntryText.ColorIndex = gCAD_COLOR_BYLAYER
                         tEntryText.Position = tBasicLine.StartPoint
                         tEntryText.Rotation = tAngle
 
@@ -573,7 +573,7 @@ Friend Class cCmd_DrawingGirderAndWall
                     tLenText.TextString = tStr
                     tLenText.Layer = "-0001"
                     tLenText.Height = tElementTextFontHeight
-                    tLenText.ColorIndex = 256
+                    tLenText.ColorIndex = gCAD_COLOR_BYLAYER
                     tLenText.Position = tCenter2
                     tLenText.Rotation = tAngle
 
@@ -589,7 +589,7 @@ Friend Class cCmd_DrawingGirderAndWall
                     tLenText2.TextString = tStr2
                     tLenText2.Layer = "-0002"
                     tLenText2.Height = tElementTextFontHeight
-                    tLenText2.ColorIndex = 256
+                    tLenText2.ColorIndex = gCAD_COLOR_BYLAYER
                     tLenText2.Position = tCenter1
                     tLenText2.Rotation = tAngle
 
@@ -605,7 +605,7 @@ Friend Class cCmd_DrawingGirderAndWall
                     tLenText3.TextString = tStr3
                     tLenText3.Layer = "-0003"
                     tLenText3.Height = tElementTextFontHeight
-                    tLenText3.ColorIndex = 256
+                    tLenText3.ColorIndex = gCAD_COLOR_BYLAYER
                     tLenText3.Position = tCenter3
                     tLenText3.Rotation = tAngle
 
@@ -809,7 +809,7 @@ Friend Class cCmd_DrawingGirderAndWall
                     tEntryText.TextString = tText
                     tEntryText.Layer = "!임시텍스트"
                     tEntryText.Height = tEntryTextFontHeight
-                    tEntryText.ColorIndex = 256
+                    tEntryText.ColorIndex = gCAD_COLOR_BYLAYER
                     tEntryText.Position = tBasicLine.StartPoint
                     tEntryText.Rotation = tAngle
 
@@ -827,7 +827,7 @@ Friend Class cCmd_DrawingGirderAndWall
                 ' Doors put the width label on "-0001", windows on "-0004".
                 tLenText.Layer = If(IsDoor, "-0001", "-0004")
                 tLenText.Height = tElementTextFontHeight
-                tLenText.ColorIndex = 256
+                tLenText.ColorIndex = gCAD_COLOR_BYLAYER
                 tLenText.Position = tCenter1
                 tLenText.Rotation = tRotate1
 
@@ -843,7 +843,7 @@ Friend Class cCmd_DrawingGirderAndWall
                 tLenText2.TextString = tStr2
                 tLenText2.Layer = "-0002"
                 tLenText2.Height = tElementTextFontHeight
-                tLenText2.ColorIndex = 256
+                tLenText2.ColorIndex = gCAD_COLOR_BYLAYER
                 tLenText2.Position = tCenter2
                 tLenText2.Rotation = tRotate2
 
@@ -859,7 +859,7 @@ Friend Class cCmd_DrawingGirderAndWall
                 tLenText3.TextString = tStr3
                 tLenText3.Layer = "-0003"
                 tLenText3.Height = tElementTextFontHeight
-                tLenText3.ColorIndex = 256
+                tLenText3.ColorIndex = gCAD_COLOR_BYLAYER
                 tLenText3.Position = tCenter3
                 tLenText3.Rotation = tRotate3
 
@@ -1145,7 +1145,7 @@ Friend Class cCmd_DrawingGirderAndWall
                         tEntryText.TextString = tText
                         tEntryText.Layer = "!임시텍스트"
                         tEntryText.Height = tEntryTextFontHeight
-                        tEntryText.ColorIndex = 256
+                        tEntryText.ColorIndex = gCAD_COLOR_BYLAYER
                         tEntryText.Position = tBasicLine.StartPoint
                         tEntryText.Rotation = tAngle
 
@@ -1162,7 +1162,7 @@ Friend Class cCmd_DrawingGirderAndWall
                     tLenText2.TextString = tStr
                     tLenText2.Layer = If(IsDoor, "-0001", "-0004")
                     tLenText2.Height = tElementTextFontHeight
-                    tLenText2.ColorIndex = 256
+                    tLenText2.ColorIndex = gCAD_COLOR_BYLAYER
                     tLenText2.Position = tCenter1
                     tLenText2.Rotation = tRotate1
 
@@ -1178,7 +1178,7 @@ Friend Class cCmd_DrawingGirderAndWall
                     tLenText3.TextString = tStr2
                     tLenText3.Layer = "-0002"
                     tLenText3.Height = tElementTextFontHeight
-                    tLenText3.ColorIndex = 256
+                    tLenText3.ColorIndex = gCAD_COLOR_BYLAYER
                     tLenText3.Position = tCenter2
                     tLenText3.Rotation = tRotate2
 
@@ -1194,7 +1194,7 @@ Friend Class cCmd_DrawingGirderAndWall
                     tLenText4.TextString = tStr3
                     tLenText4.Layer = "-0003"
                     tLenText4.Height = tElementTextFontHeight
-                    tLenText4.ColorIndex = 256
+                    tLenText4.ColorIndex = gCAD_COLOR_BYLAYER
                     tLenText4.Position = tCenter3
                     tLenText4.Rotation = tRotate3
 
@@ -1389,7 +1389,7 @@ Friend Class cCmd_DrawingGirderAndWall
                 tEntryText.TextString = tLenText
                 tEntryText.Layer = "!임시텍스트"
                 tEntryText.Height = tEntryTextFontHeight
-                tEntryText.ColorIndex = 256
+                tEntryText.ColorIndex = gCAD_COLOR_BYLAYER
                 tEntryText.Position = tPolyline.StartPoint
                 tEntryText.Rotation = tA
 
@@ -1405,7 +1405,7 @@ Friend Class cCmd_DrawingGirderAndWall
                 tLenText2.TextString = tStr
                 tLenText2.Layer = "-0001"
                 tLenText2.Height = tElementTextFontHeight
-                tLenText2.ColorIndex = 256
+                tLenText2.ColorIndex = gCAD_COLOR_BYLAYER
                 tLenText2.Position = tCenter2
                 tLenText2.Rotation = tA
 
@@ -1421,7 +1421,7 @@ Friend Class cCmd_DrawingGirderAndWall
                 tLenText3.TextString = tStr2
                 tLenText3.Layer = "-0002"
                 tLenText3.Height = tElementTextFontHeight
-                tLenText3.ColorIndex = 256
+                tLenText3.ColorIndex = gCAD_COLOR_BYLAYER
                 tLenText3.Position = tCenter1
                 tLenText3.Rotation = tA
 
@@ -1437,7 +1437,7 @@ Friend Class cCmd_DrawingGirderAndWall
                 tLenText4.TextString = tStr3
                 tLenText4.Layer = "-0003"
                 tLenText4.Height = tElementTextFontHeight
-                tLenText4.ColorIndex = 256
+                tLenText4.ColorIndex = gCAD_COLOR_BYLAYER
                 tLenText4.Position = tCenter3
                 tLenText4.Rotation = tA
 

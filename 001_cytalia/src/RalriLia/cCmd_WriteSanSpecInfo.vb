@@ -179,7 +179,7 @@ Friend Class cCmd_WriteSanSpecInfo
                     Next
 
                     Dim loBlockRecord As BlockTableRecord = CType(lo_Trans.GetObject(lo_Db.CurrentSpaceId, OpenMode.ForWrite), BlockTableRecord)
-                    Me.WriteTexts(Trans:=lo_Trans, BlockRecord:=loBlockRecord, InsertPoint:=lo_PromptResult.Value, TextList:=loTexts, TextStyleId:=liTextStyleId, ColorIndex:=256)
+                    Me.WriteTexts(Trans:=lo_Trans, BlockRecord:=loBlockRecord, InsertPoint:=lo_PromptResult.Value, TextList:=loTexts, TextStyleId:=liTextStyleId, ColorIndex:=gCAD_COLOR_BYLAYER)
                 End If
                 lo_Trans.Commit()
                 Admin.AutoCad.Editor.WriteMessageComplete(lo_Ed, lsCommand)
@@ -271,7 +271,7 @@ Friend Class cCmd_WriteSanSpecInfo
                 lbFirst = False
                 liColorIndex = 2
             Else
-                liColorIndex = 256
+                liColorIndex = gCAD_COLOR_BYLAYER
             End If
 
             '비고

@@ -1128,7 +1128,7 @@ Class cCmd_WriteText
             NewText.Layer = "!솔부호"
             NewText.Height = _TEXTHEIGHT
             ' 256 is ByLayer.
-            NewText.ColorIndex = 256
+            NewText.ColorIndex = gCAD_COLOR_BYLAYER
             NewText.Position = InsertPoint
 
             BlockRecord.AppendEntity(NewText)
@@ -1640,7 +1640,7 @@ Class cCmd_WriteText
                     .Layer = "!솔부호"
                 End If
                 .Height = TextHeight
-                .ColorIndex = 256
+                .ColorIndex = gCAD_COLOR_BYLAYER
                 .Position = InsertPoint
             End With
 

@@ -139,7 +139,7 @@ Namespace RalriLia
                 ' lt.
                 dbText.Layer = "!솔규격"
                 dbText.Height = _TextHeight
-                dbText.ColorIndex = 256
+                dbText.ColorIndex = gCAD_COLOR_BYLAYER
                 dbText.Position = tPoint
                 Common.AutoCad.Version.SetTextStyleId(dbText, tso)
                 btr.AppendEntity(dbText)
@@ -150,7 +150,7 @@ Namespace RalriLia
                 dbText2.TextString = lt.AreaFormula
                 dbText2.Layer = lt.Layer
                 dbText2.Height = _TextHeight
-                dbText2.ColorIndex = 256
+                dbText2.ColorIndex = gCAD_COLOR_BYLAYER
                 dbText2.Position = tPoint2
                 Common.AutoCad.Version.SetTextStyleId(dbText2, tso)
                 btr.AppendEntity(dbText2)
@@ -436,7 +436,7 @@ Namespace RalriLia
                         dbText2.TextString = LayerBox.AreaOrLength
                         dbText2.Layer = "!임시텍스트"
                         dbText2.Height = _TextHeight
-                        dbText2.ColorIndex = 256
+                        dbText2.ColorIndex = gCAD_COLOR_BYLAYER
                         dbText2.Position = tPoint2
                         Common.AutoCad.Version.SetTextStyleId(dbText2, tso)
                         btr.AppendEntity(dbText2)
@@ -542,7 +542,7 @@ Namespace RalriLia
                         dbText2.TextString = LayerBox.AreaOrLength
                         dbText2.Layer = "!임시텍스트"
                         dbText2.Height = _TextHeight
-                        dbText2.ColorIndex = 256
+                        dbText2.ColorIndex = gCAD_COLOR_BYLAYER
                         dbText2.Position = tPoint2
                         Common.AutoCad.Version.SetTextStyleId(dbText2, tso)
                         btr.AppendEntity(dbText2)

@@ -156,7 +156,7 @@ Partial Class cCmd_WriteTextLineOnRectCenter
             LayerText.TextString = Admin.AutoCad.Layer.GetNumberStringBySolTypeLayerName(C.Layer)
             LayerText.Layer = "!솔규격"
             LayerText.Height = _TextHeight
-            LayerText.ColorIndex = 256
+            LayerText.ColorIndex = gCAD_COLOR_BYLAYER
             LayerText.Position = pt6
             LayerText.SetTextStyleId(TextStyleId)
             BTBR.AppendEntity(LayerText)
@@ -169,7 +169,7 @@ Partial Class cCmd_WriteTextLineOnRectCenter
             DDText.TextString = C.Length
             DDText.Layer = "!솔규격"
             DDText.Height = _TextHeight
-            DDText.ColorIndex = 256
+            DDText.ColorIndex = gCAD_COLOR_BYLAYER
             DDText.Position = pt7
             DDText.SetTextStyleId(TextStyleId)
             BTBR.AppendEntity(DDText)
@@ -186,7 +186,7 @@ Partial Class cCmd_WriteTextLineOnRectCenter
             DDText2.TextString = C.LengthFormula
             DDText2.Layer = C.Layer
             DDText2.Height = _TextHeight
-            DDText2.ColorIndex = 256
+            DDText2.ColorIndex = gCAD_COLOR_BYLAYER
             DDText2.Position = pt8
             DDText2.SetTextStyleId(TextStyleId)
             BTBR.AppendEntity(DDText2)

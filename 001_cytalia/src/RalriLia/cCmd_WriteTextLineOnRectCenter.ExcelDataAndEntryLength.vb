@@ -278,7 +278,7 @@ Partial Class cCmd_WriteTextLineOnRectCenter
             CalcText.TextString = CStr(TextInfo.Area)
             CalcText.Layer = "!솔규격"
             CalcText.Height = _TextHeight
-            CalcText.ColorIndex = 256
+            CalcText.ColorIndex = gCAD_COLOR_BYLAYER
             CalcText.Position = CalcLoc
             Common.AutoCad.Version.SetTextStyleId(CalcText, SolTextStyleId)
             CadModal.AppendEntity(CalcText)
@@ -292,7 +292,7 @@ Partial Class cCmd_WriteTextLineOnRectCenter
             FormulaText.TextString = TextInfo.AreaFormula
             FormulaText.Layer = TextInfo.Layer
             FormulaText.Height = _TextHeight
-            FormulaText.ColorIndex = 256
+            FormulaText.ColorIndex = gCAD_COLOR_BYLAYER
             FormulaText.Position = FormulaLoc
             Common.AutoCad.Version.SetTextStyleId(FormulaText, SolTextStyleId)
             CadModal.AppendEntity(FormulaText)

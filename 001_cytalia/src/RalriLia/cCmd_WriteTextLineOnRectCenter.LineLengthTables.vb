@@ -139,7 +139,7 @@ Namespace RalriLia
                 LayerSolTextt.TextString = Admin.AutoCad.Layer.GetNumberStringBySolTypeLayerName(il.Layer)
                 LayerSolTextt.Layer = "!솔규격"
                 LayerSolTextt.Height = _TextHeight
-                LayerSolTextt.ColorIndex = 256
+                LayerSolTextt.ColorIndex = gCAD_COLOR_BYLAYER
                 LayerSolTextt.Position = LayerSolTextInsertPoint
                 SetTextStyleId(LayerSolTextt, PTextStyleId)
                 Space.AppendEntity(LayerSolTextt)
@@ -150,7 +150,7 @@ Namespace RalriLia
                 LayerSolTextLength.TextString = il.Length
                 LayerSolTextLength.Layer = "!솔규격"
                 LayerSolTextLength.Height = _TextHeight
-                LayerSolTextLength.ColorIndex = 256
+                LayerSolTextLength.ColorIndex = gCAD_COLOR_BYLAYER
                 LayerSolTextLength.Position = LayerSolTextLengthInsertPoint
                 SetTextStyleId(LayerSolTextLength, PTextStyleId)
                 Space.AppendEntity(LayerSolTextLength)
@@ -168,7 +168,7 @@ Namespace RalriLia
                 ' that layer's colour. The other columns use "!솔규격", and the entry uses green (3).
                 LayerSolFormulaLength.Layer = il.Layer
                 LayerSolFormulaLength.Height = _TextHeight
-                LayerSolFormulaLength.ColorIndex = 256
+                LayerSolFormulaLength.ColorIndex = gCAD_COLOR_BYLAYER
                 LayerSolFormulaLength.Position = LayerSolFormularLengthInsertPoint
                 SetTextStyleId(LayerSolFormulaLength, PTextStyleId)
                 Space.AppendEntity(LayerSolFormulaLength)
@@ -278,7 +278,7 @@ Namespace RalriLia
                 CodeText.TextString = lr.Code
                 CodeText.Layer = "!솔규격"
                 CodeText.Height = LayerTextHeight
-                CodeText.ColorIndex = 256
+                CodeText.ColorIndex = gCAD_COLOR_BYLAYER
                 CodeText.Position = New Point3d(tx2, TextY, InsertPoint.Z)
                 SetTextStyleId(CodeText, PTextStyleId)
                 Space.AppendEntity(CodeText)
@@ -289,7 +289,7 @@ Namespace RalriLia
                 NameText.TextString = lr.Name
                 NameText.Layer = "!솔규격"
                 NameText.Height = LayerTextHeight
-                NameText.ColorIndex = 256
+                NameText.ColorIndex = gCAD_COLOR_BYLAYER
                 NameText.Position = New Point3d(tx3, TextY, InsertPoint.Z)
                 SetTextStyleId(NameText, PTextStyleId)
                 Space.AppendEntity(NameText)
@@ -299,7 +299,7 @@ Namespace RalriLia
                 SizeText.TextString = lr.Size
                 SizeText.Layer = "!솔규격"
                 SizeText.Height = LayerTextHeight
-                SizeText.ColorIndex = 256
+                SizeText.ColorIndex = gCAD_COLOR_BYLAYER
                 SizeText.Position = New Point3d(tx4, TextY, InsertPoint.Z)
                 SetTextStyleId(SizeText, PTextStyleId)
                 Space.AppendEntity(SizeText)
@@ -309,7 +309,7 @@ Namespace RalriLia
                 UnitText.TextString = lr.Unit
                 UnitText.Layer = "!솔규격"
                 UnitText.Height = LayerTextHeight
-                UnitText.ColorIndex = 256
+                UnitText.ColorIndex = gCAD_COLOR_BYLAYER
                 UnitText.Position = New Point3d(tx5, TextY, InsertPoint.Z)
                 SetTextStyleId(UnitText, PTextStyleId)
                 Space.AppendEntity(UnitText)
@@ -321,7 +321,7 @@ Namespace RalriLia
                 QuantityText.TextString = lr.Value
                 QuantityText.Layer = "!솔규격"
                 QuantityText.Height = LayerTextHeight
-                QuantityText.ColorIndex = 256
+                QuantityText.ColorIndex = gCAD_COLOR_BYLAYER
                 QuantityText.Position = QuantityTextInsertPoint
                 SetTextStyleId(QuantityText, PTextStyleId)
                 Space.AppendEntity(QuantityText)
@@ -334,7 +334,7 @@ Namespace RalriLia
                 FormulaText.TextString = lr.Formula
                 FormulaText.Layer = lr.Layer
                 FormulaText.Height = LayerTextHeight
-                FormulaText.ColorIndex = 256
+                FormulaText.ColorIndex = gCAD_COLOR_BYLAYER
                 FormulaText.Position = FormulaTextInsertPoint
                 SetTextStyleId(FormulaText, PTextStyleId)
                 Space.AppendEntity(FormulaText)

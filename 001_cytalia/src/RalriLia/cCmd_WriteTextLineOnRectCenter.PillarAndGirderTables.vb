@@ -139,7 +139,7 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
             FormulaText.Height = _TextHeight
             ' Colour 256 is ByLayer, so the formula text shows the colour pair.Layer was created
             ' with.
-            FormulaText.ColorIndex = 256
+            FormulaText.ColorIndex = gCAD_COLOR_BYLAYER
             FormulaText.Position = New Point3d(x4, BaseYMove0, InsertPoint.Z)
             SetTextStyleId(FormulaText, CadTextStyleID)
             CadBTR.AppendEntity(FormulaText)
@@ -326,7 +326,7 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
             FormulaText.TextString = pair.LengthFormula
             FormulaText.Layer = pair.Layer
             FormulaText.Height = _TextHeight
-            FormulaText.ColorIndex = 256
+            FormulaText.ColorIndex = gCAD_COLOR_BYLAYER
             FormulaText.Position = New Point3d(x4, BaseYMove0, InsertPoint.Z)
             SetTextStyleId(FormulaText, CadTextStyleID)
             CadBTR.AppendEntity(FormulaText)

@@ -148,7 +148,7 @@ Namespace RalriLia
                         _DBText1.Height = _TextHeight
                         ' Colour 256 is ByLayer, so the value text takes its layer's colour while
                         ' the entry text is fixed at 3.
-                        _DBText1.ColorIndex = 256
+                        _DBText1.ColorIndex = gCAD_COLOR_BYLAYER
                         _DBText1.Position = pos
                         Common.AutoCad.Version.SetTextStyleId(_DBText1, SolTextStyleId)
                         _BlockRecord.AppendEntity(_DBText1)
@@ -173,7 +173,7 @@ Namespace RalriLia
                                      ByVal MainBoxMinPoint As Point3d, ByVal WindowList As List(Of Admin.AutoCad.Window),
                                      ByVal SolLayerInfo As Admin.AutoCad.Layer.SolLayerInfo) As Integer
 
-            Dim CrobundrunID As Integer = 170
+            Dim WindowColorIndex As Integer = 170
 
             Dim DrawCount = 0
 
@@ -195,7 +195,7 @@ Namespace RalriLia
                 End If
 
                 _WindowPolyline.Layer = SolLayerInfo.Name
-                _WindowPolyline.ColorIndex = CrobundrunID '% 창호 색상
+                _WindowPolyline.ColorIndex = WindowColorIndex '% 창호 색상
                 BlockRecord.AppendEntity(_WindowPolyline)
                 Trans.AddNewlyCreatedDBObject(_WindowPolyline, True)
 
@@ -505,7 +505,7 @@ Namespace RalriLia
                             _DBText1.TextString = _Item.EntiryValue
                             _DBText1.Layer = "!솔규격"
                             _DBText1.Height = _TextHeight
-                            _DBText1.ColorIndex = 256
+                            _DBText1.ColorIndex = gCAD_COLOR_BYLAYER
                             _DBText1.Position = pos
                             Common.AutoCad.Version.SetTextStyleId(_DBText1, SolTextStyleId)
                             _BlockRecord.AppendEntity(_DBText1)

@@ -263,7 +263,7 @@ Namespace RalriLia
                 LayerNumText.TextString = Layer.GetNumberStringBySolTypeLayerName(t.Layer)
                 LayerNumText.Layer = "!솔규격"
                 LayerNumText.Height = _TextHeight
-                LayerNumText.ColorIndex = 256
+                LayerNumText.ColorIndex = gCAD_COLOR_BYLAYER
                 LayerNumText.Position = LayerNumPos
                 Version.SetTextStyleId(LayerNumText, TextStyleId)
                 CurrSpace.AppendEntity(LayerNumText)
@@ -274,7 +274,7 @@ Namespace RalriLia
                 LengthText.TextString = t.Length
                 LengthText.Layer = "!솔규격"
                 LengthText.Height = _TextHeight
-                LengthText.ColorIndex = 256
+                LengthText.ColorIndex = gCAD_COLOR_BYLAYER
                 LengthText.Position = LengthPos
                 Version.SetTextStyleId(LengthText, TextStyleId)
                 CurrSpace.AppendEntity(LengthText)
@@ -289,7 +289,7 @@ Namespace RalriLia
                 FormulaText.TextString = t.LengthFormula
                 FormulaText.Layer = t.Layer
                 FormulaText.Height = _TextHeight
-                FormulaText.ColorIndex = 256
+                FormulaText.ColorIndex = gCAD_COLOR_BYLAYER
                 FormulaText.Position = FormulaPos
                 Version.SetTextStyleId(FormulaText, TextStyleId)
                 CurrSpace.AppendEntity(FormulaText)

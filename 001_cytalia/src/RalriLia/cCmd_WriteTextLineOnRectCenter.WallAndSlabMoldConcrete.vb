@@ -142,7 +142,7 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
                 .TextString = oWrite.AreaFormula
                 .Layer = oWrite.Layer
                 .Height = _TextHeight
-                .ColorIndex = 256
+                .ColorIndex = gCAD_COLOR_BYLAYER
                 .Position = New Point3d(NextAreaX, CurY, InsertPoint.Z)
             End With
             Version.SetTextStyleId(dbTextFormula, SolArialId)
@@ -245,7 +245,7 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
                 .TextString = WriteTextMold.AreaFormula
                 .Layer = WriteTextMold.Layer
                 .Height = _TextHeight
-                .ColorIndex = 256
+                .ColorIndex = gCAD_COLOR_BYLAYER
                 .Position = PtRightTop
             End With
             Version.SetTextStyleId(dbTextFormula, SolArialId)
@@ -270,7 +270,7 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
                 .TextString = WriteTextCon.AreaFormula
                 .Layer = WriteTextCon.Layer
                 .Height = _TextHeight
-                .ColorIndex = 256
+                .ColorIndex = gCAD_COLOR_BYLAYER
                 .Position = PtRightBottom
             End With
             Version.SetTextStyleId(dbTextFormula2, SolArialId)
@@ -383,7 +383,7 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
                 .TextString = oWrite.AreaFormula
                 .Layer = oWrite.Layer
                 .Height = _TextHeight
-                .ColorIndex = 256
+                .ColorIndex = gCAD_COLOR_BYLAYER
                 .Position = New Point3d(NextAreaX, CurY, InsertPoint.Z)
             End With
             Version.SetTextStyleId(dbTextFormula, SolArialId)

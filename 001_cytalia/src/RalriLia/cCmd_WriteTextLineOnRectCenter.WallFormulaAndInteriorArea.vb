@@ -300,7 +300,7 @@ Namespace RalriLia
                 DbText2.TextString = _WriteTextLength.LengthFormula
                 DbText2.Layer = _WriteTextLength.Layer
                 DbText2.Height = _TextHeight
-                DbText2.ColorIndex = 256
+                DbText2.ColorIndex = gCAD_COLOR_BYLAYER
                 DbText2.Position = TextInsertFormula
 
                 Common.AutoCad.Version.SetTextStyleId(DbText2, TextStyleId)
@@ -325,7 +325,7 @@ Namespace RalriLia
                 DbText4.TextString = _WriteTextArea.LengthFormula
                 DbText4.Layer = _WriteTextArea.Layer
                 DbText4.Height = _TextHeight
-                DbText4.ColorIndex = 256
+                DbText4.ColorIndex = gCAD_COLOR_BYLAYER
                 DbText4.Position = TextInsertAreaFormula
 
                 Common.AutoCad.Version.SetTextStyleId(DbText4, TextStyleId)

@@ -117,7 +117,7 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
                             .TextString = W_Window.Entry,
                             .Layer = "!임시텍스트",
                             .Height = _TextHeight,
-                            .ColorIndex = 256,
+                            .ColorIndex = gCAD_COLOR_BYLAYER,
                             .Position = W_InsertPointEntry
                         }
                         SetTextStyleId(W_DBTextEntry, W_ObjectIdTextStyle)
@@ -220,7 +220,7 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
                 W_CreatedDBText.TextString = W_LayerInfo.Area
                 W_CreatedDBText.Layer = "!솔규격"
                 W_CreatedDBText.Height = _TextHeight
-                W_CreatedDBText.ColorIndex = 256
+                W_CreatedDBText.ColorIndex = gCAD_COLOR_BYLAYER
                 W_CreatedDBText.Position = W_InsertPoint2
                 SetTextStyleId(W_CreatedDBText, W_ObjectIdTextStyle)
                 W_BlockTableRecord.AppendEntity(W_CreatedDBText)
@@ -232,7 +232,7 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
                 W_CreatedDBText2.TextString = W_LayerInfo.AreaFormula
                 W_CreatedDBText2.Layer = W_LayerInfo.Layer
                 W_CreatedDBText2.Height = _TextHeight
-                W_CreatedDBText2.ColorIndex = 256
+                W_CreatedDBText2.ColorIndex = gCAD_COLOR_BYLAYER
                 W_CreatedDBText2.Position = W_InsertPoint3
                 SetTextStyleId(W_CreatedDBText2, W_ObjectIdTextStyle)
                 W_BlockTableRecord.AppendEntity(W_CreatedDBText2)
@@ -403,7 +403,7 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
                     W_CreatedDBText.TextString = W_LayerInfo.Area
                     W_CreatedDBText.Layer = "!솔규격"
                     W_CreatedDBText.Height = _TextHeight
-                    W_CreatedDBText.ColorIndex = 256
+                    W_CreatedDBText.ColorIndex = gCAD_COLOR_BYLAYER
                     W_CreatedDBText.Position = W_InsertPoint2
                     SetTextStyleId(W_CreatedDBText, W_ObjectIdTextStyle)
                     W_BlockTableRecord.AppendEntity(W_CreatedDBText)
@@ -415,7 +415,7 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
                     W_CreatedDBText2.TextString = W_LayerInfo.AreaFormula
                     W_CreatedDBText2.Layer = W_LayerInfo.Layer
                     W_CreatedDBText2.Height = _TextHeight
-                    W_CreatedDBText2.ColorIndex = 256
+                    W_CreatedDBText2.ColorIndex = gCAD_COLOR_BYLAYER
                     W_CreatedDBText2.Position = W_InsertPoint3
                     SetTextStyleId(W_CreatedDBText2, W_ObjectIdTextStyle)
                     W_BlockTableRecord.AppendEntity(W_CreatedDBText2)

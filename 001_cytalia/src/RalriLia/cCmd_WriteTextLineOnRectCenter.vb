@@ -46,7 +46,7 @@ Namespace RalriLia
 
                     Dim LayerName As String = "!솔규격"
                     ' Colour 256 is ByLayer.
-                    Dim TextColorIndex As Integer = 256
+                    Dim TextColorIndex As Integer = gCAD_COLOR_BYLAYER
 
                     Dim Index As Integer = 0
                     Dim qBtr As BlockTableRecord = tran.GetObject(db.CurrentSpaceId, OpenMode.ForWrite)
@@ -78,7 +78,7 @@ Namespace RalriLia
                     ' are rolled back as well.
                     If LineList.Count = 0 Then Exit Sub
 
-                    Dim DeleteFamv = DeleteOldLineIntersectText(ed, tran, LineList, LayerName)
+                    Dim DeletedIds = DeleteOldLineIntersectText(ed, tran, LineList, LayerName)
 
                     Dim Dec As Integer = Admin.AutoCad.Formula.GetDecCurrent
 
@@ -142,7 +142,7 @@ Namespace RalriLia
 
                     ' The result of DeleteOldLineIntersectText goes to ReclaimMemory only after
                     ' the commit.
-                    Common.AutoCad.Erase.ReclaimMemory(ed, DeleteFamv)
+                    Common.AutoCad.Erase.ReclaimMemory(ed, DeletedIds)
 
                     ed.WriteMessage(vbLf & CommandDescription & " 완료! (" & Index.ToString & " 개)")
 
@@ -284,7 +284,7 @@ Namespace RalriLia
 
                     ' DeleteText receives every selected text not on "!임시텍스트", even when no line
                     ' is selected.
-                    Dim DeleteFamv = DeleteText(tList)
+                    Dim DeletedIds = DeleteText(tList)
 
                     Dim Index As Integer
                     ' With no lines, the transaction is still committed and Index stays 0.
@@ -299,7 +299,7 @@ Namespace RalriLia
 
                     tran.Commit()
 
-                    Common.AutoCad.Erase.ReclaimMemory(ed, DeleteFamv)
+                    Common.AutoCad.Erase.ReclaimMemory(ed, DeletedIds)
 
                     ed.WriteMessage(vbLf & cmd & " 완료! (" & Index.ToString & " 개)")
 
@@ -403,7 +403,7 @@ Namespace RalriLia
                                 NewText.TextString = Window.Entry
                                 NewText.Layer = "!임시텍스트"
                                 NewText.Height = _TextHeight
-                                NewText.ColorIndex = 256
+                                NewText.ColorIndex = gCAD_COLOR_BYLAYER
                                 NewText.Position = TextPoint
                                 Common.AutoCad.Version.SetTextStyleId(NewText, TextStyleId)
 

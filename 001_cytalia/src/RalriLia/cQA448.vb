@@ -465,7 +465,7 @@ Namespace RalriLia
                 Text.TextString = TextString
                 Text.Layer = LayerName
                 Text.Height = Me.TextHeight
-                Text.ColorIndex = 256
+                Text.ColorIndex = gCAD_COLOR_BYLAYER
                 Text.Position = Position
                 Common.AutoCad.Version.SetTextStyleId(Text, TextStyleId)
 

@@ -268,7 +268,7 @@ Public Class cQa296
             Obj.Height = TextHeight
             ' Color 256 is ByLayer, so this text takes its layer's color. Write uses the fixed
             ' index 255 instead.
-            Obj.ColorIndex = 256
+            Obj.ColorIndex = gCAD_COLOR_BYLAYER
             Obj.Position = Position
             Version.SetTextStyleId(Obj, TextStyleId)
             BlockRecord.AppendEntity(Obj)

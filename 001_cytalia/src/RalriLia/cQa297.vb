@@ -58,7 +58,7 @@ Public Class cQa297 : Inherits MelteLorCommand
                         .AddVertexAt(3, New Point2d(CadBox.Left, CadBox.Bottom), 0, 0, 0)
                         .Layer = iLayer.Name
                         ' 256 is ByLayer, so the color follows the layer.
-                        .ColorIndex = 256
+                        .ColorIndex = gCAD_COLOR_BYLAYER
                         .Closed = True
                     End With
                     br.AppendEntity(Entity)

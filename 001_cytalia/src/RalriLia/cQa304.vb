@@ -298,7 +298,7 @@ Public Class cQa304
             .Layer = LayerName
         }
         ' Color index 256 is ByLayer, so the layer's color is used instead.
-        If ColorIndex = 256 Then
+        If ColorIndex = gCAD_COLOR_BYLAYER Then
             s.Color = Color
         Else
             s.ColorIndex = ColorIndex

@@ -172,7 +172,7 @@ Public Class cQa401
                     oDBText.Layer = "!솔규격"
                     oDBText.Height = TextHeight
                     ' 256 is ByLayer, so the colour comes from the text's layer.
-                    oDBText.ColorIndex = 256
+                    oDBText.ColorIndex = gCAD_COLOR_BYLAYER
                     oDBText.Position = New Point3d(gridX1, gridY1, pntIns.Z)
                     oDBText.SetTextStyleId(TextStyleId)
                     BlockRecord.AppendEntity(oDBText)
@@ -184,7 +184,7 @@ Public Class cQa401
                     oDBText.TextString = Item.Code
                     oDBText.Layer = "!솔규격"
                     oDBText.Height = TextHeight
-                    oDBText.ColorIndex = 256
+                    oDBText.ColorIndex = gCAD_COLOR_BYLAYER
                     oDBText.Position = New Point3d(gridX2, gridY1, pntIns.Z)
                     oDBText.SetTextStyleId(TextStyleId)
                     BlockRecord.AppendEntity(oDBText)
@@ -196,7 +196,7 @@ Public Class cQa401
                     oDBText.TextString = Item.Name
                     oDBText.Layer = "!솔규격"
                     oDBText.Height = TextHeight
-                    oDBText.ColorIndex = 256
+                    oDBText.ColorIndex = gCAD_COLOR_BYLAYER
                     oDBText.Position = New Point3d(gridX3, gridY1, pntIns.Z)
                     oDBText.SetTextStyleId(TextStyleId)
                     BlockRecord.AppendEntity(oDBText)
@@ -208,7 +208,7 @@ Public Class cQa401
                     oDBText.TextString = Item.Size
                     oDBText.Layer = "!솔규격"
                     oDBText.Height = TextHeight
-                    oDBText.ColorIndex = 256
+                    oDBText.ColorIndex = gCAD_COLOR_BYLAYER
                     oDBText.Position = New Point3d(gridX4, gridY1, pntIns.Z)
                     oDBText.SetTextStyleId(TextStyleId)
                     BlockRecord.AppendEntity(oDBText)
@@ -220,7 +220,7 @@ Public Class cQa401
                     oDBText.TextString = Item.Unit
                     oDBText.Layer = "!솔규격"
                     oDBText.Height = TextHeight
-                    oDBText.ColorIndex = 256
+                    oDBText.ColorIndex = gCAD_COLOR_BYLAYER
                     oDBText.Position = New Point3d(gridX5, gridY1, pntIns.Z)
                     oDBText.SetTextStyleId(TextStyleId)
                     BlockRecord.AppendEntity(oDBText)
@@ -231,7 +231,7 @@ Public Class cQa401
                 oDBText1.TextString = Item.Qty
                 oDBText1.Layer = "!솔규격"
                 oDBText1.Height = TextHeight
-                oDBText1.ColorIndex = 256
+                oDBText1.ColorIndex = gCAD_COLOR_BYLAYER
                 oDBText1.Position = New Point3d(gridX6, gridY1, pntIns.Z)
                 oDBText1.SetTextStyleId(TextStyleId)
                 BlockRecord.AppendEntity(oDBText1)
@@ -242,7 +242,7 @@ Public Class cQa401
                 ' Unlike the other cells, the formula text keeps the layer of the source text.
                 oDBText2.Layer = Item.Layer
                 oDBText2.Height = TextHeight
-                oDBText2.ColorIndex = 256
+                oDBText2.ColorIndex = gCAD_COLOR_BYLAYER
                 oDBText2.Position = New Point3d(gridX7, gridY1, pntIns.Z)
                 oDBText2.SetTextStyleId(TextStyleId)
                 BlockRecord.AppendEntity(oDBText2)

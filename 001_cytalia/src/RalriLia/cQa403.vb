@@ -318,7 +318,7 @@ Public Class cQa403 'class name is command name
                     .TextString = constKind,
                     .Layer = "!솔규격",
                     .Height = textHegith,
-                    .ColorIndex = 256,
+                    .ColorIndex = gCAD_COLOR_BYLAYER,
                     .Position = New Point3d(txtPtX_constKind, txtPtY, InsertPoint.Z)
                 }
                 SetTextStyleId(txtConstKind, ObjectID_TextStyle)
@@ -330,7 +330,7 @@ Public Class cQa403 'class name is command name
                 .TextString = oItem.Code,
                 .Layer = "!솔규격",
                 .Height = textHegith,
-                .ColorIndex = 256,
+                .ColorIndex = gCAD_COLOR_BYLAYER,
                 .Position = New Point3d(txtPtX_code, txtPtY, InsertPoint.Z)
             }
             SetTextStyleId(txtCode, ObjectID_TextStyle)
@@ -341,7 +341,7 @@ Public Class cQa403 'class name is command name
                 .TextString = oItem.Name,
                 .Layer = "!솔규격",
                 .Height = textHegith,
-                .ColorIndex = 256,
+                .ColorIndex = gCAD_COLOR_BYLAYER,
                 .Position = New Point3d(txtPtX_name, txtPtY, InsertPoint.Z)
             }
             SetTextStyleId(txtName, ObjectID_TextStyle)
@@ -352,7 +352,7 @@ Public Class cQa403 'class name is command name
                 .TextString = oItem.Size,
                 .Layer = "!솔규격",
                 .Height = textHegith,
-                .ColorIndex = 256,
+                .ColorIndex = gCAD_COLOR_BYLAYER,
                 .Position = New Point3d(txtPtX_size, txtPtY, InsertPoint.Z)
             }
             SetTextStyleId(txtSize, ObjectID_TextStyle)
@@ -363,7 +363,7 @@ Public Class cQa403 'class name is command name
                 .TextString = oItem.Unit,
                 .Layer = "!솔규격",
                 .Height = textHegith,
-                .ColorIndex = 256,
+                .ColorIndex = gCAD_COLOR_BYLAYER,
                 .Position = New Point3d(txtPtX_unit, txtPtY, InsertPoint.Z)
             }
             SetTextStyleId(txtUnit, ObjectID_TextStyle)

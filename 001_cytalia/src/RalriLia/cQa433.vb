@@ -337,7 +337,7 @@ Public Class cQa433
             DBText.Layer = LayerName
             DBText.Height = TextHeight
             ' 256 is ByLayer, so the layer number shows in the colour of the layer it counts.
-            DBText.ColorIndex = 256
+            DBText.ColorIndex = gCAD_COLOR_BYLAYER
             DBText.Position = Position
 
             SetTextStyleId(DBText, TextStyleId)

@@ -149,7 +149,7 @@ Public Class cQa46
                     ATText.Height = CDbl(fh)
                     ' Colour 256 is ByLayer, so the text takes the colour of the layer while its
                     ' box keeps colour 62.
-                    ATText.ColorIndex = 256
+                    ATText.ColorIndex = gCAD_COLOR_BYLAYER
                     ' With a font height of 50, the row is 150 tall and the baseline sits 100
                     ' below the row top. That leaves 50 above and 50 below the text.
                     ATText.Position = New Point3d(startX + TextWidth, startY - CDbl(fh) * 2, startZ)

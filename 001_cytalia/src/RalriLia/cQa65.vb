@@ -86,7 +86,7 @@ Public Class cQa65
                     .TextString = k.ToString
                     .Layer = "!임시텍스트"
                     .Height = TextHeight
-                    .ColorIndex = 256
+                    .ColorIndex = gCAD_COLOR_BYLAYER
                     ' Text sits TextH in from the cell's left edge, with its baseline 2 times
                     ' TextHeight below the row top.
                     .Position = New Point3d(AtPoint.X + TextH, AtPoint.Y - (TextHeight * 2), AtPoint.Z)
@@ -115,7 +115,7 @@ Public Class cQa65
                     .TextString = "명칭"
                     .Layer = "!임시텍스트"
                     .Height = TextHeight
-                    .ColorIndex = 256
+                    .ColorIndex = gCAD_COLOR_BYLAYER
                     .Position = New Point3d(AtPoint.X + TextH, AtPoint.Y - (TextHeight * 2), AtPoint.Z)
                     cytalia.Common.AutoCad.Version.SetTextStyleId(BaseItemText, ItemTextStyleId)
                     oSs.AppendEntity(BaseItemText)
@@ -142,7 +142,7 @@ Public Class cQa65
                     .TextString = "0"
                     .Layer = "!임시텍스트"
                     .Height = TextHeight
-                    .ColorIndex = 256
+                    .ColorIndex = gCAD_COLOR_BYLAYER
                     .Position = New Point3d(AtPoint.X + TextH, AtPoint.Y - (TextHeight * 2), AtPoint.Z)
                     cytalia.Common.AutoCad.Version.SetTextStyleId(BaseOldSumText, ItemTextStyleId)
                     oSs.AppendEntity(BaseOldSumText)

@@ -330,7 +330,7 @@ Namespace RalriLia
                     iCountText.Height = iTextHeight
                     iCountText.Layer = "!솔규격"
                     ' 256 is ByLayer, so the texts take the colour of layer "!솔규격".
-                    iCountText.ColorIndex = 256
+                    iCountText.ColorIndex = gCAD_COLOR_BYLAYER
                     iCountText.Position = New Point3d(iX - iTextGap, iY, iZ)
                     Common.AutoCad.Version.SetTextStyleId(iCountText, iStyleId)
                     iBlockTableRecord.AppendEntity(iCountText)
@@ -340,7 +340,7 @@ Namespace RalriLia
                     iEntryText.TextString = iText.Text
                     iEntryText.Height = iTextHeight
                     iEntryText.Layer = "!솔규격"
-                    iEntryText.ColorIndex = 256
+                    iEntryText.ColorIndex = gCAD_COLOR_BYLAYER
                     iEntryText.Position = New Point3d(iX, iY, iZ)
                     Common.AutoCad.Version.SetTextStyleId(iEntryText, iStyleId)
                     iBlockTableRecord.AppendEntity(iEntryText)

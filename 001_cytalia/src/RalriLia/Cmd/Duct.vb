@@ -345,7 +345,7 @@ Namespace RalriLia.Cmd
                     NumTextEnt.Height = TextHeight
                     NumTextEnt.Layer = "!솔규격"
                     ' 256 is ByLayer, so the text takes the color of "!솔규격".
-                    NumTextEnt.ColorIndex = 256
+                    NumTextEnt.ColorIndex = gCAD_COLOR_BYLAYER
                     NumTextEnt.Position = New Point3d(PointX - NumWidth, PointY, PointZ)
                     SetTextStyleId(NumTextEnt, TextStyleId)
                     SpaceTableRecord.AppendEntity(NumTextEnt)
@@ -355,7 +355,7 @@ Namespace RalriLia.Cmd
                     TextEnt.TextString = DuctInfoText.Text
                     TextEnt.Height = TextHeight
                     TextEnt.Layer = "!솔규격"
-                    TextEnt.ColorIndex = 256
+                    TextEnt.ColorIndex = gCAD_COLOR_BYLAYER
                     TextEnt.Position = New Point3d(PointX, PointY, PointZ)
                     SetTextStyleId(TextEnt, TextStyleId)
                     SpaceTableRecord.AppendEntity(TextEnt)
@@ -462,7 +462,7 @@ Namespace RalriLia.Cmd
                             TextEntity.TextString = DuctPoint.Text
                             TextEntity.Layer = DuctLine.LayerName
                             TextEntity.Height = TextHeight
-                            TextEntity.ColorIndex = 256
+                            TextEntity.ColorIndex = gCAD_COLOR_BYLAYER
                             TextEntity.Position = DuctPoint.Position
 
                             SpaceTableRecord.AppendEntity(TextEntity)
@@ -558,7 +558,7 @@ Namespace RalriLia.Cmd
                         TextEntity.TextString = DuctPoint.Text
                         TextEntity.Layer = DuctLine.LayerName
                         TextEntity.Height = TextHeight
-                        TextEntity.ColorIndex = 256
+                        TextEntity.ColorIndex = gCAD_COLOR_BYLAYER
                         TextEntity.Position = DuctPoint.Position
 
                         SpaceTableRecord.AppendEntity(TextEntity)
