@@ -38,7 +38,7 @@ Namespace RalriLia
                             Exit Sub
                         End If
                         Dim RowIndex As Integer = oCellRange.Row
-                        oExcel.WindowState = -4140 ' xlMinimized
+                        oExcel.WindowState = Common.Excel.xlMinimized
 
                         ' Concatenating with "" turns an empty cell into "" instead of failing.
                         ' Only the last space-separated token is used, so "A 1234.5" yields

@@ -21,8 +21,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
 
             .Cells.RowHeight = 15
 
-            ' -4108 is Excel's centre alignment.
-            .Cells.VerticalAlignment = -4108
+            .Cells.VerticalAlignment = Common.Excel.xlCenter
 
             .Range("A1").Value = "부호"
             .Range("B1").Value = "부위"
@@ -44,8 +43,8 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             ' DisplayZeros belongs to the window, so the sheet is activated first and the
             ' application's active window hides zero values.
             .Parent.Parent.ActiveWindow.DisplayZeros = False
-            .Range("A1:H1").VerticalAlignment = -4108
-            .Range("A1:H1").HorizontalAlignment = -4108
+            .Range("A1:H1").VerticalAlignment = Common.Excel.xlCenter
+            .Range("A1:H1").HorizontalAlignment = Common.Excel.xlCenter
             ' Text format stops marks and codes from being turned into numbers or dates; G is left
             ' out so quantities stay numeric.
             .Range("A:F").NumberFormatLocal = "@"
@@ -53,36 +52,34 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             .Range("H:H").NumberFormatLocal = "@"
 
             With .Range("A1:H1")
-                ' Late binding has no Excel constants: 7–10 are the outer edges, 11 the inner
-                ' verticals; 1 is continuous, 2 thin, -4105 automatic colour.
-                With .Borders(8)
-                    .LineStyle = 1
-                    .Weight = 2
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlEdgeTop)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
 
-                With .Borders(7)
-                    .LineStyle = 1
-                    .Weight = 2
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlEdgeLeft)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
 
-                With .Borders(10)
-                    .LineStyle = 1
-                    .Weight = 2
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlEdgeRight)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
 
-                With .Borders(9)
-                    .LineStyle = 1
-                    .Weight = 2
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlEdgeBottom)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
 
-                With .Borders(11)
-                    .LineStyle = 1
-                    .Weight = 2
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlInsideVertical)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
             End With
 

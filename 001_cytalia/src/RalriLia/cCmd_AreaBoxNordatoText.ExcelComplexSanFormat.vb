@@ -20,8 +20,7 @@ Partial Class cCmd_AreaBoxNordatoText
             .Cells.Font.Name = "굴림체"
             .Cells.Font.Size = 9
             .Cells.RowHeight = 15
-            ' -4108 is xlCenter.
-            .Cells.VerticalAlignment = -4108
+            .Cells.VerticalAlignment = Common.Excel.xlCenter
 
             .Range("A1").Value = "부호"
             .Range("B1").Value = "부위"
@@ -45,8 +44,8 @@ Partial Class cCmd_AreaBoxNordatoText
             ' sheet while it is the active one.
             .Activate
             .Parent.Parent.ActiveWindow.DisplayZeros = False
-            .Range("A1:H1").VerticalAlignment = -4108
-            .Range("A1:H1").HorizontalAlignment = -4108
+            .Range("A1:H1").VerticalAlignment = Common.Excel.xlCenter
+            .Range("A1:H1").HorizontalAlignment = Common.Excel.xlCenter
 
             ' Column G is left as General so quantities stay numeric; the other columns are text,
             ' so codes keep leading zeros.
@@ -56,30 +55,30 @@ Partial Class cCmd_AreaBoxNordatoText
             ' Late-bound COM takes raw constants: edges 7 to 10 plus inside vertical 11, with
             ' continuous thin lines in automatic colour, box every heading cell.
             With .Range("A1:H1")
-                With .Borders(8)
-                    .LineStyle = 1
-                    .Weight = 2
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlEdgeTop)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
-                With .Borders(7)
-                    .LineStyle = 1
-                    .Weight = 2
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlEdgeLeft)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
-                With .Borders(10)
-                    .LineStyle = 1
-                    .Weight = 2
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlEdgeRight)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
-                With .Borders(9)
-                    .LineStyle = 1
-                    .Weight = 2
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlEdgeBottom)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
-                With .Borders(11)
-                    .LineStyle = 1
-                    .Weight = 2
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlInsideVertical)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
             End With
         End With

@@ -21,7 +21,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
 
     Private Sub ExcelPrintSet(ByRef sWS As Object, ByVal IsFitWide As Integer, ByVal HeaderCount As Integer, ByVal IsSan As Boolean)
         With sWS.PageSetup
-            .PaperSize = 9 'Excel.xlPaperA4
+            .PaperSize = Common.Excel.xlPaperA4
 
             ' HeaderCount must be at least 1; for 2 this gives "$1:$2", repeating rows 1-2 on
             ' every printed page.
@@ -36,13 +36,13 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             .CenterHorizontally = False
             .CenterVertically = False
 
-            .Orientation = 2 'Excel.xlLandscape
+            .Orientation = Common.Excel.xlLandscape
             .Draft = False
 
 
 
-            .FirstPageNumber = -4105
-            .Order = 1 'Excel.xlDownThenOver
+            .FirstPageNumber = Common.Excel.xlAutomatic
+            .Order = Common.Excel.xlDownThenOver
 
 
             .BlackAndWhite = False
@@ -63,9 +63,9 @@ Partial Friend Class cCmd_AreaBoxNordatoText
 
 
         With sWS
-            ' 2 is page break preview; the window zoom here is separate from the print zoom set
+            ' The window zoom here is separate from the print zoom set
             ' above.
-            .Parent.Parent.ActiveWindow.View = 2
+            .Parent.Parent.ActiveWindow.View = Common.Excel.xlPageBreakPreview
             .Parent.Parent.ActiveWindow.Zoom = 100
         End With
     End Sub
@@ -79,7 +79,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             .Cells.Font.Name = "굴림체"
             .Cells.Font.Size = 9
             .Cells.RowHeight = 15
-            .Cells.VerticalAlignment = -4108 'Microsoft.Office.Interop.Excel.XlVAlign.xlVAlignCenter
+            .Cells.VerticalAlignment = Common.Excel.xlCenter 'Microsoft.Office.Interop.Excel.XlVAlign.xlVAlignCenter
 
             .Range("A" & 1).Value = "공종"
             .Range("B" & 1).Value = "부호"
@@ -99,8 +99,8 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             .Activate()
             .Parent.Parent.ActiveWindow.DisplayZeros = False
 
-            .Range("A1:K1").VerticalAlignment = -4108 'Microsoft.Office.Interop.Excel.Constants.xlCenter
-            .Range("A1:K1").HorizontalAlignment = -4108 'Microsoft.Office.Interop.Excel.Constants.xlCenter
+            .Range("A1:K1").VerticalAlignment = Common.Excel.xlCenter
+            .Range("A1:K1").HorizontalAlignment = Common.Excel.xlCenter
 
             ' Text format keeps codes and formula strings from being turned into numbers or dates;
             ' H, J and K stay numeric. It only affects values written after this point.
@@ -108,32 +108,32 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             .Range("I:I").NumberFormatLocal = "@"
 
             With .Range("A1:K1")
-                With .Borders(8) 'Microsoft.Office.Interop.Excel.XlBordersIndex.xlEdgeTop
-                    .LineStyle = 1 'EXCEL_MAINBOADER_LINESTYLE
-                    .Weight = 2 'EXCEL_MAINBOADER_WEIGHT
-                    .ColorIndex = -4105 ' EXCEL_MAINBOADER_DEFAULTCOLOR
+                With .Borders(Common.Excel.xlEdgeTop)
+                    .LineStyle = Common.Excel.xlContinuous 'EXCEL_MAINBOADER_LINESTYLE
+                    .Weight = Common.Excel.xlThin 'EXCEL_MAINBOADER_WEIGHT
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic ' EXCEL_MAINBOADER_DEFAULTCOLOR
                 End With
-                With .Borders(7) 'Microsoft.Office.Interop.Excel.XlBordersIndex.xlEdgeLeft
-                    .LineStyle = 1 ' EXCEL_MAINBOADER_LINESTYLE
-                    .Weight = 2 'EXCEL_MAINBOADER_WEIGHT
-                    .ColorIndex = -4105 'EXCEL_MAINBOADER_DEFAULTCOLOR
+                With .Borders(Common.Excel.xlEdgeLeft)
+                    .LineStyle = Common.Excel.xlContinuous ' EXCEL_MAINBOADER_LINESTYLE
+                    .Weight = Common.Excel.xlThin 'EXCEL_MAINBOADER_WEIGHT
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic 'EXCEL_MAINBOADER_DEFAULTCOLOR
                 End With
-                With .Borders(10) 'Microsoft.Office.Interop.Excel.XlBordersIndex.xlEdgeRight
-                    .LineStyle = 1 'EXCEL_MAINBOADER_LINESTYLE
-                    .Weight = 2 'EXCEL_MAINBOADER_WEIGHT
-                    .ColorIndex = -4105 'EXCEL_MAINBOADER_DEFAULTCOLOR
+                With .Borders(Common.Excel.xlEdgeRight)
+                    .LineStyle = Common.Excel.xlContinuous 'EXCEL_MAINBOADER_LINESTYLE
+                    .Weight = Common.Excel.xlThin 'EXCEL_MAINBOADER_WEIGHT
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic 'EXCEL_MAINBOADER_DEFAULTCOLOR
                 End With
-                With .Borders(9) 'Microsoft.Office.Interop.Excel.XlBordersIndex.xlEdgeBottom
-                    .LineStyle = 1 'EXCEL_MAINBOADER_LINESTYLE
-                    .Weight = 2 'EXCEL_MAINBOADER_WEIGHT
-                    .ColorIndex = -4105 'EXCEL_MAINBOADER_DEFAULTCOLOR
+                With .Borders(Common.Excel.xlEdgeBottom)
+                    .LineStyle = Common.Excel.xlContinuous 'EXCEL_MAINBOADER_LINESTYLE
+                    .Weight = Common.Excel.xlThin 'EXCEL_MAINBOADER_WEIGHT
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic 'EXCEL_MAINBOADER_DEFAULTCOLOR
                 End With
                 ' The inner verticals together with the four edges draw a full box around every
                 ' header cell.
-                With .Borders(11) 'Microsoft.Office.Interop.Excel.XlBordersIndex.xlInsideVertical
-                    .LineStyle = 1 'EXCEL_MAINBOADER_LINESTYLE
-                    .Weight = 2 'EXCEL_MAINBOADER_WEIGHT
-                    .ColorIndex = -4105 'EXCEL_MAINBOADER_DEFAULTCOLOR
+                With .Borders(Common.Excel.xlInsideVertical)
+                    .LineStyle = Common.Excel.xlContinuous 'EXCEL_MAINBOADER_LINESTYLE
+                    .Weight = Common.Excel.xlThin 'EXCEL_MAINBOADER_WEIGHT
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic 'EXCEL_MAINBOADER_DEFAULTCOLOR
                 End With
             End With
         End With

@@ -31,9 +31,9 @@ Partial Friend Class cCmd_AreaNordatoTextItem
             .Activate
             .Parent.Parent.ActiveWindow.DisplayZeros = False
 
-            ' -4108 is Excel's xlCenter constant. Rows 1 and 2 form the header on this sheet.
-            .Range("A1:T2").VerticalAlignment = -4108
-            .Range("A1:T2").HorizontalAlignment = -4108
+            ' Rows 1 and 2 form the header on this sheet.
+            .Range("A1:T2").VerticalAlignment = Common.Excel.xlCenter
+            .Range("A1:T2").HorizontalAlignment = Common.Excel.xlCenter
             ' "@" is the Text format, so values in these columns are kept as entered rather than
             ' converted to numbers.
             .Range("F:I").NumberFormatLocal = "@"
@@ -85,8 +85,8 @@ Partial Friend Class cCmd_AreaNordatoTextItem
             .Activate
             .Parent.Parent.ActiveWindow.DisplayZeros = False
             ' This sheet has a single header row.
-            .Range("A1:H1").VerticalAlignment = -4108
-            .Range("A1:H1").HorizontalAlignment = -4108
+            .Range("A1:H1").VerticalAlignment = Common.Excel.xlCenter
+            .Range("A1:H1").HorizontalAlignment = Common.Excel.xlCenter
             .Range("A:E").NumberFormatLocal = "@"
             .Range("F:F").NumberFormatLocal = sNrFmt4
             .Range("H:H").NumberFormatLocal = "#,##0.000_ "
@@ -117,8 +117,8 @@ Partial Friend Class cCmd_AreaNordatoTextItem
         With sWS
             .Activate
             .Parent.Parent.ActiveWindow.DisplayZeros = False
-            .Range("A1:E1").VerticalAlignment = -4108
-            .Range("A1:E1").HorizontalAlignment = -4108
+            .Range("A1:E1").VerticalAlignment = Common.Excel.xlCenter
+            .Range("A1:E1").HorizontalAlignment = Common.Excel.xlCenter
             .Range("A:A").NumberFormatLocal = "@"
             ' All four value columns use the third decimal setting only.
             .Range("B:E").NumberFormatLocal = sNrFmt3

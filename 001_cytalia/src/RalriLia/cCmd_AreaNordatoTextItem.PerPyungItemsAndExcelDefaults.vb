@@ -26,14 +26,14 @@ Partial Friend Class cCmd_AreaNordatoTextItem
                     Else
                         ' This table supplies no prices, premium or 환산계수, so those stay zero for
                         ' its codes.
-                        Dim chrisT As Char = CStr(.Fields!속성.Value).Chars(2)
+                        Dim PropChar As Char = CStr(.Fields!속성.Value).Chars(2)
                         rstF.Code = Code
                         ' Concatenating with "" turns a Null field into an empty string instead of
                         ' throwing.
                         rstF.Name = "" & .Fields!명칭.Value
                         rstF.Size = "" & .Fields!규격.Value
                         rstF.Unit = "" & .Fields!단위.Value
-                        rstF.Prop = chrisT
+                        rstF.Prop = PropChar
                     End If
 
                 End With
@@ -42,12 +42,12 @@ Partial Friend Class cCmd_AreaNordatoTextItem
                 With _DicRS
                     ' 속성 must hold at least three characters, and its third character becomes
                     ' Prop. A shorter or Null value throws here.
-                    Dim chrisT As Char = CStr(.Fields("속성").Value).Chars(2)
+                    Dim PropChar As Char = CStr(.Fields("속성").Value).Chars(2)
                     rstF.Code = Code
                     rstF.Name = "" & .Fields!명칭.Value
                     rstF.Size = "" & .Fields!규격.Value
                     rstF.Unit = "" & .Fields!단위.Value
-                    rstF.Prop = chrisT
+                    rstF.Prop = PropChar
 
                     rstF.ItemPremium = _DicRS.Fields!재료할증.Value
                     rstF.Price1 = _DicRS.Fields!재료비.Value
@@ -106,7 +106,7 @@ Partial Friend Class cCmd_AreaNordatoTextItem
             .Cells.Font.Name = "굴림체"
             .Cells.Font.Size = 9
             .Cells.RowHeight = 15
-            .Cells.VerticalAlignment = -4108
+            .Cells.VerticalAlignment = Common.Excel.xlCenter
         End With
     End Sub
 
@@ -118,8 +118,8 @@ Partial Friend Class cCmd_AreaNordatoTextItem
             .Activate()
             ' DisplayZeros belongs to the active window, so the sheet must be activated first.
             .Parent.Parent.ActiveWindow.DisplayZeros = False
-            .Range("A1:U2").VerticalAlignment = -4108
-            .Range("A1:U2").HorizontalAlignment = -4108
+            .Range("A1:U2").VerticalAlignment = Common.Excel.xlCenter
+            .Range("A1:U2").HorizontalAlignment = Common.Excel.xlCenter
             .Columns("A:E").Interior.Color = 5296274
             ' Text format keeps codes from being read as numbers.
             .Range("A:A").NumberFormatLocal = "@"

@@ -427,8 +427,7 @@ Partial Friend Class cCmd_MakeSanBlock
             .Cells.Font.Size = 9
             .Cells.RowHeight = 15
 
-            ' -4108 is xlCenter.
-            .Cells.VerticalAlignment = -4108
+            .Cells.VerticalAlignment = Common.Excel.xlCenter
 
             .Range("A1").Value = "부호"
 
@@ -475,8 +474,8 @@ Partial Friend Class cCmd_MakeSanBlock
             .Activate()
             .Parent.Parent.ActiveWindow.DisplayZeros = False
 
-            .Range("A1:" & tAlpha1 & "1").VerticalAlignment = -4108    ' xlCenter
-            .Range("A1:" & tAlpha1 & "1").HorizontalAlignment = -4108    ' xlCenter
+            .Range("A1:" & tAlpha1 & "1").VerticalAlignment = Common.Excel.xlCenter
+            .Range("A1:" & tAlpha1 & "1").HorizontalAlignment = Common.Excel.xlCenter
 
             ' The whole used width is formatted as text before any data is written, so formula
             ' strings and numbers are kept as entered and not evaluated or reformatted.

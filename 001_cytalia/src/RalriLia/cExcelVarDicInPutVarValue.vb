@@ -87,7 +87,7 @@ Friend Class cExcelVarDicInPutVarValue
             .Cells().Font.Name = "굴림체"               '폰트
             .Cells().Font.Size = 9                      '크기
             .Cells().RowHeight = 15                     '세로크기
-            .Cells().VerticalAlignment = -4108          'xlCenter
+            .Cells().VerticalAlignment = Common.Excel.xlCenter
 
         End With
 
@@ -112,8 +112,8 @@ Friend Class cExcelVarDicInPutVarValue
             .Range("A1:D1").Interior.Color = RGB(BackColor.R, BackColor.G, BackColor.B)
             Admin.Excel.LineDraw(sWS, "A1:D1")
 
-            .Range("A1:D1").VerticalAlignment = -4108
-            .Range("A1:D1").HorizontalAlignment = -4108
+            .Range("A1:D1").VerticalAlignment = Common.Excel.xlCenter
+            .Range("A1:D1").HorizontalAlignment = Common.Excel.xlCenter
 
             .Range("A1").Value = "목록"
             .Range("B1").Value = "변수"

@@ -119,8 +119,7 @@ Namespace RalriLia
                 .Cells.Font.Name = "굴림체"
                 .Cells.Font.Size = 9
                 .Cells.RowHeight = 15
-                ' -4108 is Excel's xlCenter constant.
-                .Cells.VerticalAlignment = -4108
+                .Cells.VerticalAlignment = Common.Excel.xlCenter
             End With
         End Sub
         Private Sub psExcel_Class_ColFormat(ByRef sWS As Object)
@@ -135,7 +134,7 @@ Namespace RalriLia
                 nColor = Color.Goldenrod
                 .Range("A1:A1").Interior.Color = RGB(CInt(nColor.R), CInt(nColor.G), CInt(nColor.B))
                 LineDraw(sWS, "A1:A1")
-                .Range("A1:A1").VerticalAlignment = -4108
+                .Range("A1:A1").VerticalAlignment = Common.Excel.xlCenter
                 .Range("A1").Value = "분류"
 
                 ' Text format is set before any data is written, so names and formulas stay as
@@ -156,8 +155,8 @@ Namespace RalriLia
                 nColor = Color.Gold
                 .Range("A1:B1").Interior.Color = RGB(CInt(nColor.R), CInt(nColor.G), CInt(nColor.B))
                 LineDraw(sWS, "A1:B1")
-                .Range("A1:B1").VerticalAlignment = -4108
-                .Range("A1:B1").HorizontalAlignment = -4108
+                .Range("A1:B1").VerticalAlignment = Common.Excel.xlCenter
+                .Range("A1:B1").HorizontalAlignment = Common.Excel.xlCenter
                 .Range("A1").Value = "분류"
                 .Range("B1").Value = "목록"
                 .Range("A:B").NumberFormatLocal = "@"
@@ -177,8 +176,8 @@ Namespace RalriLia
                 nColor = Color.Khaki
                 .Range("A1:E1").Interior.Color = RGB(CInt(nColor.R), CInt(nColor.G), CInt(nColor.B))
                 LineDraw(sWS, "A1:E1")
-                .Range("A1:E1").VerticalAlignment = -4108
-                .Range("A1:E1").HorizontalAlignment = -4108
+                .Range("A1:E1").VerticalAlignment = Common.Excel.xlCenter
+                .Range("A1:E1").HorizontalAlignment = Common.Excel.xlCenter
                 .Range("A1").Value = "목록"
                 .Range("B1").Value = "변수"
                 .Range("C1").Value = "명칭"
@@ -205,8 +204,8 @@ Namespace RalriLia
                 nColor = Color.LightGreen
                 .Range("A1:E1").Interior.Color = RGB(CInt(nColor.R), CInt(nColor.G), CInt(nColor.B))
                 LineDraw(sWS, "A1:E1")
-                .Range("A1:E1").VerticalAlignment = -4108
-                .Range("A1:E1").HorizontalAlignment = -4108
+                .Range("A1:E1").VerticalAlignment = Common.Excel.xlCenter
+                .Range("A1:E1").HorizontalAlignment = Common.Excel.xlCenter
                 .Range("A1").Value = "목록"
                 .Range("B1").Value = "요소"
                 .Range("C1").Value = "부위"

@@ -64,7 +64,7 @@ Friend Class cExcelVarDicOutPutVarValue
             .Cells.Font.Name = "굴림체"
             .Cells.Font.Size = 9
             .Cells.RowHeight = 15
-            .Cells.VerticalAlignment = -4108 ' xlCenter
+            .Cells.VerticalAlignment = xlCenter
         End With
     End Sub
 
@@ -77,8 +77,8 @@ Friend Class cExcelVarDicOutPutVarValue
             sColor = Drawing.Color.Khaki
             .Range("A1:D1").Interior.Color = RGB(sColor.R, sColor.G, sColor.B)
             Admin.Excel.LineDraw(sWS, "A1:D1")
-            .Range("A1:D1").VerticalAlignment = -4108
-            .Range("A1:D1").HorizontalAlignment = -4108
+            .Range("A1:D1").VerticalAlignment = xlCenter
+            .Range("A1:D1").HorizontalAlignment = xlCenter
             .Range("A1").Value = "목록"
             .Range("B1").Value = "변수"
             .Range("C1").Value = "명칭"

@@ -221,12 +221,12 @@ Namespace RalriLia
 						dicCode.Price2 = .Fields("노무비").Value
 						dicCode.Price3 = .Fields("경비").Value
 
-						For ix As Integer = 0 To 5
+						For ix As Integer = 0 To SolNameConst.gPriceKindBound
 							dicCode.PriceInfo(ix) = .Fields(SolNameConst.gNAME_PRICEKIND(ix)).Value
 						Next
 
 						' The labour total is the sum of five quantity fields.
-						For ix As Integer = 0 To 4
+						For ix As Integer = 0 To SolNameConst.gPumKindBound
 							dicCode.PumQtySum += .Fields(SolNameConst.gNAME_PUMKINDQTY(ix)).Value
 						Next
 					End If
@@ -258,7 +258,7 @@ Namespace RalriLia
 				.Cells.Font.Name = "굴림체"
 				.Cells.Font.Size = 9
 				.Cells.RowHeight = 15
-				.Cells.VerticalAlignment = -4108
+				.Cells.VerticalAlignment = xlCenter
 
 				.Range("A1").Value = "자재코드"
 				.Range("B1").Value = "명칭"
@@ -282,42 +282,42 @@ Namespace RalriLia
 				' Zero cells, such as those of unmatched codes, show blank.
 				.Parent.Parent.ActiveWindow.DisplayZeros = False
 
-				.Range("A1:Q1").VerticalAlignment = -4108
-				.Range("A1:Q1").HorizontalAlignment = -4108
+				.Range("A1:Q1").VerticalAlignment = xlCenter
+				.Range("A1:Q1").HorizontalAlignment = xlCenter
 
 				' Code, name, size and unit stay text, so Excel does not turn them into numbers.
 				.Range("A:D").NumberFormatLocal = "@"
 
 				With .Range("A1:Q1")
 					' top edge
-					With .Borders(8)
-						.LineStyle = 1
-						.Weight = 2
-						.ColorIndex = -4105
+					With .Borders(xlEdgeTop)
+						.LineStyle = xlContinuous
+						.Weight = xlThin
+						.ColorIndex = xlColorIndexAutomatic
 					End With
 					' left edge
-					With .Borders(7)
-						.LineStyle = 1
-						.Weight = 2
-						.ColorIndex = -4105
+					With .Borders(xlEdgeLeft)
+						.LineStyle = xlContinuous
+						.Weight = xlThin
+						.ColorIndex = xlColorIndexAutomatic
 					End With
 					' right edge
-					With .Borders(10)
-						.LineStyle = 1
-						.Weight = 2
-						.ColorIndex = -4105
+					With .Borders(xlEdgeRight)
+						.LineStyle = xlContinuous
+						.Weight = xlThin
+						.ColorIndex = xlColorIndexAutomatic
 					End With
 					' bottom edge
-					With .Borders(9)
-						.LineStyle = 1
-						.Weight = 2
-						.ColorIndex = -4105
+					With .Borders(xlEdgeBottom)
+						.LineStyle = xlContinuous
+						.Weight = xlThin
+						.ColorIndex = xlColorIndexAutomatic
 					End With
 					' inside vertical
-					With .Borders(11)
-						.LineStyle = 1
-						.Weight = 2
-						.ColorIndex = -4105
+					With .Borders(xlInsideVertical)
+						.LineStyle = xlContinuous
+						.Weight = xlThin
+						.ColorIndex = xlColorIndexAutomatic
 					End With
 				End With
 			End With

@@ -255,8 +255,7 @@ Public Class cQa81
             .Cells.Font.Name = "굴림체"
             .Cells.Font.Size = 9
             .Cells.RowHeight = 15
-            ' -4108 is xlCenter.
-            .Cells.VerticalAlignment = -4108
+            .Cells.VerticalAlignment = Common.Excel.xlCenter
 
             .Range("A1").Value = "코드"
             .Range("B1").Value = "명칭"
@@ -271,41 +270,40 @@ Public Class cQa81
 
             .Parent.Parent.ActiveWindow.DisplayZeros = False
 
-            .Range("A1:G1").VerticalAlignment = -4108
-            .Range("A1:G1").HorizontalAlignment = -4108
+            .Range("A1:G1").VerticalAlignment = Common.Excel.xlCenter
+            .Range("A1:G1").HorizontalAlignment = Common.Excel.xlCenter
             ' Code to unit are stored as text, so codes keep leading zeros.
             .Range("A:D").NumberFormatLocal = "@"
 
             With .Range("A1:G1")
-                With .Borders(8) '.xlEdgeTop
-                    .LineStyle = 1 'xlContinuous
-                    .Weight = 2
-                    ' -4105 is xlColorIndexAutomatic.
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlEdgeTop)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
 
-                With .Borders(7) '.xlEdgeLeft
-                    .LineStyle = 1 'xlContinuous
-                    .Weight = 2
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlEdgeLeft)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
 
-                With .Borders(10) '.xlEdgeRight
-                    .LineStyle = 1 'xlContinuous
-                    .Weight = 2
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlEdgeRight)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
 
-                With .Borders(9) '.xlEdgeBottom
-                    .LineStyle = 1 'xlContinuous
-                    .Weight = 2
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlEdgeBottom)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
 
-                With .Borders(11) 'xlInsideVertical
-                    .LineStyle = 1 'xlContinuous
-                    .Weight = 2
-                    .ColorIndex = -4105
+                With .Borders(Common.Excel.xlInsideVertical)
+                    .LineStyle = Common.Excel.xlContinuous
+                    .Weight = Common.Excel.xlThin
+                    .ColorIndex = Common.Excel.xlColorIndexAutomatic
                 End With
 
             End With

@@ -58,17 +58,17 @@ Public Class PositionText
         'TextAlign (Horizontal) Set
         Select Case DBText.HorizontalMode
             Case TextHorizontalMode.TextCenter  'Center
-                _TextAlign = -4108              'XlHAlign.xlCenter
+                _TextAlign = Common.Excel.xlCenter
             Case TextHorizontalMode.TextRight   'right
-                _TextAlign = -4152              'XlHAlign.xlRight
+                _TextAlign = Common.Excel.xlRight
             Case TextHorizontalMode.TextLeft    'Left
-                _TextAlign = -4131              'XlHAlign.xlLeft
+                _TextAlign = Common.Excel.xlLeft
             Case TextHorizontalMode.TextAlign
                 _TextAlign = 0
             Case TextHorizontalMode.TextFit
-                _TextAlign = -4131              'For AutoCad DBtext(HorizontalAlignment) Alignment "Fit" will Set  xlLeft
+                _TextAlign = Common.Excel.xlLeft              'For AutoCad DBtext(HorizontalAlignment) Alignment "Fit" will Set  xlLeft
             Case TextHorizontalMode.TextMid
-                _TextAlign = -4108              'XlHAlign.xlCenter
+                _TextAlign = Common.Excel.xlCenter
             Case Else
                 _TextAlign = 0
         End Select
