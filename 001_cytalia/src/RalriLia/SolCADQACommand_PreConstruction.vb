@@ -16,9 +16,9 @@ Namespace RalriLia
         Public Overrides Sub Run()
 
             Dim ed As Editor = Core.Application.DocumentManager.MdiActiveDocument.Editor '편집기
-            Dim blogstr As String = gQACommands.GetCommandText(Me.GetType().Name)
+            Dim CommandText As String = gQACommands.GetCommandText(Me.GetType().Name)
 
-            Admin.AutoCad.Editor.WriteMessage(ed, blogstr)
+            Admin.AutoCad.Editor.WriteMessage(ed, CommandText)
 
             '작업단계 : START
             Dim tr As Transaction = ed.Document.Database.TransactionManager.StartTransaction()
@@ -30,7 +30,7 @@ Namespace RalriLia
                 Dim ssfil As New SelectionFilter(tvs)
                 Dim psr As PromptSelectionResult = ed.GetSelection(ssfil)
                 If psr.Status <> PromptStatus.OK Then
-                    ed.WriteMessage(vbLf & blogstr & " 취소")
+                    ed.WriteMessage(vbLf & CommandText & " 취소")
                     Exit Sub
                 End If
 
@@ -40,7 +40,7 @@ Namespace RalriLia
                 ' selected entities yielded a cell.
                 Dim oPositionTexts(,) As Admin.AutoCad.PositionText = Admin.AutoCad.PositionText.GetPositionTexts(tr, ss)
                 If oPositionTexts Is Nothing Then
-                    ed.WriteMessage(vbLf & blogstr & " - 대상 문자가 없습니다")
+                    ed.WriteMessage(vbLf & CommandText & " - 대상 문자가 없습니다")
                     Exit Sub
                 End If
 
@@ -129,7 +129,7 @@ Namespace RalriLia
                     oSheet.Cells.EntireColumn.AutoFit()
                 Catch ex As Exception
                     Common.AutoCad.Util.ActivateApplication() '?MsgBox오류방지
-                    Admin.AutoCad.Editor.WriteMessageError(ed, blogstr, ex)
+                    Admin.AutoCad.Editor.WriteMessageError(ed, CommandText, ex)
                 Finally
                     ' Objects are released child first: sheet, then books, then the application.
                     If _IsExcelOpened Then
@@ -140,9 +140,9 @@ Namespace RalriLia
                     End If
                 End Try
 
-                Admin.AutoCad.Editor.WriteMessageComplete(ed, blogstr)
+                Admin.AutoCad.Editor.WriteMessageComplete(ed, CommandText)
             Catch ex As Exception
-                Admin.AutoCad.Editor.WriteMessageError(ed, blogstr, ex)
+                Admin.AutoCad.Editor.WriteMessageError(ed, CommandText, ex)
             Finally
                 '마무리
                 tr.Dispose()
@@ -198,9 +198,9 @@ Namespace RalriLia
 
 
             Dim ed As Editor = Core.Application.DocumentManager.MdiActiveDocument.Editor '편집기
-            Dim blogstr As String = "기둥 그리기(기둥 문자(가로:" & _strHori & ", 세로:" & _strVert & ") 변수사전 참조)"
+            Dim CommandText As String = "기둥 그리기(기둥 문자(가로:" & _strHori & ", 세로:" & _strVert & ") 변수사전 참조)"
 
-            Admin.AutoCad.Editor.WriteMessage(ed, blogstr)
+            Admin.AutoCad.Editor.WriteMessage(ed, CommandText)
 
             '작업단계 : START
             Dim objDB As Database = ed.Document.Database
@@ -235,7 +235,7 @@ Namespace RalriLia
                     _VarRS.Index = "목록키변수"
 
                 Catch ex As Exception
-                    MessageBox.Show(ex.Message, blogstr, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show(ex.Message, CommandText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End Try
 
@@ -339,9 +339,9 @@ Namespace RalriLia
                 tr.Commit()
 
                 Common.AutoCad.Erase.ReclaimMemory(ed, oReclaimMemories)
-                Admin.AutoCad.Editor.WriteMessageComplete(ed, blogstr)
+                Admin.AutoCad.Editor.WriteMessageComplete(ed, CommandText)
             Catch ex As Exception
-                Admin.AutoCad.Editor.WriteMessageError(ed, blogstr, ex)
+                Admin.AutoCad.Editor.WriteMessageError(ed, CommandText, ex)
             Finally
                 '마무리
                 tr.Dispose()
@@ -452,21 +452,21 @@ Namespace RalriLia
 
         Public Overrides Sub Run()
             Dim ed As Editor = Core.Application.DocumentManager.MdiActiveDocument.Editor '편집기
-            Dim blogstr As String = gQACommands.GetCommandText(Me.GetType().Name)
+            Dim CommandText As String = gQACommands.GetCommandText(Me.GetType().Name)
             Dim objDB As Database = ed.Document.Database
 
-            Admin.AutoCad.Editor.WriteMessage(ed, blogstr)
+            Admin.AutoCad.Editor.WriteMessage(ed, CommandText)
 
             '영역추출
             Dim oBox As Admin.AutoCad.SolAreaBox
             ' Nothing means no work area was chosen, and the command stops before anything is
             ' written.
-            oBox = Admin.AutoCad.SolAreaBox.SelectWorkArea(ed, blogstr)
+            oBox = Admin.AutoCad.SolAreaBox.SelectWorkArea(ed, CommandText)
             If oBox Is Nothing Then Exit Sub
 
 
             Dim cSymbol As New PipeAttachWriteSymbol
-            cSymbol.Run(PipeAttachWriteSymbol.RunOption.TextMulty, True, False, {oBox}, blogstr)
+            cSymbol.Run(PipeAttachWriteSymbol.RunOption.TextMulty, True, False, {oBox}, CommandText)
 
         End Sub
     End Class

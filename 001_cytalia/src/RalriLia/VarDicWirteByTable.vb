@@ -48,14 +48,14 @@ Class VarDicWirteByTable
                             Dim Pts = Common.AutoCad.Geometry.GetPoints(PL)
                             If Pts IsNot Nothing Then
 
-                                Dim Contant = Pts.Length - 1
-                                For i = 1 To Contant
+                                Dim LastIndex = Pts.Length - 1
+                                For i = 1 To LastIndex
                                     Dim StartPoint = Pts(i - 1)
                                     Dim EndPoint = Pts(i)
                                     SimpleLines.Add(New SimpleLine(StartPoint, EndPoint))
                                 Next
                                 If PL.Closed = True Then
-                                    Dim StartPoint = Pts(Contant)
+                                    Dim StartPoint = Pts(LastIndex)
                                     Dim EndPoint = Pts(0)
                                     SimpleLines.Add(New SimpleLine(StartPoint, EndPoint))
                                 End If

@@ -17,10 +17,10 @@ Partial Class cCmd_MakeSanBlock
         Private Function GetSanCode(Entry As String) As String
             ' The cache key joins the entry and the fixed second index value 255 with "|",
             ' matching the two-field Seek below, so each entry is cached once.
-            Dim Hakey As String = Entry & "|" & CStr(255)
+            Dim HashKey As String = Entry & "|" & CStr(255)
 
-            If _SanCodeHash.ContainsKey(Hakey) = True Then
-                Return _SanCodeHash.Item(Hakey)
+            If _SanCodeHash.ContainsKey(HashKey) = True Then
+                Return _SanCodeHash.Item(HashKey)
             End If
 
             '2. RecordSet에서 찾는다.
@@ -32,7 +32,7 @@ Partial Class cCmd_MakeSanBlock
             ' Prefixing "" turns a Null material code into an empty string, so a found row with no
             ' code also yields "".
             Dim OutStr As String = "" & _SanDicRS.Fields("자재코드").Value
-            _SanCodeHash.Add(Hakey, OutStr)
+            _SanCodeHash.Add(HashKey, OutStr)
             Return OutStr
         End Function
 

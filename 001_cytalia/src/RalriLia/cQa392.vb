@@ -18,8 +18,8 @@ Public Class cQa392
 
     Public Overrides Sub Run()
         Dim oEditor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
-        Dim docName As String = gQACommands.GetCommandText(Me.GetType().Name)
-        AutoCad.Editor.WriteMessage(oEditor, docName)
+        Dim CommandText As String = gQACommands.GetCommandText(Me.GetType().Name)
+        AutoCad.Editor.WriteMessage(oEditor, CommandText)
 
         While True
             Dim oDB As Database = oEditor.Document.Database
@@ -45,7 +45,7 @@ Public Class cQa392
                     ' restarts at the first-point prompt. Nothing has been written yet, so leaving
                     ' the Using without Commit loses nothing.
                     If rstDict.Count > 2 Then
-                        oEditor.WriteMessage(Chr(10) & docName & " - " & rstDict.Count & "점이 검출 되었습니다. 두 점 만 가능합니다")
+                        oEditor.WriteMessage(Chr(10) & CommandText & " - " & rstDict.Count & "점이 검출 되었습니다. 두 점 만 가능합니다")
                         Continue While
                     End If
 
@@ -66,7 +66,7 @@ Public Class cQa392
                         ' the first area and is used for the new polyline.
                         layerName = SetPointDict(oTrans, ssSelectMatch2, rstDict, oInfo2)
                         If rstDict.Count <> 2 Then
-                            oEditor.WriteMessage(Chr(10) & docName & " - " & rstDict.Count & "점이 검출 되었습니다. 두 점 만 가능합니다")
+                            oEditor.WriteMessage(Chr(10) & CommandText & " - " & rstDict.Count & "점이 검출 되었습니다. 두 점 만 가능합니다")
                             Continue While
                         End If
                         ' Entities from the second area are added for joining only after the
@@ -107,10 +107,10 @@ Public Class cQa392
                     ' passed to JoineEntitySharePoint.
                     Common.AutoCad.Erase.ReclaimMemory(oEditor, oIdCol)
 
-                    AutoCad.Editor.WriteMessageComplete(oEditor, docName)
+                    AutoCad.Editor.WriteMessageComplete(oEditor, CommandText)
 
                 Catch ex As Exception
-                    AutoCad.Editor.WriteMessageError(oEditor, docName, ex)
+                    AutoCad.Editor.WriteMessageError(oEditor, CommandText, ex)
                     Exit While
                 End Try
             End Using

@@ -16,8 +16,8 @@ Public Class cQa394
 
     Public Overrides Sub Run()
         Dim oEditor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
-        Dim docName As String = gQACommands.GetCommandText(Me.GetType().Name)
-        AutoCad.Editor.WriteMessage(oEditor, docName)
+        Dim CommandText As String = gQACommands.GetCommandText(Me.GetType().Name)
+        AutoCad.Editor.WriteMessage(oEditor, CommandText)
 
         Dim oSelectionSet As Autodesk.AutoCAD.EditorInput.SelectionSet = GetSelectionSolTypePolyline(oEditor)
 
@@ -46,9 +46,9 @@ Public Class cQa394
 
                 ' An exception skips Commit, so none of this run's changes are kept.
                 oTrans.Commit()
-                oEditor.WriteMessage(Chr(10) & docName & " 완료! (" & cnt & " 개)")
+                oEditor.WriteMessage(Chr(10) & CommandText & " 완료! (" & cnt & " 개)")
             Catch ex As Exception
-                AutoCad.Editor.WriteMessageError(oEditor, docName, ex)
+                AutoCad.Editor.WriteMessageError(oEditor, CommandText, ex)
             Finally
                 oTrans.Dispose()
             End Try

@@ -12,8 +12,8 @@ Public Class cQa396
 
     Public Overrides Sub Run()
         Dim oEditor As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim docName As String = gQACommands.GetCommandText(Me.GetType().Name)
-        AutoCad.Editor.WriteMessage(oEditor, docName)
+        Dim CommandText As String = gQACommands.GetCommandText(Me.GetType().Name)
+        AutoCad.Editor.WriteMessage(oEditor, CommandText)
 
         Dim oSelectionSet As Autodesk.AutoCAD.EditorInput.SelectionSet = AutoCad.Selection.GetSelection(oEditor)
         ' A cancelled selection returns before any transaction is started.
@@ -26,7 +26,7 @@ Public Class cQa396
                 ' When there are no slabs, this reports it and leaves; Finally disposes the
                 ' uncommitted transaction.
                 If oSlabList Is Nothing OrElse oSlabList.Count = 0 Then
-                    oEditor.WriteMessage(Chr(10) & docName & " 산출 내용이 없습니다")
+                    oEditor.WriteMessage(Chr(10) & CommandText & " 산출 내용이 없습니다")
                     Exit Sub
                 End If
 
@@ -43,9 +43,9 @@ Public Class cQa396
 
                 oTrans.Commit()
 
-                AutoCad.Editor.WriteMessageComplete(oEditor, docName)
+                AutoCad.Editor.WriteMessageComplete(oEditor, CommandText)
             Catch ex As Exception
-                AutoCad.Editor.WriteMessageError(oEditor, docName, ex)
+                AutoCad.Editor.WriteMessageError(oEditor, CommandText, ex)
             Finally
                 oTrans.Dispose()
             End Try

@@ -12,8 +12,8 @@ Public Class cQa398
 
     Public Overrides Sub Run()
         Dim oEditor As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim docName As String = gQACommands.GetCommandText(Me.GetType().Name)
-        AutoCad.Editor.WriteMessage(oEditor, docName)
+        Dim CommandText As String = gQACommands.GetCommandText(Me.GetType().Name)
+        AutoCad.Editor.WriteMessage(oEditor, CommandText)
 
         Dim decCurrent As Integer = AutoCad.Formula.GetDecCurrent
         ' The transaction is opened before the selection prompt. A cancel or an empty result exits
@@ -38,9 +38,9 @@ Public Class cQa398
 
             oTrans.Commit()
 
-            AutoCad.Editor.WriteMessageComplete(oEditor, docName)
+            AutoCad.Editor.WriteMessageComplete(oEditor, CommandText)
         Catch ex As Exception
-            AutoCad.Editor.WriteMessageError(oEditor, docName, ex)
+            AutoCad.Editor.WriteMessageError(oEditor, CommandText, ex)
         Finally
             oTrans.Dispose()
         End Try

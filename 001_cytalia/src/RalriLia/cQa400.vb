@@ -12,8 +12,8 @@ Public Class cQa400
 
     Public Overrides Sub Run()
         Dim oEditor As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim docName As String = gQACommands.GetCommandText(Me.GetType().Name)
-        AutoCad.Editor.WriteMessage(oEditor, docName)
+        Dim CommandText As String = gQACommands.GetCommandText(Me.GetType().Name)
+        AutoCad.Editor.WriteMessage(oEditor, CommandText)
 
         Dim decCurrent As Integer = AutoCad.Formula.GetDecCurrent
         ' The transaction is opened before the selection prompt, and every early exit leaves
@@ -21,12 +21,12 @@ Public Class cQa400
         Dim oTrans As Autodesk.AutoCAD.DatabaseServices.Transaction = oEditor.Document.Database.TransactionManager.StartTransaction
         Try
             Dim oWriter As New cCmd_WriteTextLineOnRectCenter
-            Dim oSelectionSet As Autodesk.AutoCAD.EditorInput.SelectionSet = oWriter.GetAllLineAndBlockUserSelection(oEditor, docName)
+            Dim oSelectionSet As Autodesk.AutoCAD.EditorInput.SelectionSet = oWriter.GetAllLineAndBlockUserSelection(oEditor, CommandText)
             If IsNothing(oSelectionSet) Then
                 Exit Sub
             End If
 
-            Dim lstString As List(Of String) = oWriter.LineLengthMakeExcelUseSolProp(oEditor, oTrans, oSelectionSet, docName, decCurrent, True)
+            Dim lstString As List(Of String) = oWriter.LineLengthMakeExcelUseSolProp(oEditor, oTrans, oSelectionSet, CommandText, decCurrent, True)
             ' An empty result ends the command with no message and nothing committed.
             If lstString.Count = 0 Then
                 Exit Sub
@@ -37,9 +37,9 @@ Public Class cQa400
 
             oTrans.Commit()
 
-            AutoCad.Editor.WriteMessageComplete(oEditor, docName)
+            AutoCad.Editor.WriteMessageComplete(oEditor, CommandText)
         Catch ex As Exception
-            AutoCad.Editor.WriteMessageError(oEditor, docName, ex)
+            AutoCad.Editor.WriteMessageError(oEditor, CommandText, ex)
         Finally
             oTrans.Dispose()
         End Try

@@ -42,10 +42,10 @@ Public Class cQa455
                 ' Blank texts are skipped and not counted.
                 If String.IsNullOrWhiteSpace(text) Then Continue For
                 '
-                Dim text1 As String = ReplaceTextVar.ReplaceTextVarZero(text, varNames)
+                Dim zeroedText As String = ReplaceTextVar.ReplaceTextVarZero(text, varNames)
                 ' Unchanged texts stay unopened for edit and uncounted.
-                If text <> text1 Then
-                    oDbText.TextString = text1
+                If text <> zeroedText Then
+                    oDbText.TextString = zeroedText
                     replaceCount += 1
                 End If
             Next

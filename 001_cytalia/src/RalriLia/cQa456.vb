@@ -37,10 +37,10 @@ Public Class cQa456
                 Dim text As String = oDbText.TextString
                 If String.IsNullOrWhiteSpace(text) Then Continue For
                 '
-                Dim text1 As String = ReplaceTextVar.ReplaceTextVarZero(text, varNames)
+                Dim zeroedText As String = ReplaceTextVar.ReplaceTextVarZero(text, varNames)
                 ' Rounds to 3 decimals, with midpoints away from zero, e.g. 2.0005 becomes 2.001
                 ' and -2.0005 becomes -2.001.
-                Dim d As Decimal = Math.Round(cytalia.Sol.SolGlobal.gCalc.Evaluate(text1), 3, MidpointRounding.AwayFromZero)
+                Dim d As Decimal = Math.Round(cytalia.Sol.SolGlobal.gCalc.Evaluate(zeroedText), 3, MidpointRounding.AwayFromZero)
                 '
                 oDbText.TextString = CStr(d)
                 ' Every non-blank text is rewritten and counted, even if its value is unchanged.

@@ -51,9 +51,9 @@ Public Class cQa460
                 Dim text As String = oDbText.TextString
                 If String.IsNullOrWhiteSpace(text) Then Continue For
                 '
-                Dim text1 As String = ReplaceTextVar.ReplaceTextVarZero(text, varNames)
+                Dim zeroedText As String = ReplaceTextVar.ReplaceTextVarZero(text, varNames)
                 ' Rounds to 3 decimals, with midpoints away from zero, e.g. 1.2345 becomes 1.235.
-                Dim d As Decimal = Math.Round(cytalia.Sol.SolGlobal.gCalc.Evaluate(text1), 3, MidpointRounding.AwayFromZero)
+                Dim d As Decimal = Math.Round(cytalia.Sol.SolGlobal.gCalc.Evaluate(zeroedText), 3, MidpointRounding.AwayFromZero)
                 '
                 oDbText.TextString = CStr(d)
                 replaceCount += 1

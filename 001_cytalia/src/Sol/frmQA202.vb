@@ -80,14 +80,14 @@ Public Class frmQA202
     End Sub
 
     Private Sub CaseLoadGrid(ByVal s As Object, ByVal e As EventArgs)
-        Dim campub As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Dim seb As Autodesk.AutoCAD.EditorInput.SelectionSet = GetSelectAllBlockAtName(campub, _BlockName)
+        Dim editor As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
+        Dim seb As Autodesk.AutoCAD.EditorInput.SelectionSet = GetSelectAllBlockAtName(editor, _BlockName)
         ' Both searches return Nothing when nothing matches. The grid is then left as it was and
         ' no status is shown.
         If seb Is Nothing Then
             Exit Sub
         End If
-        Dim selc As Autodesk.AutoCAD.EditorInput.SelectionSet = GetSelectAllSolTypeLine(campub)
+        Dim selc As Autodesk.AutoCAD.EditorInput.SelectionSet = GetSelectAllSolTypeLine(editor)
         If selc Is Nothing Then
             Exit Sub
         End If
@@ -99,7 +99,7 @@ Public Class frmQA202
             .Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDNone
             .Rows = .FixedRows
 
-            Dim database As Autodesk.AutoCAD.DatabaseServices.Database = campub.Document.Database
+            Dim database As Autodesk.AutoCAD.DatabaseServices.Database = editor.Document.Database
             Dim transaction As Autodesk.AutoCAD.DatabaseServices.Transaction = database.TransactionManager.StartTransaction
             Try
                 Dim solAreaBox As cytalia.Admin.AutoCad.SolAreaBox
@@ -285,7 +285,7 @@ Public Class frmQA202
                     .Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDNone
 
                     ' Opened for write so CreateLayer can add missing numbered layers.
-                    Dim lota As Autodesk.AutoCAD.DatabaseServices.LayerTable = CType(tr.GetObject(
+                    Dim layerTable As Autodesk.AutoCAD.DatabaseServices.LayerTable = CType(tr.GetObject(
                                                   db.LayerTableId,
                                                   Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.LayerTable)
 
@@ -349,7 +349,7 @@ Public Class frmQA202
                             ' The layer must exist before bob.Layer is assigned to it.
                             cytalia.Admin.AutoCad.Layer.CreateLayer(tr,
                                                                             db,
-                                                                            lota,
+                                                                            layerTable,
                                                                             sLayer,
                                                                             colorIndex)
                             bob.Layer = sLayer

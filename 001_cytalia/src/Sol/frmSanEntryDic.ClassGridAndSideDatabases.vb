@@ -15,7 +15,7 @@ Partial Public Class frmSanEntryDic
 		Dim iLn As Integer
 		Dim tAry As Object(,)
 		Dim tCode As String
-		Dim tSoso As String
+		Dim tEntry As String
 		Dim tColor As Integer
 
 		iLn = 1
@@ -27,11 +27,11 @@ Partial Public Class frmSanEntryDic
 					' ListKey instead.
 					tAry = .GetRows(1)
 					tCode = "" & tAry(1, 0)
-					tSoso = "" & tAry(5, 0)
+					tEntry = "" & tAry(5, 0)
 
 					' The colour must convert to Integer. A row where it does not is skipped by
 					' the catch below.
-					tColor = GetNewColor(tCode, tSoso, CInt(tAry(6, 0)))
+					tColor = GetNewColor(tCode, tEntry, CInt(tAry(6, 0)))
 
 					With _DicRS
 						.AddNew()

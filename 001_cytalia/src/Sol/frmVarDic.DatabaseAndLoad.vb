@@ -37,13 +37,13 @@ Partial Public Class frmVarDic
 
 		Try
 			'/////DB 파일
-			Dim dasx$ = _AppPath & "\" & "변수사전"
+			Dim sDBPath$ = _AppPath & "\" & "변수사전"
 
-			If Not IO.Directory.Exists(dasx$) Then
-				IO.Directory.CreateDirectory(dasx$)
+			If Not IO.Directory.Exists(sDBPath$) Then
+				IO.Directory.CreateDirectory(sDBPath$)
 			End If
 
-			dasx$ = dasx$ & "\" & sDicName & ".mdb"
+			sDBPath$ = sDBPath$ & "\" & sDicName & ".mdb"
 
 			Dim oNewDB As Microsoft.Office.Interop.Access.Dao.Database 'DB 연결(지역)
 			Dim oTDf As Microsoft.Office.Interop.Access.Dao.TableDef
@@ -52,7 +52,7 @@ Partial Public Class frmVarDic
 			' The locale string is the Korean collation, so text indexes sort Korean names
 			' correctly; dbVersion40 makes a Jet 4.0 file. CreateDatabase raises an error if the
 			' file already exists, which ends up in the catch.
-			oNewDB = MDB.DaoDBEngine.CreateDatabase(dasx$, ";LANGID=0x0412;CP=949;COUNTRY=0", Microsoft.Office.Interop.Access.Dao.DatabaseTypeEnum.dbVersion40)
+			oNewDB = MDB.DaoDBEngine.CreateDatabase(sDBPath$, ";LANGID=0x0412;CP=949;COUNTRY=0", Microsoft.Office.Interop.Access.Dao.DatabaseTypeEnum.dbVersion40)
 
 			'변수사전 테이블 생성
 			oTDf = oNewDB.CreateTableDef("분류") 'UDT
@@ -267,7 +267,7 @@ Partial Public Class frmVarDic
 
 			' Set only when every table and index was created; on failure _DBName keeps its
 			' previous value.
-			_DBName = dasx
+			_DBName = sDBPath
 
 			pfCreateNewDB = True
 		Catch ex As Exception

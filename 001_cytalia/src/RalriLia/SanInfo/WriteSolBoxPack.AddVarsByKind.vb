@@ -77,14 +77,14 @@ Namespace RalriLia.SanInfo
         ''' this member, so run it at most once per member.
         ''' </summary>
         Private Sub MakeAddVarList_GirderWindow(sIndex As Integer)
-            Dim scell = CType(_ItemList(sIndex), _Girder)
-            If scell.AddVarList Is Nothing Then
-                scell.AddVarList = New List(Of _Var)
+            Dim girder = CType(_ItemList(sIndex), _Girder)
+            If girder.AddVarList Is Nothing Then
+                girder.AddVarList = New List(Of _Var)
             End If
 
 
             ' Nothing means no contained window, and then nothing is added.
-            Dim list = GetContainWindowGirderOrWall(scell)
+            Dim list = GetContainWindowGirderOrWall(girder)
             If list IsNot Nothing Then
                 ' VB array bounds are upper indices, so Length - 1 gives one slot per window.
                 Dim count As Integer = list.Length - 1
@@ -111,32 +111,32 @@ Namespace RalriLia.SanInfo
                 ' halves away from zero. E.g. "0.5" and "0.5625" give 1.0625, stored as 1.063,
                 ' where ToEven would give 1.062.
                 varA0000.Formula = Math.Round(gCalc.Evaluate(String.Join("+", A0000value)), 3, MidpointRounding.AwayFromZero)
-                scell.AddVarList.Add(varA0000)
-                scell.VarListDict.Add(varA0000.Var, varA0000.Formula)
+                girder.AddVarList.Add(varA0000)
+                girder.VarListDict.Add(varA0000.Var, varA0000.Formula)
 
                 Dim varG0000 As New _Var
                 varG0000.Layer = "-Sol-WD"
                 varG0000.Name = ""
                 varG0000.Var = "G0000"
                 varG0000.Formula = Math.Round(gCalc.Evaluate(String.Join("+", G0000value)), 3, MidpointRounding.AwayFromZero)
-                scell.AddVarList.Add(varG0000)
-                scell.VarListDict.Add(varG0000.Var, varG0000.Formula)
+                girder.AddVarList.Add(varG0000)
+                girder.VarListDict.Add(varG0000.Var, varG0000.Formula)
 
                 Dim varX0000 As New _Var
                 varX0000.Layer = "-Sol-WD"
                 varX0000.Name = ""
                 varX0000.Var = "X0000"
                 varX0000.Formula = Math.Round(gCalc.Evaluate(String.Join("+", X0000value)), 3, MidpointRounding.AwayFromZero)
-                scell.AddVarList.Add(varX0000)
-                scell.VarListDict.Add(varX0000.Var, varX0000.Formula)
+                girder.AddVarList.Add(varX0000)
+                girder.VarListDict.Add(varX0000.Var, varX0000.Formula)
 
                 Dim varY0000 As New _Var
                 varY0000.Layer = "-Sol-WD"
                 varY0000.Name = ""
                 varY0000.Var = "Y0000"
                 varY0000.Formula = Math.Round(gCalc.Evaluate(String.Join("+", Y0000value)), 3, MidpointRounding.AwayFromZero)
-                scell.AddVarList.Add(varY0000)
-                scell.VarListDict.Add(varY0000.Var, varY0000.Formula)
+                girder.AddVarList.Add(varY0000)
+                girder.VarListDict.Add(varY0000.Var, varY0000.Formula)
 
             End If
         End Sub
@@ -146,21 +146,21 @@ Namespace RalriLia.SanInfo
         ''' is already in VarListDict.
         ''' </summary>
         Private Sub MakeAddVarList_GirderText0000(sIndex As Integer)
-            Dim scell = CType(_ItemList(sIndex), _Girder)
-            If scell.AddVarList Is Nothing Then
-                scell.AddVarList = New List(Of _Var)
+            Dim girder = CType(_ItemList(sIndex), _Girder)
+            If girder.AddVarList Is Nothing Then
+                girder.AddVarList = New List(Of _Var)
             End If
 
 
-            Dim i = GetContainText0000GirderOrWall(scell)
+            Dim i = GetContainText0000GirderOrWall(girder)
             If i <> -1 Then
                 Dim var As New _Var
                 var.Layer = "-0000"
                 var.Name = ""
                 var.Var = "T0000"
                 var.Formula = _Text0000List(i).Text
-                scell.AddVarList.Add(var)
-                scell.VarListDict.Add(var.Var, var.Formula)
+                girder.AddVarList.Add(var)
+                girder.VarListDict.Add(var.Var, var.Formula)
             End If
         End Sub
 
@@ -529,13 +529,13 @@ Namespace RalriLia.SanInfo
         ''' rule.
         ''' </summary>
         Private Sub MakeAddVarList_WallWindow(sIndex As Integer)
-            Dim scell = CType(_ItemList(sIndex), _Wall)
-            If scell.AddVarList Is Nothing Then
-                scell.AddVarList = New List(Of _Var)
+            Dim wall = CType(_ItemList(sIndex), _Wall)
+            If wall.AddVarList Is Nothing Then
+                wall.AddVarList = New List(Of _Var)
             End If
 
 
-            Dim list = GetContainWindowGirderOrWall(scell)
+            Dim list = GetContainWindowGirderOrWall(wall)
             If list IsNot Nothing Then
                 Dim count As Integer = list.Length - 1
                 Dim A0000value(count) As String
@@ -559,32 +559,32 @@ Namespace RalriLia.SanInfo
                 varA0000.Name = ""
                 varA0000.Var = "A0000"
                 varA0000.Formula = Math.Round(gCalc.Evaluate(String.Join("+", A0000value)), 3, MidpointRounding.AwayFromZero)
-                scell.AddVarList.Add(varA0000)
-                scell.VarListDict.Add(varA0000.Var, varA0000.Formula)
+                wall.AddVarList.Add(varA0000)
+                wall.VarListDict.Add(varA0000.Var, varA0000.Formula)
 
                 Dim varG0000 As New _Var
                 varG0000.Layer = "-Sol-WD"
                 varG0000.Name = ""
                 varG0000.Var = "G0000"
                 varG0000.Formula = Math.Round(gCalc.Evaluate(String.Join("+", G0000value)), 3, MidpointRounding.AwayFromZero)
-                scell.AddVarList.Add(varG0000)
-                scell.VarListDict.Add(varG0000.Var, varG0000.Formula)
+                wall.AddVarList.Add(varG0000)
+                wall.VarListDict.Add(varG0000.Var, varG0000.Formula)
 
                 Dim varX0000 As New _Var
                 varX0000.Layer = "-Sol-WD"
                 varX0000.Name = ""
                 varX0000.Var = "X0000"
                 varX0000.Formula = Math.Round(gCalc.Evaluate(String.Join("+", X0000value)), 3, MidpointRounding.AwayFromZero)
-                scell.AddVarList.Add(varX0000)
-                scell.VarListDict.Add(varX0000.Var, varX0000.Formula)
+                wall.AddVarList.Add(varX0000)
+                wall.VarListDict.Add(varX0000.Var, varX0000.Formula)
 
                 Dim varY0000 As New _Var
                 varY0000.Layer = "-Sol-WD"
                 varY0000.Name = ""
                 varY0000.Var = "Y0000"
                 varY0000.Formula = Math.Round(gCalc.Evaluate(String.Join("+", Y0000value)), 3, MidpointRounding.AwayFromZero)
-                scell.AddVarList.Add(varY0000)
-                scell.VarListDict.Add(varY0000.Var, varY0000.Formula)
+                wall.AddVarList.Add(varY0000)
+                wall.VarListDict.Add(varY0000.Var, varY0000.Formula)
 
             End If
         End Sub
