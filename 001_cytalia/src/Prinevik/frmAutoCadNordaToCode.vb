@@ -1266,7 +1266,6 @@ NEXT_CODE:
     Private Sub psPickupData(ByVal CodeList As String, ByVal fPath As String, ByVal cDouble As Double, ByVal cString As String)
         Dim ItemArray() As String = CodeList.Split("|")
         Dim i As Integer
-        Dim TmpPath As String
         Dim ItemCode As String
 
         ' Codes are "|"-separated, and codes missing from gSubRS are skipped.

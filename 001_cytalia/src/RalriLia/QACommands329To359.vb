@@ -15,7 +15,6 @@ Namespace RalriLia
 Public Class cQa329
     Inherits MelteLorCommand
     Public Overrides Sub Run()
-        Const STRJOB As String = NameOf(cQa329)
         Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
         ' The class name is the key for the command text, so renaming the class changes the text
         ' looked up.
@@ -82,7 +81,6 @@ End Class
 Public Class cQa330
     Inherits MelteLorCommand
     Public Overrides Sub Run()
-        Const STRJOB As String = NameOf(cQa330)
         Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
         Dim CommandText As String = gQACommands.GetCommandText(Me.GetType().Name)
         Admin.AutoCad.Editor.WriteMessage(Editor, CommandText)
@@ -322,7 +320,6 @@ Public Class cQa348
     End Sub
 
     Private Function GetLineSelection(ByVal Editor As Editor) As SelectionSet
-        Const JOB As String = NameOf(GetLineSelection)
         Dim List As New List(Of TypedValue)
         List.Add(New TypedValue(DxfCode.Operator, "<and"))
         ' In selection-filter wildcards "#" matches one digit, so only layers named "-" plus four
@@ -369,7 +366,6 @@ Public Class cQa349
     End Sub
 
     Private Function GetSelection_SolWDText(ByRef Editor As Editor) As SelectionSet
-        Const JOB As String = NameOf(GetSelection_SolWDText)
         Dim Selects As New List(Of TypedValue)
         Selects.Add(New TypedValue(DxfCode.Operator, "<and"))
         Selects.Add(New TypedValue(DxfCode.LayerName, "-Sol-WD"))
@@ -569,8 +565,6 @@ End Class
 Public Class cQa355
     Inherits MelteLorCommand
     Public Overrides Sub Run()
-        Const JOB As String = NameOf(cQa355)
-
         Dim CommandText As String = gQACommands.GetCommandText(Me.GetType().Name)
         Dim Editor As Editor = Application.DocumentManager.MdiActiveDocument.Editor
         Admin.AutoCad.Editor.WriteMessage(Editor, CommandText)

@@ -186,7 +186,7 @@ Public Class cQa468
 
     ' Only LWPolyline and single-line Text pass the filter; MText and other polyline types cannot
     ' be selected.
-    Dim ssTypeValues As New List(Of Autodesk.AutoCAD.DatabaseServices.TypedValue)() From {New TypedValue(DirectCast(-4, Integer), "<or"), New TypedValue(CInt(DxfCode.Start), "LWPolyline"), New TypedValue(CInt(DxfCode.Start), "Text"), New TypedValue(DirectCast(-4, Integer), "or>")}
+    Dim ssTypeValues As New List(Of Autodesk.AutoCAD.DatabaseServices.TypedValue)() From {New TypedValue(CInt(DxfCode.Operator), "<or"), New TypedValue(CInt(DxfCode.Start), "LWPolyline"), New TypedValue(CInt(DxfCode.Start), "Text"), New TypedValue(CInt(DxfCode.Operator), "or>")}
 
 
     Dim ssFilter As New SelectionFilter(ssTypeValues.ToArray())
@@ -279,16 +279,16 @@ Public Class cQaa
   End Sub
   Private Function GetSelection_PowerTrunc(ByRef Editor As Editor) As SelectionSet
 
-    Dim ssTypeValues() As TypedValue = {New TypedValue(DirectCast(-4, Integer), "<or"),
-                                        New TypedValue(DirectCast(-4, Integer), "<and"),
+    Dim ssTypeValues() As TypedValue = {New TypedValue(CInt(DxfCode.Operator), "<or"),
+                                        New TypedValue(CInt(DxfCode.Operator), "<and"),
                                         New TypedValue(CInt(DxfCode.Start), "LWPolyline"),
                                         New TypedValue(CInt(DxfCode.LayerName), "-0001"),
-                                        New TypedValue(DirectCast(-4, Integer), "and>"),
-                                        New TypedValue(DirectCast(-4, Integer), "<and"),
+                                        New TypedValue(CInt(DxfCode.Operator), "and>"),
+                                        New TypedValue(CInt(DxfCode.Operator), "<and"),
                                         New TypedValue(CInt(DxfCode.Start), "Insert"),
                                         New TypedValue(CInt(DxfCode.LayerName), "-####"),
-                                        New TypedValue(DirectCast(-4, Integer), "and>"),
-                                        New TypedValue(DirectCast(-4, Integer), "or>")}
+                                        New TypedValue(CInt(DxfCode.Operator), "and>"),
+                                        New TypedValue(CInt(DxfCode.Operator), "or>")}
 
     Dim ssFilter As New SelectionFilter(ssTypeValues)
     Dim ssOpts As New PromptSelectionOptions()
@@ -303,14 +303,14 @@ Public Class cQaa
 
   Private Function GetSelection_Test(ByRef Editor As Editor) As SelectionSet
 
-    Dim ssTypeValues() As TypedValue = {New TypedValue(DirectCast(-4, Integer), "<and"),
-                                        New TypedValue(DirectCast(-4, Integer), "<or"),
+    Dim ssTypeValues() As TypedValue = {New TypedValue(CInt(DxfCode.Operator), "<and"),
+                                        New TypedValue(CInt(DxfCode.Operator), "<or"),
                                         New TypedValue(CInt(DxfCode.Start), "Line"),
                                         New TypedValue(CInt(DxfCode.Start), "LWPolyline"),
                                         New TypedValue(CInt(DxfCode.Start), "Arc"),
                                         New TypedValue(CInt(DxfCode.Start), "Circle"),
-                                        New TypedValue(DirectCast(-4, Integer), "or>"),
-                                        New TypedValue(DirectCast(-4, Integer), "and>")}
+                                        New TypedValue(CInt(DxfCode.Operator), "or>"),
+                                        New TypedValue(CInt(DxfCode.Operator), "and>")}
 
     Dim ssFilter As New SelectionFilter(ssTypeValues)
     Dim ssOpts As New PromptSelectionOptions()
@@ -481,9 +481,9 @@ Public Class cQaERRIP
   Private Function GetPolylineAll(Editor As Editor) As SelectionSet
 
     Dim ssTypeValues As New List(Of Autodesk.AutoCAD.DatabaseServices.TypedValue)() From {
-      New TypedValue(DirectCast(-4, Integer), "<and"),
-      New TypedValue(DirectCast(0, Integer), "LWPolyline"),
-      New TypedValue(DirectCast(-4, Integer), "and>")
+      New TypedValue(CInt(DxfCode.Operator), "<and"),
+      New TypedValue(CInt(DxfCode.Start), "LWPolyline"),
+      New TypedValue(CInt(DxfCode.Operator), "and>")
     }
     Dim ssFilter As New SelectionFilter(ssTypeValues.ToArray())
 

@@ -639,12 +639,12 @@ Class cCmd_MakeSanBlock_Simple
     ''' empty string and is not cached, so it is looked up again each time.
     ''' </summary>
     Private Function GetSanCode(Entry As String) As String
-        Dim DicKey As String = Entry & "|" & CInt(255).ToString
+        Dim DicKey As String = Entry & "|" & (255).ToString
         If _SanCodeDictionary.ContainsKey(DicKey) Then
             Return _SanCodeDictionary(DicKey)
         Else
             '' 심볼 엔트리 가져오기
-            _SanDicRS.Seek("=", Entry, CInt(255))
+            _SanDicRS.Seek("=", Entry, 255)
             If _SanDicRS.NoMatch Then
                 Return ""
             Else

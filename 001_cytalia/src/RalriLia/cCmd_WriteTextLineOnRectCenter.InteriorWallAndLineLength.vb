@@ -31,7 +31,6 @@ Namespace RalriLia
             Dim PickPoint As Point3d = pr.Value
 
             Dim DecPoint As Integer = Admin.AutoCad.Formula.GetDecCurrent
-            Dim CurrentObjectSpace As BlockTableRecord
 
             Dim CurrentDB As Database = CLS_ED.Document.Database
             Using TR As Transaction = CurrentDB.TransactionManager.StartTransaction
@@ -121,7 +120,6 @@ Namespace RalriLia
             Dim UseStartPointBox As Boolean = (GetSetting("SOLNETAPI", "Config", "ElecLineLengthUseStartPointBox", "1") = "1")
 
             Dim DecPoint As Integer = Admin.AutoCad.Formula.GetDecCurrent
-            Dim CurrentObjectSpace As BlockTableRecord
 
             Dim CurrentDB As Database = CLS_ED.Document.Database
             Using TR As Transaction = CurrentDB.TransactionManager.StartTransaction
@@ -266,7 +264,6 @@ Namespace RalriLia
             End If
             Dim PickPoint As Point3d = pr.Value
 
-            Dim CurrentObjectSpace As BlockTableRecord
             Dim CurrentDB As Database = CLS_ED.Document.Database
 
             Using TR As Transaction = CurrentDB.TransactionManager.StartTransaction
@@ -423,7 +420,6 @@ Namespace RalriLia
             End If
             Dim PickPoint As Point3d = pr.Value
 
-            Dim CurrentObjectSpace As BlockTableRecord
             Dim CurrentDB As Database = CLS_ED.Document.Database
 
             Using TR As Transaction = CurrentDB.TransactionManager.StartTransaction

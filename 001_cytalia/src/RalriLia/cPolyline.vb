@@ -314,7 +314,6 @@ Public Class cPolyline
             If segs Is Nothing Then Return 0
             Dim iDist As Double = _Polyline.Length * Percent
             Dim iLenTotal As Double = 0
-            Dim iLenSum As Double
             Dim iCount As Integer = segs.Length - 1
             Dim iLengthArr(iCount) As Double
             For i = 0 To iCount
@@ -352,7 +351,6 @@ Public Class cPolyline
 
         Dim iDist As Double = _Polyline.Length / 2
         Dim iLenTotal As Double = 0
-        Dim iLenSum As Double
         Dim iCount As Integer = segs.Length - 1
         Dim iLengthArr(iCount) As Double
         For i = 0 To iCount
@@ -396,7 +394,6 @@ Public Class cPolyline
         ' of 100.
         Dim iDist As Double = _Polyline.Length * Percent
         Dim iLenTotal As Double = 0
-        Dim iLenSum As Double
         Dim iCount As Integer = segs.Length - 1
         Dim iLengthArr(iCount) As Double
         For i = 0 To iCount
@@ -437,7 +434,6 @@ Public Class cPolyline
         ' Same walk as _GetCenterOnPoint, stopping at a quarter of the length.
         Dim iDist As Double = _Polyline.Length / 4
         Dim iLenTotal As Double = 0
-        Dim iLenSum As Double
         Dim iCount As Integer = segs.Length - 1
         Dim iLengthArr(iCount) As Double
         For i = 0 To iCount

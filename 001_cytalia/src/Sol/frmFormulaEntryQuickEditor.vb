@@ -414,7 +414,7 @@ Public Class frmFormulaEntryQuickEditor
                                                                                     mnuMove_Formula_First.Click, mnuMove_Formula_Previous.Click, mnuMove_Formula_Next.Click, mnuMove_Formula_Last.Click
         ' The sixteen toolbar and menu items share this handler and are told apart by their Name.
         ' The owner type is compared by name before any cast.
-        If CType(Me.Owner, Object).GetType.Name = GetType(frmVarDic).Name Then
+        If Me.Owner.GetType.Name = GetType(frmVarDic).Name Then
             Dim sName As Object
 
             sName = sender.Name

@@ -299,7 +299,7 @@ Partial Public Class frmQAS
 
                 With SolGlobal.gMetaLayerRS
                     .Index = "경로명자재코드"
-                    .Seek("=", CObj(LayerPath), CObj(LayerCode))
+                    .Seek("=", LayerPath, LayerCode)
 
                     If .NoMatch = False Then
                         ' The meta layer's 파일명 field holds the key of the file record, not a name.
@@ -307,7 +307,7 @@ Partial Public Class frmQAS
                         Dim FullImageName As String
                         With SolGlobal.gMetaFileRS
                             .Index = "키"
-                            .Seek("=", CObj(FileName))
+                            .Seek("=", FileName)
                             If .NoMatch = False Then
                                 FullImageName = PelroVan.Util.GetMetaFullName(CStr(.Fields.Item("파일명").Value), CStr(.Fields.Item("파일종류").Value))
                                 ImageName = "도면: " & FullImageName & If(PerNumber = 0, "", " " & LayerCode & "(" & PerNumber.ToString & ")")

@@ -243,7 +243,7 @@ Partial Public Class frmSanEntryDic
         Me._DicRS.Index = "자재코드색상"
         _RS.Index = "sIndex3"
 
-        Dim scode As String, sProper As String
+        Dim scode As String
 
         Dim sName As String, sSize As String, sUnit As String
         Dim i As Integer, s As Integer

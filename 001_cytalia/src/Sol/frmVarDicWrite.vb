@@ -166,7 +166,6 @@ Public Class frmVarDicWrite
                 Dim ListName As String
                 Dim VarName As String
                 Dim WriteValue As String
-                Dim WriteAllow As Boolean
 
                 '목록명
                 ListName = grid.TextMatrix(j, 0)

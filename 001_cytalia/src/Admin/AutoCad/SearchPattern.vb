@@ -33,7 +33,6 @@ Public Class SearchPattern
         Using acTrans As Transaction = acApp.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
             Try
                 Dim ItemList As New List(Of Item)
-                Dim StandardString As String
                 Dim Select0 As New SolSelect
                 For Each SelectedID As ObjectId In BaseSels
                     Dim ent As Autodesk.AutoCAD.DatabaseServices.Entity = CType(acTrans.GetObject(SelectedID, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity)

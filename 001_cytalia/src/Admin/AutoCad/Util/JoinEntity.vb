@@ -297,14 +297,14 @@ Namespace Admin.AutoCad.Util
 
   Public Function GetUserSelection_ArcLinePolyline(ByRef Editor As Autodesk.AutoCAD.EditorInput.Editor) As Autodesk.AutoCAD.EditorInput.SelectionSet
    Dim TypedValues As Autodesk.AutoCAD.DatabaseServices.TypedValue() = {
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(-4, Integer), "<and"),
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(8, Integer), "-####"),
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(-4, Integer), "<or"),
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(0, Integer), "Line"),
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(0, Integer), "Arc"),
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(0, Integer), "LWPolyline"),
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(-4, Integer), "or>"),
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(-4, Integer), "and>")}
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator), "<and"),
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.LayerName), "-####"),
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator), "<or"),
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start), "Line"),
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start), "Arc"),
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start), "LWPolyline"),
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator), "or>"),
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator), "and>")}
    Dim Filter As New Autodesk.AutoCAD.EditorInput.SelectionFilter(TypedValues)
    Dim opt As New Autodesk.AutoCAD.EditorInput.PromptSelectionOptions()
    opt.MessageForAdding = vbLf + " 솔타입 선,폴리선,호 선택: "
@@ -316,13 +316,13 @@ Namespace Admin.AutoCad.Util
 
   Public Function GetUserSelection_LinePolyline(ByRef Editor As Autodesk.AutoCAD.EditorInput.Editor) As Autodesk.AutoCAD.EditorInput.SelectionSet
    Dim TypedValues As Autodesk.AutoCAD.DatabaseServices.TypedValue() = {
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(-4, Integer), "<and"),
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(8, Integer), "-####"),
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(-4, Integer), "<or"),
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(0, Integer), "Line"),
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(0, Integer), "LWPolyline"),
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(-4, Integer), "or>"),
-   New Autodesk.AutoCAD.DatabaseServices.TypedValue(DirectCast(-4, Integer), "and>")}
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator), "<and"),
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.LayerName), "-####"),
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator), "<or"),
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start), "Line"),
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start), "LWPolyline"),
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator), "or>"),
+   New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator), "and>")}
    Dim Filter As New Autodesk.AutoCAD.EditorInput.SelectionFilter(TypedValues)
    Dim opt As New Autodesk.AutoCAD.EditorInput.PromptSelectionOptions()
    opt.MessageForAdding = vbLf + " 솔타입 선,폴리선 선택: "
