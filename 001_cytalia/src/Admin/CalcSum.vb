@@ -364,12 +364,12 @@ Namespace Admin
             Dim MatPremium As Decimal
             Dim WagePremium As Decimal
 
-            Dim PumQty(4) As Decimal
-            Dim PumCode(4) As String
+            Dim PumQty(SolNameConst.gPumKindBound) As Decimal
+            Dim PumCode(SolNameConst.gPumKindBound) As String
 
             ' Pum codes start as empty strings so that records not found in gDicRS carry no
             ' Nothing entries.
-            For i As Integer = 0 To 4
+            For i As Integer = 0 To SolNameConst.gPumKindBound
                 PumCode(i) = String.Empty
             Next
 
@@ -411,7 +411,7 @@ Namespace Admin
 
                 WagePremium = gDicRS.Fields("노임할증").Value
 
-                For i As Integer = 0 To 4
+                For i As Integer = 0 To SolNameConst.gPumKindBound
                     PumQty(i) = gDicRS.Fields(SolNameConst.gNAME_PUMKINDQTY(i)).Value
                     PumCode(i) = String.Empty & gDicRS.Fields(SolNameConst.gNAME_PUMKINDCODE(i)).Value
                 Next
@@ -480,10 +480,10 @@ Namespace Admin
                 Dim MatPremium As Decimal = .Fields("재료할증").Value
                 Dim WagePremium As Decimal = .Fields("노임할증").Value
 
-                Dim PumQty(4) As Decimal
-                Dim PumCode(4) As String
+                Dim PumQty(SolNameConst.gPumKindBound) As Decimal
+                Dim PumCode(SolNameConst.gPumKindBound) As String
 
-                For i As Integer = 0 To 4
+                For i As Integer = 0 To SolNameConst.gPumKindBound
 
                     PumQty(i) = .Fields(SolNameConst.gNAME_PUMKINDQTY(i)).Value
                     PumCode(i) = String.Empty & .Fields(SolNameConst.gNAME_PUMKINDCODE(i)).Value
@@ -517,7 +517,7 @@ Namespace Admin
             ' pum code are summed across all records, and zero results are not stored.
             For Each record As MainSan.SanRecordEx In RecordDict.Values
                 If Not record.IsGovernment Then
-                    For i As Integer = 0 To 4
+                    For i As Integer = 0 To SolNameConst.gPumKindBound
                         If record.PumQty(i) <> 0 Then
                             Dim pumCode = record.PumCode(i)
 
@@ -943,7 +943,7 @@ Namespace Admin
 
                         Dim RentRecord As MainSan.SanRecordEx = _
                             New MainSan.SanRecordEx(RentCode, Item, Spec, Unit, 1, 1, Price1, Price2, Price3, _
-                                            False, 0, 0, New Decimal(4) {}, _
+                                            False, 0, 0, New Decimal(SolNameConst.gPumKindBound) {}, _
                                             New String() {String.Empty, String.Empty, String.Empty, String.Empty, String.Empty}, _
                                             False, RentTarget, RentApply, Qty, Kind, Process, "3"c)
 

@@ -21,7 +21,7 @@ Friend Class Code
     ''' <summary>
     ''' 종류코드의 시퀀스 관리를 위한 
     ''' </summary>
-    Public Shared KindCounts(775) As String
+    Public Shared KindCounts(KindCountMax) As String
 
     ''' <summary>
     ''' 종류코드의 Dictionary

@@ -104,7 +104,7 @@ Partial Friend Class Pumsem
 
     Public Shared Function IsPumCodeValue(ByVal RS As Microsoft.Office.Interop.Access.Dao.Recordset) As Boolean
         Dim i As Integer
-        For i = 0 To 4
+        For i = 0 To gPumKindBound
             ' True when any of the five labor-code fields of the current dictionary row holds an
             ' 11-character code.
             If ("" & gDicRS.Fields(gNAME_PUMKINDCODE(i)).Value).Length = 11 Then Return True
@@ -114,7 +114,7 @@ Partial Friend Class Pumsem
 
     Public Shared Function IsPumCodeQtyValue(ByVal RS As Microsoft.Office.Interop.Access.Dao.Recordset) As Boolean
         Dim i As Integer
-        For i = 0 To 4
+        For i = 0 To gPumKindBound
             ' Like IsPumCodeValue, but the matching quantity field must also be nonzero.
             If ("" & gDicRS.Fields(gNAME_PUMKINDCODE(i)).Value).Length = 11 AndAlso
                 gDicRS.Fields(gNAME_PUMKINDQTY(i)).Value <> 0 Then Return True
@@ -130,7 +130,7 @@ Partial Friend Class Pumsem
                 gMainNeRS.Fields("노무비").Value <> 0 Then
                 ' All five code and quantity pairs are cleared, not just the ones holding a code.
                 gDicRS.Edit()
-                For i As Integer = 0 To 4
+                For i As Integer = 0 To gPumKindBound
                     gDicRS.Fields(gNAME_PUMKINDQTY(i)).Value = 0
                     If CStr("" + gDicRS.Fields(gNAME_PUMKINDCODE(i)).Value).Length = 11 Then
                         '수량이 0 인데, 코드가 있는 경우.

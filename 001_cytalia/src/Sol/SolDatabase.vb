@@ -901,9 +901,9 @@ ExitCode:
 			If tMoney = 0 Then Return
 			' 속성 needs at least three characters, or Substring throws.
 			If CStr(sRS.Fields("속성").Value).Substring(0, 3) = "+\5" Then Return
-			Dim VP(5) As Double
+			Dim VP(SolNameConst.gPriceKindBound) As Double
 			Dim Flag As Boolean = False
-			For j As Integer = 0 To 5
+			For j As Integer = 0 To SolNameConst.gPriceKindBound
 				VP(j) = sRS.Fields(SolNameConst.gNAME_PRICEKIND(j)).Value
 				If VP(j) > 0 Then
 					Flag = True : Exit For
@@ -1243,7 +1243,7 @@ ExitCode:
 			If BeforeKindCode.Length = 0 Then
 				' Indices 0 to 774 cover all of gKindCountList: "01" to "99" sit at 0 to 98, and
 				' the letter codes for columns 27 to 702 sit at 99 to 774.
-				For i As Integer = 0 To 774									'000~999 -> 001~99, A-1 ~ Z-27 ... 3자리, 774종까지...
+				For i As Integer = 0 To gKindCountListBound									'000~999 -> 001~99, A-1 ~ Z-27 ... 3자리, 774종까지...
 					NewKindCode = ParentCode & gKindCountList(i)
 					gMainSanRS.Seek("=", sPath, NewKindCode)
 					If gMainSanRS.NoMatch Then
@@ -1263,7 +1263,7 @@ ExitCode:
 					If iKindNumber < 27 OrElse iKindNumber > 702 Then Return ""
 					iKindNumber += 72
 				End If
-				For i As Integer = iKindNumber To 774									'000~999 -> 001~99, A-1 ~ Z-27 ... 3자리, 774종까지...
+				For i As Integer = iKindNumber To gKindCountListBound									'000~999 -> 001~99, A-1 ~ Z-27 ... 3자리, 774종까지...
 					NewKindCode = ParentCode & gKindCountList(i)
 					gMainSanRS.Seek("=", sPath, NewKindCode)
 					If gMainSanRS.NoMatch Then
@@ -1291,7 +1291,7 @@ ExitCode:
 			End If
 			gMainSanRS.Index = "sIndex1"
 			Dim NewKindCode As String
-			For i As Integer = 0 To 774										'000~999 -> 001~99, A-1 ~ Z-27 ... 3자리, 774종까지...
+			For i As Integer = 0 To gKindCountListBound										'000~999 -> 001~99, A-1 ~ Z-27 ... 3자리, 774종까지...
 				NewKindCode = ParentCode & gKindCountList(i)
 				gMainSanRS.Seek("=", sPath, NewKindCode)
 				If gMainSanRS.NoMatch Then

@@ -61,12 +61,12 @@ Class AddPumCode
                         If BuildingMainSanRS.NoMatch = False Then
                             ' The five code/quantity pairs are copied out first because seeking
                             ' each component moves the recordset off the parent row.
-                            Dim Vars(4) As String, Qtys(4) As Double
-                            For j As Integer = 0 To 4
+                            Dim Vars(SolNameConst.gPumKindBound) As String, Qtys(SolNameConst.gPumKindBound) As Double
+                            For j As Integer = 0 To SolNameConst.gPumKindBound
                                 Vars(j) = "" & BuildingMainSanRS.Fields(SolNameConst.gNAME_PUMKINDCODE(j)).Value
                                 Qtys(j) = CDbl(BuildingMainSanRS.Fields(SolNameConst.gNAME_PUMKINDQTY(j)).Value)
                             Next
-                            For j As Integer = 0 To 4
+                            For j As Integer = 0 To SolNameConst.gPumKindBound
                                 ' Empty slots are skipped without using up a display number.
                                 If Vars(j).Length = 0 Then
                                     Continue For
