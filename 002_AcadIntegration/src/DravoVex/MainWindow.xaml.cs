@@ -453,7 +453,7 @@ namespace DravoVex
                                         apiE != null && apiE.IsChecked.GetValueOrDefault(),
                                         vlxE != null && vlxE.IsChecked.GetValueOrDefault());
 
-                System.Windows.Controls.CheckBox runAsAdminBox = this.GetBgCheckBox(Index);
+                System.Windows.Controls.CheckBox runAsAdminBox = this.GetAcadPathCheckBox(Index);
                 string startUpPath = RunAsAdminFlags.CombineWithLauncher(reg.AcadPath);
                 // The run-as-admin flag is written only when the launcher file exists. This
                 // matches LoadCb, which only shows the box in that case.
@@ -647,7 +647,7 @@ namespace DravoVex
             }
         }
 
-        private System.Windows.Controls.CheckBox GetBgCheckBox(int index)
+        private System.Windows.Controls.CheckBox GetAcadPathCheckBox(int index)
         {
             switch (index)
             {
@@ -732,7 +732,7 @@ namespace DravoVex
             }
         }
 
-        private System.Windows.Controls.CheckBox GetCheckboxCB(int index)
+        private System.Windows.Controls.CheckBox GetRowToggle(int index)
         {
             switch (index)
             {
@@ -756,7 +756,7 @@ namespace DravoVex
             int index = -1;
             for (int i = 0; i < 4; i++)
             {
-                if (this.GetCheckboxCB(i) == checkbox)
+                if (this.GetRowToggle(i) == checkbox)
                 {
                     index = i;
                     break;
@@ -777,7 +777,7 @@ namespace DravoVex
                 return;
 
             GetAcadReg reg = this.GetAcadRegList[index];
-            System.Windows.Controls.CheckBox rowToggle = this.GetCheckboxCB(index);
+            System.Windows.Controls.CheckBox rowToggle = this.GetRowToggle(index);
             if (rowToggle != null)
             {
                 rowToggle.IsChecked = isChecked;
@@ -808,7 +808,7 @@ namespace DravoVex
             if (vlxE != null && vlxE.Visibility == System.Windows.Visibility.Visible)
                 reg.ISCheckPrinevikEVLX = !(vlxE.IsChecked.GetValueOrDefault() == reg.ISPrinevikEVLX);
 
-            System.Windows.Controls.CheckBox runAsAdminBox = this.GetBgCheckBox(index);
+            System.Windows.Controls.CheckBox runAsAdminBox = this.GetAcadPathCheckBox(index);
             if (runAsAdminBox != null && runAsAdminBox.Visibility == System.Windows.Visibility.Visible)
                 runAsAdminBox.IsChecked = isChecked;
 
