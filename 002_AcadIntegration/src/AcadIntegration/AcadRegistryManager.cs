@@ -535,13 +535,11 @@ namespace AcadIntegration
                     {
                         continue;
                     }
-                    int numberedCount = 0;
                     List<object> values = new List<object>();
                     foreach (string valueName in startupKey.GetValueNames())
                     {
                         if (IsNumberedStartupName(valueName))
                         {
-                            numberedCount++;
                             object value = startupKey.GetValue(valueName);
                             // Every numbered value is read and deleted first, then all are written
                             // back under their new numbers, so no name is overwritten before it is read.
@@ -553,7 +551,7 @@ namespace AcadIntegration
                     {
                         startupKey.SetValue(string.Format(StringTable.GetString45(), j + 1), values[j]);
                     }
-                    startupKey.SetValue(StringTable.GetString46(), string.Format(StringTable.GetString28(), numberedCount));
+                    startupKey.SetValue(StringTable.GetString46(), string.Format(StringTable.GetString28(), values.Count));
                 }
                 catch
                 {
