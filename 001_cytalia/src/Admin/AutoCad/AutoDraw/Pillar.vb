@@ -124,7 +124,6 @@ Friend Class Pillar
     Public Sub SetFormula()
         '면적 공식
         Dim PolygonDictArea As New Dictionary(Of Double, Integer)
-        PolygonDictArea.Add(Area, 1)
         For Each a As Pillar In Children
             If PolygonDictArea.ContainsKey(a.Area) Then
                 PolygonDictArea(a.Area) += 1
@@ -133,6 +132,7 @@ Friend Class Pillar
             End If
         Next
         Dim BuilderArea As New System.Text.StringBuilder
+        BuilderArea.Append(CDbl(Area))
         For Each a As KeyValuePair(Of Double, Integer) In PolygonDictArea
             Dim Value As String
 
@@ -229,7 +229,7 @@ Friend Class Pillar
             Dim FilterResult As List(Of Pillar) = Grouping(Polygons)
             Return FilterResult
         Catch ex As Exception
-            Return New List(Of Pillar)
+            Throw
         End Try
 
     End Function
