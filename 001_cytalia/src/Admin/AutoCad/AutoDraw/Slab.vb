@@ -192,7 +192,6 @@ Friend Class Slab
         ' Areas are grouped by their already-rounded value, so areas that differ only beyond
         ' DecPoint share a single term.
         Dim dic As New Dictionary(Of Double, Integer)
-        dic(Me.Area) = 1
         For Each Child As Slab In Me.Children
             If dic.ContainsKey(Child.Area) Then
                 dic(Child.Area) += 1
@@ -202,6 +201,7 @@ Friend Class Slab
         Next
 
         Dim formula As New StringBuilder
+        formula.Append(CDbl(Me.Area))
         For Each kvp As KeyValuePair(Of Double, Integer) In dic
             Dim formula_unit As String
             If kvp.Value = 1 Then
@@ -267,6 +267,7 @@ Friend Class Slab
                         End Function)  '면적 내림차순으로
                 Return Grouping(li, DecPoint)
             Catch ex As Exception
+                Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf & ex.Message)
                 Return New List(Of Slab)
             End Try
 
@@ -292,6 +293,7 @@ Friend Class Slab
                     End Function)  '면적 내림차순으로
             Return Grouping(li, DecPoint)
         Catch ex As Exception
+            Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf & ex.Message)
             Return New List(Of Slab)
         End Try
     End Function
