@@ -98,7 +98,10 @@ Namespace Admin.AutoCad.CadMonitor
                     Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(NordaToPropertyForm)
                     ' Leaving the Using block without Commit aborts the transaction, so nothing is
                     ' written on cancel.
-                    If NordaToPropertyForm.DialogResult <> DialogResult.OK Then Exit Sub
+                    If NordaToPropertyForm.DialogResult <> DialogResult.OK Then
+                        NordaToPropertyForm.Dispose()
+                        Exit Sub
+                    End If
                     Prop = NordaToPropertyForm.SolProp
                     Dim DeleteProp As Dictionary(Of String, Boolean) = NordaToPropertyForm.SolPropDeleteKeyDict
                     NordaToPropertyForm.Close()
@@ -175,7 +178,10 @@ Namespace Admin.AutoCad.CadMonitor
                     Dim Prop As New SolEntityProp(TransAdd, Sels)
                     Dim NordaToPropertyForm As New Sol.frmNordaToProperty(Prop)
                     Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(NordaToPropertyForm)
-                    If NordaToPropertyForm.DialogResult <> DialogResult.OK Then Exit Sub
+                    If NordaToPropertyForm.DialogResult <> DialogResult.OK Then
+                        NordaToPropertyForm.Dispose()
+                        Exit Sub
+                    End If
                     Prop = NordaToPropertyForm.SolProp
                     Dim DeleteProp As Dictionary(Of String, Boolean) = NordaToPropertyForm.SolPropDeleteKeyDict
                     NordaToPropertyForm.Close()
