@@ -218,12 +218,13 @@ Class NordaToSelect
         Return CBlockArray
     End Function
     ''' <summary>
-    ''' Min and max start at zero, so the box always contains the origin. Polylines spanning (10,10)
-    ''' to (20,20) give (0,0) to (20,20), and an empty array gives a zero-size box. Z is flattened
+    ''' Min and max start from the first polyline, so polylines spanning (10,10) to (20,20) give
+    ''' (10,10) to (20,20), and an empty array gives a zero-size box at the origin. Z is flattened
     ''' to 0.
     ''' </summary>
     Private Function GetBoxExtents(Trans As Transaction, PolylineObjectIds() As ObjectId) As Extents3d
-        Dim MinX, MinY, MaxX, MaxY As Double
+        Dim MinX As Double = Double.MaxValue, MinY As Double = Double.MaxValue
+        Dim MaxX As Double = Double.MinValue, MaxY As Double = Double.MinValue
         For Each PolylineObjectId In PolylineObjectIds
             Dim PolylineExtents As Extents3d = CType(Trans.GetObject(PolylineObjectId, OpenMode.ForRead), Polyline).GeometricExtents
             MinX = Math.Min(MinX, PolylineExtents.MinPoint.X)
@@ -231,6 +232,9 @@ Class NordaToSelect
             MaxX = Math.Max(MaxX, PolylineExtents.MaxPoint.X)
             MaxY = Math.Max(MaxY, PolylineExtents.MaxPoint.Y)
         Next
+        If PolylineObjectIds.Length = 0 Then
+            MinX = 0 : MinY = 0 : MaxX = 0 : MaxY = 0
+        End If
         Dim MinPoint As New Point3d(MinX, MinY, 0)
         Dim MaxPoint As New Point3d(MaxX, MaxY, 0)
         GetBoxExtents = New Extents3d(MinPoint, MaxPoint)
@@ -327,7 +331,7 @@ Class NordaToSelect
             ' Height uses the X scale only.
             Dim TextHeight As Double = _TextHeight / NumPixelIn1Unit.X
             Dim TextStyleId As ObjectId = SolTextStyle.CreateStyleStandard(Trans, CadDB.TextStyleTableId)
-            Dim DBText As DBText = New DBText
+            Using DBText As DBText = New DBText
             DBText.SetDatabaseDefaults()
             DBText.Position = InfoPoint
             DBText.TextString = _InfoText
@@ -337,6 +341,7 @@ Class NordaToSelect
             ' The text is never added to the database. It is drawn as transient geometry for this
             ' monitor event only.
             e.Context.DrawContext.Geometry.Draw(DBText)
+            End Using
         End If
     End Sub
     Private Sub EraseObjects()
