@@ -158,6 +158,7 @@ Class Solid3
         Dim IntCol As New IntegerCollection
         For Each GetDraw As Drawable In _Drawn
             TransientManager.EraseTransient(GetDraw, IntCol)
+            GetDraw.Dispose()
         Next
         _Drawn.Clear()
     End Sub
@@ -181,7 +182,7 @@ Class Solid3
             ' function and yields 0. Edges collected before a loop error stay in the list and are
             ' still drawn.
             If Containment = PointContainment.OnBoundary Then
-                Dim Face As Autodesk.AutoCAD.BoundaryRepresentation.Face = Entity
+                Dim Face As Autodesk.AutoCAD.BoundaryRepresentation.Face = TryCast(Entity, Autodesk.AutoCAD.BoundaryRepresentation.Face)
                 If Face IsNot Nothing Then
                     Try
                         For Each Loop3 As BoundaryLoop In Face.Loops
