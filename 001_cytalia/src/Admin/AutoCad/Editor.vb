@@ -49,9 +49,9 @@ Public Class Editor
         If BasePoint = New Point3d() Then BasePoint = Point3d.Origin
 
         Dim ss As ACED.SelectionSet = ACED.SelectionSet.FromObjectIds(DragObjectIds)
-        ' Holds the last accepted displacement. It stays at its default value if the cursor never
+        ' Holds the last accepted displacement. It stays the identity if the cursor never
         ' leaves BasePoint.
-        Dim disp As Matrix3d = Nothing
+        Dim disp As Matrix3d = Matrix3d.Identity
         Dim ucs As Matrix3d = ED.CurrentUserCoordinateSystem
         Dim res As ACED.PromptPointResult =
             ED.Drag(ss,
@@ -62,7 +62,7 @@ Public Class Editor
                         ' from BasePoint is taken.
                         Dim tCPoint As Point3d = tCurrentPoint.TransformBy(ucs)
                         ' No redraw while the cursor sits on the base point.
-                        If tCurrentPoint.IsEqualTo(BasePoint) Then
+                        If tCPoint.IsEqualTo(BasePoint) Then
                             Return ACED.SamplerStatus.NoChange
                         End If
 
