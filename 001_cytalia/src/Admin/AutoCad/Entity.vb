@@ -27,12 +27,12 @@ Friend Class Entity
 
     '끌기
     Dim DragCurrentUcs As Matrix3d = Editor.CurrentUserCoordinateSystem
-    Dim DragBasePoint As Point3d = DragEd.Value
-    Dim DragMatrix3d As Matrix3d = Nothing
+    Dim DragBasePoint As Point3d = DragEd.Value.TransformBy(DragCurrentUcs)
+    Dim DragMatrix3d As Matrix3d = Matrix3d.Identity
     Dim DragCallBackHandler As New DragCallback(Function(ByVal tCurrentPoint As Point3d, ByRef tTransMatrix As Matrix3d) As SamplerStatus
       Dim DestPoint As Point3d = tCurrentPoint.TransformBy(DragCurrentUcs)
 
-      If tCurrentPoint.IsEqualTo(DragBasePoint) Then
+      If DestPoint.IsEqualTo(DragBasePoint) Then
         Return SamplerStatus.NoChange
       End If
 
@@ -57,7 +57,7 @@ Friend Class Entity
         For Each pEnt As Autodesk.AutoCAD.DatabaseServices.Entity In Ents
           pEnt.Erase()
         Next
-        CopyObjectId = Nothing
+        CopyObjectId = New ObjectId() {}
       End If
       ' Commit on both branches, otherwise erasing cancelled clones would be rolled back.
       tr.Commit()
@@ -103,7 +103,7 @@ Friend Class Entity
           pEnt.UpgradeOpen()
           pEnt.Erase()
         Next
-        CopyObjectId = Nothing
+        CopyObjectId = New ObjectId() {}
       End If
       tr.Commit()
     End Using
