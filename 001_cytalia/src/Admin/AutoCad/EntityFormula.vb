@@ -80,7 +80,7 @@ Public Class EntityFormula
         BuildFormula.Append(vbCrLf)
       Next
       If BuildFormula.Length > 0 Then
-        BuildFormula.Remove(BuildFormula.Length - 1, 1)
+        BuildFormula.Remove(BuildFormula.Length - vbCrLf.Length, vbCrLf.Length)
       End If
       Return BuildFormula.ToString()
     Catch ex As Exception
@@ -171,7 +171,7 @@ Public Class EntityFormula
         BuildFormula.Append(vbCrLf)
       Next
       If BuildFormula.Length > 0 Then
-        BuildFormula.Remove(BuildFormula.Length - 1, 1)
+        BuildFormula.Remove(BuildFormula.Length - vbCrLf.Length, vbCrLf.Length)
       End If
       Return BuildFormula.ToString()
     Catch ex As Exception
