@@ -452,11 +452,14 @@ Namespace Admin.AutoCad
                     Dim InnerValues As New List(Of String)
 
                     ' XRecord 데이터 읽기
-                    For Each TypeVal As Autodesk.AutoCAD.DatabaseServices.TypedValue In XRec.Data
-                        ' This cast is outside the Try, so a record holding a non-text value
-                        ' throws out of this method instead of being skipped.
-                        InnerValues.Add(CType(TypeVal.Value, String))
-                    Next
+                    Try
+                        For Each TypeVal As Autodesk.AutoCAD.DatabaseServices.TypedValue In XRec.Data
+                            ' A record holding a non-text value is skipped.
+                            InnerValues.Add(CType(TypeVal.Value, String))
+                        Next
+                    Catch
+                        Continue For
+                    End Try
 
                     Select Case InnerValues.Count
                         Case 0
@@ -587,7 +590,7 @@ Namespace Admin.AutoCad
             If Not Entity.ExtensionDictionary.IsValid Then Return False
 
             ' 확장사전 Write 기능 확보
-            Dim DBDict As Autodesk.AutoCAD.DatabaseServices.DBDictionary = Trans.GetObject(Entity.ExtensionDictionary, 1)
+            Dim DBDict As Autodesk.AutoCAD.DatabaseServices.DBDictionary = Trans.GetObject(Entity.ExtensionDictionary, 0)
             ' Keys are collected first and removed after the loop, because removing entries while
             ' enumerating the dictionary would break the enumeration. Only Xrecord entries are
             ' removed.
