@@ -14,7 +14,7 @@ Namespace Admin.AutoCad
         Friend Shared Function RightRectangle(Polyline As Polyline) As RectangleBox
             Dim Points As Point3d() = Common.AutoCad.Geometry.GetPoints(Polyline)
             If Points Is Nothing Then Return Nothing
-            If Points.Length > 5 Then Return Nothing
+            If Points.Length < 4 OrElse Points.Length > 5 Then Return Nothing
             If Points.Length = 5 AndAlso (Not Points(0).Equals(Points(4))) Then Return Nothing
             ' First form: edges 0-1 and 2-3 are vertical, so edges 1-2 and 3-0 must be horizontal.
             ' MakePolyline's vertex order matches this form.
@@ -201,6 +201,9 @@ Namespace Admin.AutoCad
             Try
                 dbObjColl = Editor.TraceBoundary(InnerPoint, DetectIslands)
             Catch ex As Exception
+                If MinMaxExist Then
+                    Editor.SetCurrentView(CurrentView)
+                End If
                 Return New DBObjectCollection
             End Try
             If MinMaxExist Then
@@ -229,12 +232,18 @@ Namespace Admin.AutoCad
         Public Shared Function GetExtents(Trans As Transaction, BlockTableRecord As BlockTableRecord) As Extents3d
             ' Starts from a default Extents3d, so a record with no entities returns that default.
             Dim GeomExt As New Extents3d
+            Dim HasExt As Boolean
             Using BlockEntititys As BlockTableRecordEnumerator = BlockTableRecord.GetEnumerator
                 While BlockEntititys.MoveNext
                     Dim ObjId As ObjectId = BlockEntititys.Current
                     Dim Entity As Autodesk.AutoCAD.DatabaseServices.Entity = CType(Trans.GetObject(ObjId, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity)
                     If Entity IsNot Nothing Then
-                        GeomExt.AddExtents(Common.AutoCad.Geometry.GeometryExtentsBestFit(Entity))
+                        If HasExt Then
+                            GeomExt.AddExtents(Common.AutoCad.Geometry.GeometryExtentsBestFit(Entity))
+                        Else
+                            GeomExt = Common.AutoCad.Geometry.GeometryExtentsBestFit(Entity)
+                            HasExt = True
+                        End If
                     End If
                 End While
             End Using
