@@ -512,7 +512,7 @@ Namespace Admin.AutoCad
       Dim lFieldNamesDict As Dictionary(Of String, Integer) = New Dictionary(Of String, Integer)
       For lIdx As Integer = 0 To FieldNames.Length - 1
         Dim lFieldName As String = FieldNames(lIdx)
-        If lFieldNamesDict.ContainsKey(lFieldName) = False Then
+        If lFieldName IsNot Nothing AndAlso lFieldNamesDict.ContainsKey(lFieldName) = False Then
           lFieldNamesDict.Add(lFieldName, lIdx)
         End If
       Next
@@ -521,7 +521,7 @@ Namespace Admin.AutoCad
 
     Public Function GetFieldIndex(ByVal FieldName As String) As Integer
       If _FieldNamesDict Is Nothing AndAlso Not _FieldNames Is Nothing Then
-        GetFieldNamesDict(_FieldNames)
+        _FieldNamesDict = GetFieldNamesDict(_FieldNames)
       End If
       ' Lookup uses the default string comparer, so it is case-sensitive. An unknown name throws
       ' instead of returning -1.
