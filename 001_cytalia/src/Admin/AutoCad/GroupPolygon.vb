@@ -423,7 +423,6 @@ Friend Class GroupPolygon
         ''' </summary>
         Public Sub SetFormula()
             Dim FormulaList As New Dictionary(Of Double, Integer)
-            FormulaList.Add(Me.Area, 1)
 
             For Each Child As Polygon In Me.Children
                 If FormulaList.ContainsKey(Child.Area) Then
@@ -434,6 +433,7 @@ Friend Class GroupPolygon
             Next
 
             Dim SB As New Text.StringBuilder
+            SB.Append(CStr(Me.Area))
 
             For Each Pair As KeyValuePair(Of Double, Integer) In FormulaList
                 Dim Formula As String
