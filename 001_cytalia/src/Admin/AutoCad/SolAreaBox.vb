@@ -314,8 +314,8 @@ Public Class SolAreaBox
     ''' <summary>
     ''' The view in effect before the loop is set back after all polygon selections. An area with no
     ''' flow-height polygons keeps FlowHeightDict as Nothing, so GetEntryDouble falls back to Entry.
-    ''' An object inside two flow-height polygons of one area makes Add throw on the duplicate
-    ''' ObjectId. That ends the caller at its Catch.
+    ''' An object inside two flow-height polygons of one area keeps the entry of the polygon
+    ''' handled last.
     ''' </summary>
     Private Shared Sub SetFlowHeightDictionary(Editor As Autodesk.AutoCAD.EditorInput.Editor, Trans As Transaction, SolAeraList As List(Of SolAreaBox))
 
@@ -336,7 +336,7 @@ Public Class SolAreaBox
 
                     Dim strEntry As String = ExtDict.GetEntityValue_Entry(Trans, Poly)
                     For Each item As SelectedObject In FlowHeightItemList
-                        Area.FlowHeightDict.Add(item.ObjectId, strEntry)
+                        Area.FlowHeightDict(item.ObjectId) = strEntry
                     Next
                 Next
 
