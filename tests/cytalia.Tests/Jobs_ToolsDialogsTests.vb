@@ -180,6 +180,8 @@ Public Class Jobs_ToolsDialogsTests
         Assert.Equal(4, texts.Where(Function(x) x.TextString = "전선" AndAlso x.Layer = "!임시텍스트").Count())
         Assert.Equal(3, texts.Where(Function(x) x.TextString = "3+9" AndAlso x.Layer = "-0012").Count())
         Assert.Equal(3, texts.Where(Function(x) x.TextString = "2+3" AndAlso x.Layer = "-0013").Count())
+        r.Run("WriteGridOfDic", "0,-5000")
+        Assert.Equal({"0012", "A01", "전선", "2.5SQ", "M", "12", "100", "50", "5"}, r.Entities().OfType(Of DBText)().Where(Function(x) x.Position.Y = -5325).Select(Function(x) x.TextString))
         ' the positional layouts (sum loop, dictionary) read a grid whose columns stand in their own order
         File.WriteAllLines(grid, {"1.0", "12", "0", "1", "0", "Arial", "9", "", T("6", "6", "6", "6", "6", "6", "6", "6", "6", "6", "6", "6"), T("1", "1", "1", "1", "1", "1", "1", "1", "1", "1", "1", "1"),
             T("비고", "자재코드", "명칭", "규격", "단위", "수량", "재료비", "노무비", "경비", "공종", "레이어", "산출"), T("0021", "B01", "전등", "LED", "EA", "4", "10", "20", "1", "03", "", "")})

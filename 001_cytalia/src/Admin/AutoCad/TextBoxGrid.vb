@@ -720,7 +720,7 @@ Partial Class TextBoxGrid
             Dim ReturnY = Y 'ADDTAG, 2023.12.18
 
             'ModTAG, 2023.12.18
-            If GridData.Datas(RowIndex, ConstKindIndex).ToString.StartsWith("+") Then
+            If Convert.ToString(GridData.Datas(RowIndex, ConstKindIndex)).StartsWith("+") Then
                 X = StartPoint.X 'ADDTAG, 2023.12.18
                 ' Line stays True only until the first group row. Every later group row first
                 ' steps down one row height. Each formula row has already stepped down once, so
@@ -1606,8 +1606,8 @@ Partial Class TextBoxGrid
         ' Columns are drawn left to right in this order, whatever the grid order is. 공종 is read
         ' for the extension data but never drawn.
         Dim ColIndexes() As Integer = {ColIndexRemark, ColIndexCode, ColIndexName, ColIndexSize, ColIndexUnit, ColIndexQty, ColIndexMat, ColIndexLab, ColIndexExp}
-        ' The array holds indexes 0 to 9, so every field index used here must be at most 9.
-        Dim ColWidths(9) As Double
+        ' The array holds one slot per grid column, so any field index in the grid fits.
+        Dim ColWidths(GridData.Cols - 1) As Double
         For Each index In ColIndexes
             ColWidths(index) = (GridData.ColWidths(index) * NewWidthUnit) + GridColSub
         Next
@@ -1636,16 +1636,15 @@ Partial Class TextBoxGrid
                 Dim ColWidth = ColWidths(ColIndex)
                 WriteTextBox(Trans, BlockRecord, X, Y, ColWidth, RowHeight) 'Box
 
-                ' RowValues is built in a fixed order but indexed by grid column index. The right
-                ' value is picked only when the grid's columns follow that same order, remark at 0
-                ' through 공종 at 9.
-                Dim BoxText = RowValues(ColIndex)
+                ' The cell text is read from the grid by the looked-up column index, so the grid's
+                ' column order does not matter.
+                Dim BoxText = CStr(GridData.Datas(RowIndex, ColIndex))
                 Dim XWriteFormula = ColIndex = ColIndexRemark AndAlso LayerName.Length > 0 'ModTAG, 2023.10.07
 
                 If Not BoxText Is Nothing AndAlso BoxText.Trim.Length > 0 Then
                     Dim DbTextEntity = New DBText
                     Dim TextEntity = DbTextEntity
-                    TextEntity.TextString = RowValues(ColIndex)
+                    TextEntity.TextString = BoxText
 
                     ' The layered remark cell gets fixed color 2 instead of ByLayer and carries
                     ' the row's extension data.
