@@ -51,6 +51,7 @@ Namespace Admin.AutoCad.Util
                 If FindSolBoxObjectIds Is Nothing Then Continue For
                 '심볼에 해당하는 솔박스를 찾으면 
                 For Each SymbolSolBoxObjectId As ObjectId In FindSolBoxObjectIds
+                    If SymbolSolBoxObjectId.IsErased Then Continue For
                     Dim FindSolBoxPL As Polyline = _Trans.GetObject(SymbolSolBoxObjectId, OpenMode.ForWrite)
                     '해당솔박스의 Entity 범위 포인트를 구한다
                     Dim FindSanBox_MinPoint As Point3d = FindSolBoxPL.GeometricExtents.MinPoint
@@ -82,7 +83,7 @@ Namespace Admin.AutoCad.Util
                             ' The symbol text is excluded here so that only IsDeleteSymbolText
                             ' decides its fate. Erasing it here would also make the later Erase
                             ' fail on an erased object.
-                            If SymbolText.ObjectId <> SelectObject.ObjectId Then
+                            If SymbolText.ObjectId <> SelectObject.ObjectId AndAlso Not SelectObject.ObjectId.IsErased Then
                                 Dim SelectEntity As Autodesk.AutoCAD.DatabaseServices.Entity
                                 SelectEntity = _Trans.GetObject(SelectObject.ObjectId, OpenMode.ForWrite)
                                 SelectEntity.Erase()
@@ -124,6 +125,7 @@ Namespace Admin.AutoCad.Util
                 If FindSolBoxObjectIds Is Nothing Then Continue For
                 '심볼에 해당하는 솔박스를 찾으면 
                 For Each SymbolSolBoxObjectId As ObjectId In FindSolBoxObjectIds
+                    If SymbolSolBoxObjectId.IsErased Then Continue For
                     Dim FindSolBoxPL As Polyline = _Trans.GetObject(SymbolSolBoxObjectId, OpenMode.ForWrite)
 
                     '해당솔박스의 Entity 범위 포인트를 구한다
@@ -147,7 +149,7 @@ Namespace Admin.AutoCad.Util
 
                     If ResultObjectID Is Nothing = False Then
                         For Each SelectObject As SelectedObject In ResultObjectID
-                            If SymbolText.ObjectId <> SelectObject.ObjectId Then
+                            If SymbolText.ObjectId <> SelectObject.ObjectId AndAlso Not SelectObject.ObjectId.IsErased Then
                                 Dim SelectEntity As Autodesk.AutoCAD.DatabaseServices.Entity
                                 SelectEntity = _Trans.GetObject(SelectObject.ObjectId, OpenMode.ForWrite)
                                 SelectEntity.Erase()
