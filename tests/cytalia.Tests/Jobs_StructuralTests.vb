@@ -237,6 +237,11 @@ Public Class Jobs_StructuralTests
         Assert.Equal(2, Polys(r, "!임시텍스트").Count)
         Assert.Equal({"0,8000;0,8200;5000,8200;5000,8000"}, Polys(r, "-0006").Select(AddressOf Pts))
         Assert.Contains("옹벽 그리기 - 닫힌 폴리선이 없습니다", out)
+        ' qa281 with a rectangle and an L outline: the rectangle's centre line once, the L split into two boxes
+        Dim r2 As New HostRun("LWPOLYLINE handle=A1 layer=-0005 closed=1 pts=0,0;1000,0;1000,200;0,200",
+                              "LWPOLYLINE handle=A2 layer=-0005 closed=1 pts=0,1000;1000,1000;1000,1200;200,1200;200,2000;0,2000")
+        r2.Run("qa281", "h A1 A2")
+        Assert.Equal(3, Polys(r2, "!임시텍스트").Count)
     End Sub
 
     Private Shared ReadOnly FourLines As String() = {"LINE handle=C1 start=0,-100 end=3000,-100", "LINE handle=C2 start=2900,-200 end=2900,2000",

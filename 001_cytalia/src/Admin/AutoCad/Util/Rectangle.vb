@@ -60,8 +60,8 @@ Public Class Rectangle
             Dim CenterePolylineList As New List(Of Polyline)
             Dim DeleteIndexList As List(Of Integer) = MakeRectangle(Kind.ByHatch, ClosedPolylineList, RectanglePolylineList, CenterePolylineList)
             ' Indices in DeleteIndexList refer to positions in ClosedPolylineList and are applied
-            ' here to HatchPolyline.
-            ErasePolyline(DeleteObjectIds, HatchPolyline, DeleteIndexList)
+            ' here to that same list.
+            ErasePolyline(DeleteObjectIds, ClosedPolylineList, DeleteIndexList)
             Dim Cnt As Integer = WriteLineAtRectanglePolyline(CadDB, Trans, RectanglePolylineList, CenterePolylineList)
             ' Commit comes before ReclaimMemory, which is given the ids erased inside the
             ' transaction.
@@ -128,8 +128,8 @@ Public Class Rectangle
             If NoneSquareList.Count = 0 Then
                 Trans.Commit()
             Else
-                ' Every closed polyline is handed on here, not only those in NoneSquareList.
-                CenterLineCount += RunNoneSquareCenterline(Editor, CadDB, Trans, ClosedPolylineList)
+                ' Only the polylines in NoneSquareList are handed on here.
+                CenterLineCount += RunNoneSquareCenterline(Editor, CadDB, Trans, NoneSquareList)
             End If
 
             Editor.WriteMessage(vbLf & CommandName & " 완료! (" & CenterLineCount.ToString & " 개)")
@@ -455,12 +455,16 @@ Public Class Rectangle
         End If
 
         '마지막에 폴리선 삭제
+        RectDeleteList.Sort()
         For Idx As Integer = RectDeleteList.Count - 1 To 0 Step -1
             Dim DeleteIdx As Integer = RectDeleteList(Idx)
+            If Idx < RectDeleteList.Count - 1 AndAlso RectDeleteList(Idx + 1) = DeleteIdx Then Continue For
             RectanglePolylineList.RemoveAt(DeleteIdx)
         Next
+        CenterlineDeleteList.Sort()
         For Idx As Integer = CenterlineDeleteList.Count - 1 To 0 Step -1
             Dim DeleteIdx As Integer = CenterlineDeleteList(Idx)
+            If Idx < CenterlineDeleteList.Count - 1 AndAlso CenterlineDeleteList(Idx + 1) = DeleteIdx Then Continue For
             CenterePolylineList.RemoveAt(DeleteIdx)
         Next
 
@@ -846,8 +850,9 @@ Public Class Rectangle
         For Idx As Integer = 0 To Max1
             Dim Line1 As Line = LineArray(Idx)
             ' Starting at Idx + 2 skips the neighbouring segment, which always touches this one at
-            ' a shared vertex. The upper bound also leaves out the last segment.
-            For Idx2 As Integer = Idx + 2 To Max1 - 1 '바로옆이웃이며 교차하므로 제외 및 마지막건 제외
+            ' a shared vertex. For the first segment the upper bound also leaves out the last
+            ' segment, which touches it at the closing vertex.
+            For Idx2 As Integer = Idx + 2 To If(Idx = 0, Max1 - 1, Max1) '바로옆이웃이며 교차하므로 제외 및 마지막건 제외
                 Dim Line2 As Line = LineArray(Idx2)
                 If gfIsIntersectLineLine(Line1.StartPoint, Line1.EndPoint, Line2.StartPoint, Line2.EndPoint) = True Then
                     Return True
@@ -998,21 +1003,19 @@ Public Class Rectangle
 
 
     ''' <summary>
-    ''' Directions are folded into 0 to 90 degrees before comparing. For example, a line at 179
-    ''' degrees folds to 1 degree and pairs with one at 0.5 degrees.
+    ''' Directions are compared modulo 180 degrees. For example, a line at 179 degrees is 1.5
+    ''' degrees from one at 0.5 degrees and pairs with it.
     ''' </summary>
     Private Function IsParallel(Line1 As Line, Line2 As Line) As Boolean
         Dim Angle1 As Double = GetAngle(Line1.StartPoint, Line1.EndPoint) Mod 180
-        If Angle1 > 90 Then
-            Angle1 = 180 - Angle1
-        End If
         Dim Angle2 As Double = GetAngle(Line2.StartPoint, Line2.EndPoint) Mod 180
-        If Angle2 > 90 Then
-            Angle2 = 180 - Angle2
+        Dim AngleDiff As Double = Math.Abs(Angle1 - Angle2) Mod 180
+        If AngleDiff > 90 Then
+            AngleDiff = 180 - AngleDiff
         End If
 
         '각도 오차 10 이하이면
-        Return Math.Abs(Angle1 - Angle2) < 10
+        Return AngleDiff < 10
 
     End Function
 
@@ -1250,11 +1253,11 @@ Public Class Rectangle
             Return False
         End Function
         ''' <summary>
-        ''' The hash uses the same bounding-box corners rounded to 2 decimals, in line with the 0.01
-        ''' tolerance Equals uses.
+        ''' All boxes share one hash, since no rounding of the corners agrees with the 0.01
+        ''' tolerance Equals uses; Equals alone decides whether two boxes match.
         ''' </summary>
         Public Overrides Function GetHashCode() As Integer
-            Return (Math.Round(Square.Bounds.Value.MinPoint.X, _ToleranceRound) & "|" & Math.Round(Square.Bounds.Value.MinPoint.Y, _ToleranceRound) & "|" & Math.Round(Square.Bounds.Value.MaxPoint.X, _ToleranceRound) & "|" & Math.Round(Square.Bounds.Value.MaxPoint.Y, _ToleranceRound)).GetHashCode
+            Return 0
 
         End Function
 
