@@ -187,10 +187,10 @@ Namespace Admin.AutoCad.Util
                         Dim Source2 As Autodesk.AutoCAD.DatabaseServices.Entity = T.GetObject(NewIDs(0), OpenMode.ForRead)
 
                         Dim SourcePoint As Point3d = Geometry.InsertPoint(Source2)
-                        ' The target's insert point is converted by the current UCS before the
-                        ' displacement is built. The clone is moved so that its insert point lands
+                        ' The target's insert point is used in world coordinates, like the source
+                        ' point. The clone is moved so that its insert point lands
                         ' on that point.
-                        Dim BasePoint As Point3d = Geometry.InsertPoint(Target).TransformBy(UCS)
+                        Dim BasePoint As Point3d = Geometry.InsertPoint(Target)
                         Dim MoveMatrix As Matrix3d = Matrix3d.Displacement(
                             SourcePoint.GetVectorTo(BasePoint))
 
