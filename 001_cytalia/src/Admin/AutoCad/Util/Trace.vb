@@ -232,6 +232,7 @@ Namespace Admin.AutoCad.Util
                 Dim ItemLine = LineList(Index)
 
                 Dim Point As New Point3d
+                Dim Touches = True
                 If Common.AutoCad.Geometry.EqualPoint2d(CurrentLine.Point1, ItemLine.Point1) Then '00
                     Point = ItemLine.Point1
                     CurrentLine.Point1Used = True
@@ -252,12 +253,13 @@ Namespace Admin.AutoCad.Util
                         CurrentLine.Point1Used = True
                     ElseIf Common.AutoCad.Geometry.EqualPoint2d(Point, CurrentLine.Point2, _Tolerance) Then
                         CurrentLine.Point2Used = True
+                    Else
+                        Touches = False
                     End If
                 End If
 
-                ' A default Point3d (the origin) means no contact here, so a line touching the
-                ' current one only at (0,0,0) is never picked up.
-                If Point <> New Point3d Then
+                ' Touches is False when the line meets the current one at no end point.
+                If Touches Then
                     ' A value of 1 means the line continues from the far end of the current line,
                     ' away from StartPoint. A value of 0 means it leaves from the near end, which
                     ' makes it a branch.
