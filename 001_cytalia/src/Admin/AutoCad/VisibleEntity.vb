@@ -992,11 +992,12 @@ Namespace Admin.AutoCad
                                             HasOnPointIndexDictionary.Add(OnPointIndex, True)
                                         End If
 
-                                        ' The key keeps the text's own Z, while the box corner
-                                        ' below is built with Z = 0. A label therefore links to a
-                                        ' box only when its Z is 0 and its position equals the
-                                        ' box's top-left corner exactly.
-                                        If Not SymbolMidPositionDictionary.ContainsKey(DBText.Position) Then SymbolMidPositionDictionary.Add(DBText.Position, True)
+                                        ' Z is forced to 0 so the key can equal a box corner,
+                                        ' which is also built with Z = 0. A label links to a box
+                                        ' only when its X and Y equal the box's top-left corner
+                                        ' exactly.
+                                        Dim MidPointKey As Point3d = New Point3d(DBText.Position.X, DBText.Position.Y, 0)
+                                        If Not SymbolMidPositionDictionary.ContainsKey(MidPointKey) Then SymbolMidPositionDictionary.Add(MidPointKey, True)
                                         VisibleDictionary.Add(SelectedObject, True)
                                         L_DBText.Add(DBText)
                                     End If
