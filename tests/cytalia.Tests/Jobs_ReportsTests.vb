@@ -325,4 +325,16 @@ Public Class Jobs_ReportsTests
         Windows.Forms.Clipboard.SetText("메모")
         Assert.Contains("[MessageBox] 클립보드 내역 집계 계산: 작성할 내용이 없습니다", r.Run("qa417"))
     End Sub
+    <Fact>
+    Public Sub J53_BoQ_row_of_a_code_found_only_in_the_package_table()
+        Dim r = ReportRun()
+        Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(DbFile(r, "SOLCAD_FILE_MAIN"))
+        db.Execute("INSERT INTO 사전 (자재코드, 명칭, 규격, 단위, 재료비, 노무비, 경비, 속성) VALUES ('20001000001', '동선', '1.5SQ', 'M', 30, 0, 0, '113')")
+        db.Execute("INSERT INTO 산목 (경로명, 자재코드, 명칭, 규격, 단위, 속성, 화면순서) VALUES ('\', '20001000001', '동선', '1.5SQ', 'M', '113', 2)")
+        db.Close()
+        Windows.Forms.Clipboard.SetText("20001000001" & vbTab & "동선" & vbTab & "1.5SQ" & vbTab & "M" & vbTab & "5" & vbCrLf)
+        r.Run("qa59", "*cancel*", "qa417", "0,-500")
+        ' the code sits only in 산목 (a 3-kind row): the command ends in "No current record" without the mend; 5 × 30 = 150
+        Assert.Contains(vbLf & "20001000001|동선|1.5SQ|M|30|150|0|0|0|0|30|150" & vbLf, Table(r, "!임시텍스트"))
+    End Sub
 End Class

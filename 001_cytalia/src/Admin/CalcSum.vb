@@ -108,8 +108,10 @@ Namespace Admin
 
         Private Sub SetConstKind()
 
-            Dim ConfigRS As Access.Dao.Recordset
-            ConfigRS = Common.Database.MDB.DaoDBEngine.OpenDatabase(gConfigName).OpenRecordset("공종")
+            Dim ConfigDB As Access.Dao.Database = Common.Database.MDB.DaoDBEngine.OpenDatabase(gConfigName)
+            Dim ConfigRS As Access.Dao.Recordset = Nothing
+            Try
+            ConfigRS = ConfigDB.OpenRecordset("공종")
             ConfigRS.Index = "sIndex1"
 
             Dim RSS() As Access.Dao.Recordset = New Access.Dao.Recordset() _
@@ -124,7 +126,10 @@ Namespace Admin
                 _RecordDict(Key).ConstKind = GetConstKind(RSS, ConfigRS, Key)
             Next
 
-            ConfigRS.Close()
+            Finally
+                If ConfigRS IsNot Nothing Then ConfigRS.Close()
+                ConfigDB.Close()
+            End Try
 
         End Sub
 
@@ -270,7 +275,7 @@ Namespace Admin
 
                         If rec.Qty = 0 Then Continue For
 
-                        AddRecord(sCode, rec.Qty, gMainSanRS)
+                        AddRecord(sCode, rec.Qty, If(gMainSanRS.NoMatch, gSanRS, gMainSanRS))
                     Case "4"c
                         If rec.Qty = 0 Then Continue For
 
@@ -316,7 +321,7 @@ Namespace Admin
 
             For Each recx In RecordList
                 If recx.Prop = "5"c Then
-                    res = SumWageQtyLoop("\" & recx.Code & "\", recx.Qty)
+                    res += SumWageQtyLoop("\" & recx.Code & "\", recx.Qty)
                 ElseIf recx.Prop = "3"c AndAlso
                     recx.Unit = _NameWageUnit Then
                     ' Only Prop '3' records whose unit is exactly _NameWageUnit are counted as
@@ -662,6 +667,7 @@ Namespace Admin
                 Else
 
                     f = Val("0." & "".PadRight(Dec - 1, "0"c) & "1")
+                    If DecValue < 0 Then f = -f
 
                 End If
 
@@ -841,8 +847,6 @@ Namespace Admin
 
                         With RecordDict(RentCode)
 
-                            TargetPrice += SumPrices.PriceByTarget(.RentTarget)
-
                             ' A fixed rent record keeps its quantity and prices.
                             If Not .Fix Then
 
@@ -856,17 +860,19 @@ Namespace Admin
 
                                 If Val(.CalcProp) = 0 Then .CalcProp = gRentRS.Fields("수량").Value
 
-                                If Not "01,02,03,04".Contains(.RentTarget) Then
+                                If .RentTarget.Length = 0 OrElse Not "01,02,03,04".Contains(.RentTarget) Then
 
                                     .RentTarget = Rent.PriceKindToApplyKind(Trim(gRentRS.Fields("대상").Value))
 
                                 End If
 
-                                If Not "01,02,03".Contains(.RentApply) Then
+                                If .RentApply.Length = 0 OrElse Not "01,02,03".Contains(.RentApply) Then
 
                                     .RentApply = Rent.PriceKindToApplyKind(Trim(gRentRS.Fields("적용").Value))
 
                                 End If
+
+                                TargetPrice += SumPrices.PriceByTarget(.RentTarget)
 
                                 ' CalcProp acts as the rent multiplier. For example, CalcProp "3",
                                 ' a target price of 100000 and RentPercent 2 give 6000, rounded
