@@ -457,11 +457,11 @@ Friend Class Code
                 TailStartIndex = Val(BeforeKindCode)
             Else
                 TailStartIndex = AlphatoColumn(BeforeKindCode)
-                ' Only the values 27 to 702 have alphabetic slots. After adding 72 the start lies
-                ' in 99 to 774, inside KindCounts.
+                ' Only the values 27 to 702 have alphabetic slots. After adding 73 the start lies
+                ' in 100 to 775, inside KindCounts.
                 If TailStartIndex < 27 OrElse TailStartIndex > 702 Then Return String.Empty
 
-                TailStartIndex += 99 - 27
+                TailStartIndex += 100 - 27
             End If
             ' Val of "00" gives 0, and slot 0 is empty, so the search starts at slot 1 instead.
             If TailStartIndex = 0 Then TailStartIndex = 1
@@ -513,7 +513,7 @@ Friend Class Code
                 TailStartIndex = AlphatoColumn(BeforeKindCode)
                 If TailStartIndex < 27 OrElse TailStartIndex > 702 Then Return String.Empty
 
-                TailStartIndex += 99 - 27
+                TailStartIndex += 100 - 27
             End If
             If TailStartIndex = 0 Then TailStartIndex = 1
             For TailNum As Integer = TailStartIndex To KindCountMax
@@ -555,7 +555,7 @@ Friend Class Code
                 TailStartIndex = AlphatoColumn(BeforeKindCode)
                 If TailStartIndex < 27 OrElse TailStartIndex > 702 Then Return String.Empty
 
-                TailStartIndex += 99 - 27
+                TailStartIndex += 100 - 27
             End If
             If TailStartIndex = 0 Then TailStartIndex = 1
             For TailNum As Integer = TailStartIndex To KindCountMax
@@ -596,7 +596,7 @@ Friend Class Code
                 TailStartIndex = AlphatoColumn(BeforeKindCode)
                 If TailStartIndex < 27 OrElse TailStartIndex > 702 Then Return String.Empty
 
-                TailStartIndex += 99 - 27
+                TailStartIndex += 100 - 27
             End If
             If TailStartIndex = 0 Then TailStartIndex = 1
             For TailNum As Integer = TailStartIndex To KindCountMax
