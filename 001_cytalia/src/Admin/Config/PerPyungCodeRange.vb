@@ -76,7 +76,7 @@ Friend Class PerPyungCodeRange
         Try
             If System.IO.File.Exists(_Filename) Then
                 Using sw As New System.IO.StreamReader(_Filename, Common.Windows.Text.EncodingKorean)
-                    Return sw.ReadToEnd
+                    Return sw.ReadToEnd.TrimEnd(ControlChars.Cr, ControlChars.Lf)
                 End Using
             End If
         Catch ex As Exception
