@@ -72,7 +72,7 @@ Friend Class QtySum
         End If
         Try
             Dim lst As New List(Of ColorItem)
-            Dim sr As New System.IO.StreamReader(_Filename, Common.Windows.Text.EncodingKorean)
+            Using sr As New System.IO.StreamReader(_Filename, Common.Windows.Text.EncodingKorean)
             Do Until sr.EndOfStream
                 Dim text As String = sr.ReadLine
                 ' A blank line ends reading, and any lines after it are ignored.
@@ -85,6 +85,7 @@ Friend Class QtySum
                 End If
             Loop
             sr.Close()
+            End Using
             Return lst
         Catch ex As Exception
             Return New List(Of ColorItem)
