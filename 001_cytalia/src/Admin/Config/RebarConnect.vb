@@ -85,7 +85,7 @@ Friend Class RebarConnect
         End If
         Try
             Dim lst As New List(Of RebarConnectItem)
-            Dim sr As New System.IO.StreamReader(_Filename, Common.Windows.Text.EncodingKorean)
+            Using sr As New System.IO.StreamReader(_Filename, Common.Windows.Text.EncodingKorean)
             Do Until sr.EndOfStream
                 Dim text As String = sr.ReadLine
                 ' Reading stops at the first blank line.
@@ -97,7 +97,7 @@ Friend Class RebarConnect
                     lst.Add(New RebarConnectItem(CInt(items(0)), CDbl(items(1))))
                 End If
             Loop
-            sr.Close()
+            End Using
             Return lst
         Catch ex As Exception
             Return New List(Of RebarConnectItem)
