@@ -83,7 +83,7 @@ Friend Class SprinklerSize
         End If
         Try
             Dim lst As New List(Of SprinkerItem)
-            Dim sr As New System.IO.StreamReader(_Filename, Common.Windows.Text.EncodingKorean)
+            Using sr As New System.IO.StreamReader(_Filename, Common.Windows.Text.EncodingKorean)
             Do Until sr.EndOfStream
                 Dim text As String = sr.ReadLine
                 ' Reading stops at the first blank line.
@@ -95,7 +95,7 @@ Friend Class SprinklerSize
                     lst.Add(New SprinkerItem(CInt(items(0)), CInt(items(1))))
                 End If
             Loop
-            sr.Close()
+            End Using
             Return lst
         Catch ex As Exception
             Return New List(Of SprinkerItem)
