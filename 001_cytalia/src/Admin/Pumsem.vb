@@ -92,6 +92,7 @@ Partial Friend Class Pumsem
                                 "Where Len(자재코드) = " & 11.ToString & " OR Len(품셈코드1) > 0 OR Len(품셈코드2) > 0 OR " &
                                 "Len(품셈코드3) > 0 OR Len(품셈코드4) > 0 OR Len(품셈코드5) > 0 OR Trim(단위) = '인'Order By 자재코드"
         Dim RS As Microsoft.Office.Interop.Access.Dao.Recordset = DB.OpenRecordset(sSql)
+        If Not RS.EOF Then RS.MoveLast() : RS.MoveFirst()
         Dim RecordCount As Integer = RS.RecordCount
         If RecordCount < 1 Then
             CloseRS(RS)
@@ -127,7 +128,7 @@ Partial Friend Class Pumsem
         If HasRecord(gDicRS) = True Then gDicRS.MoveFirst()
         Do Until gDicRS.EOF
             If IsPumCodeValue(gDicRS) = True AndAlso
-                gMainNeRS.Fields("노무비").Value <> 0 Then
+                gDicRS.Fields("노무비").Value <> 0 Then
                 ' All five code and quantity pairs are cleared, not just the ones holding a code.
                 gDicRS.Edit()
                 For i As Integer = 0 To gPumKindBound
