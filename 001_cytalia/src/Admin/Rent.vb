@@ -122,10 +122,10 @@ Public Class Rent
         ' Seek uses the index named here, so Index must be set before each Seek.
         TargetRentRS.Index = "sIndex1"
         TargetRentRS.Seek("=", Code)
-        If Not TargetRentRS.NoMatch Then
+        If TargetRentRS.NoMatch Then
             SourceRentRS.Index = "sIndex1"
             SourceRentRS.Seek("=", Code)
-            If SourceRentRS.NoMatch Then
+            If Not SourceRentRS.NoMatch Then
                 TargetRentRS.AddNew()
                 DaoProcClr.CopyRecordDefault(SourceRentRS, TargetRentRS)
                 TargetRentRS.Fields("화면순서").Value = TargetRentRS.RecordCount + 1
