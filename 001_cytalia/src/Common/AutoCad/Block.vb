@@ -113,7 +113,7 @@ Namespace Common.AutoCad
         Public Shared Function MoveCenterInsertionPoint(Trans As Transaction, BlockObjectId As ObjectId, IsLockBlockLocate As Boolean) As Boolean
             Try
                 Dim blockReference As BlockReference = Trans.GetObject(BlockObjectId, OpenMode.ForWrite)
-                Block.MoveCenterInsertionPoint(Trans, blockReference, IsLockBlockLocate)
+                If Not Block.MoveCenterInsertionPoint(Trans, blockReference, IsLockBlockLocate) Then Return False
             Catch ex As Exception
                 Return False
             End Try
@@ -456,8 +456,8 @@ Namespace Common.AutoCad
         Public Const DxfLWPolyline = "LWPolyline"
         Public Const DxfPolyline2d3d = "Polyline"
         Public Const DxfPolylineState3d = 8
-        Public Const DxfPolylineClose = 0
-        Public Const DxfPolylineOpen = 1
+        Public Const DxfPolylineClose = 1
+        Public Const DxfPolylineOpen = 0
 
         Public Const DxfArc = "Arc"
         Public Const DxfCircle = "Circle"
