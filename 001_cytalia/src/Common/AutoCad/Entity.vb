@@ -206,7 +206,7 @@ Public Class Entity
         Dim MsgText As String = "객체 감추기"
 
         ' Entities must already be open in Trans. This overload commits the caller's transaction
-        ' on success. On failure it reports the error and commits nothing.
+        ' on success. On failure it reports the error, commits nothing and rethrows.
         Dim CadEditor As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
         CadEditor.WriteMessage(vbLf & MsgText & "...")
         Dim ObjectCount As Integer
@@ -234,6 +234,7 @@ Public Class Entity
             CadEditor.WriteMessage(vbLf & MsgText & " (" & ObjectCount.ToString & " 개)")
         Catch ex As Exception
             Admin.AutoCad.Editor.WriteMessageError(CadEditor, MsgText, ex)
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -261,7 +262,8 @@ Public Class Entity
         Dim YMax As Double = Double.MinValue
         For Each SelectedObject As SelectedObject In SelectionSet
             Dim Entity As DatabaseServices.Entity = Trans.GetObject(SelectedObject.ObjectId, OpenMode.ForRead)
-            ' An entity without extents contributes the origin point to the union.
+            ' An entity without extents is skipped and does not affect the union.
+            If Not Entity.Bounds.HasValue Then Continue For
             Dim Bounds As Extents3d = GetBounds(Entity)
             If Bounds.MinPoint.X < XMin Then XMin = Bounds.MinPoint.X
             If Bounds.MinPoint.Y < YMin Then YMin = Bounds.MinPoint.Y
