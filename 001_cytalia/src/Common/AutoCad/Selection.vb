@@ -246,10 +246,14 @@ ParamArray Filter() As TypedValue) As PromptSelectionResult
         Return Nothing
       End If
 
+      ' GetSelection takes up the pickfirst set and applies the filter to it.
+      If Filter IsNot Nothing Then
+        Return GetSelection(Editor, Filter)
+      End If
+
       Return Result.Value
     Else
-      ' The filter applies only to the prompted selection; a preselected set is returned without
-      ' filtering.
+      ' The filter applies to the prompted selection and to a preselected set alike.
       Return GetSelection(Editor, Filter)
     End If
 
