@@ -89,6 +89,7 @@ Namespace Common.AutoCad
             If acadSset Is Nothing Then
                 Return String.Empty
             End If
+            Dim CurrentView As ViewTableRecord = Nothing
             Try
                 Dim WmfPath As String = (SaveFileNameWithOutExt & ".Wmf")
                 ' Any existing file is deleted before export, so a leftover file is never returned
@@ -96,9 +97,9 @@ Namespace Common.AutoCad
                 If System.IO.File.Exists(WmfPath) Then
                     System.IO.File.Delete(WmfPath)
                 End If
-                ' The view is saved before zooming and set back after export. This happens only on
-                ' the success path.
-                Dim CurrentView As ViewTableRecord = Editor.GetCurrentView()
+                ' The view is saved before zooming and set back after export, or when a later
+                ' step throws.
+                CurrentView = Editor.GetCurrentView()
                 ' 10 percent in total, 5 percent on each side. Bounds 200 wide become 220 wide.
                 Bounds = Util.InflateBounds(Bounds, 10R)
                 View.ZoomWindow(Editor, Bounds.MinPoint, Bounds.MaxPoint)
@@ -107,6 +108,9 @@ Namespace Common.AutoCad
                 Editor.SetCurrentView(CurrentView)
                 Return WmfPath
             Catch Ex As System.Exception
+                If CurrentView IsNot Nothing Then
+                    Editor.SetCurrentView(CurrentView)
+                End If
                 Return String.Empty
             Finally
                 ' The set is always named "WmfSet". Deleting it here lets the next call add a set
@@ -194,10 +198,11 @@ Namespace Common.AutoCad
         End Function
 
         ''' <summary>
-        ''' Writes SNAPMODE, a separate variable from the OSMODE read by GetOsnap.
+        ''' Clears or sets bit 16384 of OSMODE, the same bit read by GetOsnap.
         ''' </summary>
         Public Shared Sub SetOsnap(ByVal IsOn As Boolean)
-            Application.SetSystemVariable(_VarOsnap, If(IsOn, 1, 0))
+            Dim Mode As Integer = GetOSMODE()
+            SetOSMODE(CShort(If(IsOn, Mode And Not 16384, Mode Or 16384)))
         End Sub
 
         ''' <summary>
