@@ -14,15 +14,13 @@ Namespace Common.AutoCad
 
         ''' <summary>
         ''' Adds MinusValue to both width and height, so positive values zoom out. A width of 100
-        ''' with MinusValue 20 becomes 120. The center is moved by half of MinusValue before
-        ''' conversion.
+        ''' with MinusValue 20 becomes 120. The view center is kept as it is.
         ''' </summary>
         Public Shared Sub ZoomMinus(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal MinusValue As Double)
             Using CurrentView As ViewTableRecord = Editor.GetCurrentView()
                 CurrentView.Width += MinusValue
                 CurrentView.Height += MinusValue
-                Dim Pt As Point3d = New Point3d((CurrentView.CenterPoint.X + (MinusValue / 2)), (CurrentView.CenterPoint.Y + (MinusValue / 2)), 0R)
-                Pt = WCSInverse(CurrentView, Pt)
+                Dim Pt As Point3d = New Point3d(CurrentView.CenterPoint.X, CurrentView.CenterPoint.Y, 0R)
                 CurrentView.CenterPoint = New Point2d(Pt.X, Pt.Y)
                 Editor.SetCurrentView(CurrentView)
             End Using
