@@ -37,10 +37,11 @@ Namespace Common.Database
         End Sub
 
         Public Shared Sub CommitTrans()
-            ' Errors are discarded, so a commit with no pending transaction returns normally.
+            ' Errors are passed on to the caller, so a failed commit is not reported as done.
             Try
                 DaoDBEngine.CommitTrans(0)
             Catch
+                Throw
             End Try
         End Sub
 
