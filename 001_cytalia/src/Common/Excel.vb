@@ -205,14 +205,13 @@ Public Class Excel
     Public Shared Function GetExcel(ByRef Excel As Object, ByRef WB As Object, ByRef WS As Object, ByVal Visible As Boolean) As Boolean
         Try
             Excel = ProcessUtil.Marshal.GetActiveObject(xlApplicationName, False)
-            ' An instance without an active workbook is dropped and another is looked for. There
-            ' is no retry limit: the loop ends only when an instance with a workbook is found, or
-            ' when GetActiveObject throws and control goes to the catch below.
-            While Excel.ActiveWorkBook Is Nothing
+            ' An instance without an active workbook is dropped and another is looked for once.
+            ' If that one has no workbook either, the code below fails and False is returned.
+            If Excel.ActiveWorkBook Is Nothing Then
                 Call ReleaseObject(Excel, True)
                 KillProcessByNoneTitle() '' [OnError] 엑셀과 매크로가 개체에 액세스할 수 없습니다. 요청한 개체가 이미 사라졌습니다
                 Excel = ProcessUtil.Marshal.GetActiveObject(xlApplicationName, False)
-            End While
+            End If
         Catch ex As Exception
             MessageBox.Show("엑셀을 활성화 할 수 없습니다" & vbCrLf & vbCrLf & "엑셀을 관리자 권한으로 실행하여 확인 하세요")
             GetExcel = False
@@ -318,12 +317,13 @@ Public Class Excel
         ' calls below open keys read-only.
         Dim HKLM As RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey("Software").CreateSubKey("Microsoft").CreateSubKey("Office")
         Dim VerList() As String = HKLM.GetSubKeyNames
+        Dim Success As Boolean = True
         For i As Integer = 0 To VerList.Length - 1
             ' Only versions that already have Excel\Security are changed. No Security key is
             ' created where there is none.
             If IsNumeric(VerList(i)) Then
-                ' A failure on one version, such as a non-numeric AccessVBOM value, is swallowed
-                ' and the loop goes on. The function always returns True.
+                ' A failure on one version, such as a non-numeric AccessVBOM value, is recorded
+                ' and the loop goes on. The function returns False if any version failed.
                 Try
                     Dim temp As RegistryKey = HKLM.OpenSubKey(VerList(i))
                     If Not temp Is Nothing Then
@@ -338,21 +338,28 @@ Public Class Excel
                                     SecurityR.Close()
                                     ' Reopened through CreateSubKey because a handle from
                                     ' OpenSubKey cannot be written.
-                                    SecurityR = HKLM.CreateSubKey(VerList(i)).CreateSubKey(xlExcelName).CreateSubKey("Security")
+                                    Dim verKey As RegistryKey = HKLM.CreateSubKey(VerList(i))
+                                    Dim xlKey As RegistryKey = verKey.CreateSubKey(xlExcelName)
+                                    SecurityR = xlKey.CreateSubKey("Security")
+                                    xlKey.Close()
+                                    verKey.Close()
                                     SecurityR.SetValue("AccessVBOM", 1)
                                 End If
                                 SecurityR.Close()
                                 SecurityR = Nothing
                             End If
+                            temp2.Close()
                         End If
+                        temp.Close()
                     End If
                 Catch ex As Exception
+                    Success = False
                 End Try
             End If
         Next
         HKLM.Close()
         HKLM = Nothing
-        Return True
+        Return Success
     End Function
 
     ''' <summary>
@@ -456,7 +463,7 @@ Public Class Excel
         ElseIf System.Text.RegularExpressions.Regex.IsMatch(ColText, "^[a-zA-Z]+$") = False Then
             ReturnErrorMessage = "열 문자는 영문자만 사용 가능합니다"
             Return False
-        ElseIf (ColText.Length = 3) AndAlso (ColText > "XFD") Then
+        ElseIf (ColText.Length = 3) AndAlso (ColText.ToUpperInvariant() > "XFD") Then
             ReturnErrorMessage = "열 문자가 범위를 초과 합니다"
             Return False
         End If
