@@ -73,13 +73,14 @@ Public Class CadErrorLog
             ' clipboard is lost, and the clipboard is left empty afterwards.
             Clipboard.Clear()
             Clipboard.SetText(GetErrorString())
-            Dim p As Process = Process.Start("notepad.exe")
+            Using p As Process = Process.Start("notepad.exe")
             ' Without waiting for Notepad to become idle, the paste keystroke could arrive before
             ' its window can take input.
             p.WaitForInputIdle()
             ' SendKeys targets the foreground window, so the paste lands wherever focus is at that
             ' moment.
             SendKeys.SendWait("^V")
+            End Using
             Clipboard.Clear()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "오류 로그 보기 - 메모장", MessageBoxButtons.OK, MessageBoxIcon.Warning)
