@@ -6,7 +6,7 @@ Public Class MMF
         Dim Size As Integer = EncodedS.Length
         ' The map is sized in UTF-8 bytes, which can exceed the character count. The size returned
         ' is the byte count that Read needs.
-        Using accessor As MemoryMappedViewAccessor = MemoryMappedFile.CreateOrOpen(MemoryMapName, Size).CreateViewAccessor(0, Size)
+        Using accessor As MemoryMappedViewAccessor = MemoryMappedFile.CreateOrOpen(MemoryMapName, Math.Max(Size, 1)).CreateViewAccessor(0, Size)
             accessor.WriteArray(Of Byte)(0, EncodedS, 0, Size)
         End Using
         Return Size
