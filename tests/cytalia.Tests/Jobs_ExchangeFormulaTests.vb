@@ -301,6 +301,13 @@ Public Class Jobs_ExchangeFormulaTests
         Assert.Equal("K1||||3" & vbLf & "K2||||1" & vbLf, Clip())
     End Sub
 
+    <Fact>
+    Public Sub J60_Tag_take_off_cuts_the_length_without_losing_the_last_digit()
+        Dim r = Run(Sol("LINE layer=-1001 start=0,0 end=1005,0", "A1", "ENTRY=P-01"))
+        r.Run("qa114", "all")
+        Assert.Equal("P-01||||1.005" & vbLf, Clip())
+    End Sub
+
     ' ---------------- J71 (2 commands) ----------------
 
     <Fact>

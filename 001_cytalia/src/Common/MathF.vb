@@ -15,12 +15,12 @@ Friend Class MathF
         Select Case mode
             Case RoundMode.RoundDown
                 Dim sign As Integer = Math.Sign(number)
-                Dim abs As Double = CDbl(Math.Abs(number))
-                result = CDec(sign * Math.Floor(abs * CDbl(temp)) / CDbl(temp))
+                Dim abs As Decimal = Math.Abs(number)
+                result = sign * Math.Floor(abs * temp) / temp
             Case RoundMode.RoundUp
                 Dim sign As Integer = Math.Sign(number)
-                Dim abs As Double = CDbl(Math.Abs(number))
-                result = CDec(sign * Math.Ceiling(abs * CDbl(temp)) / CDbl(temp))
+                Dim abs As Decimal = Math.Abs(number)
+                result = sign * Math.Ceiling(abs * temp) / temp
             ' Halves round away from zero, so 2.345 gives 2.35 and -2.345 gives -2.35.
             Case Else
                 Dim sign As Integer = Math.Sign(number)
