@@ -192,7 +192,7 @@ Partial Public Class frmQAS
         gr.Clear(grdList.BackColorFixed)
         gr.FillRectangle(New SolidBrush(Color), rect)
         gr.DrawRectangle(frameLinePen, rect)
-        resultImace = Image.FromHbitmap(baseImage.GetHbitmap)
+        resultImace = New Bitmap(baseImage)
 
 
         gr.Dispose()

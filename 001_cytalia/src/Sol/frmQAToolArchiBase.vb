@@ -718,7 +718,7 @@ Public Class frmQAToolArchiBase
         '사각형 그리기 
         g.DrawRectangle(drawingPen, lineRect)
 
-        GetLineColorImage = Image.FromHbitmap(lineImage.GetHbitmap())
+        GetLineColorImage = New Bitmap(lineImage)
 
         '펜, 그래픽 클래스 해제
         g.Dispose()

@@ -355,8 +355,8 @@ Public Class frmQAToolBase
         g.Clear(grdList.BackColorFixed)
         g.FillRectangle(New SolidBrush(Color), outrc)
         g.DrawRectangle(pen, outrc)
-        ' FromHbitmap copies the pixels, so res can be disposed afterwards.
-        GetLineColorImage = Bitmap.FromHbitmap(res.GetHbitmap)
+        ' The copy holds its own pixels, so res can be disposed afterwards.
+        GetLineColorImage = New Bitmap(res)
         g.Dispose() : res.Dispose() : pen.Dispose()
     End Function
     Private Sub mnuOption_SelectAuto_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuOption_AutoSelect.Click

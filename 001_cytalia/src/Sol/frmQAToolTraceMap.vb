@@ -490,7 +490,7 @@ Public Class frmQAToolTraceMap
         g.DrawEllipse(blPen, brect)
         g.DrawEllipse(blPen, Inner)
 
-        resultImage = Drawing.Image.FromHbitmap(bitmap.GetHbitmap)
+        resultImage = New Bitmap(bitmap)
         g.Dispose()
         bitmap.Dispose()
         blPen.Dispose()

@@ -33,7 +33,7 @@ Friend Class ColorBoxIcon
         Using G As Graphics = Graphics.FromImage(Bitmap)
             G.Clear(CreateColor)
             G.DrawRectangle(RectPen, FillRect)
-            Img = Image.FromHbitmap(Bitmap.GetHbitmap)
+            Img = New Bitmap(Bitmap)
         End Using
         Bitmap.Dispose()
         RectPen.Dispose()
