@@ -24,6 +24,8 @@ Public Class Info
             Return CurVersionKey.GetValue("ProductName")
         Catch ex As Exception
             Return "Unknown"
+        Finally
+            If CurVersionKey IsNot Nothing Then CurVersionKey.Close()
         End Try
     End Function
 
@@ -33,7 +35,7 @@ Public Class Info
     ''' The sequential layout must match the native structure field for field, or the fields after
     ''' the mismatch are read wrongly.
     ''' </summary>
-    <StructLayout(LayoutKind.Sequential)>
+    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Unicode)>
     Private Structure OSVERSIONINFOEX
         Public OSVersionInfoSize As Integer
         Public MajorVersion As Integer
