@@ -37,6 +37,7 @@ Public Class ImageCombo
         r = e.Bounds
 
         'this is what separates icons from pure text
+        Using textBrush As New SolidBrush(e.ForeColor)
         Try
 
             ' Cast the item from the combobox to your 
@@ -45,20 +46,21 @@ Public Class ImageCombo
             ' the image width.
             If pItem.ImageIndex <> -1 Then
                 _ImageList.Draw(e.Graphics, r.Left, r.Top, pItem.ImageIndex)
-                e.Graphics.DrawString(pItem.Text, e.Font, New SolidBrush(e.ForeColor), r.Left + ImageSize.Width, r.Top)
+                e.Graphics.DrawString(pItem.Text, e.Font, textBrush, r.Left + ImageSize.Width, r.Top)
             Else
-                e.Graphics.DrawString(pItem.Text, e.Font, New SolidBrush(e.ForeColor), r.Left, r.Top)
+                e.Graphics.DrawString(pItem.Text, e.Font, textBrush, r.Left, r.Top)
             End If
 
         Catch ex As Exception
             ' e.Index is -1 when the edit area is drawn with no selected item. Items that are not
             ' ComboBoxIconItem also fail the cast and end up here.
             If e.Index <> -1 Then
-                e.Graphics.DrawString(Items(e.Index).ToString(), e.Font, New SolidBrush(e.ForeColor), r.Left, r.Top)
+                e.Graphics.DrawString(Items(e.Index).ToString(), e.Font, textBrush, r.Left, r.Top)
             Else
-                e.Graphics.DrawString(Me.Text, e.Font, New SolidBrush(e.ForeColor), r.Left, r.Top)
+                e.Graphics.DrawString(Me.Text, e.Font, textBrush, r.Left, r.Top)
             End If
         End Try
+        End Using
 
         MyBase.OnDrawItem(e)
 
