@@ -140,6 +140,7 @@ Namespace Old
 
                     ' The helper commits Trans itself, so this routine must not commit it again.
                     Dim TotalCount As Integer = EntitiesForTrasactionOnly(Editor, Trans, SymbolList)
+                    If TotalCount < 0 Then Return False
                     Editor.WriteMessage(Chr(10) & FunctionName & " " & "완료!" & " (" & TotalCount.ToString & " 개)")
 
                     Return True
@@ -157,9 +158,9 @@ Namespace Old
         ''' exception; in that case nothing is committed.
         ''' </summary>
         Private Function EntitiesForTrasactionOnly(ByVal Editor As Autodesk.AutoCAD.EditorInput.Editor, ByVal Trans As Autodesk.AutoCAD.DatabaseServices.Transaction, ByVal EntityList As List(Of Autodesk.AutoCAD.DatabaseServices.Entity)) As Integer
+            Dim LogOn As Boolean = True
+            Dim ProgressMeter As New Common.AutoCad.ProgressMeter
             Try
-                Dim LogOn As Boolean = True
-                Dim ProgressMeter As New Common.AutoCad.ProgressMeter
                 If LogOn Then
                     ProgressMeter.SetLimit(EntityList.Count)
                     ProgressMeter.Start("Entity 삭제")
@@ -175,10 +176,6 @@ Namespace Old
                     Entity.Erase()
                     cnt += 1
                 Next
-                If LogOn Then
-                    ProgressMeter.Stop()
-                    ProgressMeter.Dispose()
-                End If
                 Trans.Commit()
                 Common.AutoCad.Erase.ReclaimMemory(Editor, objIds)
                 Return cnt
@@ -186,6 +183,11 @@ Namespace Old
             Catch ex As Exception
                 Editor.WriteMessage(Chr(10) & "Entity 삭제 오류: " + ex.Message)
                 Return -1
+            Finally
+                If LogOn Then
+                    ProgressMeter.Stop()
+                    ProgressMeter.Dispose()
+                End If
             End Try
         End Function
 #Enable Warning BC42105 ' 모든 경로에서 값이 반환되는 것은 아닙니다.
