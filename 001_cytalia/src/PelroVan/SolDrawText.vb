@@ -161,7 +161,7 @@ Friend Class SolDrawText
         ' A plain number is parsed directly; anything else is cleaned and evaluated as an
         ' expression.
         If IsNumeric(_Text) Then
-            _TextValue = Decimal.Parse(_Text)
+            _TextValue = CDec(_Text)
         Else
             _TextValue = CDec(Sol.SolGlobal.gCalc.Evaluate(Prinevik.PrinevikGeneral.gfRemoveForCalc(_Text)))
         End If
