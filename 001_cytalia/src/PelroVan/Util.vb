@@ -330,7 +330,9 @@ Friend Class Util
                     g.FillRectangle(Brushes.Gray, nRect)
                     g.DrawRectangle(Pens.Black, nRect)
                     Dim str As String = Val.ToString()
-                    g.DrawString(str, New Font("굴림", 4), Brushes.White, sPoint)
+                    Using strFont As New Font("굴림", 4)
+                        g.DrawString(str, strFont, Brushes.White, sPoint)
+                    End Using
                 Else
                     g.FillRectangle(Brushes.Gray, nRect)
                     g.DrawRectangle(Pens.Black, nRect)
