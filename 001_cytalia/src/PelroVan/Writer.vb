@@ -296,8 +296,8 @@ Namespace PelroVan
                     Case TypeOf Entity Is BlockReference
                         Dim BlockRef As BlockReference = DirectCast(Entity, BlockReference)
                         If WriteBlock(TotalBytes, BlockRef) Then
+                            AddBlock(BlockRef.BlockTableRecord, BlockRef.Name)
                             If WorkLayerDict.ContainsKey(EntityLayer) Then
-                                AddBlock(BlockRef.BlockTableRecord, BlockRef.Name)
                                 Dim Points As yaong.Drawing.Point2D() = GetBlockReferencePoints(DirectCast(Entity, BlockReference))
                                 SolDrawItem = New SolDrawCount(BlockRef, Nothing, Points)
                             End If
