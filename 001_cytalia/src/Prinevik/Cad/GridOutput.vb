@@ -208,8 +208,8 @@ Namespace Prinevik.Cad
 
             Dim TotalCount As Integer
             With xlSheet
-                ' Unlike the other Excel variants, an empty SheetName is assigned here too.
-                .Name = SheetName
+                ' An empty or missing name keeps Excel's default sheet name.
+                If SheetName IsNot Nothing AndAlso SheetName.Length <> 0 Then .Name = SheetName
                 .Activate()
                 TotalCount = pfWriteExcel(xlSheet)
                 cytalia.Common.Excel.ReleaseObject(xlSheet, False)
@@ -471,6 +471,7 @@ Namespace Prinevik.Cad
             ' Seek needs a table-type recordset with an active index; entries are looked up by
             ' code in the 명칭 index.
             Dim UnitScreenSeq As Integer = 0 : VariantUnitsRS.Index = "명칭"
+            Try
             With _Grid
                 For cec As Integer = 0 To .SelectedRows - 1
                     Dim cel As Integer = .SelectedRow(cec)
@@ -509,10 +510,12 @@ Namespace Prinevik.Cad
                     End If
                 Next
             End With
+            Finally
             If VariantExpressionRS IsNot Nothing Then VariantExpressionRS.Close() : VariantExpressionRS = Nothing
             If VariantUnitsRS IsNot Nothing Then VariantUnitsRS.Close() : VariantUnitsRS = Nothing
             If VariantClassRS IsNot Nothing Then VariantClassRS.Close() : VariantClassRS = Nothing
             If db IsNot Nothing Then db.Close() : db = Nothing
+            End Try
             Return UnitScreenSeq
         End Function
 
@@ -540,6 +543,7 @@ Namespace Prinevik.Cad
             If PrinevikGeneral.gfIsThere(db.Properties, "FormulaEntryEditOption") = False Then db.Properties.Append(db.CreateProperty("FormulaEntryEditOption", Microsoft.Office.Interop.Access.Dao.DataTypeEnum.dbInteger, 2))
             Dim FormulaEntryEditOption As Integer = db.Properties("FormulaEntryEditOption").Value : Dim ColClass As Integer = Sol.SolGrid.gfGridCol(_Grid, "명칭") : Dim ColKey As Integer = Sol.SolGrid.gfGridCol(_Grid, "키")
             Dim UnitScreenSeq As Integer = 0
+            Try
             With _Grid
 
                 For r As Integer = 0 To .SelectedRows - 1
@@ -590,10 +594,12 @@ Namespace Prinevik.Cad
                     End With
                 Next
             End With
+            Finally
             If VariantExpressionRS IsNot Nothing Then VariantExpressionRS.Close() : VariantExpressionRS = Nothing
             If VariantUnitsRS IsNot Nothing Then VariantUnitsRS.Close() : VariantUnitsRS = Nothing
             If VariantClassRS IsNot Nothing Then VariantClassRS.Close() : VariantClassRS = Nothing
             If db IsNot Nothing Then db.Close() : db = Nothing
+            End Try
             Return UnitScreenSeq
         End Function
 
