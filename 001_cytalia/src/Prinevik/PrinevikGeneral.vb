@@ -465,16 +465,30 @@ Friend Module PrinevikGeneral
                             Exit Do
                     End Select
                 Loop
+                Dim CutN As Integer = pfCharCountInBytes(tmpSTR, CutC - i)
                 If Sb.Length = 0 Then
-                    Sb.Append(gfMidH(tmpSTR, 1, (CutC - i)))
+                    Sb.Append(tmpSTR.Substring(0, CutN))
                 Else
-                    Sb.Append(vbCrLf & gfMidH(tmpSTR, 1, (CutC - i)))
+                    Sb.Append(vbCrLf & tmpSTR.Substring(0, CutN))
                 End If
-                tmpSTR = gfMidH(tmpSTR, (CutC - i + 1), gfLenH(tmpSTR))
+                tmpSTR = tmpSTR.Substring(CutN)
             End If
         Loop
 
         Return Sb.ToString
+    End Function
+
+    Private Function pfCharCountInBytes(ByVal Target As String, ByVal ByteLen As Integer) As Integer
+        ' Number of whole characters whose EncodingKorean bytes fit in ByteLen, at least one.
+        Dim Count As Integer = 0
+        Dim Bytes As Integer = 0
+        Do While Count < Target.Length
+            Bytes += EncodingKorean.GetByteCount(Target.Substring(Count, 1))
+            If Bytes > ByteLen Then Exit Do
+            Count += 1
+        Loop
+        If Count = 0 AndAlso Target.Length > 0 Then Count = 1
+        Return Count
     End Function
 
     Public Function gfSanReSet(ByVal sSik As String) As String
@@ -783,10 +797,10 @@ Friend Module PrinevikGeneral
         Dim AllChk As Boolean = (FMName = "")
 
         Try
-            ' Closing a form removes it from OpenForms, which can break the enumeration. The
+            ' Closing a form removes it from OpenForms, so the first pass walks a copy. The
             ' second pass closes the forms the first one missed. When FMName is given, the form
             ' with that name stays open.
-            For Each Frm As Windows.Forms.Form In Windows.Forms.Application.OpenForms
+            For Each Frm As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().ToArray()
                 If AllChk Then
                     Frm.Close()
                 Else
@@ -896,9 +910,9 @@ Friend Module PrinevikGeneral
         Dim intPoint As Integer = Number.IndexOf(".")
 
         If intPoint > -1 Then
-            gfNumberView = String.Format("{0:#,0." & New String("0"c, Number.Length - intPoint - 1) & "}", Val(Number))
+            gfNumberView = String.Format("{0:#,0." & New String("0"c, Number.Length - intPoint - 1) & "}", Val(Number.Replace(",", "")))
         Else
-            gfNumberView = String.Format("{0:#,0}", Val(Number))
+            gfNumberView = String.Format("{0:#,0}", Val(Number.Replace(",", "")))
         End If
 
     End Function
