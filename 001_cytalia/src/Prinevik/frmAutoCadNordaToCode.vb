@@ -364,12 +364,15 @@ Public Class frmAutoCadNordaToCode
                         Try
                             ' 산출을 추가
                             Dim TmpSan As New cytalia.RalriLia.cNordatoTmpSan
-                            ' Errors from one drawing are swallowed so the remaining files still
+                            ' Errors from one drawing are reported so the remaining files still
                             ' run; any lines that drawing already wrote remain.
                             TmpSan.Run(False, _SubKind, _SubSanKind, _CodeMethod, acDoc, acDocDB)
                         Catch ex As System.Exception
                             ' a failure encountered, just skip that 
+                            MessageBox.Show(filname & vbCrLf & ex.Message, Me.Text)
                         End Try
+
+                        HostApplicationServices.WorkingDatabase = acWorkDb
 
                         ' 도면의 닫음
                         acDocDB.CloseInput(True)
@@ -523,9 +526,8 @@ Public Class frmAutoCadNordaToCode
                     ' A trailing numeric "(n)" sets the row quantity and is cut from the name;
                     ' anything else gives quantity 1. For "철근(3)", InStrRev gives 3 (1-based),
                     ' Substring(3, 1) is "3" and Substring(0, 2) is "철근". "철근(a)" keeps its full
-                    ' name with quantity 1. Every segment must be non-empty, because Chars(Length
-                    ' - 1) is read first.
-                    If KindSplit(i).Chars(KindSplit(i).Length - 1) = ")" Then
+                    ' name with quantity 1. An empty segment also gets quantity 1.
+                    If KindSplit(i).Length > 0 AndAlso KindSplit(i).Chars(KindSplit(i).Length - 1) = ")" Then
                         Dim P As Integer = InStrRev(KindSplit(i), "(")
                         If P > 0 Then
                             Dim Tmpchar As String = KindSplit(i).Substring(P, KindSplit(i).Length - P - 1)
@@ -541,7 +543,7 @@ Public Class frmAutoCadNordaToCode
 
                 For i As Integer = 0 To SanKindSplit.Length - 1
 
-                    If SanKindSplit(i).Chars(SanKindSplit(i).Length - 1) = ")" Then
+                    If SanKindSplit(i).Length > 0 AndAlso SanKindSplit(i).Chars(SanKindSplit(i).Length - 1) = ")" Then
                         Dim P As Integer = InStrRev(SanKindSplit(i), "(")
                         If P > 0 Then
                             Dim Tmpchar As String = SanKindSplit(i).Substring(P, SanKindSplit(i).Length - P - 1)
