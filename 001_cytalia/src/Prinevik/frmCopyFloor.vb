@@ -136,7 +136,7 @@ Public Class frmCopyFloor
     ''' <summary>
     ''' Rebuilds _ConfigText from the grid, so it must run after every load, edit, add or delete. A
     ''' row counts only when start and end are nonzero, end is at least start, and the tail is not
-    ''' empty; the lead may be empty.
+    ''' empty; the lead may be empty but must not contain "|".
     ''' </summary>
     Private Sub psCheckWork()
         With grdCopyList
@@ -147,6 +147,7 @@ Public Class frmCopyFloor
                 .RowData(row) = False
                 .TextMatrix(row, 5) = _NOTHING
                 Dim lead As String = .TextMatrix(row, 1).Trim.ToUpper
+                If lead.Contains("|") Then Continue For
                 ' Non-numeric text gives 0 and the row is skipped. A value beyond Int32 range
                 ' throws OverflowException.
                 Dim c1 As Integer = Convert.ToInt32(Val(.TextMatrix(row, 2).Trim))
