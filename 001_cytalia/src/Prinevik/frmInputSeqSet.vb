@@ -84,9 +84,9 @@ Public Class frmInputSeqSet
     ''' </summary>
     Private Sub LoadOption()
 
-        ' The default is 1. A stored value that CInt cannot convert throws inside the constructor.
-        txtStartNumber.Text = CInt(GetSetting("SOLNETAPI", Me.Name, START_NUMBER, "1"))
-        txtAddNumber.Text = CInt(GetSetting("SOLNETAPI", Me.Name, ADD_NUMBER, "1"))
+        ' The default is 1. A stored value that CLng cannot convert throws inside the constructor.
+        txtStartNumber.Text = CLng(GetSetting("SOLNETAPI", Me.Name, START_NUMBER, "1"))
+        txtAddNumber.Text = CLng(GetSetting("SOLNETAPI", Me.Name, ADD_NUMBER, "1"))
 
     End Sub
     ''' <summary>
@@ -94,8 +94,8 @@ Public Class frmInputSeqSet
     ''' </summary>
     Private Sub SaveOption()
 
-        Dim startNumber As Integer = Val(txtStartNumber.Text)
-        Dim AddNumber As Integer = Val(txtAddNumber.Text)
+        Dim startNumber As Long = Val(txtStartNumber.Text)
+        Dim AddNumber As Long = Val(txtAddNumber.Text)
 
         SaveSetting("SOLNETAPI", Me.Name, START_NUMBER, startNumber)
         SaveSetting("SOLNETAPI", Me.Name, ADD_NUMBER, AddNumber)
