@@ -144,6 +144,7 @@ Public Class frmQA196
     Else
       Me._LayerPerEntityListDict.Clear()
     End If
+    Me.grdList.Rows = Me.grdList.FixedRows
 
     Dim _InternalLayerDict As New Dictionary(Of String, Boolean)
     Dim _LayerPerEntityKeyList As New List(Of String)
@@ -219,7 +220,7 @@ Public Class frmQA196
       gsStatus(Me, "")
     End Try
 
-    ' With no groups, the grid is left as it was and is not rebuilt.
+    ' With no groups, the grid stays empty and is not rebuilt.
     If Me._LayerPerEntityListDict.Count = 0 Then Exit Sub
 
     gsStatus(Me, "로딩...")
@@ -493,6 +494,7 @@ Public Class frmQA196
 
           Me.grdList.TextMatrix(ListRow.Item(Idx), 4) = ChangeCount
           Me.grdList.TextMatrix(ListRow.Item(Idx), 1) = LayerName
+          Me.grdList.RowData(ListRow.Item(Idx)) = LayerPerEntityKey
           ' The count is read from the current key, which after line conversion is the polyline
           ' key on the numbered layer.
           Me.grdList.TextMatrix(ListRow.Item(Idx), 2) = EntityName & " (" & Me._LayerPerEntityListDict(LayerPerEntityKey).Count & ")"
@@ -511,9 +513,11 @@ Public Class frmQA196
         gsStatus(Me, "완료!")
 
       Catch ex As Exception
-        ' No Commit is reached on this path, so disposing the transaction abandons every change
-        ' made in the loop. The result column is cleared to match.
+        ' No Commit is reached on this path, so the transaction is aborted and every change
+        ' made in the loop is abandoned. The result column is cleared and the list reloaded to match.
         ClearResult()
+        Trans.Abort()
+        If Me._IsClose = False Then LoadGrid()
         gsStatus(Me, "오류! " & ex.Message)
         Admin.AutoCad.Editor.WriteMessageError(Editor, CaptionText, ex)
         ' Returning here leaves e.Bool unset and skips all follow-up steps.
