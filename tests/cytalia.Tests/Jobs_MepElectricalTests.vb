@@ -238,6 +238,7 @@ Public Class Jobs_MepElectricalTests
         Assert.Equal(4, g.Rows)
         g.TextMatrix(1, 2) = "65" : g.TextMatrix(3, 2) = "abc"
         ClickItem(f, "tsbRun")
+        Assert.Equal("-0050", g.TextMatrix(1, 1))
         g.TextMatrix(3, 2) = "" : g.TextMatrix(2, 2) = "80"
         ClickItem(f, "tsbRun")
         f.Close()

@@ -237,6 +237,7 @@ Namespace Prinevik
 					Me.grdList.Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDNone
 					' Opened for write so that new layers can be added during the loop.
 					Dim layerTable As LayerTable = tr.GetObject(Database.LayerTableId, OpenMode.ForWrite)
+					Dim changedRows As New Dictionary(Of Integer, String)()
 
 					Dim iTotal As Integer = Me.grdList.Rows - Me.grdList.FixedRows
 					Dim iCnt_ As Integer = Me.grdList.FixedRows - 1
@@ -286,9 +287,8 @@ Namespace Prinevik
 									' can be set to it.
 									cytalia.Admin.AutoCad.Layer.CreateLayer(tr, Database, layerTable, LayerName, iColor)
 									o.Layer = LayerName
-									' Shows the new layer in place of the old one.
-									Me.grdList.TextMatrix(i, 1) = LayerName
-									Me.grdList.TextMatrix(i, 3) = "1"
+									' The new layer is shown in place of the old one once the run commits.
+									changedRows(i) = LayerName
 
 									iCnt += 1
 								End If
@@ -299,6 +299,11 @@ Namespace Prinevik
 
 					' Committed only after every row succeeds, so a run is all or nothing.
 					tr.Commit()
+
+					For Each kv In changedRows
+						Me.grdList.TextMatrix(kv.Key, 1) = kv.Value
+						Me.grdList.TextMatrix(kv.Key, 3) = "1"
+					Next
 
 					Editor.UpdateScreen()
 
