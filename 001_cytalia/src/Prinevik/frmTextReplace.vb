@@ -353,7 +353,7 @@ Public Class frmTextReplace
                     Me.grdEdit.TextMatrix(RowIndex2, 1) = S
                     Me.grdEdit.TextMatrix(RowIndex2, 2) = S
                 Next
-                For I As Integer = 1 To Me.grdList.Cols - 1
+                For I As Integer = 1 To Me.grdEdit.Cols - 1
                     Me.grdEdit.AutoSizeCols(I)
                 Next
                 Me.SetFormulaValue()
@@ -386,7 +386,7 @@ Public Class frmTextReplace
         Using ed.Document.LockDocument()
             Using tr As Transaction = ed.Document.Database.TransactionManager.StartTransaction()
                 Try
-                    Dim ChangedTexts As New List(Of _TextForReplace)
+                    Dim ChangedTexts As New Dictionary(Of _TextForReplace, String)
                     For RowIndex As Integer = 1 To Me.grdList.Rows - 1
                         For ColIndex As Integer = 1 To Me.grdList.Cols - 1
                             If Me.grdList.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpData, RowIndex, ColIndex) Is Nothing = False Then
@@ -394,24 +394,26 @@ Public Class frmTextReplace
                                 Dim TextForReplace As _TextForReplace = Me._TextList(TextIndex)
                                 Dim Text As String = Me.grdList.TextMatrix(RowIndex, ColIndex)
                                 ' Only cells whose text differs from the last saved text are
-                                ' written. ChangeText records the new text, so saving again writes
-                                ' nothing new.
+                                ' written. After a successful commit ChangeText records the new
+                                ' text, so saving again writes nothing new.
                                 If TextForReplace.TextString <> Text Then
-                                    TextForReplace.ChangeText(Text)
-                                    ChangedTexts.Add(TextForReplace)
+                                    ChangedTexts.Add(TextForReplace, Text)
                                 End If
                             End If
                         Next
                     Next
                     Dim Count As Integer
-                    For Each Text As _TextForReplace In ChangedTexts
-                        Dim DBText As DBText = tr.GetObject(Text.ObjectId, OpenMode.ForWrite)
-                        DBText.TextString = Text.TextString
+                    For Each Text As KeyValuePair(Of _TextForReplace, String) In ChangedTexts
+                        Dim DBText As DBText = tr.GetObject(Text.Key.ObjectId, OpenMode.ForWrite)
+                        DBText.TextString = Text.Value
                         Count += 1
                     Next
                     ' If any write throws, Commit is never reached and disposing the transaction
                     ' drops every change, so no text is partly saved.
                     tr.Commit()
+                    For Each Text As KeyValuePair(Of _TextForReplace, String) In ChangedTexts
+                        Text.Key.ChangeText(Text.Value)
+                    Next
                     ed.WriteMessage(Constants.vbLf & _WorkName & " 완료! (" & Count.ToString & " 개)" & ei)
                     Return True
                 Catch ex As System.Exception
