@@ -41,6 +41,7 @@ Partial Public Class frmVarDic
 					_ListRS.Seek("=", sPastName)
 					If _ListRS.NoMatch Then
 						lKey = -1
+						Dim bStored As Boolean = False
 						Try
 							_ListRS.AddNew()
 							_ListRS.Fields("분류키").Value = lClassKey
@@ -50,16 +51,19 @@ Partial Public Class frmVarDic
 							_ListRS.Fields("명칭").Value = sPastName
 							_ListRS.Fields("화면순서").Value = 0
 							_ListRS.Update()
+							bStored = True
+							lRow += 1
 
 							psPaste_List_Var(sSourceKey, lKey)
 							psPaste_List_Formula(sSourceKey, lKey)
 
-							lRow += 1
-
 						Catch ex As Exception
 							' A failed insert skips AddItem, so only stored records get a grid row
 							' and are counted.
-							Continue For
+							If Not bStored Then
+								Continue For
+							End If
+							MsgBox(ex.Message)
 						End Try
 
 						' The tab-separated values must follow the grid's column order: class key,
@@ -114,6 +118,7 @@ Partial Public Class frmVarDic
 					_ListRS.Seek("=", sPastName)
 					If _ListRS.NoMatch Then
 						Dim lKey As Integer = -1
+						Dim bStored As Boolean = False
 						Try
 							_ListRS.AddNew()
 							_ListRS.Fields("분류키").Value = lClassKey
@@ -121,13 +126,17 @@ Partial Public Class frmVarDic
 							_ListRS.Fields("명칭").Value = sPastName
 							_ListRS.Fields("화면순서").Value = 0
 							_ListRS.Update()
+							bStored = True
+							lRow += 1
 
 							psPaste_List_Var(sSourceKey, lKey)
 							psPaste_List_Formula(sSourceKey, lKey)
 
-							lRow += 1
 						Catch ex As Exception
-							Continue For
+							If Not bStored Then
+								Continue For
+							End If
+							MsgBox(ex.Message)
 						End Try
 
 						.AddItem(lClassKey & vbTab & lKey & vbTab & sPastName & vbTab & "0", lFixedRow)
