@@ -287,7 +287,10 @@ Partial Public Class frmVarDic
 
 		' If the lock file can be deleted, no process holds it, so it is treated as stale; if
 		' deletion fails the file counts as in use and the open stops before the current
-		' dictionary is closed.
+		' dictionary is closed, unless that dictionary is the one being reopened.
+		If _Opened AndAlso String.Equals(IO.Path.GetFullPath(sFile), IO.Path.GetFullPath(_DBName), StringComparison.OrdinalIgnoreCase) Then
+			psCloseDB()
+		End If
 		If IO.File.Exists(sLdbName$) Then
 			Try
 				IO.File.Delete(sLdbName$)
