@@ -152,6 +152,7 @@ Namespace PrinevikCAD
                     Dim preChangeText As String = textEnt.TextString
                     textEnt.TextString = preText
                     tr.Commit()
+                    tr.Dispose()
 
                     ed.WriteMessage(vbLf & cn & " (" & preChangeText & " -> " & preText & ")" & vbLf)
                     ' A fresh transaction is opened after every commit, and the Finally block
