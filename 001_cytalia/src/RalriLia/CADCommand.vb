@@ -46,7 +46,7 @@ Public Class cQa96
                 For Each tSelectedObject As acaEd.SelectedObject In oUserSelectText
                     cADObjectID = tSelectedObject.ObjectId
 
-                    Dim cADDBText As acaDb.DBText = cADTrans.GetObject(cADObjectID, acaDb.OpenMode.ForWrite)
+                    Dim cADDBText As acaDb.DBText = cADTrans.GetObject(cADObjectID, acaDb.OpenMode.ForRead)
                     cADDBText.UpgradeOpen()
                     cADDBText.Erase()
                     nDeleteCount += 1
