@@ -83,9 +83,9 @@ Namespace RalriLia.CadMenu
         ''' </summary>
         Private Shared Function ReadConfigDatabase() As String
             Dim DBName As String = gAppPath & "\qamenuset.mdb"
-            Dim RS As DAO.Recordset
+            Dim RS As DAO.Recordset = Nothing
             Dim SQL As String
-            Dim myDB As DAO.Database
+            Dim myDB As DAO.Database = Nothing
             Dim TabRows As Object(,) = Nothing
 
             If Not Exists(DBName) Then Return ""
@@ -140,7 +140,8 @@ Namespace RalriLia.CadMenu
 
                     If Common.Database.MDB.NoRecord(RS) Then
                         RS.Close()  'recordset 닫기
-                        Exit For
+                        RS = Nothing
+                        Continue For
                     End If
 
                     RS.MoveLast(0)  '마지막 레코드로 포인트 이동
@@ -182,6 +183,14 @@ Namespace RalriLia.CadMenu
 
                 Return Line.ToString
             Catch
+                Try
+                    If RS IsNot Nothing Then RS.Close()
+                Catch
+                End Try
+                Try
+                    If myDB IsNot Nothing Then myDB.Close()
+                Catch
+                End Try
                 Return ""
             End Try
         End Function
@@ -635,6 +644,9 @@ Namespace RalriLia.CadMenu
                 G_Y = MaxBottom + Y0
             Next
 
+            G.Dispose()
+            Button.Dispose()
+
             Return TabUC
         End Function
 
@@ -655,7 +667,7 @@ Namespace RalriLia.CadMenu
 
         Private Shared Sub ListView_ItemSelectionChanged(sender As Object, e As ListViewItemSelectionChangedEventArgs)
             ' tc.Tag holds the selected command for the Run button.
-            _QaUserControl.tc.Tag = e.Item.Text
+            _QaUserControl.tc.Tag = If(e.IsSelected, e.Item.Text, "")
             DisplayDescription(e.Item.Text, e.Item.SubItems(1).Text, CStr(e.Item.Tag))
         End Sub
 
