@@ -371,6 +371,15 @@ Public Class Jobs_MepElectricalTests
     End Sub
 
     <Fact>
+    Public Sub J107_Duct_from_a_preselection_holding_a_line()
+        Dim r As New HostRun("LWPOLYLINE handle=A1 layer=0 pts=0,0;3000,0", "LINE handle=A2 layer=0 start=0,1000 end=3000,1000",
+                             "TEXT handle=F1 layer=0 pos=0,500 height=100 text=600x400")
+        Dim out = r.Run(":select all", "qa282", "*cancel*")
+        Assert.Contains("덕트 그리기 완료 (덕트 1 개, 덕트기구 0 개)", out)
+        Assert.Equal({"-0001|0,0;3000,0", "0|0,1000-3000,1000"}, {Shapes(r)("A1"), Shapes(r)("A2")})
+    End Sub
+
+    <Fact>
     Public Sub J108_Riser_diagram_from_a_level_table()
         Dim lines As New List(Of String) From {"LAYER name=-0020 color=2"}
         For y = 0 To 1500 Step 500

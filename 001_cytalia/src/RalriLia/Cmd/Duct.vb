@@ -195,9 +195,9 @@ Namespace RalriLia.Cmd
 
                                 DeviceSymbolCount += 1 ' 덕트기구 수
 
-                            ElseIf TypeOf Entity IsNot DBText Then
+                            ElseIf TypeOf Entity Is Polyline Then
 
-                                ' Anything that is neither a block nor a text is cast to Polyline.
+                                ' Only lightweight polylines are drawn; other entities are skipped.
                                 ' The prompt filter admits only LWPolyline besides blocks and
                                 ' text.
                                 Dim Polyline As Polyline = Entity
