@@ -599,6 +599,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 _dir = (value - _base).GetNormal()
             End Set
         End Property
+        Public ReadOnly Property UnitDir As Vector3d
+            Get
+                Return _dir
+            End Get
+        End Property
         Public Overrides ReadOnly Property GeometricExtents As Extents3d
             Get
                 Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.InvalidExtents)

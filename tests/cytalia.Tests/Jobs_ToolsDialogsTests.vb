@@ -112,7 +112,7 @@ Public Class Jobs_ToolsDialogsTests
         r.Run("qa324", "h A2 A3", "qa325", "h A2", "qa326", "h A3", "qa326", "")
         Assert.Equal({"-0004 200,25 300,25", "-0004 0,20 60,20", "-0005 250,50 250,0", "-0004 0,20 60,20", "-0005 30,40 30,0"},
                      r.Entities().OfType(Of Line)().Select(Function(l) $"{l.Layer} {l.StartPoint.X},{l.StartPoint.Y} {l.EndPoint.X},{l.EndPoint.Y}"))
-        Dim out = r.Run("qa383", "0,1000", "3", "100,1000", "12345", "100,1100", "")
+        Dim out = r.Run("qa383", "0,1000", "3", "100,1000", "12345", "3.5", "100,1100", "")
         Assert.Contains("현재 도면층은 '-0003' 입니다", out)
         Assert.Contains("선 그리기 - 번호 레이어 범위 초과!", out)
         Assert.Equal(2, r.Entities().OfType(Of Line)().Count(Function(l) l.StartPoint.Y >= 1000))

@@ -53,7 +53,8 @@ Namespace RalriLia
                             Exit Sub
                         End If
                         If IsNumeric(strResult) = True Then
-                            Dim intReslt As Integer = Integer.Parse(strResult)
+                            Dim intReslt As Integer
+                            If Not Integer.TryParse(strResult, intReslt) Then intReslt = -1
                             ' Only 0 to 9999 is accepted. Any other number leaves the layer
                             ' unchanged.
                             If intReslt > -1 AndAlso intReslt < 10000 Then
@@ -353,7 +354,7 @@ Namespace RalriLia
             Dim Plane As Plane = OtherEntity.GetPlane
             For Each CurrentExtendLine As _ExtendLine In ExtendLineArray
                 ' ExtendBoth turns the ray into an unbounded line, so points behind its base come
-                ' back too. The angle test below keeps only those ahead of it.
+                ' back too. The direction test below keeps only those ahead of it.
                 CurrentExtendLine.Ray.IntersectWith(OtherEntity, Intersect.ExtendBoth, Plane, PointList, IntPtr.Zero, IntPtr.Zero)
                 ' Double.MaxValue means no point ahead was found yet. If it is still there after
                 ' the loop, that end is left as it is.
@@ -362,11 +363,9 @@ Namespace RalriLia
                 For Each ObjectPoint As Point3d In PointList
                     Dim TargetPoint As Point3d = CurrentExtendLine.Ray.BasePoint
                     Dim TargetPoint2 As Point3d = ObjectPoint
-                    Dim PointAngle As Double = GetAngleInt(TargetPoint, TargetPoint2)
-                    ' A point counts as ahead only when its rounded angle from the base equals the
-                    ' ray's own rounded angle. Rounding to whole units absorbs small
-                    ' floating-point noise.
-                    If CurrentExtendLine.Angle = PointAngle Then
+                    ' A point counts as ahead only when it lies in the ray's direction from the
+                    ' base, so small floating-point noise does not matter.
+                    If CurrentExtendLine.Ray.UnitDir.DotProduct(TargetPoint.GetVectorTo(TargetPoint2)) > 0 Then
                         Dim Length As Double = Common.AutoCad.Geometry.GetLineLength2d(TargetPoint, TargetPoint2)
                         If Length < MinLength Then
                             MinLength = Length
@@ -380,7 +379,7 @@ Namespace RalriLia
                     ' never shortened. For a line from (0,0) to (10,0) and a vertical line at
                     ' x=15: the behind ray from (0,0) finds (15,0) at distance 15 > 10, so
                     ' EndPoint moves to (15,0). The front ray from (10,0) points the other way, so
-                    ' that point fails the angle test.
+                    ' that point fails the direction test.
                     If CurrentExtendLine.Length < MinLength Then
                         EditLine(Entity, CurrentExtendLine, MinPoint)
                     End If
@@ -388,6 +387,7 @@ Namespace RalriLia
                 ' IntersectWith appends to the collection, so it is emptied before the next end is
                 ' tested.
                 PointList.Clear()
+                CurrentExtendLine.Ray.Dispose()
             Next
         End Sub
         ''' <summary>
