@@ -1009,6 +1009,8 @@ Namespace RalriLia
                     Catch ex As Exception
                     End Try
                 Next
+                ProgressMeter.Stop()
+                ProgressMeter.Dispose()
 
                 ' The commit comes before ReclaimMemory, which is given every erased text id.
                 Trans.Commit()
@@ -1253,7 +1255,7 @@ Namespace RalriLia
         End Sub
 
         ''' <summary>
-        ''' Same work as RunOfEntry with a selection, but with no Try block, so an exception reaches
+        ''' Same work as RunOfEntry with a selection, but with no Catch, so an exception reaches
         ''' the caller and the commit is skipped.
         ''' </summary>
         Public Sub RunOfEntry1(CommandClassName As String, Sels As SelectionSet)
@@ -1261,6 +1263,7 @@ Namespace RalriLia
             Dim CommandName As String = RalriLiaGlobal.gQACommands.GetCommandText(CommandClassName)
             Dim CadDB As Database = Editor.Document.Database
             Dim Trans As Transaction = CadDB.TransactionManager.StartTransaction()
+            Try
             Dim EntityList As New List(Of Entity)
             Dim IntersectLineList As New List(Of Entity)
             Dim RefBlockList As New List(Of Entity)
@@ -1352,7 +1355,10 @@ Namespace RalriLia
 
             Trans.Commit()
             ResultMessage = vbLf & CommandName & " 완료! (" & WriteCnt & " 개)"
+            Editor.WriteMessage(ResultMessage)
+            Finally
             Trans.Dispose()
+            End Try
         End Sub
 
     End Class
