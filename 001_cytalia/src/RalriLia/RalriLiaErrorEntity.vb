@@ -381,7 +381,7 @@ Public Class cQad
         End If
       End If
     End Using
-    db.Dispose()
+    db = Nothing
     ed = Nothing
 
     Application.ShowModelessDialog(New frmVarDic With {.FindListName = Name})
