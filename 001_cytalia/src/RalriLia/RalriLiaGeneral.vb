@@ -136,7 +136,7 @@ Module RalriLiaGeneral
     ''' </summary>
     Public Function gfIsPipeText(Text As String) As Boolean
         If Text.Length < 2 Then Return False
-        If "C-,D-,E-,H-,K-,M-,R-,S-,T-,U-,Y-,X-".Contains(Text.Substring(0, 1)) AndAlso Text.Substring(1, 1) = "-" Then
+        If "C-,D-,E-,H-,K-,M-,R-,S-,T-,U-,Y-,X-".Contains(Text.Substring(0, 2)) AndAlso Text.Substring(1, 1) = "-" Then
             Return True
         Else
             Return False
