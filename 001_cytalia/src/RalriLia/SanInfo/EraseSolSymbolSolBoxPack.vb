@@ -30,15 +30,17 @@ Friend Class EraseSolSymbolSolBoxPack
 
 
             Dim IDC As New ObjectIdCollection
-            For Each Entity As Entity In EntityList
+            Try
+                For Each Entity As Entity In EntityList
 
-                If Marking = True Then Meter.MeterProgress()
+                    If Marking = True Then Meter.MeterProgress()
 
-                ' UpgradeOpen switches the entity to write access, which Erase needs.
-                IDC.Add(Entity.ObjectId) : Entity.UpgradeOpen() : Entity.Erase() : nEntity += 1
-            Next
-
-            If Marking = True Then Meter.Stop() : Meter.Dispose()
+                    ' UpgradeOpen switches the entity to write access, which Erase needs.
+                    IDC.Add(Entity.ObjectId) : Entity.UpgradeOpen() : Entity.Erase() : nEntity += 1
+                Next
+            Finally
+                If Marking = True Then Meter.Stop() : Meter.Dispose()
+            End Try
             ' Commit runs before ReclaimMemory, so the erasures are final before the collected IDs
             ' are passed on. If anything throws before Commit, the caller's Dispose aborts the
             ' transaction and none of the erasures are kept.
@@ -66,14 +68,16 @@ Friend Class EraseSolSymbolSolBoxPack
 
 
             Dim IDC As New ObjectIdCollection
-            For Each Entity As Entity In EntityList
+            Try
+                For Each Entity As Entity In EntityList
 
-                If Marking = True Then Meter.MeterProgress()
+                    If Marking = True Then Meter.MeterProgress()
 
-                IDC.Add(Entity.ObjectId) : Entity.UpgradeOpen() : Entity.Erase() : nEntity += 1
-            Next
-
-            If Marking = True Then Meter.Stop() : Meter.Dispose()
+                    IDC.Add(Entity.ObjectId) : Entity.UpgradeOpen() : Entity.Erase() : nEntity += 1
+                Next
+            Finally
+                If Marking = True Then Meter.Stop() : Meter.Dispose()
+            End Try
             Trans.Commit() : Common.AutoCad.Erase.ReclaimMemory(Editor, IDC)
 
         Catch ex As Exception
@@ -129,6 +133,7 @@ Friend Class EraseSolSymbolSolBoxPack
             ' With no areas, or nothing found, the count is 0 and the transaction is still
             ' committed.
             nEntity = EntitiesForTransactionOnly(pEditor, pTransaction, EntityList)
+            If nEntity < 0 Then Return False
             pEditor.WriteMessage(vbLf + CommandDescription + " 완료! (Entity " + nEntity.ToString() + " 개)")
             Return True
         Catch ex As Exception
@@ -157,6 +162,7 @@ Friend Class EraseSolSymbolSolBoxPack
             Dim EntityList As List(Of Entity) = pSelect.GetSolBoxPackList(pEditor, pTransaction, WorkArea)
 
             nEntity = EntitiesForTransactionOnly(pEditor, pTransaction, EntityList)
+            If nEntity < 0 Then Return False
             pEditor.WriteMessage(vbLf + CommandDescription + " 완료! (Entity " + nEntity.ToString() + " 개)")
             Return True
         Catch ex As Exception
@@ -205,6 +211,7 @@ Friend Class EraseSolSymbolSolBoxPack
             Loop_Meter.Stop() : Loop_Meter.Dispose()
 
             nEntity = EntitiesForTransactionOnly(pEditor, pTransaction, EntityList)
+            If nEntity < 0 Then Return False
             pEditor.WriteMessage(vbLf + CommandDescription + " 완료! (Entity " + nEntity.ToString() + " 개)")
             Return True
         Catch ex As Exception
@@ -240,6 +247,7 @@ Friend Class EraseSolSymbolSolBoxPack
             Dim EntityList As List(Of DBText) = pSelect.GetSolSymbolList(pEditor, pTransaction, WorkArea, Nothing)
 
             nEntity = EntitiesForTransactionOnly(pEditor, pTransaction, EntityList)
+            If nEntity < 0 Then Return False
             pEditor.WriteMessage(vbLf + CommandDescription + " 완료! (부호 " + nEntity.ToString() + " 개)")
             Return True
         Catch ex As Exception
@@ -269,6 +277,7 @@ Friend Class EraseSolSymbolSolBoxPack
             Dim EntityList As List(Of Entity) = pSelect.GetSolSymbolList(pEditor, pTransaction, "P*", pWorkArea)
 
             nEntity = EntitiesForTransactionOnly(pEditor, pTransaction, EntityList)
+            If nEntity < 0 Then Return False
             pEditor.WriteMessage(vbLf + CommandDescription + " 완료! (부호 " + nEntity.ToString() + " 개)")
             Return True
         Catch ex As Exception
@@ -299,6 +308,7 @@ Friend Class EraseSolSymbolSolBoxPack
             Dim EntityList As List(Of Entity) = pSelect.GetSolSymbolList(pEditor, pTransaction, "L*", pWorkArea)
 
             nEntity = EntitiesForTransactionOnly(pEditor, pTransaction, EntityList)
+            If nEntity < 0 Then Return False
             pEditor.WriteMessage(vbLf + CommandDescription + " 완료! (부호 " + nEntity.ToString() + " 개)")
             Return True
         Catch ex As Exception
