@@ -264,7 +264,7 @@ Partial Friend Class cCmd_MakeSanBlock
                                 End If
                                 vy = vy - fontHeight
 
-                                If ((r.Var & ":" & r.Formula).Trim.Length > 0) Then
+                                If ((r.Var & r.Formula).Trim.Length > 0) Then
                                     Dim ent As New DBText()
                                     ent.TextString = r.Var & ":" & r.Formula
                                     ent.Layer = "!솔박스"

@@ -111,7 +111,7 @@ Partial Friend Class WriteSolBoxPack
 
                         TextY -= _TextHeightNordaTo
 
-                        If (AddVar.Var + ":" + AddVar.Formula).Trim.Length > 0 Then
+                        If (AddVar.Var + AddVar.Formula).Trim.Length > 0 Then
 
                             Dim T As New DBText()
                             T.TextString = AddVar.Var + ":" + AddVar.Formula
