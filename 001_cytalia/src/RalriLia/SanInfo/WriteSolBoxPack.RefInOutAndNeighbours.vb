@@ -126,6 +126,7 @@ Partial Friend Class WriteSolBoxPack
                     ' gives 0 and one at 45 gives 45. Ties keep the one found first because the
                     ' test is strict.
                     Dim tDifferenceAngle As Double = Math.Abs(tGirderAngle - tTempGirder.Angle) Mod 180.0
+                    tDifferenceAngle = Math.Min(tDifferenceAngle, 180.0 - tDifferenceAngle)
                     If tDifferenceAngle < InLeftAngle Then
                         InLeftAngle = tDifferenceAngle
                         tLeftGirder = Idx
@@ -160,6 +161,7 @@ Partial Friend Class WriteSolBoxPack
                 If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tPointRightMin, tPointRightMax, tGirder.MinPoint) = False AndAlso RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tPointRightMin, tPointRightMax, tGirder.MaxPoint) = False Then
                     Dim tTempGirder As _Girder = _ItemList(Idx)
                     Dim tDifferenceAngle As Double = Math.Abs(tGirderAngle - tTempGirder.Angle) Mod 180.0
+                    tDifferenceAngle = Math.Min(tDifferenceAngle, 180.0 - tDifferenceAngle)
                     If tDifferenceAngle < InRightAngle Then
                         InRightAngle = tDifferenceAngle
                         tRightGirder = Idx
@@ -193,6 +195,7 @@ Partial Friend Class WriteSolBoxPack
                 If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tPointLeftMin, tPointLeftMax, tWall.MinPoint) = False AndAlso RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tPointLeftMin, tPointLeftMax, tWall.MaxPoint) = False Then
                     Dim tTempWall As _Wall = _ItemList(Idx)
                     Dim tDifferenceAngle As Double = Math.Abs(tGirderAngle - tTempWall.Angle) Mod 180.0
+                    tDifferenceAngle = Math.Min(tDifferenceAngle, 180.0 - tDifferenceAngle)
                     If tDifferenceAngle < InLeftAngle Then
                         InLeftAngle = tDifferenceAngle
                         tLeftWall = Idx
@@ -219,6 +222,7 @@ Partial Friend Class WriteSolBoxPack
                 If RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tPointRightMin, tPointRightMax, tWall.MinPoint) = False AndAlso RalriLia.RalriLiaGeometry.gfIsContainBoxPoint(tPointRightMin, tPointRightMax, tWall.MaxPoint) = False Then
                     Dim tTempWall As _Wall = _ItemList(Idx)
                     Dim tDifferenceAngle As Double = Math.Abs(tGirderAngle - tTempWall.Angle) Mod 180.0
+                    tDifferenceAngle = Math.Min(tDifferenceAngle, 180.0 - tDifferenceAngle)
                     If tDifferenceAngle < InRightAngle Then
                         InRightAngle = tDifferenceAngle
                         tRightWall = Idx
