@@ -65,9 +65,9 @@ Partial Friend Class WriteSolBoxPack
                     Else
                         Continue For
                     End If
-                    ' A wMinValue of 0 marks that nothing has been chosen yet; after that, a lower
+                    ' A wIndex of -1 marks that nothing has been chosen yet; after that, a lower
                     ' score replaces the current pick.
-                    If wMinValue = 0 Then
+                    If wIndex = -1 Then
                         wMinValue = wComValue
                         wIndex = wRefIndex
                     Else
@@ -102,7 +102,7 @@ Partial Friend Class WriteSolBoxPack
                     Else
                         Continue For
                     End If
-                    If wMinValue = 0 Then
+                    If wIndex = -1 Then
                         wMinValue = wComValue
                         wIndex = wRefIndex
                     Else
@@ -144,7 +144,7 @@ Partial Friend Class WriteSolBoxPack
                     Else
                         Continue For
                     End If
-                    If wMinValue = 0 Then
+                    If wIndex = -1 Then
                         wMinValue = wComValue
                         wIndex = wRefIndex
                     Else
@@ -179,7 +179,7 @@ Partial Friend Class WriteSolBoxPack
                     Else
                         Continue For
                     End If
-                    If wMinValue = 0 Then
+                    If wIndex = -1 Then
                         wMinValue = wComValue
                         wIndex = wRefIndex
                     Else
