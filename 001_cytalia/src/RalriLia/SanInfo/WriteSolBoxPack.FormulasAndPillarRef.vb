@@ -207,10 +207,10 @@ Namespace RalriLia.SanInfo
 
             For Each NowIndex As Integer In _ItemIndexList
                 NowStruct = _ItemList(NowIndex)
-                ' A missing table ends the whole pass, not just this item, so the items after it
-                ' keep their previous formula lists and widths.
+                ' A missing table skips only this item, which keeps its previous formula list and
+                ' widths.
                 If _VarMaster.VarDicListHash.ContainsKey(NowStruct.Text) = False Then
-                    Exit Sub
+                    Continue For
                 End If
                 NowVarList = _VarMaster.VarDicList(_VarMaster.VarDicListHash(NowStruct.Text))
 
