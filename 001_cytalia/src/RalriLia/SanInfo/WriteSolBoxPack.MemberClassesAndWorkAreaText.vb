@@ -554,9 +554,9 @@ Partial Class WriteSolBoxPack
 
         For Each SS_Item As Autodesk.AutoCAD.EditorInput.SelectedObject In SelectionSet
             ' _Trans must already hold an open transaction when this runs. Every selected object
-            ' is opened ForWrite, so the drawing has to allow write access even though this method
-            ' only reads the objects and sorts them into lists.
-            Dim dbObject As Object = _Trans.GetObject(SS_Item.ObjectId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
+            ' is opened ForRead, because this method only reads the objects and sorts them into
+            ' lists.
+            Dim dbObject As Object = _Trans.GetObject(SS_Item.ObjectId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
             Dim Entiry As Autodesk.AutoCAD.DatabaseServices.Entity
             Entiry = dbObject
             Dim sLayerName As String = Entiry.Layer
