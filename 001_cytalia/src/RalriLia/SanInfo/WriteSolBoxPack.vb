@@ -150,9 +150,13 @@ Namespace RalriLia.SanInfo
 
             Dim SanDicFileName As String = RalriLia.mRalriLiaAutoCAD.gfGetSanDicFile()
             ' An empty dictionary path returns False here without opening the dictionary.
-            If (SanDicFileName.Length = 0) Then Return False
+            If (SanDicFileName.Length = 0) Then
+                CloseMasterDB()
+                Return False
+            End If
             Try
                 If (SolDatabase.gfUpgradeSanEntryDicDB(SanDicFileName) = False) Then
+                    CloseMasterDB()
                     Return False
                 End If
                 _SanDicDB = MDB.DaoDBEngine.OpenDatabase(SanDicFileName)
@@ -168,6 +172,7 @@ Namespace RalriLia.SanInfo
                     _SanDicDB = Nothing
                 End If
                 MessageBox.Show(ex.Message, "산출사전 열기!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                CloseMasterDB()
                 Return False
             End Try
 
@@ -211,10 +216,11 @@ Namespace RalriLia.SanInfo
             ' One transaction spans every area and is committed only after the loop. An exception
             ' in any area skips Commit, and Dispose in Finally then aborts the writes of all
             ' areas.
+            Dim pm As ProgressMeter = Nothing
             _Trans = _CadDB.TransactionManager.StartTransaction
             Try
 
-                Dim pm As New ProgressMeter
+                pm = New ProgressMeter
                 pm.SetLimit(WorkAreas.Length)
                 pm.Start(Sub_SapName)
 
@@ -291,11 +297,17 @@ Namespace RalriLia.SanInfo
 
                 pm.Stop()
                 pm.Dispose()
+                pm = Nothing
                 _Trans.Commit()
                 ' The count is the sum of what RunWorkArea returned for each processed area.
                 _Editor.WriteMessage(vbLf & Sub_SapName & " (" & WorkCount & " 개)")
                 Return True
             Catch ex As Exception
+                If (pm IsNot Nothing) Then
+                    pm.Stop()
+                    pm.Dispose()
+                    pm = Nothing
+                End If
 
                 _Editor.WriteMessage(vbLf & Sub_SapName & " 오류! " & ex.Message)
                 Return False
@@ -328,6 +340,25 @@ Namespace RalriLia.SanInfo
                 _Trans.Dispose()
             End Try
         End Function
+
+        Private Sub CloseMasterDB()
+            If (_ForRS IsNot Nothing) Then
+                _ForRS.Close()
+                _ForRS = Nothing
+            End If
+            If (_VarRS IsNot Nothing) Then
+                _VarRS.Close()
+                _VarRS = Nothing
+            End If
+            If (_ListRS IsNot Nothing) Then
+                _ListRS.Close()
+                _ListRS = Nothing
+            End If
+            If (_DB IsNot Nothing) Then
+                _DB.Close()
+                _DB = Nothing
+            End If
+        End Sub
 
         ''' <summary>
         ''' True builds new containers for an area; False empties them and drops _VarMaster.
