@@ -133,10 +133,16 @@ Namespace RalriLia.SanInfo
             End Try
 
             Dim sanDicFile As String = gfGetSanDicFile()
-            If sanDicFile.Length = 0 Then Return -1
+            If sanDicFile.Length = 0 Then
+                CloseVarDB()
+                Return -1
+            End If
 
             Try
-                If Not Sol.SolDatabase.gfUpgradeSanEntryDicDB(sanDicFile) Then Return -1
+                If Not Sol.SolDatabase.gfUpgradeSanEntryDicDB(sanDicFile) Then
+                    CloseVarDB()
+                    Return -1
+                End If
 
                 _SanDicDB = Common.Database.MDB.DaoDBEngine.OpenDatabase(sanDicFile)
                 _SanDicRS = _SanDicDB.OpenRecordset("사전")
@@ -151,6 +157,8 @@ Namespace RalriLia.SanInfo
                     _SanDicDB.Close()
                     _SanDicDB = Nothing
                 End If
+
+                CloseVarDB()
 
                 MessageBox.Show(ex.Message, msgHead, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return -1
@@ -266,6 +274,28 @@ Namespace RalriLia.SanInfo
                 _Trans.Dispose()
             End Try
         End Function
+
+        Private Sub CloseVarDB()
+            If _ForRS IsNot Nothing Then
+                _ForRS.Close()
+                _ForRS = Nothing
+            End If
+
+            If _VarRS IsNot Nothing Then
+                _VarRS.Close()
+                _VarRS = Nothing
+            End If
+
+            If _ListRS IsNot Nothing Then
+                _ListRS.Close()
+                _ListRS = Nothing
+            End If
+
+            If _VarDB IsNot Nothing Then
+                _VarDB.Close()
+                _VarDB = Nothing
+            End If
+        End Sub
 
         Private Function GetWorkAreaInSymbol(Editor As Editor, WorkArea As SolAreaBox) As List(Of DBText)
             Dim sym As New List(Of DBText)
