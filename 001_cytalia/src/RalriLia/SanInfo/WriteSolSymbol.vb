@@ -66,6 +66,7 @@ Namespace RalriLia.SanInfo
                 ProgressMeter.SetLimit(WorkAreas.Length)
                 ProgressMeter.Start(CommandDescriptionName)
                 Dim RunCount As Integer = 0
+                Try
                 For Each WorkArea In WorkAreas
                     ProgressMeter.MeterProgress()
                     ''작업영역내 객체를 가져온다.
@@ -75,8 +76,10 @@ Namespace RalriLia.SanInfo
                     If Entities.Count = 0 Then Continue For
                     RunCount += Me.RunWorkArea(ACTR, BlockRecord, Entities, LayerColorDict)
                 Next
+                Finally
                 ProgressMeter.Stop()
                 ProgressMeter.Dispose()
+                End Try
 
                 ACTR.Commit()
                 ACAD.WriteMessage(vbLf & CommandDescriptionName & " (" & RunCount & " 개)")
