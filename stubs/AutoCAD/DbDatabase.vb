@@ -243,6 +243,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Overridable Function GetObject(id As ObjectId, mode As OpenMode, openErased As Boolean) As DBObject
             Return OpenObject(id, mode, openErased)
         End Function
+        Public Overridable Function GetObject(id As ObjectId, mode As OpenMode, openErased As Boolean, forceOpenOnLockedLayer As Boolean) As DBObject
+            Return OpenObject(id, mode, openErased)
+        End Function
         ''' <summary>Objects are tracked when they enter the database (AppendEntity, Add, SetAt...); one not yet in it goes in with no owner.</summary>
         Public Overridable Sub AddNewlyCreatedDBObject(obj As DBObject, add As Boolean)
             If Not add Then

@@ -513,6 +513,7 @@ Friend Class WriteSolSymbolPipeAttach
         ' All work areas share one transaction. An exception disposes it without Commit, so no
         ' labels from any area are kept.
         _Trans = _CadDB.TransactionManager.StartTransaction()
+        Dim PMeter As cytalia.Common.AutoCad.ProgressMeter = Nothing
 
         Try
 
@@ -532,7 +533,7 @@ Friend Class WriteSolSymbolPipeAttach
             _BlockRecord = _Trans.GetObject(_CadDB.CurrentSpaceId, OpenMode.ForWrite)
             Dim AllSymbolTextCount As Integer
 
-            Dim PMeter As New cytalia.Common.AutoCad.ProgressMeter
+            PMeter = New cytalia.Common.AutoCad.ProgressMeter
             PMeter.SetLimit(WorkAreas.Length)
             PMeter.Start(DescriptionTitle)
 
@@ -557,11 +558,16 @@ Friend Class WriteSolSymbolPipeAttach
             Next
             PMeter.Stop()
             PMeter.Dispose()
+            PMeter = Nothing
 
             _Trans.Commit()
             Editor.WriteMessage(vbLf + DescriptionTitle + " 완료!" + " (" + CStr(AllSymbolTextCount) + ")")
             Return True
         Catch e As System.Exception
+            If PMeter IsNot Nothing Then
+                PMeter.Stop()
+                PMeter.Dispose()
+            End If
             Editor.WriteMessage(vbLf + DescriptionTitle + " 오류! " + e.Message)
             Return False
         Finally
@@ -651,7 +657,7 @@ Friend Class WriteSolSymbolPipeAttach
             Return 0
         End If
         For Each SelectedObject As SelectedObject In SelectionResult
-            Dim EditObject As Entity = _Trans.GetObject(SelectedObject.ObjectId, OpenMode.ForWrite)
+            Dim EditObject As Entity = _Trans.GetObject(SelectedObject.ObjectId, OpenMode.ForWrite, False, True)
             Dim LayerName = EditObject.Layer
             AllCount += 1
             ' Select Case True runs the first branch whose type test holds, so every entity other
