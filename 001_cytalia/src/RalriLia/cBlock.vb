@@ -88,8 +88,11 @@ Namespace RalriLia
 
         Private Sub RefreshClear()
             If Not _DBObjectCollectionByIntersect Is Nothing Then
-                ' Only the cached reference is dropped. The next Explod rebuilds the pieces from
-                ' the clone's current state.
+                ' The exploded pieces are disposed and the cached reference is dropped. The next
+                ' Explod rebuilds the pieces from the clone's current state.
+                For Each dbo As DBObject In _DBObjectCollectionByIntersect
+                    dbo.Dispose()
+                Next
                 _DBObjectCollectionByIntersect = Nothing
             End If
         End Sub
@@ -100,7 +103,7 @@ Namespace RalriLia
 
         Public Sub Dispose()
             RefreshClear()
-            BaseBlock.Dispose()
+            CloneBlock.Dispose()
         End Sub
 
         ''' <summary>
@@ -240,7 +243,7 @@ eFn:
 
             '폴리선 분리. 교차점을 기준으로 두개로 나눈다.
             Dim cutPolyline As DBObjectCollection = Polyline.GetSplitCurves(IntersectPoints)
-            If cutPolyline.Count = 0 Then Return False
+            If cutPolyline.Count < 2 Then Return False
 
             ' One split point gives two curves: index 0 runs from the start to the crossing, index
             ' 1 from the crossing to the end. The piece kept is the one holding the endpoint
@@ -281,7 +284,7 @@ eFn:
 
             '폴리선 분리. 교차점을 기준으로 두개로 나눈다.
             Dim cutPolyline As DBObjectCollection = Line.GetSplitCurves(IntersectPoints)
-            If cutPolyline.Count = 0 Then Return False
+            If cutPolyline.Count < 2 Then Return False
 
             Dim pline1 As Line = CType(cutPolyline(0), Line)
             Dim pline2 As Line = CType(cutPolyline(1), Line)
