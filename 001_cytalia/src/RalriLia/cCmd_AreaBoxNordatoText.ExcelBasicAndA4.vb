@@ -44,6 +44,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             Return False
         End Try
 
+        Try
         With xlApp
             ' Screen updates, events and alerts stay off while writing and are turned back on
             ' below before Excel is shown.
@@ -132,6 +133,15 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             ' row 6.
             LineIndex += 1
         Next
+        Catch
+            m_progress.Stop()
+            m_progress.Dispose()
+            xlApp.Quit()
+            If sh IsNot Nothing Then Call Common.Excel.ReleaseObject(sh, False)
+            If xls IsNot Nothing Then Call Common.Excel.ReleaseObject(xls, False)
+            Call Common.Excel.ReleaseObject(xlApp, True)
+            Throw
+        End Try
 
         m_progress.Stop()
         m_progress.Dispose()
@@ -172,6 +182,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             Return False
         End Try
 
+        Try
         With xlApp
             .ScreenUpdating = False
             .EnableEvents = False
@@ -252,6 +263,15 @@ Partial Friend Class cCmd_AreaBoxNordatoText
 
             LineIndex += 1
         Next
+        Catch
+            m_progress.Stop()
+            m_progress.Dispose()
+            xlApp.Quit()
+            If sh IsNot Nothing Then Call Common.Excel.ReleaseObject(sh, False)
+            If xls IsNot Nothing Then Call Common.Excel.ReleaseObject(xls, False)
+            Call Common.Excel.ReleaseObject(xlApp, True)
+            Throw
+        End Try
 
         m_progress.Stop()
         m_progress.Dispose()
