@@ -246,7 +246,7 @@ Namespace RalriLia
                     ' it, so the same level can be exported more than once.
                     Do
                         Try
-                            WS.Name = lSumSheetNameToLevel & myCount
+                            WS.Name = ValidSheetName(lSumSheetNameToLevel, myCount)
                             Exit Do
                         Catch ex As Exception
                             myCountNo += 1
@@ -279,7 +279,7 @@ Namespace RalriLia
                 Dim lSheetCountNo As Integer = 0
                 Do
                     Try
-                        WS.Name = lFilePath & lSheetCount
+                        WS.Name = ValidSheetName(lFilePath, lSheetCount)
                         Exit Do
                     Catch ex As Exception
                         lSheetCountNo += 1
@@ -416,6 +416,17 @@ Namespace RalriLia
 
             Return True
 
+        End Function
+
+        ' Excel sheet names are at most 31 characters and may not contain : \ / ? * [ ]
+        ' or start or end with an apostrophe.
+        Private Shared Function ValidSheetName(Name As String, Suffix As String) As String
+            For Each c As Char In ":\/?*[]"
+                Name = Name.Replace(c, "_"c)
+            Next
+            Name = Name.Trim("'"c)
+            If Name.Length + Suffix.Length > 31 Then Name = Name.Substring(0, Math.Max(0, 31 - Suffix.Length)).TrimEnd("'"c)
+            Return Name & Suffix
         End Function
 
 
