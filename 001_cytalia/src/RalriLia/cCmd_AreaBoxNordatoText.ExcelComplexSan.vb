@@ -78,8 +78,9 @@ Partial Friend Class cCmd_AreaBoxNordatoText
 
                 ' Only codes that were found are cached. An unknown code is sought again each time
                 ' it appears and leaves columns C to F empty.
-                If EntryCodeHashSet.ContainsKey(ItemText.EntryCode) Then
-                    CodeSet = EntryCodeHashSet(ItemText.EntryCode)
+                Dim CacheKey As String = If(_ExcelOption = ExcelOption.Complex AndAlso _IsColorUse = True, ItemText.EntryCode & "|" & Symbol.ColorIndex, ItemText.EntryCode)
+                If EntryCodeHashSet.ContainsKey(CacheKey) Then
+                    CodeSet = EntryCodeHashSet(CacheKey)
                 Else
                     If _ExcelOption = ExcelOption.Complex AndAlso _IsColorUse = True Then
                         _SanDicRS.Seek(">=", ItemText.EntryCode, Symbol.ColorIndex)
@@ -100,7 +101,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
                         CodeSet.Name = "" & _SanDicRS.Fields("명칭").Value
                         CodeSet.Size = "" & _SanDicRS.Fields("규격").Value
                         CodeSet.Unit = "" & _SanDicRS.Fields("단위").Value
-                        EntryCodeHashSet.Add(ItemText.EntryCode, CodeSet)
+                        EntryCodeHashSet.Add(CacheKey, CodeSet)
                     End If
                 End If
 
