@@ -184,18 +184,18 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             Dim nPos1 As Integer = sText.IndexOf("<")
             If nPos1 = -1 Then Return Nothing
 
-            Dim nPos2 As Integer = sText.IndexOf(">")
+            Dim nPos2 As Integer = sText.IndexOf(">", nPos1)
             If nPos2 = -1 Then Return Nothing
 
             Dim sKind As String = sText.Substring(nPos1 + 1, nPos2 - nPos1 - 1).Trim.ToUpper
             If sKind.Length = 0 Then Return Nothing
 
-            ' The "[" and "]" searches start at ">", so brackets inside the kind are not picked
-            ' up.
+            ' The "[" search starts at ">" and the "]" search at "[", so brackets inside the kind
+            ' are not picked up.
             nPos1 = sText.IndexOf("[", nPos2)
             If nPos1 = -1 Then Return Nothing
 
-            Dim nPos3 As Integer = sText.IndexOf("]", nPos2)
+            Dim nPos3 As Integer = sText.IndexOf("]", nPos1)
             If nPos3 = -1 Then Return Nothing
 
             Dim sCode As String = sText.Substring(nPos2 + 1, nPos1 - nPos2 - 1).Trim.ToUpper
