@@ -124,7 +124,7 @@ Public Class Jobs_ReportsTests
         Assert.Contains("[총괄표]" & vbLf & "부위" & vbTab & "재료비" & vbTab & "노무비" & vbTab & "경비" & vbTab & "합계" & vbLf & "(없음)" & vbTab & "=SUMIF(", x)
         Assert.Contains(vbLf & "외벽" & vbTab & "=SUMIF(집계표!B:B,A3,집계표!N:N)", x)
         Assert.Contains(vbTab & "10002" & vbTab & "배관" & vbTab & "16C" & vbTab & "M" & vbTab & "=SUMIF(산출근거!U:U,B6&""|""&F6,산출근거!J:J)" & vbTab & "=ROUNDDOWN(0,3)" & vbTab & "=ROUNDDOWN(J6*(1+K6),4)" & vbTab & "=ROUNDDOWN(200,0)", x)
-        Assert.Contains("=총괄표!A3" & vbTab & "C200" & vbTab & "4+1" & vbTab & "=ROUNDDOWN(VBAEvaluate(D6),4)", x)
+        Assert.Contains("=총괄표!A3" & vbTab & "C200" & vbTab & "4+1" & vbTab & "=ROUNDDOWN(VBAEvaluate(D7),4)", x)
         Assert.Contains("100" & vbTab & "M2" & vbTab & "=E2*0.3025", x)
         Assert.Contains("[부재별]" & vbLf & "부재" & vbTab & "자재코드" & vbTab & "명칭" & vbTab & "규격" & vbTab & "단위" & vbTab & "수량" & vbTab & "환산계수" & vbTab & "환산수량" & vbLf &
                         "바닥" & vbTab & "10001" & vbTab & "전선" & vbTab & "2.5SQ" & vbTab & "M" & vbTab & "10" & vbTab, x)

@@ -92,14 +92,14 @@ Partial Friend Class cCmd_AreaNordatoTextItem
                 nRow += 1
                 Dim nRowLast As Integer = nRow - 1
                 Data(sIndex, 6) = "[ 합  계 ]"
-                Data(sIndex, 13) = "=SUM(N" & nFirstDataRow & ":N" & nRowLast & "," & sDecFormat(2) & ")"
-                Data(sIndex, 15) = "=SUM(P" & nFirstDataRow & ":P" & nRowLast & "," & sDecFormat(2) & ")"
-                Data(sIndex, 17) = "=SUM(R" & nFirstDataRow & ":R" & nRowLast & "," & sDecFormat(2) & ")"
+                Data(sIndex, 13) = "=ROUNDDOWN(SUM(N" & nFirstDataRow & ":N" & nRowLast & ")," & sDecFormat(2) & ")"
+                Data(sIndex, 15) = "=ROUNDDOWN(SUM(P" & nFirstDataRow & ":P" & nRowLast & ")," & sDecFormat(2) & ")"
+                Data(sIndex, 17) = "=ROUNDDOWN(SUM(R" & nFirstDataRow & ":R" & nRowLast & ")," & sDecFormat(2) & ")"
                 Data(sIndex, 19) = "=N" & nRow & "+P" & nRow & "+R" & nRow & ""
                 Try
                     sWS.Range("A" & nFirstDataRow & ":T" & nRow).Value = Data
                 Catch ex As Exception
-
+                    Throw
                 Finally
                     Data = Nothing
 
@@ -180,7 +180,7 @@ Partial Friend Class cCmd_AreaNordatoTextItem
                 Try
                     sWS.Range("A" & nFirstDataRow & ":H" & nRow).Value = Data
                 Catch ex As Exception
-
+                    Throw
                 Finally
                     Data = Nothing
 
@@ -232,7 +232,7 @@ Partial Friend Class cCmd_AreaNordatoTextItem
 
                 Dim nLineValuesCount As Integer = Line.Record.Count + 1
 
-                If nLineValuesCount = 0 Then
+                If Line.Record.Count = 0 Then
                     Continue For
                 End If
 
@@ -327,18 +327,21 @@ Partial Friend Class cCmd_AreaNordatoTextItem
                 nRow += 1
 
                 Data(sIndex, 6) = "[ 합  계 ]"
-                Data(sIndex, 13) = "=SUM(N" & nRowStart & ":N" & nLastR & "," & sDecFormat(2) & ")"
-                Data(sIndex, 15) = "=SUM(P" & nRowStart & ":P" & nLastR & "," & sDecFormat(2) & ")"
-                Data(sIndex, 17) = "=SUM(R" & nRowStart & ":R" & nLastR & "," & sDecFormat(2) & ")"
+                Data(sIndex, 13) = "=ROUNDDOWN(SUM(N" & nRowStart & ":N" & nLastR & ")," & sDecFormat(2) & ")"
+                Data(sIndex, 15) = "=ROUNDDOWN(SUM(P" & nRowStart & ":P" & nLastR & ")," & sDecFormat(2) & ")"
+                Data(sIndex, 17) = "=ROUNDDOWN(SUM(R" & nRowStart & ":R" & nLastR & ")," & sDecFormat(2) & ")"
                 Data(sIndex, 19) = "=N" & nRow & "+P" & nRow & "+R" & nRow & ""
 
                 If nRowDataStart < sIndex Then
                     nRowDataStart = sIndex
                 End If
 
+                nRow = nRowEnd
+
                 Try
                     sWS.Range(sRange).Value = Data
                 Catch ex As Exception
+                    Throw
                 Finally
                     Data = Nothing
                 End Try

@@ -208,17 +208,19 @@ Partial Friend Class cCmd_AreaNordatoTextItem
         WsSum.Name = _SheetNameSum
         WsSan.Name = _SheetNameSan
 
-        psExcel_Summary(WsSummary, sDecFormat)
-        psExcel_Sum(WsSum, sDecFormat)
-        psExcel_San(sDatas, WsSan, sDecFormat)
-        WsSummary.Activate()
-
-        Common.Excel.ActivateApplication(xlApp)
-        Common.Excel.ReleaseObject(WsSan, False)
-        Common.Excel.ReleaseObject(WsSum, False)
-        Common.Excel.ReleaseObject(WsSummary, False)
-        Common.Excel.ReleaseObject(WB, False)
-        Common.Excel.ReleaseObject(xlApp, True)
+        Try
+            psExcel_Summary(WsSummary, sDecFormat)
+            psExcel_Sum(WsSum, sDecFormat)
+            psExcel_San(sDatas, WsSan, sDecFormat)
+            WsSummary.Activate()
+        Finally
+            Common.Excel.ActivateApplication(xlApp)
+            Common.Excel.ReleaseObject(WsSan, False)
+            Common.Excel.ReleaseObject(WsSum, False)
+            Common.Excel.ReleaseObject(WsSummary, False)
+            Common.Excel.ReleaseObject(WB, False)
+            Common.Excel.ReleaseObject(xlApp, True)
+        End Try
     End Sub
 
     ''' <summary>
