@@ -37,9 +37,9 @@ Partial Friend Class cCmd_AreaNordatoTextItem
         ThisDrawing.WriteMessage(vbLf & _CommandDescription)
         psOpenVarDB()
         _SanDicFile = gfGetSanDicFile()   '2023.05 산목 변수사전 추가
-        If _SanDicFile.Length = 0 Then Exit Sub
+        If _SanDicFile.Length = 0 Then psCloseVarDB() : Exit Sub
         Dim pSeparations() As String = Sol.SolDatabase.gfConfigSeps()
-        If pSeparations Is Nothing Then Exit Sub
+        If pSeparations Is Nothing Then psCloseVarDB() : Exit Sub
         Dim lpLayerEntrySep As String = pSeparations(0)
         Dim lpEntTextSep As String = pSeparations(1)
         Dim lpSubPartSep As String = pSeparations(2)
