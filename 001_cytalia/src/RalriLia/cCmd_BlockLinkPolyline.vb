@@ -433,7 +433,7 @@ Friend Class cCmd_BlockLinkPolyline
 
             End If
 
-        ElseIf Poly.StartPoint.X = Poly.EndPoint.X Then
+        ElseIf Poly.StartPoint.X = Poly.EndPoint.X AndAlso Poly.StartPoint.Y <> Poly.EndPoint.Y Then
             ' A straight vertical link first detours left. A detour on the left moves right, and
             ' one on the right is straightened.
             If IsStraight Then
@@ -447,7 +447,7 @@ Friend Class cCmd_BlockLinkPolyline
                     RemakePolyline(Poly, DrawMethod.RoundRight, True, ChamferRadius)
                 End If
             End If
-        ElseIf Poly.StartPoint.Y = Poly.EndPoint.Y Then
+        ElseIf Poly.StartPoint.Y = Poly.EndPoint.Y AndAlso Poly.StartPoint.X <> Poly.EndPoint.X Then
             ' A straight horizontal link first detours down. A detour below moves up, and one
             ' above is straightened.
             If IsStraight Then
@@ -549,7 +549,7 @@ Friend Class cCmd_BlockLinkPolyline
 
             End If
 
-        ElseIf Poly.StartPoint.X = Poly.EndPoint.X Then
+        ElseIf Poly.StartPoint.X = Poly.EndPoint.X AndAlso Poly.StartPoint.Y <> Poly.EndPoint.Y Then
             If IsStraight Then
                 RemakePolyline(Poly, DrawMethod.RoundLeft, False, ChamferRadius)
             Else
@@ -572,7 +572,7 @@ Friend Class cCmd_BlockLinkPolyline
                     End If
                 End If
             End If
-        ElseIf Poly.StartPoint.Y = Poly.EndPoint.Y Then
+        ElseIf Poly.StartPoint.Y = Poly.EndPoint.Y AndAlso Poly.StartPoint.X <> Poly.EndPoint.X Then
             If IsStraight Then
                 RemakePolyline(Poly, DrawMethod.RoundDown, False, ChamferRadius)
             Else
