@@ -268,6 +268,11 @@ Public Class Jobs_MepElectricalTests
         Dim s = Shapes(r)
         Assert.Equal("-0322|-Sol-E1@1000,0", s("B1"))
         Assert.Equal("-0251|-Sol-E1@2000,0", s("B2"))
+        ' A polyline bending at the fitting is a corner (1), not a pipe end (4).
+        Dim r2 As New HostRun("LAYER name=-0025 color=3", E1, E1c, "LWPOLYLINE handle=A1 layer=-0025 pts=1000,0;2000,0;2000,1000",
+                              "INSERT handle=B1 layer=-Sol-E1 block=-Sol-E1 pos=2000,0")
+        r2.Run("qa382", "all")
+        Assert.Equal("-0251|-Sol-E1@2000,0", Shapes(r2)("B1"))
     End Sub
 
     <Fact>

@@ -120,9 +120,10 @@ Friend Class cCmd_BlockRef_AttachNumerMake
                             If Line.LayerNumber > MaxNumber Then
                                 MaxNumber = Line.LayerNumber
                             End If
-                            ' Only the first crossing segment of each line is kept, so a polyline
-                            ' counts once even if several of its segments cross the box.
-                            Exit For
+                            ' A segment that only passes through the box ends the scan of its line.
+                            ' Segments with an end inside the box are all kept, so a polyline that
+                            ' bends inside the box counts each of its legs.
+                            If Not TempLineStru.IsEndPoint Then Exit For
                         End If
                     Next
                 End With
