@@ -41,7 +41,7 @@ Friend Class cCmd_ConcatLine
 
                 '라인 정보로 변환
                 Dim SourceLine(1) As _Line, ArrayCount As Integer = -1
-                ' A closed polyline leaves its slot empty.
+                ' A closed polyline ends the command with a message.
                 For Each Item As SelectedObject In SelectionSet
                     Dim Line As Entity = Trans.GetObject(Item.ObjectId, OpenMode.ForRead)
                     ArrayCount += 1
@@ -52,6 +52,9 @@ Friend Class cCmd_ConcatLine
                             Dim ModifyLine As Polyline = Line
                             If Not ModifyLine.Closed Then
                                 SourceLine(ArrayCount) = New _Line(ModifyLine)
+                            Else
+                                Editor.WriteMessage(vbLf & CommandName & " - 닫힌 폴리선은 연결할 수 없습니다")
+                                Exit Sub
                             End If
                     End Select
                 Next
