@@ -158,7 +158,8 @@ Friend Class cCmd_DrawWidthLine
       Dim sText_SSet As SelectionSet = pfGetTextAllScreen(Editor)
       If sText_SSet IsNot Nothing Then
         For Each Id As SelectedObject In sText_SSet
-          Dim Text As DBText = CType(Transaction.GetObject(Id.ObjectId, OpenMode.ForRead), DBText)
+          Dim Text As DBText = TryCast(Transaction.GetObject(Id.ObjectId, OpenMode.ForRead), DBText)
+          If Text Is Nothing Then Continue For
           Dim sText As String = Text.TextString
           Dim lxValue As Double = 0
           Dim lyValue As Double = 0
@@ -290,6 +291,9 @@ Friend Class cCmd_DrawWidthLine
       Editor.WriteMessage(vbLf & cmdText & " 완료! (" & crtCount & "개)")
       Return True
     Catch ex As Exception
+      If _VarRS Is Nothing = False Then _VarRS.Close() : _VarRS = Nothing
+      If _ListRS Is Nothing = False Then _ListRS.Close() : _ListRS = Nothing
+      If _DB Is Nothing = False Then _DB.Close() : _DB = Nothing
       Editor.WriteMessageError(cmdText, ex)
       Return False
     Finally
