@@ -310,7 +310,7 @@ Friend Class cCmd_DrawingCGWS
                 For i As Integer = 1 To X.PillarCrossPoints.Count - 1
                     Dim ComparePointKey As String = X.PillarCrossPoints(i - 1).X & "|" & X.PillarCrossPoints(i - 1).Y & "|" & X.PillarCrossPoints(i).X & "|" & X.PillarCrossPoints(i).Y
                     If CompareDicY.ContainsKey(ComparePointKey) = False AndAlso
-                        Common.AutoCad.Geometry.EqualPoint2d(X.CrossPoints(i - 1), X.CrossPoints(i)) = False Then
+                        Common.AutoCad.Geometry.EqualPoint2d(X.PillarCrossPoints(i - 1), X.PillarCrossPoints(i)) = False Then
 
                         Dim objLine As _LINESTRU
                         objLine = New _LINESTRU
