@@ -431,6 +431,7 @@ Friend Class cCmd_DrawingGirderAndWall
             ' 폭(텍스트 가로길이가 인식이 안되서)
             tWidth = Admin.AutoCad.SolTextStyle.GetWidth(tElementTextFontHeight, tElementTextStyleId)
 
+            Trans.Commit()
         Catch ex As System.Exception
             Admin.AutoCad.Editor.WriteMessageError(Editor, tDescription, ex)
             Return False
@@ -689,6 +690,7 @@ Friend Class cCmd_DrawingGirderAndWall
             ' 폭(텍스트 가로길이가 인식이 안되서)
             tWidth = Admin.AutoCad.SolTextStyle.GetWidth(tElementTextFontHeight, tElementTextStyleId)
 
+            Trans.Commit()
         Catch ex As System.Exception
             Admin.AutoCad.Editor.WriteMessageError(Editor, tDescription, ex)
             Return False
@@ -1284,6 +1286,7 @@ Friend Class cCmd_DrawingGirderAndWall
             ' 폭(텍스트 가로길이가 인식이 안되서)
             tWidth = Admin.AutoCad.SolTextStyle.GetWidth(tElementTextFontHeight, tElementTextStyleId)
 
+            Trans.Commit()
         Catch ex As System.Exception
             Admin.AutoCad.Editor.WriteMessageError(Editor, tDescription, ex)
             Return False
@@ -3217,6 +3220,7 @@ Friend Class cCmd_DrawingGirderAndWall
             Next
 
             Dim tPick As Integer = (tIndex + 2) Mod 4
+            If tPick >= tLineDic.Count Then Return Nothing
 
             Return {tLineDic(tIndex).Center, tLineDic(tPick).Center}
         End With
