@@ -471,9 +471,10 @@ Namespace RalriLia
                ' or is cancelled. The layer table and space record are reopened from the new
                ' transaction, because objects opened in a committed transaction must not be used
                ' in the next one.
-               tr.Commit()
-
                SlabList.Add(New _Slab(SlabPolyline))
+               tr.Commit()
+               tr.Dispose()
+
                ed.WriteMessageComplete(strCaption)
 
                tr = db.TransactionManager.StartTransaction()
@@ -601,6 +602,8 @@ Namespace RalriLia
                End Select
 
             Next
+
+            If LineList.Count < 3 Then Exit Sub
 
             Dim PointList As New List(Of Point3d)
 
