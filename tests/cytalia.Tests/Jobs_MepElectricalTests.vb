@@ -135,8 +135,14 @@ Public Class Jobs_MepElectricalTests
                              "LWPOLYLINE handle=A1 layer=-0025 pts=0,0;1000,0;1000,1000", "LINE handle=A2 layer=-0025 start=0,2000 end=1000,2000")
         Dim out = r.Run("qa129", "h A1 A2", "h B2 B1", "qa130", "h A1 A2", "h B2", "qa130", "h A1", "*cancel*")
         Assert.Contains("선(폴리라인, 라인)에 블록 삽입 완료! (4개)", out)
-        Assert.Equal(Sorted({"-0025|VA@100,2000", "-0025|VA@50,0", "-0025|VB@210,0", "-0025|VB@260,2000", "-0025|VB@500,0", "-0025|VB@500,2000"}),
+        Assert.Equal(Sorted({"-0025|VA@50,0", "-0025|VA@50,2000", "-0025|VB@210,0", "-0025|VB@210,2000", "-0025|VB@500,0", "-0025|VB@500,2000"}),
                      Made(r, "A1", "A2", "B1", "B2"))
+        ' On an arc starting at 90 degrees the rest of the sweep is counted from the arc's start: all four stay on the arc.
+        Dim r2 As New HostRun({"LAYER name=-0025 color=3", "LWPOLYLINE handle=A1 layer=-0025 pts=0,300;0,-300;1000,-300 bulges=1,0,0"}.Concat(
+            {"VA", "VB", "VC", "VD"}.SelectMany(Function(n, i) {$"BLOCK_RECORD handle={&HC0 + i:X} name={n}", $"CIRCLE owner={&HC0 + i:X} center=0,0 radius=50",
+                                                                $"INSERT handle={&HB0 + i:X} layer=-0025 block={n} pos={i * 500},5000"})).ToArray())
+        r2.Run("qa129", "h A1", "h B0 B1 B2 B3")
+        Assert.Equal(Sorted({"-0025|VA@-50,296", "-0025|VB@-201,223", "-0025|VC@-292,71", "-0025|VD@-287,-87"}), Made(r2, "A1", "B0", "B1", "B2", "B3"))
     End Sub
 
     <Fact>

@@ -152,7 +152,7 @@ Namespace RalriLia
                     Dim CurrentPoint As Point3d
                     Dim IsFirst As Boolean = True
 
-                    Dim LengthAll As Double
+                    Dim LengthAll As Double = 0
                     For BlockIndex As Integer = 0 To BlockCount
                         ' The clone keeps the source's properties, such as layer, scale and
                         ' rotation; only Position is changed below. It is not in the database
@@ -337,9 +337,14 @@ Final:
 
                         Case SegmentType.Arc
                             Dim arcs As CircularArc3d = Poly.GetArcSegmentAt(TempIndex)
-                            ' The remaining sweep is the arc's end angle minus the angle already
-                            ' used at CurrentPoint.
-                            Dim radian As Double = arcs.EndAngle - Math.Abs(CurrentRadian)
+                            ' The remaining sweep is the arc's end angle minus the sweep already
+                            ' used from the start point to CurrentPoint.
+                            Dim StartRadian As Double = GetRadianFromDegree(GetAngleCAD(arcs.Center, arcs.StartPoint))
+                            Dim usedRadian As Double = CurrentRadian - StartRadian
+                            If Poly.GetBulgeAt(TempIndex) < 0 Then usedRadian *= -1
+                            usedRadian = usedRadian Mod (2 * Math.PI)
+                            If usedRadian < 0 Then usedRadian += 2 * Math.PI
+                            Dim radian As Double = arcs.EndAngle - usedRadian
 
                             Dim TempStepLength As Double = GetArcLengthByRadian(arcs.Radius, radian)
                             temp += TempStepLength
