@@ -209,7 +209,7 @@ Partial Friend Class cCmd_LayerOnOff
         Dim Hs As New Dictionary(Of String, Boolean)
 
         For Each Sel As SelectedObject In Sels
-            Dim Ent As Entity = Trans.GetObject(Sel.ObjectId, OpenMode.ForWrite)
+            Dim Ent As Entity = Trans.GetObject(Sel.ObjectId, OpenMode.ForRead)
             If Hs.ContainsKey(Ent.Layer) = False Then Hs.Add(Ent.Layer, True)
         Next
 
@@ -233,7 +233,7 @@ Partial Friend Class cCmd_LayerOnOff
         '선택객체의 레이어명 해셋에 입력
         Dim Hs As New Dictionary(Of String, Boolean)
         For Each Sel As SelectedObject In Sels
-            Dim Ent As Entity = Trans.GetObject(Sel.ObjectId, OpenMode.ForWrite)
+            Dim Ent As Entity = Trans.GetObject(Sel.ObjectId, OpenMode.ForRead)
             If Hs.ContainsKey(Ent.Layer) = False Then Hs.Add(Ent.Layer, True)
         Next
 
