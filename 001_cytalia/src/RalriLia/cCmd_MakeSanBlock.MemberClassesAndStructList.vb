@@ -34,7 +34,7 @@ Partial Friend Class cCmd_MakeSanBlock
             Return Nothing
         End If
 
-        Dim iPartEnd As Integer = sText.IndexOf(">")
+        Dim iPartEnd As Integer = sText.IndexOf(">", iPartStart)
         If iPartEnd = -1 Then
             Return Nothing
         End If
@@ -51,7 +51,7 @@ Partial Friend Class cCmd_MakeSanBlock
             Return Nothing
         End If
 
-        Dim iCodeEnd As Integer = sText.IndexOf("]", iPartEnd)
+        Dim iCodeEnd As Integer = sText.IndexOf("]", iCodeStart)
         If iCodeEnd = -1 Then
             Return Nothing
         End If
@@ -664,10 +664,11 @@ Partial Friend Class cCmd_MakeSanBlock
             ' The code map starts empty on every run.
             _SanCodeHash = New Dictionary(Of String, String)
 
+            Dim oProgressMeter As Common.AutoCad.ProgressMeter = Nothing
             Try
                 SetObjectIdHash()
 
-                Dim oProgressMeter As New Common.AutoCad.ProgressMeter
+                oProgressMeter = New Common.AutoCad.ProgressMeter
                 ' The limit of 8 matches the eight MeterProgress calls below. Keep them in step if
                 ' steps are added or removed.
                 oProgressMeter.SetLimit(8)
@@ -754,6 +755,10 @@ Partial Friend Class cCmd_MakeSanBlock
                 Return True
 
             Catch ex As System.Exception
+                If oProgressMeter IsNot Nothing Then
+                    oProgressMeter.Stop()
+                    oProgressMeter.Dispose()
+                End If
                 Return False
             Finally
                 ' Close the recordset before its database. The same order is used in the

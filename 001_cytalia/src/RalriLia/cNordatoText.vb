@@ -325,7 +325,7 @@ Friend Class cNordatoText
 
     ''' <summary>
     ''' Expects text shaped like "&lt;…&gt;ENTRY[QTY]": a "&lt;" anywhere, then the first "&gt;",
-    ''' then the first "[" after it, then the first "]" after the "&gt;". For example,
+    ''' then the first "[" after it, then the first "]" after the "[". For example,
     ''' "&lt;A&gt;ab12 [ 3*4 ]" gives Entry "AB12" and Formula "3*4". Both parts are trimmed and
     ''' upper-cased, and an empty part makes the call fail.
     ''' </summary>
@@ -338,7 +338,7 @@ Friend Class cNordatoText
         isFind2 = sText.IndexOf("[", iFirst)
         If isFind2 = -1 Then Return False
 
-        iLast = sText.IndexOf("]", iFirst)
+        iLast = sText.IndexOf("]", isFind2)
         If iLast = -1 Then Return False
 
         Entry = sText.Substring(iFirst + 1, isFind2 - iFirst - 1).Trim.ToUpper

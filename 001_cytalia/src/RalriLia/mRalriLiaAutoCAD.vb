@@ -44,7 +44,7 @@ Module mRalriLiaAutoCAD
         If nPos1 = -1 Then
             Return False
         End If
-        nPos2 = sText.IndexOf(">")
+        nPos2 = sText.IndexOf(">", nPos1)
         If nPos2 = -1 Then
             Return False
         End If
@@ -62,7 +62,7 @@ Module mRalriLiaAutoCAD
         If nPos3 = -1 Then
             Return False
         End If
-        nPos4 = sText.IndexOf("]", nPos2)
+        nPos4 = sText.IndexOf("]", nPos3)
         If nPos4 = -1 Then
             Return False
         End If
@@ -94,7 +94,7 @@ Module mRalriLiaAutoCAD
         If nPos1 = -1 Then
             Return False
         End If
-        nPos2 = sText.IndexOf(">")
+        nPos2 = sText.IndexOf(">", nPos1)
         If nPos2 = -1 Then
             Return False
         End If
@@ -105,7 +105,7 @@ Module mRalriLiaAutoCAD
         If nPos3 = -1 Then
             Return False
         End If
-        nPos4 = sText.IndexOf("]", nPos2)
+        nPos4 = sText.IndexOf("]", nPos3)
         If nPos4 = -1 Then
             Return False
         End If
