@@ -54,6 +54,7 @@ Partial Friend Class cCmd_MakeSanBlock
                                                 ' wall at 0, the target is 90, and a wall at 90 or
                                                 ' at 270 both give 0.
                                                 tAngleDif = Math.Abs(_Angle - .Angle) Mod 180
+                                                tAngleDif = Math.Min(tAngleDif, 180 - tAngleDif)
                                                 ' The test is strict, so of two equally close walls
                                                 ' the earlier one in _WallList is kept.
                                                 If tAngleDif < mAngleDif Then
@@ -92,6 +93,7 @@ Partial Friend Class cCmd_MakeSanBlock
                                         If Not gfIsContainBoxPoint(minPD, maxPD, .MaxPoint) Then
                                             With CType(_List(myIndex), _Wall)
                                                 tAngleDif = Math.Abs(_Angle - .Angle) Mod 180
+                                                tAngleDif = Math.Min(tAngleDif, 180 - tAngleDif)
                                                 If tAngleDif < mAngleDif Then
                                                     mAngleDif = tAngleDif
                                                     mIndex = myIndex
@@ -608,9 +610,9 @@ Partial Friend Class cCmd_MakeSanBlock
                                     Else
                                         Continue For
                                     End If
-                                    ' An mAngleDif of 0 marks that no candidate has been recorded
+                                    ' An mIndex of -1 marks that no candidate has been recorded
                                     ' yet.
-                                    If mAngleDif = 0 Then
+                                    If mIndex = -1 Then
                                         mAngleDif = tAngleDif
                                         mIndex = myIndex
                                     Else
@@ -645,7 +647,7 @@ Partial Friend Class cCmd_MakeSanBlock
                                     Else
                                         Continue For
                                     End If
-                                    If mAngleDif = 0 Then
+                                    If mIndex = -1 Then
                                         mAngleDif = tAngleDif
                                         mIndex = myIndex
                                     Else
