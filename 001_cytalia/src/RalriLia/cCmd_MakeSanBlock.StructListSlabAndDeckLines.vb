@@ -43,7 +43,7 @@ Namespace RalriLia
                         Else
                             Continue For
                         End If
-                        If FindAngle = 0 Then
+                        If FindIndex = -1 Then
                             FindAngle = FindAngle1
                             FindIndex = idx
                         Else
@@ -79,7 +79,7 @@ Namespace RalriLia
                         Else
                             Continue For
                         End If
-                        If FindAngle = 0 Then
+                        If FindIndex = -1 Then
                             FindAngle = FindAngle1
                             FindIndex = idx
                         Else
