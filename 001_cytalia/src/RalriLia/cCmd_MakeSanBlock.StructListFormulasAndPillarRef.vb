@@ -178,7 +178,7 @@ Namespace RalriLia
 
 				For Each index As Integer In _RealIndexList
 					structItem = _List(index)
-					If Me._VarMaster.VarDicListHash.ContainsKey(structItem.Text) = False Then Exit Sub
+					If Me._VarMaster.VarDicListHash.ContainsKey(structItem.Text) = False Then Continue For
 					varItem = _VarMaster.VarDicList(_VarMaster.VarDicListHash(structItem.Text))
 					structItem.FormulaList = New List(Of _Formula)
 					Dim FormulaPartWidth As Integer = 0, FormulaNameWidth As Integer = 0, FormulaFormulaValueWidth As Integer = 0
