@@ -69,6 +69,7 @@ Class cCmd_MakeSanBlock_PipeAttach
             _IsBlockOnly = IsBlockOnly
             db = _Editor.Document.Database
             _Trans = db.TransactionManager.StartTransaction
+            Dim ProgressMeter1 As cytalia.Common.AutoCad.ProgressMeter = Nothing
 
             Try
                 Dim i As Integer = 0
@@ -118,13 +119,14 @@ Class cCmd_MakeSanBlock_PipeAttach
                 _TextObjectIds = SolTextSelectionSet.GetObjectIds
                 _LineObjectIds = LineSelectionSet.GetObjectIds
 
-                Dim ProgressMeter1 As New cytalia.Common.AutoCad.ProgressMeter
+                ProgressMeter1 = New cytalia.Common.AutoCad.ProgressMeter
                 ProgressMeter1.SetLimit(0)
                 ProgressMeter1.Start("(1/3) 산출박스 작성...(기존데이타 삭제)")
                 '삭제 
                 DelOldBlockAll()
                 ProgressMeter1.Stop()
                 ProgressMeter1.Dispose()
+                ProgressMeter1 = Nothing
 
                 sDicFile = RalriLia.mRalriLiaAutoCAD.gfGetSanDicFile
                 ' An empty path ends the command without writing anything.
@@ -205,6 +207,7 @@ Class cCmd_MakeSanBlock_PipeAttach
                 SetSymbolList()
                 ProgressMeter1.Stop()
                 ProgressMeter1.Dispose()
+                ProgressMeter1 = Nothing
 
                 ProgressMeter1 = New cytalia.Common.AutoCad.ProgressMeter
                 ProgressMeter1.SetLimit(_SymbolList.Count)
@@ -315,6 +318,7 @@ Class cCmd_MakeSanBlock_PipeAttach
                 Next
                 ProgressMeter1.Stop()
                 ProgressMeter1.Dispose()
+                ProgressMeter1 = Nothing
 
                 ' Commit is reached only after every symbol is drawn. Before that, the old-box
                 ' deletion and all new text and polylines exist only inside the transaction.
@@ -324,6 +328,11 @@ Class cCmd_MakeSanBlock_PipeAttach
             Catch ex As System.Exception
                 _Editor.WriteMessage(vbLf & _Description & " 오류! " & ex.Message)
             Finally
+                If ProgressMeter1 IsNot Nothing Then
+                    ProgressMeter1.Stop()
+                    ProgressMeter1.Dispose()
+                    ProgressMeter1 = Nothing
+                End If
                 If _SanDicRS IsNot Nothing Then
                     _SanDicRS.Close()
                     _SanDicRS = Nothing
