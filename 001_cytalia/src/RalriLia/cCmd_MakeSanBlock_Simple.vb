@@ -1465,9 +1465,9 @@ Class cCmd_MakeSanBlock_Simple
                     End If
 
                     '### 부위 이름 추가
-                    Dim PartAndNameDic As String = Formula.Entry & "|" & CStr(ColorIndex)
+                    Dim PartAndNameDic As String = Formula.Entry & "|" & CStr(ColorIndex) & "|" & Formula.Part & "|" & Formula.Name
                     ' The part/name cache is shared by all symbols for this run, keyed
-                    ' "entry|color". Each pair reads 사전 once, and later symbols reuse the result.
+                    ' "entry|color|part|name". Each key reads 사전 once, and later symbols reuse the result.
                     If PartAndNameDictionary.ContainsKey(PartAndNameDic) Then
                         With PartAndNameDictionary(PartAndNameDic)
                             Formula.Part = .Part
