@@ -989,13 +989,12 @@ Friend Class cCmd_MakeSanBlock_SimpleOld
                     End If
                     Dim PartAndNameKey As String = FormulaItem.Entry & "|" & BlockColor
                     ' The cache key is entry plus block color, and the cache is shared by all
-                    ' symbols in this run. Whatever Part and Name the first occurrence produced
-                    ' are reused for every later formula with the same entry and color, including
-                    ' under option 0, where the values come from the formula row itself.
+                    ' symbols in this run. Only the values read from the dictionary are reused;
+                    ' a Part or Name that comes from the formula row itself is kept.
                     If PartAndNameDictionary.ContainsKey(PartAndNameKey) = True Then
                         Dim PartAndName As _PartAndName = PartAndNameDictionary.Item(PartAndNameKey)
-                        FormulaItem.Part = PartAndName.Part
-                        FormulaItem.Name = PartAndName.Name
+                        If _FormulaEntryEditOption = 3 Then FormulaItem.Part = PartAndName.Part
+                        If _FormulaEntryEditOption <> 0 Then FormulaItem.Name = PartAndName.Name
                     Else
                         Dim NewPartAndName As New _PartAndName
                         ' The edit option stored in the variable dictionary decides whether Part

@@ -1025,8 +1025,8 @@ Namespace RalriLia.SanInfo
                         Dim r1 As String = cFormula.Entry & "|" & SanBlock_Color
                         If PartAndNameDictionary.ContainsKey(r1) Then
                             Dim t As _PartAndName = PartAndNameDictionary.Item(r1)
-                            cFormula.Part = t.Part
-                            cFormula.Name = t.Name
+                            If _FormulaEntryEditOption = 3 Then cFormula.Part = t.Part
+                            If _FormulaEntryEditOption <> 0 Then cFormula.Name = t.Name
                         Else
                             Dim t As New _PartAndName
                             ' Only options 0 to 3 set Part and Name; 2 is the default written by
