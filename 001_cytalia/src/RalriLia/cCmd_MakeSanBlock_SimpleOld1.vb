@@ -1687,8 +1687,8 @@ Friend Class cCmd_MakeSanBlock_SimpleOld1
                         ' and formatted only once.
                         If PartAndNameDictionary_ColorIndex.ContainsKey(PartAndNameKey) Then
                             Dim PartAndName As _PartAndName = PartAndNameDictionary_ColorIndex(PartAndNameKey)
-                            Formula.Part = PartAndName.Part
-                            Formula.Name = PartAndName.Name
+                            If _FormulaEntryEditOption = SolFormulaEntryEditOption.Change_ALL_Name_NameFormat Then Formula.Part = PartAndName.Part
+                            If _FormulaEntryEditOption <> SolFormulaEntryEditOption.NoChange Then Formula.Name = PartAndName.Name
                         Else
                             Dim NewPartAndName As New _PartAndName
                             Select Case _FormulaEntryEditOption
