@@ -85,6 +85,7 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
 
             Dim DB As Database = _Editor.Document.Database
             _Trans = DB.TransactionManager.StartTransaction
+            Dim Mp As Common.AutoCad.ProgressMeter = Nothing
             Try
                 ' Only the stored text "1" turns exclusion on. A missing or any other value keeps
                 ' zero rows.
@@ -116,7 +117,7 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
                 _TextObjectIds = SolSymbolSS.GetObjectIds
                 _LineObjectIds = SolSymbolBound.GetObjectIds
 
-                Dim Mp As Common.AutoCad.ProgressMeter = New Common.AutoCad.ProgressMeter()
+                Mp = New Common.AutoCad.ProgressMeter()
                 Mp.SetLimit(0)
                 Mp.Start("(1/3) 산출박스 작성...(기존데이타 삭제)")
                 ' Deletion runs inside _Trans before either database is opened. If a database then
@@ -124,6 +125,7 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
                 Call DelOldBlockAll()
                 Mp.Stop()
                 Mp.Dispose()
+                Mp = Nothing
 
                 '//솔사전
                 Dim SanDicFile As String = RalriLia.mRalriLiaAutoCAD.gfGetSanDicFile()
@@ -206,6 +208,7 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
 
                 Mp.Stop()
                 Mp.Dispose()
+                Mp = Nothing
 
                 Mp = New Common.AutoCad.ProgressMeter
                 Mp.SetLimit(_SymbolList.Count)
@@ -311,6 +314,7 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
                 Next OSymbol
                 Mp.Stop()
                 Mp.Dispose()
+                Mp = Nothing
 
                 ' This is the only commit. Every early Exit Sub or exception reaches Finally
                 ' without it, so _Trans.Dispose aborts everything done so far, including the
@@ -320,6 +324,11 @@ Class cCmd_MakeSanBlock_Simple_ItemSum
             Catch ex As Exception
                 _Editor.WriteMessage(vbLf & _CommandDescription & " 오류! " & ex.Message)
             Finally
+                If Mp IsNot Nothing Then
+                    Mp.Stop()
+                    Mp.Dispose()
+                    Mp = Nothing
+                End If
                 ' Recordsets are closed before the database that owns them.
                 If _SanDicRS IsNot Nothing Then
                     _SanDicRS.Close()
