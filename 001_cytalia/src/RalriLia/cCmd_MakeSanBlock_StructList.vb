@@ -332,6 +332,7 @@ Partial Friend Class cCmd_MakeSanBlock
 					If gfIsContainBoxPoint(CheckMin, CheckMax, _G.MaxPoint) = True Then Continue For
 					Dim TG As _Girder = _List(i)
 					Dim Value As Double = Math.Abs(TargetAngle - TG.Angle) Mod 180
+					Value = Math.Min(Value, 180 - Value)
 					' CurrentValue starts at 180 and Mod 180 keeps every score below that, so any
 					' candidate beats the start value. On a tie the earlier girder in _GirderList
 					' is kept.
@@ -362,6 +363,7 @@ Partial Friend Class cCmd_MakeSanBlock
 					If gfIsContainBoxPoint(CheckMin, CheckMax, _G.MaxPoint) = True Then Continue For
 					Dim TG As _Girder = _List(i)
 					Dim Value As Double = Math.Abs(TargetAngle - TG.Angle) Mod 180
+					Value = Math.Min(Value, 180 - Value)
 					If Value < CurrentValue Then
 						CurrentValue = Value
 						Index = i
