@@ -224,6 +224,15 @@ Public Class Jobs_MepElectricalTests
     End Sub
 
     <Fact>
+    Public Sub J100_Pipe_size_finds_the_branch_whatever_the_pick_order()
+        Dim r As New HostRun("LAYER name=-0001", "LAYER name=-0050", "LAYER name=-0040",
+                             "LINE handle=A1 layer=-0050 start=0,0 end=1000,0", "LINE handle=A2 layer=-0050 start=1000,0 end=2000,0",
+                             "LINE handle=A3 layer=-0040 start=1000,0 end=1000,1000", "LINE handle=A6 layer=-0001 start=1000,1000 end=1000,2000")
+        r.Run("qa197", "h A1 A2 A3 A6")
+        Assert.Equal("-0040", Shapes(r)("A6").Split("|"c)(0))
+    End Sub
+
+    <Fact>
     Public Sub J100_Pipe_size_and_fitting_number_change()
         Dim r As New HostRun("LAYER name=-0001 color=1", "LAYER name=-0050 color=4", "LAYER name=-0040 color=5", E1, E1c,
                              "BLOCK_RECORD handle=C1 name=BOX", "LWPOLYLINE owner=C1 closed=1 pts=-100,-100;100,-100;100,100;-100,100",

@@ -22,6 +22,8 @@ Namespace RalriLia
         ''' </summary>
         Const _BASELINE_MAXNUMBER As Integer = 9
 
+        Private _TracedLines As HashSet(Of _Line) = New HashSet(Of _Line)
+
         Public Sub AutoSizeChange()
 
             Dim Editor As Editor = DocumentManager.MdiActiveDocument.Editor
@@ -154,6 +156,7 @@ Namespace RalriLia
                         '접합점의 T축 설정
                         For Each Point As Point3d In JunctionPoints.Keys
 
+                            _TracedLines.Clear()
                             Dim JunctionPoint As _JunctionPoint = JunctionPoints(Point)
                             ' The branch layer is the T line's own layer. It is empty when the
                             ' junction has only one pair of lines.
@@ -347,6 +350,13 @@ Namespace RalriLia
                         MaxAngleLine(0) = Line1
                         MaxAngleLine(1) = Line2
 
+                    Else
+                        For Each L As _Line In {Line1, Line2}
+                            If L.ObjectId.Equals(MaxAngleLine(0).ObjectId) = False AndAlso
+                                    L.ObjectId.Equals(MaxAngleLine(1).ObjectId) = False Then
+                                TLine = L
+                            End If
+                        Next
                     End If
                 End If
 
@@ -402,6 +412,9 @@ Namespace RalriLia
             Dim MaxAngle As Double = Nothing
             Dim MaxAngleLine As _Line = Nothing
             Dim SecondMaxAngleLine As _Line = Nothing
+            Dim SecondMaxAngle As Double = Nothing
+
+            If _TracedLines.Add(Line) = False Then Exit Sub
 
             Dim LineList As List(Of cCmd_PipeSize._Line) = If(IsPointEqals(NextPoint, Line.Points(0)), Line.StartFindList, Line.EndFindList)
 
@@ -443,12 +456,15 @@ Namespace RalriLia
                     MaxAngle = Angle
                     MaxAngleLine = CheckLine
                 Else
-                    ' SecondMaxAngleLine is only the previous maximum at the moment it is
-                    ' displaced. It is Nothing when the first neighbour seen is the widest one.
+                    ' SecondMaxAngleLine keeps the second widest neighbour.
                     If MaxAngle < Angle Then
                         SecondMaxAngleLine = MaxAngleLine
+                        SecondMaxAngle = MaxAngle
                         MaxAngle = Angle
                         MaxAngleLine = CheckLine
+                    ElseIf SecondMaxAngleLine Is Nothing OrElse SecondMaxAngle < Angle Then
+                        SecondMaxAngleLine = CheckLine
+                        SecondMaxAngle = Angle
                     End If
                 End If
 
