@@ -1252,6 +1252,7 @@ Namespace RalriLia
             Dim iReturnCodeArrayIndex As Integer = -1
 
             sDicRS.Index = "자재코드"
+            If iGetEndIndex < 0 Then Return sReturnCodeArray
 
             Dim sAddrCode As String = ""
             Do
