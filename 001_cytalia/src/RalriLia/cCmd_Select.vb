@@ -65,10 +65,9 @@ Partial Friend Class cCmd_Select
                 ' 시작점 구하기
                 Dim u_InsertPoint As Point3d = AdminAutoCad.Geometry.InsertPoint(u_Entity)
                 Dim i_InsertPoint As Point3d = AdminAutoCad.Geometry.InsertPoint(i_Entity)
-                ' The target point passes through the current UCS matrix before the displacement
-                ' is taken. Under the world UCS this matrix is the identity and the point is
-                ' unchanged.
-                Dim i_USCP As Point3d = i_InsertPoint.TransformBy(CUCS)
+                ' The target point is already in world coordinates, the same as the clone's
+                ' insertion point, so the displacement is taken between them directly.
+                Dim i_USCP As Point3d = i_InsertPoint
 
                 ' 이동
                 Dim Move As Matrix3d = Matrix3d.Displacement(u_InsertPoint.GetVectorTo(i_USCP))
@@ -222,7 +221,7 @@ Partial Friend Class cCmd_Select
                 ' 시작점 구하기
                 Dim u_InsertPoint As Point3d = AdminAutoCad.Geometry.InsertPoint(i_Entity)
                 Dim i_InsertPoint As Point3d = AdminAutoCad.Geometry.InsertPoint(u_DBText)
-                Dim i_USCP As Point3d = i_InsertPoint.TransformBy(CUCS)
+                Dim i_USCP As Point3d = i_InsertPoint
 
                 ' 이동
                 Dim Move As Matrix3d = Matrix3d.Displacement(u_InsertPoint.GetVectorTo(i_USCP))
