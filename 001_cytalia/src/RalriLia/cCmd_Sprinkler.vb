@@ -167,6 +167,9 @@ Namespace RalriLia
                         Dim FindPointDict As New Dictionary(Of Point3d, Boolean)
 
                         FindPointDict.Add(FindPoint, True)
+                        If FindPointDict.ContainsKey(BeforePoint) = False Then
+                            FindPointDict.Add(BeforePoint, True)
+                        End If
                         Dim FindPointList As New List(Of _Point)
                         FindPointList.Add(New _Point(pLine, FindPoint, False, False))
                         TraceLoop(FindPointDict, FindPointList, pLine, BeforePoint, FindPoint, False)
