@@ -144,9 +144,15 @@ Namespace RalriLia
                     '===============================================================================
                     _Form.ShowDialog()
                     '===============================================================================
-                    If _Form.DialogResult = DialogResult.Abort Then Exit Do
+                    If _Form.DialogResult = DialogResult.Abort Then
+                        _Form.Dispose()
+                        Exit Do
+                    End If
                     ' Cancel goes to the next selection without applying anything.
-                    If _Form.DialogResult = DialogResult.Cancel Then Continue Do
+                    If _Form.DialogResult = DialogResult.Cancel Then
+                        _Form.Dispose()
+                        Continue Do
+                    End If
 
                     _Layer = _Form.LayerNumber
                     _Entry = _Form.Entry
@@ -191,11 +197,12 @@ Namespace RalriLia
 
                     For Each _SelectedObject As SelectedObject In _SelSet
                         '-----------------------------------------------------------------------------------------------------------
-                        Dim _Entity = DirectCast(_Tr.GetObject(_SelectedObject.ObjectId, OpenMode.ForWrite), Entity)
+                        Dim _Entity = DirectCast(_Tr.GetObject(_SelectedObject.ObjectId, OpenMode.ForRead), Entity)
                         '-----------------------------------------------------------------------------------------------------------
                         If _CheckUnLock = True Then
                             If _LockLayerDict.ContainsKey(_Entity.Layer) Then Continue For
                         End If
+                        _Entity.UpgradeOpen()
                         '-------------------------------------------------------------------------------------------------------------------------------------------------------
                         Dim _EntityUpdate As Boolean = False
                         '-------------------------------------------------------------------------------------------------------------------------------------------------------
