@@ -431,7 +431,7 @@ Partial Friend Class cCmd_TraceLine
             ' Commit runs even when no texts were found, and in that case the transaction holds no
             ' changes.
             Trans.Commit()
-            Editor.WriteMessage(vbLf & TaskName & " 완료! (" & CStr(TextSelection.Count) & " 개)")
+            Editor.WriteMessage(vbLf & TaskName & " 완료! (" & CStr(If(TextSelection Is Nothing, 0, TextSelection.Count)) & " 개)")
         Catch ex As System.Exception
             Admin.AutoCad.Editor.WriteMessageError(Editor, TaskName, ex)
         Finally
