@@ -214,7 +214,7 @@ Namespace RalriLia
                 Return True
 
             Catch ex As Exception
-                Return False
+                Throw
             Finally
                 MeterObj.Stop()    'meter 종료
                 MeterObj.Dispose() 'meter 해제
@@ -228,6 +228,8 @@ Namespace RalriLia
 
             _Trans = _CadDB.TransactionManager.StartTransaction()
 
+            Dim MeterObj As New cytalia.Common.AutoCad.ProgressMeter
+
             Try
                 _TextLayerName = "!임시텍스트"
                 _TextHeight = GetWriteTextHeight()
@@ -237,7 +239,6 @@ Namespace RalriLia
                 Dim TextStyleRecordId As ObjectId = SolTextStyle.CreateStyleSolArial(_Trans, _CadDB.TextStyleTableId)
                 _TextUnitWidth = SolTextStyle.GetWidth(_TextHeight, TextStyleRecordId)
 
-                Dim MeterObj As New cytalia.Common.AutoCad.ProgressMeter
                 ' Each group advances the meter twice, once while it is measured and once while it
                 ' is drawn, hence the limit of count * 2.
                 MeterObj.SetLimit(_ColorPerCodeFormulaList.Count * 2)
@@ -311,16 +312,15 @@ Namespace RalriLia
                 ArrTextList = Nothing
                 ArrColorIndex = Nothing
 
-                MeterObj.Stop()
-                MeterObj.Dispose()
-
                 _Trans.Commit()
 
                 Return True
 
             Catch ex As Exception
-                Return False
+                Throw
             Finally
+                MeterObj.Stop()
+                MeterObj.Dispose()
                 _Trans.Dispose()
             End Try
 
@@ -559,7 +559,7 @@ Namespace RalriLia
                     Else
                         With _MainSanRS
                             ItemSet.Code = Code
-                            ItemSet.Name = .Fields("명칭").Value
+                            ItemSet.Name = "" & .Fields("명칭").Value
                             ' Prefixing "" turns a Null field into an empty string.
                             ItemSet.Size = "" & .Fields("규격").Value
                             ItemSet.Unit = "" & .Fields("단위").Value
@@ -569,7 +569,7 @@ Namespace RalriLia
                 Else
                     With _MainDicRS
                         ItemSet.Code = Code
-                        ItemSet.Name = .Fields("명칭").Value
+                        ItemSet.Name = "" & .Fields("명칭").Value
                         ItemSet.Size = "" & .Fields("규격").Value
                         ItemSet.Unit = "" & .Fields("단위").Value
                         ItemSet.ItemPremium = .Fields("재료할증").Value
