@@ -227,6 +227,9 @@ Class cCmd_WriteRoomInfoText
 
                 Length = Unit.GetLength(.Length)
                 Height = Math.Round(.Thickness / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
+
+                AreaHeight = CStr(Area) & "*" & CStr(Height)
+                FenceHeight = CStr(Fence) & "*" & CStr(Height)
             End With
 
         End Sub
