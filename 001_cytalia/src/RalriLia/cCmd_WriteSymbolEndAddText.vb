@@ -127,8 +127,8 @@ Namespace RalriLia
                         '산출부호 문자 찾기
                         Dim oSolTextSO As SelectedObject
                         For Each oSolTextSO In oSolTextSS
-                            Dim oText As DBText = oTran.GetObject(oSolTextSO.ObjectId, OpenMode.ForRead)
-
+                            Dim oText As DBText = TryCast(oTran.GetObject(oSolTextSO.ObjectId, OpenMode.ForRead), DBText)
+                            If oText Is Nothing Then Continue For
                             Dim p As Point3d = oText.Position
                             For Each oTraceLine As _TraceLine In oTraceLineList
                                 ' A text counts when its insertion point lies within 0.0001 of
@@ -311,7 +311,8 @@ Namespace RalriLia
                         End If
                         Dim oTextList As New List(Of _Text)
                         For Each oTextSO As SelectedObject In oTextSS
-                            Dim oText As DBText = oTran.GetObject(oTextSO.ObjectId, OpenMode.ForRead)
+                            Dim oText As DBText = TryCast(oTran.GetObject(oTextSO.ObjectId, OpenMode.ForRead), DBText)
+                            If oText Is Nothing Then Continue For
                             oTextList.Add(New _Text(oText))
                         Next
                         For Each oSymbolText In oSymbolTextList
