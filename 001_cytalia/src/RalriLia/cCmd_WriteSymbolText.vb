@@ -52,7 +52,8 @@ Friend Class cCmd_WriteSymbolText
             ' Positions are captured here and are not refreshed after a text is moved below. Later
             ' matches therefore use the spot the text had when it was selected.
             For Each SelObj As SelectedObject In SymbolSelSet
-                Dim DBText As DBText = Trans.GetObject(SelObj.ObjectId, OpenMode.ForWrite)
+                Dim DBText As DBText = TryCast(Trans.GetObject(SelObj.ObjectId, OpenMode.ForWrite), DBText)
+                If DBText Is Nothing Then Continue For
                 SymbolTextList.Add(New _SymbolText(DBText))
             Next
             If SymbolTextList.Count = 0 Then Return False
@@ -65,6 +66,7 @@ Friend Class cCmd_WriteSymbolText
                     Case "-0003"
                         '보
                         Dim Girder As New _Girder(Entity, Editor, Trans, Btr, Erased, "G1")
+                        If Girder.IsErrorItem = True Then Continue For
                         Dim SymbolText As _SymbolText = Girder.GetSymbolText(SymbolTextList)
                         ' The first text in list order that lies on the member is used. Matched
                         ' texts stay in the list, so one text can match more than one member.
@@ -80,6 +82,7 @@ Friend Class cCmd_WriteSymbolText
                     Case "-0005"
                         '옹벽
                         Dim Wall As New _Wall(Entity, Editor, Trans, Btr, Erased, "W1")
+                        If Wall.IsErrorItem = True Then Continue For
                         Dim SymbolText As _SymbolText = Wall.GetSymbolText(SymbolTextList)
                         If SymbolText Is Nothing = False Then
                             Dim DBText As DBText = Trans.GetObject(SymbolText.ObjectId, OpenMode.ForWrite)
