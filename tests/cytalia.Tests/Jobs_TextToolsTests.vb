@@ -67,7 +67,7 @@ Public Class Jobs_TextToolsTests
                              "LINE handle=B2 layer=-0101 color=3 start=0,1000 end=2000,1000",
                              "TEXT handle=B4 layer=-Sol-E1 color=1 pos=0,5000 height=100 text=전선A")
         r.Run("qa49", "all", "qa49", "")
-        Assert.Equal({"L0101[3]", "L0101[2]"}, Texts(r, "-Sol-BIM"))
+        Assert.Equal({"<전선A>L0101[3]", "<A^B>L0101[2]"}, Texts(r, "-Sol-BIM"))
         Assert.Equal({1, 3}, r.Entities().OfType(Of DBText)().Where(Function(t) t.Layer = "-Sol-BIM").Select(Function(t) t.ColorIndex).ToArray())
         r.Run("qa73", "all", "qa73", "all", "qa93", "h B1")
         Assert.Equal({"2"}, Texts(r, "!솔부호"))

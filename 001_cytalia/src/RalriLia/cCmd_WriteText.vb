@@ -375,6 +375,7 @@ Class cCmd_WriteText
                 Dim ProgressMeter_SelectedList As New cytalia.Common.AutoCad.ProgressMeter()
                 ProgressMeter_SelectedList.SetLimit(EntityList.Count)
                 ProgressMeter_SelectedList.Start(CommandName + " - 객체별 산출 부호 준비...")
+                Try
 
                 For Each Entity As Entity In EntityList
 
@@ -489,6 +490,11 @@ Class cCmd_WriteText
                     End Try
 
                 Next
+                Catch
+                    ProgressMeter_SelectedList.Stop()
+                    ProgressMeter_SelectedList.Dispose()
+                    Throw
+                End Try
 
                 ProgressMeter_SelectedList.Stop()
                 ProgressMeter_SelectedList.Dispose()
@@ -1588,7 +1594,7 @@ Class cCmd_WriteText
 
             Dim DBText As New DBText
 
-            DBText.TextString = Text
+            DBText.TextString = WriteTextHead & Text
             DBText.Layer = "-Sol-BIM"
             DBText.Height = TextHeight
             DBText.ColorIndex = ColorIndex
@@ -2196,8 +2202,8 @@ Class cCmd_WriteText
 
                 '영역 point
                 InsertPoint = RalriLia.RalriLiaGeometry.gfGetPointArcOnPercent(Arc, 0.493)
-                MinPoint = New Point3d(.StartPoint.X - 1.0, .StartPoint.Y - 1.0, .StartPoint.Z)
-                MaxPoint = New Point3d(.StartPoint.X + 1.0, .StartPoint.Y + 1.0, .StartPoint.Z)
+                MinPoint = New Point3d(InsertPoint.X - 1.0, InsertPoint.Y - 1.0, InsertPoint.Z)
+                MaxPoint = New Point3d(InsertPoint.X + 1.0, InsertPoint.Y + 1.0, InsertPoint.Z)
 
                 EntryText = _ItemKindArc & .Layer.Remove(0, 1)
                 LayerEntry = "L" & .Layer.Remove(0, 1)
