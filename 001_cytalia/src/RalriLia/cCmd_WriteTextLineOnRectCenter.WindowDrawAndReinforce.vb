@@ -183,7 +183,7 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
                     If W_HoriVert.IsNull Then Continue For
                     Dim W_Hori = Math.Round(W_HoriVert.Hori, DecCurrent, MidpointRounding.AwayFromZero)
                     Dim W_Vert = Math.Round(W_HoriVert.Vert, DecCurrent, MidpointRounding.AwayFromZero)
-                    철근 = "(" & W_HoriVert.Hori & "*" & RodUnitLength & "+" & W_HoriVert.Vert & "*2+2.4*" & RodUnitLength * 2 & ")*2"
+                    철근 = "(" & W_Hori & "*" & RodUnitLength & "+" & W_Vert & "*2+2.4*" & RodUnitLength * 2 & ")*2"
                     W_ReinforceList.Add(철근)
                     W_Count += 1
                 Next
