@@ -31,16 +31,15 @@ Namespace RalriLia
 
             For Each _LayerBox In LayerBoxList
 
-                ' If every box is skipped, this stays Double.MinValue and the label row is placed
-                ' from it.
+                ' If every box is skipped, this stays Double.MinValue and box 0's top is used for
+                ' the label row instead.
                 Dim _MainMaxBoxY = Double.MinValue
                 ' Boxs must hold at least five entries, or this index throws before anything of
                 ' this LayerBox is drawn.
                 Dim _MainBoxHeight = _LayerBox.Boxs(4).Height
-                ' Declared without an initializer inside the loop, so VB keeps its value from the
-                ' previous LayerBox. It is set only when box 0 is drawn; otherwise it holds the
-                ' last LayerBox's midpoint, or 0 on the first pass.
-                Dim _MainBoxMidY As Double
+                ' Starts at box 0's horizontal centre for this LayerBox, so it holds that value
+                ' even when box 0 is not drawn.
+                Dim _MainBoxMidY As Double = _LayerBox.Boxs(0).Left + ((_LayerBox.Boxs(0).Right - _LayerBox.Boxs(0).Left) / 2.0)
 
 
                 ' Runs backward so box 0, the only one that gets a midpoint and windows, is
@@ -104,6 +103,7 @@ Namespace RalriLia
 
                 ' The label baseline sits one text height above the highest box top; a top of 500
                 ' with _TextHeight 2.5 gives 502.5.
+                If _MainMaxBoxY = Double.MinValue Then _MainMaxBoxY = _LayerBox.Boxs(0).Top
                 Dim LayerBoxTextMinY1 = _MainMaxBoxY + _TextHeight
 
                 If String.IsNullOrEmpty(_LayerBox.Entry) = False Then
