@@ -37,9 +37,8 @@ Namespace RalriLia
             Dim Lines() As String = GetLines()
             If Lines Is Nothing Then Return False
             If Lines.Length < 1 Then Return False
-            ' The new list is stored before the first row's field count is checked. A paste
-            ' rejected below therefore still leaves an empty list behind.
-            If Not CreateNewList() Then Return False
+            ' The new list is stored only after the first row's field count is checked, so a
+            ' rejected paste leaves no empty list behind.
             ' Only the first line is checked here. Later lines with another field count are
             ' skipped in PasteLines.
             Dim l() As String = Lines(0).Split(vbTab)
@@ -47,6 +46,7 @@ Namespace RalriLia
                 MessageBox.Show("자재코드/명칭/규격/단위/요소/색상/산식 7개 필드영역이 아닙니다.", _WORKNAME)
                 Return False
             End If
+            If Not CreateNewList() Then Return False
             PasteLines(Lines)
 
             Return True
@@ -165,7 +165,9 @@ Namespace RalriLia
 
                     tmpCount += 1
                     tmpScreenOrder += 1
-                Catch
+                Catch ex As Exception
+                    If _DicRS.EditMode <> 0 Then _DicRS.CancelUpdate()
+                    MessageBox.Show((i + 1).ToString & ": " & ex.Message, _WORKNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             Next i
             Prinevik.PrinevikGeneral.gsStatus(_OwnerForm, "완료!(엑셀 복사내용 붙이기 " & tmpCount.ToString & " 개)")
