@@ -36,6 +36,7 @@ Friend Class cExcelVarDicInPutVarValue
             iWB = iApp.Workbooks.Open(sExcelFile)
         Catch ex As Exception
             MsgBox("엑셀파일을 열 수 없습니다." & vbCrLf & vbCrLf & sExcelFile)
+            psExcelQuit(iApp)
             Return -1
         End Try
 
@@ -43,6 +44,9 @@ Friend Class cExcelVarDicInPutVarValue
             iWS = iWB.Worksheets("변수값")
         Catch ex As Exception
             MsgBox("변수값 쉬트가 없습니다.")
+            iWB.Close(False)
+            Common.Excel.ReleaseObject(iWB, False)
+            psExcelQuit(iApp)
             Return -1
         End Try
 
@@ -55,6 +59,7 @@ Friend Class cExcelVarDicInPutVarValue
             iCount = pfExcel_Var_Read(iWS, sListRS, sVarRS)
 
         Catch ex As Exception
+            iCount = -1
         End Try
 
         Common.Excel.ReleaseObject(iWS, False)
@@ -74,6 +79,16 @@ Friend Class cExcelVarDicInPutVarValue
         Return iCount
 
     End Function
+
+    Private Sub psExcelQuit(ByRef sApp As Object)
+        With sApp
+            .ScreenUpdating = True
+            .EnableEvents = True
+            .DisplayAlerts = True
+        End With
+        sApp.Quit()
+        Common.Excel.ReleaseObject(sApp, True)
+    End Sub
 
     ''' <summary>
     ''' 엑셀 DEFAULT
