@@ -291,7 +291,7 @@ Namespace RalriLia
                 .MoveFirst()
                 Do Until .EOF
                     nKey = CInt(.Fields("키").Value)
-                    sClass = CStr(.Fields("명칭").Value)
+                    sClass = "" & .Fields("명칭").Value
                     Call sListRS.Seek(">=", nKey)
                     If sListRS.NoMatch = True Then
                         .MoveNext()
@@ -315,7 +315,7 @@ Namespace RalriLia
                 Loop
             End With
             Try
-                sWS.Range("A2:B" & CStr(nRecord)).Value = aryList
+                If nRecord > 1 Then sWS.Range("A2:B" & CStr(nRecord)).Value = aryList
             Catch ex As Exception
                 Debug.Print(ex.Message)
             Finally
@@ -363,7 +363,7 @@ Exist_Proc:
                 Next
             End With
             Try
-                sWS.Range("A2:E" & CStr(nRecord)).Value = aryVar
+                If nRecord > 1 Then sWS.Range("A2:E" & CStr(nRecord)).Value = aryVar
             Catch ex As Exception
                 Debug.Print(ex.Message)
             Finally
@@ -409,7 +409,7 @@ Exist_Proc:
                 Next
             End With
             Try
-                sWS.Range("A2:E" & CStr(nRecord)).Value = aryVar
+                If nRecord > 1 Then sWS.Range("A2:E" & CStr(nRecord)).Value = aryVar
             Catch ex As Exception
                 Debug.Print(ex.Message)
             Finally
