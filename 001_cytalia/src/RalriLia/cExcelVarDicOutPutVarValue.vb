@@ -164,7 +164,7 @@ Friend Class cExcelVarDicOutPutVarValue
 
         With sWS
             Try
-                .Range("A2:D" & lRowCount).Value = sString
+                If lRowCount > 1 Then .Range("A2:D" & lRowCount).Value = sString
             Catch ex As Exception
             Finally
                 Erase sString
