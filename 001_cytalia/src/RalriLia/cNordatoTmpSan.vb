@@ -203,18 +203,18 @@ Friend Class cNordatoTmpSan
                     If SelectionSet Is Nothing Then
                         Return False
                     End If
+                End If
 
-                    ' Colour texts are gathered only in whole-drawing runs that use the code
-                    ' method with colour labelling.
-                    If _CodeMethod = CodeMethod.Code AndAlso _SubSanKind = SubSanKind.SymbolCoord_or_Color Then
-                        ColorTextList = New List(Of _ColorText)
-                        Dim ColorTextSet As SelectionSet = GetColorTextAll(Editor)
-                        If ColorTextSet IsNot Nothing Then
-                            For Each SelectedObject As SelectedObject In ColorTextSet
-                                Dim Text As DBText = Tr.GetObject(SelectedObject.ObjectId, OpenMode.ForRead)
-                                ColorTextList.Add(New _ColorText(Text))
-                            Next
-                        End If
+                ' Colour texts are gathered only in runs that use the code
+                ' method with colour labelling.
+                If _CodeMethod = CodeMethod.Code AndAlso _SubSanKind = SubSanKind.SymbolCoord_or_Color Then
+                    ColorTextList = New List(Of _ColorText)
+                    Dim ColorTextSet As SelectionSet = GetColorTextAll(Editor)
+                    If ColorTextSet IsNot Nothing Then
+                        For Each SelectedObject As SelectedObject In ColorTextSet
+                            Dim Text As DBText = Tr.GetObject(SelectedObject.ObjectId, OpenMode.ForRead)
+                            ColorTextList.Add(New _ColorText(Text))
+                        Next
                     End If
                 End If
 
@@ -496,6 +496,7 @@ Friend Class cNordatoTmpSan
             End If
 
             Dim nCount As Integer
+            Dim Replaced As Boolean = False
 
             ' Counting starts right after the name, so the matching ")" is where the count first
             ' returns to zero. nCount keeps its value across loop passes, but each completed call
@@ -517,10 +518,14 @@ Friend Class cNordatoTmpSan
                         ' remaining TRUNC.
                         Formula = Formula.Remove(idd, EndPos _
                                                 ).Insert(idd, TrunkValue.ToString)
+                        Replaced = True
                         Exit For
                     End If
                 End If
             Next
+            If Not Replaced Then
+                Exit Do
+            End If
 
         Loop
 
