@@ -309,6 +309,7 @@ Public Class cPolyline
     End Function
     Private _PercentIndex As Integer = -1
     Private Function _GetPercentIndex(Percent As Double) As Integer
+        _PercentIndex = -1
         If _PercentIndex = -1 Then
             Dim segs() As PolylineSegment = _GetSegementArray()
             If segs Is Nothing Then Return 0
@@ -338,6 +339,7 @@ Public Class cPolyline
                         End With
                 End Select
             Next
+            If _PercentIndex = -1 Then _PercentIndex = iCount
         End If
         Return _PercentIndex
     End Function
@@ -953,7 +955,7 @@ Public Class cPolyline
                     If tempPoint = Nothing Then
                         Return _Centriod
                     Else
-                        _Centriod = GetFindPolygonInnerPointByRandom(pts, GetRectangleMinPoint, GetRectangleMaxPoint)
+                        _Centriod = tempPoint
                     End If
                 End If
             End If
@@ -969,7 +971,7 @@ Public Class cPolyline
         Return _CenterOnPoint
     End Function
     Public Function GetPercentOnPoint(Percent As Double) As Point3d
-        If _PercentOnPoint = Nothing Then _PercentOnPoint = _GetPercentOnPoint(Percent)
+        _PercentOnPoint = _GetPercentOnPoint(Percent)
         Return _PercentOnPoint
     End Function
     Public Function GetQuarterOnPoint() As Point3d
@@ -980,7 +982,7 @@ Public Class cPolyline
     ''' 미터단위로 반환
     ''' </summary>
     Public Function GetSegmentPerLengthArray(DecPoint As Integer) As Decimal()
-        If _SegmentPerLengthArray Is Nothing Then _SegmentPerLengthArray = _GetSegmentPerLengthArray(DecPoint)
+        _SegmentPerLengthArray = _GetSegmentPerLengthArray(DecPoint)
         Return _SegmentPerLengthArray
     End Function
     Public Function GetSegmentArray() As PolylineSegment()
