@@ -325,7 +325,7 @@ Public Class cQa431
         If SelectionSet Is Nothing Then Exit Sub
 
         Dim PromptPointResult = Editor.GetPoint(vbLf & "삽입점을 지정하세요")
-        If PromptPointResult.Status = PromptStatus.Cancel Then Exit Sub
+        If PromptPointResult.Status <> PromptStatus.OK Then Exit Sub
 
         Dim Database = Editor.Document.Database
         Using Trans = Database.TransactionManager.StartTransaction
