@@ -293,6 +293,10 @@ Public Class Jobs_TextToolsTests
         Dim output = r.Run("qa449", "all")
         Assert.Equal({"벽[1]", "벽[2]", "벽[3]"}, {"C1", "C2", "C3"}.Select(Function(h) TextOf(r, h).TextString).ToArray())
         Assert.Contains("(2 개)", output)
+        ' A text already holding its number still counts as the base of the next one
+        Dim kept As New HostRun(lines(0), lines(1).Replace("[1]", "[2]"), lines(2))
+        kept.Run("qa449", "all")
+        Assert.Equal("벽[3]", TextOf(kept, "C3").TextString)
 
         Dim cancelled As New HostRun(lines)
         cancelled.Run("qa449", "*cancel*")

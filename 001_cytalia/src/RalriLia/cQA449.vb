@@ -118,6 +118,7 @@ Namespace RalriLia
                         Else
                             ' 번호 변경
                             SourceNumber = AddNumbers(SourceNumber, AddNumber)
+                            AddNumber = 0
                             CurrentText.TextString =
                                     Common.Windows.Text.ReplaceNumberAtSquareBrackets(CurrentText.TextString,
                                                                                      SourceNumber)
