@@ -44,7 +44,7 @@ Public Class Jobs_LayersSelectionInfoTests
                              "CIRCLE handle=A3 center=100,0 radius=5", "CIRCLE handle=A4 center=200,0 radius=5",
                              "LINE handle=A5 layer=-0101 start=300,0 end=400,0", "LINE handle=A6 layer=-0101 start=300,10 end=400,10",
                              "LINE handle=A7 start=0,500 end=10,500")
-        r.Run(":select h A1 A2", "qa158", ":set  7", ":click OK",
+        r.Run(":select h A1 A2", "qa158", ":set  1.5", ":click OK", ":set  7", ":click OK",
               "qa188", "h A3", ":set  8", ":click OK",
               "qa189", "h A5", ":set  9", ":click OK",
               ":select h A7", "qaw", ":set  NEW LAYER", ":click OK",

@@ -43,7 +43,7 @@ Public Class cQa158
             ' An empty or cancelled input ends the command without changes.
             If InputString.Length = 0 Then Exit Sub
 
-            If IsNumeric(InputString) Then
+            If Integer.TryParse(InputString, ContactNum) Then
                 ContactNum = Convert.ToInt32(InputString)
                 If ContactNum >= 1 And ContactNum <= 9999 Then
                     Exit While
