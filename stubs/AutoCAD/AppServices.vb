@@ -210,6 +210,10 @@ Namespace Autodesk.AutoCAD.ApplicationServices.Core
 
         Public Shared ReadOnly Property MainWindow As IWin32Window = New NativeWindow()
 
+        Public Shared Sub ShowAlertDialog(message As String)
+            MessageBox.Show(message, "AutoCAD")
+        End Sub
+
         Public Shared Function ShowModalDialog(formToShow As Form) As DialogResult
             AddHandler formToShow.Load, AddressOf ActivateLoaded
             Return formToShow.ShowDialog()
