@@ -15,6 +15,7 @@ Namespace RalriLia
                 Admin.AutoCad.Global.QAFormWorkLock = True
                 Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(New Sol.frmQA207(Me.GetType.Name))
             Catch ex As Exception
+                Autodesk.AutoCAD.ApplicationServices.Application.ShowAlertDialog(ex.Message)
 
             Finally
                 Admin.AutoCad.Global.QAFormWorkLock = False
