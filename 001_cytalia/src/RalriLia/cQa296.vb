@@ -120,6 +120,9 @@ Public Class cQa296
                 For Each Key As String In SortList
                     Dim Itm As _Item = ItemDict(Key)
 
+                    Dim NoStrLen As Integer = gfLenH(Itm.LayerName)
+                    If NoLength < NoStrLen Then NoLength = NoStrLen
+
                     Dim TypeNm As String = Itm.TypeName
                     Dim TypeNmStrLen As Integer = gfLenH(TypeNm)
                     If TypeLength < TypeNmStrLen Then TypeLength = TypeNmStrLen
