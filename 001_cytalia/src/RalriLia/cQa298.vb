@@ -110,6 +110,7 @@ Public Class cQa298 : Inherits MelteLorCommand
                         With Items(sKey)
                             Dim len As Integer = gfLenH(.TypeName)
                             If lenTypeName < len Then lenTypeName = len
+                            Dim lf = .LengthFormula
                             Dim vs = .Count
                             len = gfLenH(vs.ToString)
                             If lenCount < len Then lenCount = len
