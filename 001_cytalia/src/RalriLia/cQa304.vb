@@ -214,10 +214,9 @@ Public Class cQa304
                     cColor = ltr.Color
                 End If
 
-                ' CDec and rounding run before the error check, so a result CDec cannot convert
-                ' throws into the Catch instead of showing the red message.
+                ' CDec and rounding run only after the error check, so a failed formula shows the
+                ' red message.
                 Dim res = SolGlobal.gCalc.Evaluate(dbtext.TextString)
-                Dim textValue = MathF.Round(CDec(res), _Dec, _DecKind)
 
                 Dim strInfoText As String
                 Dim ctInfoTextColor As Autodesk.AutoCAD.Colors.Color = Autodesk.AutoCAD.Colors.Color.FromColor(_InfoColor)
@@ -227,10 +226,14 @@ Public Class cQa304
                     strInfoText = "계산 오류"
                     ctInfoTextColor = Autodesk.AutoCAD.Colors.Color.FromColor(Color.Red)
                 Else
+                    Dim textValue = MathF.Round(CDec(res), _Dec, _DecKind)
                     strInfoText = "계산 값: " & textValue
                     ctInfoTextColor = Autodesk.AutoCAD.Colors.Color.FromColor(_InfoColor)
                 End If
 
+                If _ObjectId <> ent.ObjectId Then
+                    UnHighlight(ed)
+                End If
                 ent.Highlight()
 
                 ' Only the last highlighted entity is remembered, for UnHighlight.
