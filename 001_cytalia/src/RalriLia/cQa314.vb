@@ -68,10 +68,10 @@ Public Class cQa314
                         Dim tempStr = str
 
                         For Each Var In Vars
-                            ' The key is a case-insensitive regex pattern that matches anywhere,
-                            ' so key "L1" also matches inside "L10". Each replacement runs on the
+                            ' The key is matched literally and case-insensitively as a whole name,
+                            ' so key "L1" does not match inside "L10". Each replacement runs on the
                             ' text left by the previous one.
-                            str = Regex.Replace(str, Var.Key, Var.Value.ToString(), RegexOptions.IgnoreCase)
+                            str = Regex.Replace(str, "(?<!\w)" & Regex.Escape(Var.Key) & "(?!\w)", Var.Value.ToString(), RegexOptions.IgnoreCase)
 
                             ' 치환이 실제로 발생했는지 직접 확인하여 카운트
                             If str <> tempStr Then
