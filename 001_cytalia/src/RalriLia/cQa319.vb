@@ -62,6 +62,7 @@ Public Class cQa319
                         ' The reference itself is never added to the drawing; only its exploded
                         ' pieces are.
                         Dim ExObjs = GetExplode(BlockRef)
+                        BlockRef.Dispose()
                         If ExObjs.Count > 0 Then
                             For Each Obj As DBObject In ExObjs
                                 CurrentSpace.AppendEntity(Obj)
@@ -99,6 +100,7 @@ Public Class cQa319
                 For Each Ex As DBObject In ExObjs
                     NewObjs.Add(Ex)
                 Next
+                Obj.Dispose()
             Else
                 NewObjs.Add(Obj)
             End If
