@@ -214,6 +214,15 @@ Public Class Jobs_StructuralTests
     End Sub
 
     <Fact>
+    Public Sub J12_A_second_run_replaces_windows_whose_outlines_touch_two_symbols()
+        Dim r As New HostRun(VarDic("W1 X=1.2 Y=1.5 H=0.9"), "LWPOLYLINE layer=-0005 pts=1000,1000;9000,1000",
+                             "TEXT layer=-Sol-WD pos=3000,1000 height=200 text=W1", "TEXT layer=-Sol-WD pos=3500,1000 height=200 text=W1")
+        Dim out = r.Run("qa34", "all", "qa34", "all")
+        Assert.DoesNotContain("오류!", out)
+        Assert.Equal({"2400,1000;3600,1000", "2900,1000;4100,1000"}, Polys(r, "-Sol-WD").Select(AddressOf Pts).OrderBy(Function(x) x))
+    End Sub
+
+    <Fact>
     Public Sub J12_Window_text_copied_to_an_insertion_point_from_the_tool_menu()
         Dim r As New HostRun("TEXT layer=-Sol-WD pos=3000,1000 height=200 text=W1")
         r.Run("qa349", ":click mnuToolCopyToInsertPoint", "500,500", "", ":close")

@@ -104,6 +104,7 @@ Public Class cQa34 : Inherits MelteLorCommand
 						If DelWindow IsNot Nothing Then
 							CType(Trans.GetObject(DelWindow.ObjectId, OpenMode.ForWrite), Polyline).Erase()
 							DelWindowIds.Add(DelWindow.ObjectId)
+							DelWindowList.List.Remove(DelWindow)
 						End If
 					Next
 				End If
