@@ -60,8 +60,8 @@ Namespace RalriLia
                         If aNextRect.Length = 4 Then
                             Dim aNextShortSize As Double = Rule.GetLongShortSide(aNextPline).ShortLength
                             Dim aNextAngle As Double = GetAngleOfLongSide(aNextRect)
-                            ' Both values are compared with plain equality.
-                            If aShortSize = aNextShortSize AndAlso aAngle = aNextAngle Then
+                            ' Both values are compared within the global geometry tolerance.
+                            If Math.Abs(aShortSize - aNextShortSize) <= Tolerance.Global.EqualPoint AndAlso Math.Abs(aAngle - aNextAngle) <= Tolerance.Global.EqualVector Then
                                 aObjIdList.Add(aSelObj.ObjectId)
                             End If
                         End If
