@@ -78,22 +78,7 @@ Partial Friend Class cCmd_MakeSanBlock
                 Catch ex As Exception
                     ' Objects are closed in reverse order of opening, and each one only if it was
                     ' opened before the failure.
-                    If _ForRS IsNot Nothing Then
-                        _ForRS.Close()
-                        _ForRS = Nothing
-                    End If
-                    If _VarRS IsNot Nothing Then
-                        _VarRS.Close()
-                        _VarRS = Nothing
-                    End If
-                    If _ListRS IsNot Nothing Then
-                        _ListRS.Close()
-                        _ListRS = Nothing
-                    End If
-                    If _DB IsNot Nothing Then
-                        _DB.Close()
-                        _DB = Nothing
-                    End If
+                    CloseMasterDB()
                     MessageBox.Show(ex.Message, CmdString, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Return False
                 End Try

@@ -119,22 +119,7 @@ Partial Friend Class cCmd_MakeSanBlock
 
                 'end 구조변수DB
             Catch ex As Exception
-                If _ForRS Is Nothing = False Then
-                    _ForRS.Close()
-                    _ForRS = Nothing
-                End If
-                If _VarRS Is Nothing = False Then
-                    _VarRS.Close()
-                    _VarRS = Nothing
-                End If
-                If _ListRS Is Nothing = False Then
-                    _ListRS.Close()
-                    _ListRS = Nothing
-                End If
-                If _DB Is Nothing = False Then
-                    _DB.Close()
-                    _DB = Nothing
-                End If
+                CloseMasterDB()
                 MessageBox.Show(ex.Message, sCmdTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             End Try
@@ -543,27 +528,31 @@ Partial Friend Class cCmd_MakeSanBlock
             ed.WriteMessage(vbLf & sCmdTitle & " 완료! (" & RunCount & ")")
             Return True
         Catch ex As Exception
-            If _ForRS Is Nothing = False Then
-                _ForRS.Close()
-                _ForRS = Nothing
-            End If
-            If _VarRS Is Nothing = False Then
-                _VarRS.Close()
-                _VarRS = Nothing
-            End If
-            If _ListRS Is Nothing = False Then
-                _ListRS.Close()
-                _ListRS = Nothing
-            End If
-            If _DB Is Nothing = False Then
-                _DB.Close()
-                _DB = Nothing
-            End If
+            CloseMasterDB()
             Admin.AutoCad.Editor.WriteMessageError(ed, sCmdTitle, ex)
             Return False
         Finally
             trans.Dispose()
         End Try
     End Function
+
+    Private Sub CloseMasterDB()
+        If _ForRS Is Nothing = False Then
+            _ForRS.Close()
+            _ForRS = Nothing
+        End If
+        If _VarRS Is Nothing = False Then
+            _VarRS.Close()
+            _VarRS = Nothing
+        End If
+        If _ListRS Is Nothing = False Then
+            _ListRS.Close()
+            _ListRS = Nothing
+        End If
+        If _DB Is Nothing = False Then
+            _DB.Close()
+            _DB = Nothing
+        End If
+    End Sub
 End Class
 End Namespace

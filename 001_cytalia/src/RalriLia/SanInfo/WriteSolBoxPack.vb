@@ -128,22 +128,7 @@ Namespace RalriLia.SanInfo
             Catch ex As Exception
                 ' Closes whatever was opened before the failure, recordsets before their database,
                 ' so a failed open leaves nothing open.
-                If (_ForRS IsNot Nothing) Then
-                    _ForRS.Close()
-                    _ForRS = Nothing
-                End If
-                If (_VarRS IsNot Nothing) Then
-                    _VarRS.Close()
-                    _VarRS = Nothing
-                End If
-                If (_ListRS IsNot Nothing) Then
-                    _ListRS.Close()
-                    _ListRS = Nothing
-                End If
-                If (_DB IsNot Nothing) Then
-                    _DB.Close()
-                    _DB = Nothing
-                End If
+                CloseMasterDB()
                 MessageBox.Show(ex.Message, Sub_SapName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             End Try

@@ -108,25 +108,7 @@ Namespace RalriLia.SanInfo
                     _FormulaEntryEditOption = CInt(_VarDB.Properties("FormulaEntryEditOption").Value)
                 End If
             Catch ex As Exception
-                If _ForRS IsNot Nothing Then
-                    _ForRS.Close()
-                    _ForRS = Nothing
-                End If
-
-                If _VarRS IsNot Nothing Then
-                    _VarRS.Close()
-                    _VarRS = Nothing
-                End If
-
-                If _ListRS IsNot Nothing Then
-                    _ListRS.Close()
-                    _ListRS = Nothing
-                End If
-
-                If _VarDB IsNot Nothing Then
-                    _VarDB.Close()
-                    _VarDB = Nothing
-                End If
+                CloseVarDB()
 
                 MessageBox.Show(ex.Message, msgHead, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return -1
