@@ -134,12 +134,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             LineIndex += 1
         Next
         Catch
-            m_progress.Stop()
-            m_progress.Dispose()
-            xlApp.Quit()
-            If sh IsNot Nothing Then Call Common.Excel.ReleaseObject(sh, False)
-            If xls IsNot Nothing Then Call Common.Excel.ReleaseObject(xls, False)
-            Call Common.Excel.ReleaseObject(xlApp, True)
+            QuitExcelOnError(m_progress, xlApp, xls, sh)
             Throw
         End Try
 
@@ -167,6 +162,16 @@ Partial Friend Class cCmd_AreaBoxNordatoText
         Return True
     End Function
 
+
+    ' A sheet that fails to write stops the meter and closes Excel before the error is passed on.
+    Private Sub QuitExcelOnError(m_progress As Common.AutoCad.ProgressMeter, xlApp As Object, xls As Object, sh As Object)
+        m_progress.Stop()
+        m_progress.Dispose()
+        xlApp.Quit()
+        If sh IsNot Nothing Then Call Common.Excel.ReleaseObject(sh, False)
+        If xls IsNot Nothing Then Call Common.Excel.ReleaseObject(xls, False)
+        Call Common.Excel.ReleaseObject(xlApp, True)
+    End Sub
 
     Private Function MakeExcel_A4() As Boolean
 
@@ -264,12 +269,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             LineIndex += 1
         Next
         Catch
-            m_progress.Stop()
-            m_progress.Dispose()
-            xlApp.Quit()
-            If sh IsNot Nothing Then Call Common.Excel.ReleaseObject(sh, False)
-            If xls IsNot Nothing Then Call Common.Excel.ReleaseObject(xls, False)
-            Call Common.Excel.ReleaseObject(xlApp, True)
+            QuitExcelOnError(m_progress, xlApp, xls, sh)
             Throw
         End Try
 

@@ -65,16 +65,8 @@ Friend Class cExcelVarDicInPutVarValue
         Common.Excel.ReleaseObject(iWS, False)
 
 
-        With iApp
-            .ScreenUpdating = True
-            .EnableEvents = True
-            .DisplayAlerts = True
-        End With
-        iApp.Quit()
-
-        Common.Excel.ReleaseObject(iWS, False)
         Common.Excel.ReleaseObject(iWB, False)
-        Common.Excel.ReleaseObject(iApp, True)
+        psExcelQuit(iApp)
 
         Return iCount
 
