@@ -390,13 +390,6 @@ Namespace RalriLia
                 CurrentExtendLine.Ray.Dispose()
             Next
         End Sub
-        ''' <summary>
-        ''' Rounds to whole angle units, with halves rounded away from zero.
-        ''' </summary>
-        Private Function GetAngleInt(ByVal StartPoint As Point3d, ByVal EndPoint As Point3d) As Double
-            Dim Angle As Double = Common.AutoCad.Geometry.GetAngle(StartPoint, EndPoint)
-            Return Math.Round(Angle, 0, MidpointRounding.AwayFromZero)
-        End Function
         Private Sub EditLine(ByVal Entity As Entity, ByVal ExtendLine As _ExtendLine, ByVal EditPoint As Point3d)
             Select Case True
                 Case TypeOf (Entity) Is Line
@@ -434,13 +427,11 @@ Namespace RalriLia
                     Dim FrontRay As New Ray
                     FrontRay.BasePoint = Line.EndPoint
                     FrontRay.SecondPoint = Line.StartPoint
-                    Dim FrontAngle As Double = GetAngleInt(Line.EndPoint, Line.StartPoint)
                     Dim BehindRay As New Ray
                     BehindRay.BasePoint = Line.StartPoint
                     BehindRay.SecondPoint = Line.EndPoint
-                    Dim BehindAngle As Double = GetAngleInt(Line.StartPoint, Line.EndPoint)
-                    Dim FrontExtendLine As New _ExtendLine(Entity, True, FrontRay, Line.Length, FrontAngle)
-                    Dim BehindExtendLine As New _ExtendLine(Entity, False, BehindRay, Line.Length, BehindAngle)
+                    Dim FrontExtendLine As New _ExtendLine(Entity, True, FrontRay, Line.Length)
+                    Dim BehindExtendLine As New _ExtendLine(Entity, False, BehindRay, Line.Length)
                     Return {FrontExtendLine, BehindExtendLine}
                 Case TypeOf (Entity) Is Polyline
                     Dim Polyline As Polyline = Entity
@@ -456,16 +447,14 @@ Namespace RalriLia
                         Dim FrontRay As New Ray
                         FrontRay.BasePoint = LineSegment.EndPoint
                         FrontRay.SecondPoint = LineSegment.StartPoint
-                        Dim FrontAngle As Double = GetAngleInt(LineSegment.EndPoint, LineSegment.StartPoint)
-                        ExtendLineList.Add(New _ExtendLine(Entity, True, FrontRay, LineSegment.Length, FrontAngle))
+                        ExtendLineList.Add(New _ExtendLine(Entity, True, FrontRay, LineSegment.Length))
                     End If
                     If Polyline.GetSegmentType(BehindIndex) = SegmentType.Line Then
                         Dim LineSegment As LineSegment3d = Polyline.GetLineSegmentAt(BehindIndex)
                         Dim BehindRay As New Ray
                         BehindRay.BasePoint = LineSegment.StartPoint
                         BehindRay.SecondPoint = LineSegment.EndPoint
-                        Dim BehindAngle As Double = GetAngleInt(LineSegment.StartPoint, LineSegment.EndPoint)
-                        ExtendLineList.Add(New _ExtendLine(Entity, False, BehindRay, LineSegment.Length, BehindAngle))
+                        ExtendLineList.Add(New _ExtendLine(Entity, False, BehindRay, LineSegment.Length))
                     End If
                     ' Returns Nothing when neither end is straight, and the caller then skips this
                     ' entity.
@@ -493,13 +482,11 @@ Namespace RalriLia
             Public IsFront As Boolean
             Public Ray As Ray
             Public Length As Double
-            Public Angle As Double
-            Public Sub New(ByVal Entity As Entity, ByVal IsFront As Boolean, ByVal Ray As Ray, ByVal Length As Double, ByVal Angle As Double)
+            Public Sub New(ByVal Entity As Entity, ByVal IsFront As Boolean, ByVal Ray As Ray, ByVal Length As Double)
                 Me.Entity = Entity
                 Me.IsFront = IsFront
                 Me.Ray = Ray
                 Me.Length = Length
-                Me.Angle = Angle
             End Sub
         End Class
     End Class

@@ -1229,7 +1229,6 @@ Public Class Rectangle
             End If
         End Sub
         Private Const _Tolerance As Double = 0.01
-        Private Const _ToleranceRound As Integer = 2
         ''' <summary>
         ''' Two boxes are equal when their bounding-box corners match within 0.01. With AutoSwap on,
         ''' this box takes over the other's outline and centre line if the other's centre line is
