@@ -784,7 +784,10 @@ Friend Class cCmd_MakeSanBlock_SimpleOld1
         FilterList.Add(New TypedValue(DxfCode.Operator, "or>")) '종료
         FilterList.Add(New TypedValue(DxfCode.Operator, "and>")) '종료
         FilterList.Add(New TypedValue(DxfCode.Operator, "or>")) '종료
-        Dim Result As PromptSelectionResult = SelectByPolygon(Editor, False, Area.MakePolyline(), PolygonSelectionMode.Window, FilterList.ToArray)
+        Dim Result As PromptSelectionResult
+        Using AreaPoly As Polyline = Area.MakePolyline()
+            Result = SelectByPolygon(Editor, False, AreaPoly, PolygonSelectionMode.Window, FilterList.ToArray)
+        End Using
         If Result.Status <> PromptStatus.OK Then Return ObjectdIdDictionary
         If Result.Value Is Nothing Then Return ObjectdIdDictionary
 
@@ -814,7 +817,10 @@ Friend Class cCmd_MakeSanBlock_SimpleOld1
         FilterList.Add(New TypedValue(DxfCode.Start, "Text")) '선택 개체 타입
         FilterList.Add(New TypedValue(DxfCode.Operator, "or>")) '종료
         FilterList.Add(New TypedValue(DxfCode.Operator, "and>")) '종료
-        Dim Result As PromptSelectionResult = SelectByPolygon(Editor, False, Area.MakePolyline(), PolygonSelectionMode.Window, FilterList.ToArray)
+        Dim Result As PromptSelectionResult
+        Using AreaPoly As Polyline = Area.MakePolyline()
+            Result = SelectByPolygon(Editor, False, AreaPoly, PolygonSelectionMode.Window, FilterList.ToArray)
+        End Using
         If Result.Status <> PromptStatus.OK Then Return New List(Of Entity)
         If Result.Value Is Nothing Then Return New List(Of Entity)
 
@@ -829,7 +835,10 @@ Friend Class cCmd_MakeSanBlock_SimpleOld1
         FilterList.Add(New TypedValue(DxfCode.Start, "Text")) '선택 개체 타입
         FilterList.Add(New TypedValue(DxfCode.LayerName, "!솔부호")) 'AND
         FilterList.Add(New TypedValue(DxfCode.Operator, "and>")) '종료
-        Dim Result As PromptSelectionResult = SelectByPolygon(Editor, False, Area.MakePolyline(), PolygonSelectionMode.Window, FilterList.ToArray)
+        Dim Result As PromptSelectionResult
+        Using AreaPoly As Polyline = Area.MakePolyline()
+            Result = SelectByPolygon(Editor, False, AreaPoly, PolygonSelectionMode.Window, FilterList.ToArray)
+        End Using
         If Result.Status <> PromptStatus.OK Then Return New List(Of DBText)
         If Result.Value Is Nothing Then Return New List(Of DBText)
 
@@ -1151,7 +1160,10 @@ Friend Class cCmd_MakeSanBlock_SimpleOld1
         FilterList.Add(New TypedValue(DxfCode.Color, 190))
         FilterList.Add(New TypedValue(DxfCode.Operator, "and>")) '종료
 
-        Dim Result As PromptSelectionResult = SelectByPolygon(Editor, False, Area.MakePolyline(), PolygonSelectionMode.Window, FilterList.ToArray)
+        Dim Result As PromptSelectionResult
+        Using AreaPoly As Polyline = Area.MakePolyline()
+            Result = SelectByPolygon(Editor, False, AreaPoly, PolygonSelectionMode.Window, FilterList.ToArray)
+        End Using
         If Result.Status <> PromptStatus.OK Then Return Nothing
         If Result.Value.Count = 0 Then Return Nothing
         Return Result.Value

@@ -129,17 +129,19 @@ Public Class cQa440
              New TypedValue(DxfCode.Operator, "and>")}   '------------
         '--------------------------------
         'Select Sol Type Block
+        Using AreaPoly As Polyline = Admin.AutoCad.Geometry.MakePolyline(New Admin.AutoCad.SolAreaBox(MinPoint, MaxPoint))
         Dim ProSelResults As PromptSelectionResult = _
         Common.AutoCad.Selection.SelectByPolygon(
                                  Editor,
                                  True,
-                                 Admin.AutoCad.Geometry.MakePolyline(New Admin.AutoCad.SolAreaBox(MinPoint, MaxPoint)),
+                                 AreaPoly,
                                  Common.AutoCad.Selection.PolygonSelectionMode.Window,
                                  FilterList.ToArray
                                  )
         If Not ProSelResults.Status = PromptStatus.OK Then Return Nothing
         If ProSelResults.Value.Count = 0 Then Return Nothing
         Return ProSelResults.Value
+        End Using
     End Function
 
     ''' <summary>

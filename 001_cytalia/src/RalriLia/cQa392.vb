@@ -180,7 +180,7 @@ Public Class cQa392
                             New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start, "Line"),
                             New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator, "or>"),
                             New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator, "and>")}
-        Dim areaPoly As Polyline = MakePolyline(Area)
+        Using areaPoly As Polyline = MakePolyline(Area)
 
         Dim oPromptSelectionResult As Autodesk.AutoCAD.EditorInput.PromptSelectionResult =
         Common.AutoCad.Selection.SelectByPolygonNoZoom(Editor, areaPoly, Common.AutoCad.Selection.PolygonSelectionMode.Crossing, lstTypedValue.ToArray)
@@ -188,6 +188,7 @@ Public Class cQa392
             Return Nothing
         End If
         Return oPromptSelectionResult.Value
+        End Using
     End Function
 
     ''' <summary>

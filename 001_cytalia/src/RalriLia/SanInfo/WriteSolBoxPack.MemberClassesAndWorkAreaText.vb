@@ -537,12 +537,14 @@ Partial Class WriteSolBoxPack
         Dim PromptSelectionResult As PromptSelectionResult
 
 
+        Using AreaPoly As Polyline = Admin.AutoCad.Geometry.MakePolyline(WorkArea)
         PromptSelectionResult = cytalia.Common.AutoCad.Selection.SelectByPolygon( _
                                      Editor, _
                                      False, _
-                                     Admin.AutoCad.Geometry.MakePolyline(WorkArea), _
+                                     AreaPoly, _
                                      cytalia.Common.AutoCad.Selection.PolygonSelectionMode.Window, _
                                      New TypedValue() {})
+        End Using
 
 
         ' A cancelled or empty window selection returns 0 and leaves every output list untouched.

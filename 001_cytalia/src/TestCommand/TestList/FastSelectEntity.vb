@@ -88,7 +88,10 @@ Namespace TestCommand.TestList
                 '다각형영역 선택 : 같은 선 엔터티 같은 좌표로 엔터티(선)단위로 있는경우 관련된 엔터티 분리 
                 Dim fltEntities As New Dictionary(Of Entity, Boolean)
 
-                Dim res As PromptSelectionResult = Common.AutoCad.Selection.SelectByPolygon(Editor, False, MakePolyline(Area), Common.AutoCad.Selection.PolygonSelectionMode.Window, New TypedValue() {})
+                Dim res As PromptSelectionResult
+                Using AreaPoly As Polyline = MakePolyline(Area)
+                    res = Common.AutoCad.Selection.SelectByPolygon(Editor, False, AreaPoly, Common.AutoCad.Selection.PolygonSelectionMode.Window, New TypedValue() {})
+                End Using
                 If res.Status = PromptStatus.OK Then
                     SearchCount += res.Value.Count
                 End If

@@ -90,7 +90,10 @@ Class SetLayerNumber
             New ACDB.TypedValue(ACDB.DxfCode.Operator, "or>")
         }
 
-        Dim res = Selection.SelectByPolygon(Editor, True, Geometry.MakePolyline(Area), Area.SelectionMode, vtl.ToArray)
+        Dim res As ACED.PromptSelectionResult
+        Using AreaPoly As ACDB.Polyline = Geometry.MakePolyline(Area)
+            res = Selection.SelectByPolygon(Editor, True, AreaPoly, Area.SelectionMode, vtl.ToArray)
+        End Using
 
         If res.Status <> ACED.PromptStatus.OK Then
             Return Nothing
