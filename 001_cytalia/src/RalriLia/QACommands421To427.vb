@@ -81,9 +81,6 @@ Namespace RalriLia
                         NewFileName = CreateNewProject(SanRecordList)
                     End If
 
-                    ' 프로젝트 닫기
-                    CloseProject()
-
                     ' The drawing is only read. The commit just closes the transaction cleanly.
                     Trans.Commit()
                     If NewFileName.Length = 0 Then
@@ -94,6 +91,9 @@ Namespace RalriLia
 
                 Catch ex As Exception
                     Admin.AutoCad.Editor.WriteMessageError(Editor, CommandText, ex)
+                Finally
+                    ' 프로젝트 닫기
+                    CloseProject()
                 End Try
             End Using
 
@@ -181,6 +181,7 @@ Namespace RalriLia
                 Common.Database.MDB.CommitTrans()
             Catch ex As Exception
                 Common.Database.MDB.Rollback()
+                Throw
             End Try
             ' Returns the path of the new copy that holds the written rows.
             Return BlankFileName
