@@ -202,7 +202,7 @@ Public Class Jobs_ReportsTests
     <Fact>
     Public Sub J58_Dictionary_entries_from_texts()
         Dim r = ReportRun(Bim.Concat({"TEXT layer=-12345678901-동선-1.5SQ-M color=3 pos=2000,100 height=10 text=c500",
-                                      "TEXT layer=-12345678902-강관-50A-M pos=2000,80 height=10 text=p100",
+                                      "TEXT layer=-12345678902-강관-50A-M pos=2000,80 height=10 text=p100", "TEXT layer=-12345678903-강관 pos=2000,60 height=10 text=p200",
                                       "TEXT layer=-Sol-E1 pos=3000,100 height=10 text=L-1", "TEXT layer=-Sol-E1 pos=3000,80 height=10 text=""P-2 분전반""",
                                       "TEXT layer=-Sol-BIM pos=4000,100 height=10 text=""<덕트> L0250 [1]""", "TEXT layer=-Sol-BIM pos=4000,80 height=10 text=""<덕트> L0250 [2]""",
                                       "TEXT layer=-Sol-BIM pos=4000,60 height=10 text=""<디퓨저> SD-300 [1]""", "TEXT layer=-Sol-WD pos=5000,60 height=10 text=LP-1A~2"}).ToArray())

@@ -144,6 +144,7 @@ Public Class cQa41 : Inherits MelteLorCommand
                 Dim oObject As DBText = Tr.GetObject(setText(i).ObjectId, OpenMode.ForRead)
                 ' The leading "-" leaves element 0 empty, so the code is element 1.
                 Dim cInfo() As String = oObject.Layer.Split("-")
+                If cInfo.Length < 5 Then Continue For
 
                 Dim uSanCode$ = cInfo(1)
                 Dim uFullName$ = cInfo(2)
