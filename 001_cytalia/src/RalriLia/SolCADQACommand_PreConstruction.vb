@@ -52,6 +52,7 @@ Namespace RalriLia
                 _IsExcelOpened = Common.Excel.GetOrCreateExcel(oApp, oBooks, oSheet, False)
                 If _IsExcelOpened = False Then Exit Sub
                 Common.Excel.ActivateApplication(oApp)
+                Dim bWritten As Boolean = False
 
 
                 Try
@@ -127,6 +128,7 @@ Namespace RalriLia
                     Admin.Excel.LineDraw(oSheet, sRange)
                     '열너비 자동맞춤
                     oSheet.Cells.EntireColumn.AutoFit()
+                    bWritten = True
                 Catch ex As Exception
                     Common.AutoCad.Util.ActivateApplication() '?MsgBox오류방지
                     Admin.AutoCad.Editor.WriteMessageError(ed, CommandText, ex)
@@ -140,7 +142,7 @@ Namespace RalriLia
                     End If
                 End Try
 
-                Admin.AutoCad.Editor.WriteMessageComplete(ed, CommandText)
+                If bWritten Then Admin.AutoCad.Editor.WriteMessageComplete(ed, CommandText)
             Catch ex As Exception
                 Admin.AutoCad.Editor.WriteMessageError(ed, CommandText, ex)
             Finally

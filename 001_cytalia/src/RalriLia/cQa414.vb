@@ -143,6 +143,7 @@ Public Class cQa414
         Dim Excel As Object = Nothing
         Dim Workbook As Object = Nothing
         Dim SheetObj As Object = Nothing
+        Dim Written As Boolean = False
         ' Without a workbook and sheet, return False so that Run reports no completion.
         If Not Common.Excel.GetOrCreateExcel(Excel, Workbook, SheetObj, False) Then
             Return False
@@ -261,6 +262,7 @@ Public Class cQa414
                 StartRow += nextRowStart + 1
             Next
             SheetObj.Cells.EntireColumn.AutoFit()
+            Written = True
         Catch ex As Exception
             Common.AutoCad.Util.ActivateApplication()
             Editor.WriteMessageError(CommandDescription, ex)
@@ -273,7 +275,7 @@ Public Class cQa414
             Common.Excel.ReleaseObject(Excel, True)
         End Try
 
-        Return True
+        Return Written
     End Function
 
     Private Function WriteExcelOld(Editor As Autodesk.AutoCAD.EditorInput.Editor, CommandDescription As String, Data As PositionText(,), SolPropList As List(Of MainSan.SanRecord)) As Boolean

@@ -342,6 +342,7 @@ Namespace RalriLia
                 If _IsExcelOpened = False Then Exit Sub
 
                 Common.Excel.ActivateApplication(pExcelApp)
+                Dim pWritten As Boolean = False
 
                 Try
                     Dim pCellRange As Object = Nothing
@@ -368,6 +369,7 @@ Namespace RalriLia
                     ' Row and Column of a multi-cell range give its top-left cell, so writing
                     ' always starts there.
                     WriteCell(pWS, pTextList, pCellRange.Row, pCellRange.Column)
+                    pWritten = True
                 Catch ex As System.Exception
                     Common.AutoCad.Util.ActivateApplication()
                     Admin.AutoCad.Editor.WriteMessageError(Ed, PgmNm, ex)
@@ -380,7 +382,7 @@ Namespace RalriLia
                     End If
                 End Try
 
-                Admin.AutoCad.Editor.WriteMessageComplete(Ed, PgmNm)
+                If pWritten Then Admin.AutoCad.Editor.WriteMessageComplete(Ed, PgmNm)
             Catch ex As System.Exception
                 Admin.AutoCad.Editor.WriteMessageError(Ed, PgmNm, ex)
             Finally
@@ -408,7 +410,6 @@ Namespace RalriLia
                 Try
                     ' A single assignment of the 2D array writes the whole column in one call.
                     WS.Range(pColAlpha & Row & ":" & pColAlpha & pToRow).Value = pValues
-                Catch ex As System.Exception
                 Finally
                     pValues = Nothing
                 End Try
