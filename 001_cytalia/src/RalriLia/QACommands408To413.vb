@@ -57,12 +57,12 @@ Namespace RalriLia
                 End If
                 cCmd_SumNe.WriteExcelForNeSumPerConstKind(tSumDatas, tMy)
 
-                Me.CloseProject()
                 tTrans.Commit()
 
             Catch ex As System.Exception
                 Admin.AutoCad.Editor.WriteMessageError(tEditor, tMy, ex)
             Finally
+                Me.CloseProject()
                 tTrans.Dispose()
             End Try
 
@@ -383,9 +383,9 @@ Namespace RalriLia
                 End Try
 
                 If tOffset Is Nothing Then
-                    Return True
+                    Return False
                 ElseIf TypeOf tOffset Is Boolean Then
-                    Return True
+                    Return False
                 End If
 
                 ' This is paired with RefreshOn in Finally, which runs even when writing fails.
@@ -443,6 +443,7 @@ Namespace RalriLia
             Catch ex As System.Exception
                 Common.AutoCad.Util.ActivateApplication()
                 Admin.AutoCad.Editor.WriteMessageError(Editor, CommandDescription, ex)
+                Return False
             Finally
                 Common.Excel.RefreshOn(appl)
                 Common.Excel.ReleaseObject(wb, False)
