@@ -184,6 +184,12 @@ Namespace Microsoft.Office.Interop.Excel
             _App.ActiveWorkbook = Me
         End Sub
 
+        ''' <summary>Closes the workbook without saving (the plug-in passes SaveChanges False); the last one left becomes active.</summary>
+        Public Sub Close(Optional SaveChanges As Object = Nothing, Optional Filename As Object = Nothing, Optional RouteWorkbook As Object = Nothing)
+            _App.Workbooks.Items.Remove(Me)
+            If _App.ActiveWorkbook Is Me Then _App.ActiveWorkbook = _App.Workbooks.Items.LastOrDefault()
+        End Sub
+
         ''' <summary>Writes every sheet: a line [sheet name], then its rows from row 1 with the values tab-separated.</summary>
         Public Sub SaveAs(Filename As String)
             Dim Sb As New Text.StringBuilder

@@ -95,6 +95,8 @@ Namespace RalriLia
 			End With
 
 			oExcelA.SheetsInNewWorkbook = 1
+			Dim Succeeded As Boolean = False
+			Try
 			oBOOK = oExcelA.Workbooks.Add
 			oWS = oBOOK.Worksheets.Add
 			oWS.Name = "수량집계표"
@@ -160,14 +162,16 @@ Namespace RalriLia
 			' shift or get cut off.
 			oWS.Range(sAddress2).Value = sVariant2
 
-			sPB.Stop()
-			sPB.Dispose()
-
 			oWS.Cells.Select()
 			oWS.Cells.EntireColumn.AutoFit()
 			oWS.Range("A2").Select()
+			Succeeded = True
 
-			ActivateApplication(oExcelA)
+			Finally
+			sPB.Stop()
+			sPB.Dispose()
+
+			If Succeeded Then ActivateApplication(oExcelA)
 
 			With oExcelA
 				.ScreenUpdating = True
@@ -175,9 +179,16 @@ Namespace RalriLia
 				.DisplayAlerts = True
 			End With
 
+			' An unfinished workbook is closed unsaved and the hidden Excel is shut down.
+			If Not Succeeded Then
+				If oBOOK IsNot Nothing Then oBOOK.Close(False)
+				oExcelA.Quit()
+			End If
+
 			ReleaseObject(oWS, False)
 			ReleaseObject(oBOOK, False)
 			ReleaseObject(oExcelA, True)
+			End Try
 
 			Return True
 		End Function

@@ -100,6 +100,8 @@ Public Class cQa81
         ' left.
         App.SheetsInNewWorkbook = 1
 
+        Dim Succeeded As Boolean = False
+        Try
         Books = App.Workbooks.Add()
 
         ' Starts a fresh cache for each run.
@@ -168,11 +170,13 @@ Public Class cQa81
                 .TintAndShade = 0
             End With
         Next
+        Succeeded = True
 
+        Finally
         Meter.Stop()
         Meter.Dispose()
 
-        Common.Excel.ActivateApplication(App)
+        If Succeeded Then Common.Excel.ActivateApplication(App)
 
         With App
             .ScreenUpdating = True
@@ -180,10 +184,17 @@ Public Class cQa81
             .DisplayAlerts = True
         End With
 
+        ' An unfinished workbook is closed unsaved and the hidden Excel is shut down.
+        If Not Succeeded Then
+            If Books IsNot Nothing Then Books.Close(False)
+            App.Quit()
+        End If
+
         ' The sheet and workbook are released before the application.
         Common.Excel.ReleaseObject(WS, False)
         Common.Excel.ReleaseObject(Books, False)
         Common.Excel.ReleaseObject(App, True)
+        End Try
         Return True
     End Function
 
