@@ -64,7 +64,7 @@ Public Class Jobs_DictionaryDialogsTests
     Public Sub J156_Qam_copies_the_entry_list_under_each_text_name()
         Dim r0 As New HostRun()
         Dim dic = MakeDictionary(r0.Folder)
-        Dim r As New HostRun(Drawing(dic, "복사목록=새목록", "없는목록=없음", "둘째=새목록"))
+        Dim r As New HostRun(Drawing(dic, "복사목록=새목록", "없는목록=없음", "둘째=새목록", "둘째=다른목록"))
         Dim out = r.Run("qam", "all", "qam", "")
         Assert.Contains("완료! (2 개)", out)
         Dim l = Lists(dic)

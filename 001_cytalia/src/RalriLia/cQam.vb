@@ -87,7 +87,7 @@ Public Class cQam
                 ' If a list already carries the text's name, it is not copied again.
                 _ListRS.Seek("=", TextValue)
                 If _ListRS.NoMatch = False Then
-                    ExistsTextDic.Add(TextValue, 0)
+                    ExistsTextDic(TextValue) = 0
                     Continue For
                 End If
                 ' Seek leaves the source list as the current record. pfCopyList reads from that
@@ -106,7 +106,7 @@ Public Class cQam
                 If pfCopyList(SourceListKey, TextValue, ListMaxCount + 1) = True Then
                     ListMaxCount = ListMaxCount + 1
                     SeqListCount = SeqListCount + 1
-                    ExistsTextDic.Add(TextValue, 0)
+                    ExistsTextDic(TextValue) = 0
                 End If
             Next
             acTrans.Commit()
@@ -115,6 +115,10 @@ Public Class cQam
             Editor.WriteMessageError(CmdName, ex)
         Finally
             acTrans.Dispose()
+            If _ForRS IsNot Nothing Then
+                _ForRS.Close()
+                _ForRS = Nothing
+            End If
             If _VarRS IsNot Nothing Then
                 _VarRS.Close()
                 _VarRS = Nothing
@@ -185,7 +189,9 @@ Public Class cQam
                     sCount = sCount + 1
                 End With
             Catch ex As Exception
-
+                If _VarRS.EditMode <> Microsoft.Office.Interop.Access.Dao.EditModeEnum.dbEditNone Then _VarRS.CancelUpdate()
+                RS.Close()
+                Throw
             End Try
         Loop
         RS.Close()
@@ -216,7 +222,9 @@ Public Class cQam
                     sCount = sCount + 1
                 End With
             Catch ex As Exception
-
+                If _ForRS.EditMode <> Microsoft.Office.Interop.Access.Dao.EditModeEnum.dbEditNone Then _ForRS.CancelUpdate()
+                RS.Close()
+                Throw
             End Try
         Loop
         RS.Close()
