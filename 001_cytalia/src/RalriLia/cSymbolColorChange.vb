@@ -199,8 +199,9 @@ Class cSymbolColorChange
     ''' A leading "-" counts only when the next character is also in the set.
     ''' </summary>
     Private Function IsStartWithNumber(ByVal Text As String) As Boolean
+        If Text.Length = 0 Then Return False
         If Text.Substring(0, 1) = "-" Then
-            Return _NumbersDictionary.ContainsKey(Text.Substring(1, 1))
+            Return Text.Length > 1 AndAlso _NumbersDictionary.ContainsKey(Text.Substring(1, 1))
         Else
             Return _NumbersDictionary.ContainsKey(Text.Substring(0, 1))
         End If
