@@ -133,6 +133,7 @@ Friend Class frmQAMenu
                 btnDefault.Visible = True
             Case _QABaseName
                 psLoadQABase()
+                btnDefault.Visible = False
             Case Else
                 btnDefault.Visible = False
         End Select
