@@ -138,10 +138,12 @@ Namespace Sol.Calc
             If sTmp.Length <> 2 Then
                 RetVal = {""}
             Else
-                ' The operator is whatever remains once both operands are deleted. For example,
+                ' The operator is the text between the two operands. For example,
                 ' "A>=3" splits to "A" and "3" and leaves ">=". It must match a Case in [If], or
                 ' the If yields 0.
-                Dim sValue1 As String = sCriterion.Replace(sTmp(0), "").Replace(sTmp(1), "")
+                Dim iOpStart As Integer = sCriterion.IndexOf(sTmp(0), StringComparison.Ordinal) + sTmp(0).Length
+                Dim iOpEnd As Integer = sCriterion.LastIndexOf(sTmp(1), StringComparison.Ordinal)
+                Dim sValue1 As String = sCriterion.Substring(iOpStart, iOpEnd - iOpStart)
                 RetVal = {sTmp(0), sValue1, sTmp(1)}
             End If
 
