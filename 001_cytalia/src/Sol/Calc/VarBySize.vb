@@ -235,8 +235,8 @@ Class VarBySize
                 End If
             Next
             sFormula = Join(PaserItem.Items, String.Empty)
+            Var.FormulaValue = sFormula
         End If
-        Var.FormulaValue = sFormula
     End Sub
 
     ''' <summary>
