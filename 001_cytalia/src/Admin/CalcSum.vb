@@ -417,7 +417,8 @@ Namespace Admin
                 WagePremium = gDicRS.Fields("노임할증").Value
 
                 For i As Integer = 0 To SolNameConst.gPumKindBound
-                    PumQty(i) = gDicRS.Fields(SolNameConst.gNAME_PUMKINDQTY(i)).Value
+                    Dim QtyValue As Object = gDicRS.Fields(SolNameConst.gNAME_PUMKINDQTY(i)).Value
+                    PumQty(i) = If(IsDBNull(QtyValue), 0, CDbl(QtyValue))
                     PumCode(i) = String.Empty & gDicRS.Fields(SolNameConst.gNAME_PUMKINDCODE(i)).Value
                 Next
 
@@ -490,7 +491,8 @@ Namespace Admin
 
                 For i As Integer = 0 To SolNameConst.gPumKindBound
 
-                    PumQty(i) = .Fields(SolNameConst.gNAME_PUMKINDQTY(i)).Value
+                    Dim QtyValue As Object = .Fields(SolNameConst.gNAME_PUMKINDQTY(i)).Value
+                    PumQty(i) = If(IsDBNull(QtyValue), 0, CDbl(QtyValue))
                     PumCode(i) = String.Empty & .Fields(SolNameConst.gNAME_PUMKINDCODE(i)).Value
 
                 Next

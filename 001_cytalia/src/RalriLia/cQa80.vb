@@ -238,7 +238,8 @@ Namespace RalriLia
 
 						' The labour total is the sum of five quantity fields.
 						For ix As Integer = 0 To SolNameConst.gPumKindBound
-							dicCode.PumQtySum += .Fields(SolNameConst.gNAME_PUMKINDQTY(ix)).Value
+							Dim QtyValue As Object = .Fields(SolNameConst.gNAME_PUMKINDQTY(ix)).Value
+							dicCode.PumQtySum += If(IsDBNull(QtyValue), 0, CDbl(QtyValue))
 						Next
 					End If
 

@@ -64,7 +64,8 @@ Class AddPumCode
                             Dim Vars(SolNameConst.gPumKindBound) As String, Qtys(SolNameConst.gPumKindBound) As Double
                             For j As Integer = 0 To SolNameConst.gPumKindBound
                                 Vars(j) = "" & BuildingMainSanRS.Fields(SolNameConst.gNAME_PUMKINDCODE(j)).Value
-                                Qtys(j) = CDbl(BuildingMainSanRS.Fields(SolNameConst.gNAME_PUMKINDQTY(j)).Value)
+                                Dim QtyValue As Object = BuildingMainSanRS.Fields(SolNameConst.gNAME_PUMKINDQTY(j)).Value
+                                Qtys(j) = If(IsDBNull(QtyValue), 0, CDbl(QtyValue))
                             Next
                             For j As Integer = 0 To SolNameConst.gPumKindBound
                                 ' Empty slots are skipped without using up a display number.
@@ -83,7 +84,7 @@ Class AddPumCode
                                     ' and any other option leaves both fields empty.
                                     Select Case FormulaEntry_EditOption
                                         Case 0
-                                            BuiXP = CStr(BuildingMainSanRS.Fields("명칭").Value)
+                                            BuiXP = "" & BuildingMainSanRS.Fields("명칭").Value
                                             Std = CStr(BuildingMainSanRS.Fields("규격").Value &
                                                 " / " & BuildingMainSanRS.Fields("단위").Value)
                                         Case 1
