@@ -254,7 +254,7 @@ Public Class Jobs_ReportsTests
         Dim out = r.Run("QA79", "", "QA79", "all")
         Assert.Contains("솔산출 자료로 복사 완료! (2개)", out)
         Assert.Equal("\|10001|전선|16|2*3+10" & vbLf & "\|10002|배관|5|1+4" & vbLf, Rows(copy, "Select 경로명, 자재코드, 명칭, 수량, 산식 From 산출"))
-        Assert.Equal("\|10001|전선|0" & vbLf & "\10001\|20001|동선|2" & vbLf & "\|20001|동선|2" & vbLf, Rows(copy, "Select 경로명, 자재코드, 명칭, 수량 From 산목"))
+        Assert.Equal("\|10001|전선|0" & vbLf & "\10001\|20001|동선|2" & vbLf, Rows(copy, "Select 경로명, 자재코드, 명칭, 수량 From 산목"))
         Assert.Contains("솔산출 자료로 복사(부호색상별) 완료! (3개)", r.Run("QA90", "all"))
         Assert.Equal("\|01|1|1|" & vbLf & "\01\|10001|전선|6|2*3" & vbLf & "\01\|10002|배관|5|1+4" & vbLf & "\|02|3|1|" & vbLf & "\02\|10001|전선|10|10" & vbLf,
                      Rows(copy, "Select 경로명, 자재코드, 명칭, 수량, 산식 From 산출"))

@@ -343,12 +343,14 @@ Partial Class CopySolSan
 
                 Case "4"c
                     ''실행
+                    _gSanRS.Index = "sIndex1"
+                    _gSanRS.Seek("=", "\", Code)
                     _SanRS.Index = "sIndex1"
                     ' sIndex1 is keyed on path plus code, and only the root path "\" is checked
                     ' here, so a code already copied under another path is still added at the
                     ' root.
                     _SanRS.Seek("=", "\", Code)
-                    If _SanRS.NoMatch = True Then
+                    If _SanRS.NoMatch = True AndAlso _gSanRS.NoMatch = False Then
                         _SanRS.AddNew()
                         DaoProcClr.CopyRecord(_gSanRS, _SanRS, _SanFieldsCount)
                         _SanRS.Fields("화면순서").Value = _SanRS.RecordCount + 1
