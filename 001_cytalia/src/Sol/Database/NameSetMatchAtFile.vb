@@ -161,6 +161,7 @@ Namespace Sol.Database
                                 ' character is 4 are excluded.
                                 Dim vSQL As String = "Select 자재코드 From 산목 Where 경로명='" & vDirName.Replace("'", "''") & "' And MID(속성,3,1)<>'4'"
                                 Dim RSSanMok2 As Recordset = _WDB.OpenRecordset(vSQL)
+                                If Not RSSanMok2.EOF Then RSSanMok2.MoveLast()
                                 Dim vSanMokCode As String = ""
                                 If RSSanMok2.RecordCount = 1 Then
                                     vSanMokCode = RSSanMok2.Fields(0).Value
