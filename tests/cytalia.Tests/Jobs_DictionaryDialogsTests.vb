@@ -98,6 +98,22 @@ Public Class Jobs_DictionaryDialogsTests
     End Sub
 
     <Fact>
+    Public Sub J156_A_new_package_code_keeps_the_leading_zeros_of_its_head()
+        Dim r0 As New HostRun()
+        Using f As New frmSanEntryDic()
+            GetType(frmSanEntryDic).GetField("_AppPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, r0.Folder)
+            Member(f, "pfCreateNewDB", "시험")
+            Member(f, "psLoad")
+            Member(f, "psAddClass")
+            Member(f, "psAddList")
+            Member(f, "psAddDic", "4"c)
+            ' the default package rule is 11|009100
+            Assert.Equal("00910000001", f.grdDic.TextMatrix(f.grdDic.Rows - 1, 2))
+            Member(f, "psCloseDB")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub J152_Copy_and_move_go_to_the_AutoCAD_commands()
         Dim r As New HostRun("LINE handle=A1 layer=0 start=0,0 end=100,0", "CIRCLE handle=A2 layer=0 center=50,50 radius=5")
         Dim out = r.Run("qa231", "h A1 A2", "0,0", "10,0", "20,0", "", "qa232", "h A1", "0,0", "0,5", "qa232", "")

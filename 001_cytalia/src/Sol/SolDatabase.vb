@@ -56,9 +56,9 @@ Namespace Sol
 			Dim tDB As DAO.Database
 			Try
 				tDB = Common.Database.MDB.DaoDBEngine.OpenDatabase(fname)
-				gfIsThere(tDB.Properties, "MInformation")
+				Dim HasInfo As Boolean = gfIsThere(tDB.Properties, "MInformation")
 				tDB.Close() : tDB = Nothing
-				Return True
+				Return HasInfo
 			Catch
 				Return False
 			End Try
@@ -96,7 +96,7 @@ Namespace Sol
 					End If
 					gAddRuleKeys(i).FullLength = Val(tStrs(0))									'키값설정 |=전체길이, ㎥=헤드명(2012 Config 예: 12|010001)
 					If i > 1 Then
-						gAddRuleKeys(i).Head = Val(tStrs(1))
+						gAddRuleKeys(i).Head = tStrs(1)
 					Else
 						gAddRuleKeys(i).Head = ""
 					End If
@@ -1078,12 +1078,11 @@ ExitCode:
 
 #Region "나눗셈, 포맷 변경시 레코드 Update 등"
 		''' <summary>
-		''' Prepares text for a quoted Jet LIKE. Quotes are doubled and "[" becomes "[[]" so it
+		''' Prepares text for a single-quoted Jet LIKE. Single quotes are doubled and "[" becomes "[[]" so it
 		''' matches literally: "a[b's" becomes "a[[]b''s".
 		''' </summary>
 		Public Function gfSQLFindTextConvert(ByVal sSQLStatement As String) As String
 			Dim Statement As String = sSQLStatement.Replace("'", "''")
-			Statement = Statement.Replace("""", """""")
 			Statement = Statement.Replace("[", "[[]")
 			Return Statement
 		End Function
@@ -1144,7 +1143,7 @@ ExitCode:
 				Return
 			End Try
 			Try
-				' This overload stores a single width in place of the three-slot string.
+				' This overload serves the 사전, 변수 and 산식 grids, whose MColWidth holds a single width.
 				Table.Fields(FieldName).Properties("MColWidth").Value = Common.Windows.Dpi.InvertDpi(Grid.ColWidth(Col))
 			Catch ex As Exception
 				MessageBox.Show(ex.Message, "열의 넓이 저장")
