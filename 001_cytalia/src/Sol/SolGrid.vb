@@ -113,7 +113,7 @@ Module SolGrid
             FA.AddItem(fNewRow, rRowAdd)
         End If
 
-        FA.Row = rRowAdd
+        If Not sException OrElse rRowAdd <> 1 Then FA.Row = rRowAdd
         ' IsAdd is only set on the copy path. A copied row pushes its grid values into tRS, and a
         ' new row resets every mapped field to its default.
         If IsAdd Then                                           '화면에 체크되어져 있으면 체크된상태에서 추가
