@@ -287,7 +287,7 @@ Partial Public Class frmAnalyze
                 msgDesc = msgTitle & " 완료 (" & Cnt & " 개)"
                 gsStatus(Me, msgDesc)
             Catch ex As Exception
-                msgDesc = msgTitle & " 완료"
+                msgDesc = msgTitle & " 오류! " & ex.Message
                 gsStatus(Me, msgDesc)
 
                 msgDesc = msgTitle & " 오류! " & ex.Message
@@ -361,6 +361,8 @@ Partial Public Class frmAnalyze
                 End If
             Next rs
         Catch ex As Exception
+            CodeSet.Clear()
+            MessageBox.Show("자재코드 조회 오류! " & ex.Message, "오류")
         End Try
 
         Return CodeSet
@@ -408,6 +410,8 @@ Partial Public Class frmAnalyze
                 Next rs
             Next Code
         Catch ex As Exception
+            dic.Clear()
+            MessageBox.Show("공종 조회 오류! " & ex.Message, "오류")
         End Try
 
         Return dic
