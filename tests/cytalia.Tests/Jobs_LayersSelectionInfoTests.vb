@@ -335,10 +335,11 @@ Public Class Jobs_LayersSelectionInfoTests
         Dim r As New HostRun("LAYER name=-0101", "LINE handle=A1 layer=-0101 start=10,10 end=50,10",
                              "LINE handle=B1 layer=-0101 start=10,20 end=50,20", "LINE handle=C1 layer=-0101 start=10,30 end=50,30")
         r.Run("qa412", "h A1", ":set cboLayerName -0222", ":set cboColorIndex 4", ":set cboEntry W5", ":click btnSave",
-              ":select h B1 C1", "qap", ":set cboEntry W6", ":click btnSave", "qap", "h C1", ":click btnClose")
+              ":select h B1 C1", "qap", ":set cboEntry W6", ":set cboColorIndex", ":click btnSave", "qap", "h C1", ":click btnClose")
         Dim e = Ents(r)
         Assert.Equal({"-0222", "-0101"}, {e("A1").Layer, e("B1").Layer})
         Assert.Equal(4, e("A1").ColorIndex)
+        Assert.Equal(256, e("B1").ColorIndex)
         Assert.Equal({"W5", "W6", "W6"}, {Entry(r, "A1"), Entry(r, "B1"), Entry(r, "C1")})
     End Sub
 

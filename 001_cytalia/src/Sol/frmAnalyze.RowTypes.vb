@@ -138,7 +138,7 @@ Partial Public Class frmAnalyze
                         _Thickness = .Thickness
                     End With
                 Case TypeOf Entity Is MText
-                    EntityType = EntityType.Text
+                    EntityType = EntityType.MText
                     With CType(Entity, MText)
                         Text = .Text
                     End With

@@ -246,7 +246,7 @@ Partial Public Class frmAnalyze
         For i = RowList.Count - 1 To 0 Step -1
             Dim Row As Integer = RowList(i)
             Dim row_value As _RowValue = _List(Row - 1)
-            If row_value.EntityType <> EntityType.Text Then
+            If row_value.EntityType <> EntityType.Text AndAlso row_value.EntityType <> EntityType.MText Then
                 RowList.RemoveAt(i)
             End If
         Next
