@@ -264,7 +264,7 @@ Public Class frmBoxDrawPattern
             End Select
 
             'set the bitmap as the new bitmap
-            img = Image.FromHbitmap(bmp.GetHbitmap)
+            img = New Bitmap(bmp)
         End Using
 
         bmp.Dispose()
