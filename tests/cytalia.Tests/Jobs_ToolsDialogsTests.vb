@@ -232,12 +232,17 @@ Public Class Jobs_ToolsDialogsTests
     Public Sub J155_Environment_and_decimal_options_are_saved()
         Dim restore = KeepSettings("Config", "DecConfig")
         Dim r As New HostRun("LINE start=0,0 end=1,0")
-        Dim out = r.Run("qac", ":set txtEntryFontHeight abc", ":click btnOk", ":click OK", ":set txtEntryFontHeight 300", ":click btnOk",
+        Dim dic = Path.Combine(r.Folder, "main.dic")
+        File.WriteAllText(dic, "")
+        Dim out = r.Run("qac", ":set txtMainSubFile " & dic, ":click btnMoveFileSubDicToDefaultPath", ":set txtEntryFontHeight abc", ":click btnOk", ":click OK", ":set txtEntryFontHeight 0.0", ":click btnOk", ":click OK",
+                        ":set txtEntryFontHeight 300", ":set txtDuplicateDec 1.5", ":click btnOk", ":click OK", ":set txtDuplicateDec 3", ":click btnOk",
                         "qa306", ":set optElectric 1", ":set cboElectric 3", ":click btnApply", "qa306", ":set cboElectric 5", ":set optDecStandard 1", ":click btnClose")
         Assert.Contains("[MessageBox]", out)
+        Assert.Contains("[MessageBox] : 소수 자리 범위를 초과합니다 (0 ~ 8)", out)
         Using tr = r.Db.TransactionManager.StartTransaction()
             Dim nod = CType(tr.GetObject(r.Db.NamedObjectsDictionaryId, OpenMode.ForRead), DBDictionary)
             Assert.Equal("300", CType(tr.GetObject(nod.GetAt("SOLCAD_ENTRY_FONTHEIGHT"), OpenMode.ForRead), Xrecord).Data.Cast(Of TypedValue)().First().Value)
+            Assert.Equal(dic, CType(tr.GetObject(nod.GetAt("SOLCAD_FILE_MAINSUB"), OpenMode.ForRead), Xrecord).Data.Cast(Of TypedValue)().First().Value)
         End Using
         Assert.Equal({"3", "3"}, {GetSetting("SOLNETAPI", "DecConfig", "CurrentDecOption", ""), GetSetting("SOLNETAPI", "DecConfig", "Electric", "")})
         restore()

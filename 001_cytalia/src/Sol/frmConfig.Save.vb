@@ -68,36 +68,36 @@ Partial Friend Class frmConfig
             Return False
         End If
 
-        ' Only the exact text "0" is rejected. "0.0", "00" and negative values pass this check.
-        If sTextHeight = "0" Then
+        ' Each text height rejects any value of zero or below, such as "0.0" or "-1".
+        If CDbl(sTextHeight) <= 0 Then
             MessageBox.Show(_ERRMSG_NOTZERO)
             Me.tc.SelectedIndex = nIndex
             Me.txtEntryFontHeight.Focus()
             Return False
         End If
 
-        If sFontHeight = "0" Then
+        If CDbl(sFontHeight) <= 0 Then
             MessageBox.Show(_ERRMSG_NOTZERO)
             Me.tc.SelectedIndex = nIndex
             Me.txtFontHeight.Focus()
             Return False
         End If
 
-        If sElementFontHeight = "0" Then
+        If CDbl(sElementFontHeight) <= 0 Then
             MessageBox.Show(_ERRMSG_NOTZERO)
             Me.tc.SelectedIndex = nIndex
             Me.txtElementFontHeight.Focus()
             Return False
         End If
 
-        If sSolE1WrteNordaToTextHeight = "0" Then
+        If CDbl(sSolE1WrteNordaToTextHeight) <= 0 Then
             MessageBox.Show(_ERRMSG_NOTZERO)
             Me.tc.SelectedIndex = nIndex
             Me.txtSolE1WrteNordaToTextHeight.Focus()
             Return False
         End If
 
-        If sBlockAndLineTextHeight = "0" Then
+        If CDbl(sBlockAndLineTextHeight) <= 0 Then
             MessageBox.Show(_ERRMSG_NOTZERO)
             Me.tc.SelectedIndex = nIndex
             Me.txtBlockAndLineFontHeight.Focus()
@@ -397,9 +397,10 @@ Partial Friend Class frmConfig
         End If
         Dim dLineMixDistance = Val(lineMixDistance)
 
-        ' Convert.ToInt32 gets the raw text with no emptiness check, so empty or non-integer text
-        ' throws here instead of showing a message. Only 0 to 28 inclusive passes.
-        Dim nSanBlock_DecPoint = Convert.ToInt32(Me.txtSanBlock_DecPoint.Text)
+        ' The raw text is parsed with no emptiness check; empty or non-integer text is treated as
+        ' -1 and gets the range message. Only 0 to 28 inclusive passes.
+        Dim nSanBlock_DecPoint As Int32
+        If Not Int32.TryParse(Me.txtSanBlock_DecPoint.Text, nSanBlock_DecPoint) Then nSanBlock_DecPoint = -1
         If nSanBlock_DecPoint < 0 OrElse nSanBlock_DecPoint > 28 Then
             MessageBox.Show("산출박스 소수 자릿수는 0 부터 28까지의 숫자이어야 합니다.")
             Me.tc.SelectedIndex = nIndex
@@ -407,7 +408,8 @@ Partial Friend Class frmConfig
             Return False
         End If
 
-        Dim nSanBlock_ItemDecPoint = Convert.ToInt32(Me.txtSanBlock_ItemDecPoint.Text)
+        Dim nSanBlock_ItemDecPoint As Int32
+        If Not Int32.TryParse(Me.txtSanBlock_ItemDecPoint.Text, nSanBlock_ItemDecPoint) Then nSanBlock_ItemDecPoint = -1
         If nSanBlock_ItemDecPoint < 0 OrElse nSanBlock_ItemDecPoint > 28 Then
             MessageBox.Show("산출박스 소수 자릿수는 0 부터 28까지의 숫자이어야 합니다.")
             Me.tc.SelectedIndex = nIndex
@@ -423,8 +425,8 @@ Partial Friend Class frmConfig
             Return False
         End If
         ' CInt rounds a fractional string before the range check, so "9.6" becomes 10 and passes.
-        ' Text that cannot convert, such as "abc", throws instead of showing a message.
-        Dim iExcelExportImageSize = CInt(excelExportImageSize)
+        ' Non-numeric text, such as "abc", is treated as 0 and gets the size message.
+        Dim iExcelExportImageSize = If(IsNumeric(excelExportImageSize), CInt(excelExportImageSize), 0)
         If iExcelExportImageSize < 10 Then
             MessageBox.Show("엑셀 연속 내보내기 이미지 크기는 9보다 커야 합니다")
             Me.tc.SelectedIndex = nIndex
@@ -440,9 +442,10 @@ Partial Friend Class frmConfig
             Me.txtBlockStartNumber.Focus()
             Return False
         End If
-        ' Integer.Parse throws on text such as "1.5" or on values beyond Int32, so only whole
-        ' numbers reach the 1 to 9999 range check.
-        Dim blockStartNumberValue = Integer.Parse(blockStartNumber)
+        ' Text such as "1.5" or values beyond Int32 are treated as 0, so they get the 1 to 9999
+        ' range message.
+        Dim blockStartNumberValue As Integer
+        If Not Integer.TryParse(blockStartNumber, blockStartNumberValue) Then blockStartNumberValue = 0
         If blockStartNumberValue < 1 OrElse blockStartNumberValue > 9999 Then
             MessageBox.Show("블록 시작 번호 범위를 초과합니다 (1 ~ 9999)")
             Me.tc.SelectedIndex = nIndex
@@ -458,9 +461,9 @@ Partial Friend Class frmConfig
             Me.txtDuplicateDec.Focus()
             Return False
         End If
-        ' Integer.Parse throws on fractional or oversized text. Whole numbers outside 0 to 8 get a
-        ' message instead.
-        Dim duplicateDecValue = Integer.Parse(duplicateDec)
+        ' Fractional or oversized text is treated as -1. Values outside 0 to 8 get a message.
+        Dim duplicateDecValue As Integer
+        If Not Integer.TryParse(duplicateDec, duplicateDecValue) Then duplicateDecValue = -1
         If duplicateDecValue < 0 OrElse duplicateDecValue > 8 Then
             MessageBox.Show("소수 자리 범위를 초과합니다 (0 ~ 8)")
             Me.tc.SelectedIndex = nIndex
