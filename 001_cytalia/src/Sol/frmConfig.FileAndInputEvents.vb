@@ -37,7 +37,11 @@ Partial Friend Class frmConfig
             lblStatus.ForeColor = Color.Blue
             lblStatus.Text = "..."
             ' 1. 메인사전 파일을 솔프로그램 폴더로 이동한다. 
-            File.Move(mainSubFile, movedFile)
+            Try
+                File.Move(mainSubFile, movedFile)
+            Catch ex As IOException
+            Catch ex As UnauthorizedAccessException
+            End Try
             ' A source still present means the move failed, so the box and the stored setting stay
             ' unchanged.
             If File.Exists(mainSubFile) Then
