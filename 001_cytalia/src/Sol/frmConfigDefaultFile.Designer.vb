@@ -106,7 +106,7 @@ Partial Class frmConfigDefaultFile
         Me.btnMainSubFile.Name = "btnMainSubFile"
         Me.btnMainSubFile.Size = New System.Drawing.Size(135, 23)
         Me.btnMainSubFile.TabIndex = 17
-        Me.btnMainSubFile.Text = "메인사전 파일(&S)..."
+        Me.btnMainSubFile.Text = "메인사전 파일(&M)..."
         Me.btnMainSubFile.UseVisualStyleBackColor = True
         '
         'txtMainFile
