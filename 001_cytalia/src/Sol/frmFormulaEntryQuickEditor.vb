@@ -136,7 +136,7 @@ Public Class frmFormulaEntryQuickEditor
                                  sReadSplit(0).Trim.ToUpper & vbTab & _
                                  sReadSplit(1).Trim.ToUpper & vbTab & _
                                  sReadSplit(2).Trim.ToUpper & vbTab & _
-                                 sReadSplit(3).Trim.ToUpper
+                                 String.Join("|", sReadSplit, 3, sReadSplit.Length - 3).Trim.ToUpper
 
                         .AddItem(sValue)
                     End If
