@@ -237,7 +237,11 @@ Public Class frmInputBox
         rs = DB.OpenRecordset(strSQL)
 
         ' With no rows, the existing combo items are left as they are and False is returned.
-        If Common.Database.MDB.NoRecord(rs) Then Return False
+        If Common.Database.MDB.NoRecord(rs) Then
+            rs.Close()
+            rs = Nothing
+            Return False
+        End If
 
         ' DAO only knows the full RecordCount after MoveLast. MoveFirst then rewinds so GetRows
         ' reads every row from the start.
@@ -311,7 +315,11 @@ Public Class frmInputBox
         strSQL = "Select 명칭 From 목록 Order By 명칭"
         rs = DB.OpenRecordset(strSQL)
 
-        If Common.Database.MDB.NoRecord(rs) Then Return False
+        If Common.Database.MDB.NoRecord(rs) Then
+            rs.Close()
+            rs = Nothing
+            Return False
+        End If
 
         rs.MoveLast()
         rs.MoveFirst()
