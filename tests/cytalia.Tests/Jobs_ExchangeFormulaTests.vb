@@ -395,14 +395,18 @@ Public Class Jobs_ExchangeFormulaTests
     <Fact>
     Public Sub J73_Layer_analysis_table()
         Dim r = Run({"LINE handle=A1 layer=-1001 start=0,0 end=1000,0", "LWPOLYLINE handle=A2 layer=-1002 closed=1 pts=0,500;2000,500;2000,1500;0,1500",
-                     "LINE handle=A4 layer=0 start=0,0 end=10,0"}.Concat(Sol("TEXT layer=-1003 pos=0,3000 height=100 text=W1", "A3", "ENTRY=EA", "CODE=10000000001")))
+                     "LINE handle=A4 layer=0 start=0,0 end=10,0", "MTEXT handle=A5 layer=-1004 pos=0,4000 height=100 text=M1"}.Concat(Sol("TEXT layer=-1003 pos=0,3000 height=100 text=W1", "A3", "ENTRY=EA", "CODE=10000000001")))
         Dim out = r.Run("qa187", "h A4", "qa187", "all")
         Dim f = Application.OpenForms.Cast(Of Form)().Last(Function(x) x.Name = "frmAnalyze")
         Dim g As Object = f.Controls.Find("grdList", True)(0)
         Dim rows = Enumerable.Range(0, g.Rows).Select(Function(i) String.Join("|", Enumerable.Range(1, g.Cols - 1).Select(Function(c) g.TextMatrix(i, c)))).ToArray()
+        r.Run(":click mnuTool_SetValueByTextAll")
+        Dim values = {g.TextMatrix(3, g.Cols - 1), g.TextMatrix(4, g.Cols - 1)}
         f.Close()
         Assert.Equal({"핸들|레이어|속성|번호|길이|면적|체적|두께|전역폭|문자|엔트리|CODE", "161|-1001|선|1001-1|1|0|0|0|0|||",
-                      "162|-1002|폴리선|1002-1|6|2|0|0|0|||", "163|-1003|문자|1003-1|0|0|0|0|0|W1|EA|10000000001"}, rows)
+                      "162|-1002|폴리선|1002-1|6|2|0|0|0|||", "163|-1003|문자|1003-1|0|0|0|0|0|W1|EA|10000000001",
+                      "165|-1004|여러 줄 문자|1004-1|0|0|0|0|0|M1||"}, rows)
+        Assert.Equal({"W1", "M1"}, values)
     End Sub
 
     <Fact>

@@ -81,7 +81,7 @@ Public Class frmNordaToProperty
             Next
         End If
         If Not Prop.Thicknesses Is Nothing Then
-            For Each Thickness As Integer In Prop.Thicknesses
+            For Each Thickness As Double In Prop.Thicknesses
                 cboThickness.Items.Add(Thickness)
             Next
         End If
@@ -220,17 +220,17 @@ Public Class frmNordaToProperty
         Dim TextColorIndex As String = cboColorIndex.Text.Trim
         ' -1 is the placeholder for color and thickness, matching what the constructor turns into
         ' "*다양함*".
-        If TextColorIndex = "*다양함*" Then
+        If TextColorIndex = "*다양함*" OrElse TextColorIndex.Length = 0 Then
             ColorIndex = -1
         Else
-            ' The text must be the placeholder or a valid Integer. Empty or other text throws
+            ' The text must be the placeholder, empty or a valid Integer. Other text throws
             ' FormatException out of this handler.
             ColorIndex = Integer.Parse(TextColorIndex)
         End If
 
         Dim Thickness As Double
         Dim TextThickness As String = cboThickness.Text.Trim
-        If TextThickness = "*다양함*" Then
+        If TextThickness = "*다양함*" OrElse TextThickness.Length = 0 Then
             Thickness = -1
         Else
             Thickness = Double.Parse(TextThickness)
