@@ -506,5 +506,15 @@ Public Class Jobs_MepElectricalTests
         Using tr = r.Db.TransactionManager.StartTransaction()
             Assert.Equal({"1.5", "1.5"}, r.Entities().Where(Function(e) {"B5", "B6"}.Contains(e.Handle.ToString())).Select(Function(e) cytalia.Admin.AutoCad.ExtDict.GetEntityValue_Entry(tr, e)).ToArray())
         End Using
+        ' switching to an area that holds nothing empties the list, so a number typed before has nothing left to run on
+        r = New HostRun("LINE start=0,0 end=1000,0", "LWPOLYLINE layer=!솔영역 color=170 closed=1 pts=50000,0;60000,0;60000,10000;50000,10000",
+                        "TEXT layer=!솔영역 pos=50100,9950 height=200 text=2F")
+        r.Run("qa198")
+        Dim f198 = Modeless("frmQA198")
+        Grid(f198).TextMatrix(1, 3) = "2"
+        CType(Descendants(f198).OfType(Of ToolStrip)().SelectMany(Function(ts) ts.Items.Find("tscWorkArea", True)).First(), ToolStripComboBox).SelectedIndex = 1
+        ClickItem(f198, "tsbRun")
+        Assert.Equal("작업 내용이 없습니다", Descendants(f198).OfType(Of StatusStrip)().SelectMany(Function(ss) ss.Items.Cast(Of ToolStripItem)()).First(Function(it) it.Text <> "").Text)
+        f198.Close()
     End Sub
 End Class

@@ -95,6 +95,7 @@ Public Class frmQA198
         Else
             _ObjectListDict.Clear()
         End If
+        grdList.Rows = grdList.FixedRows
 
         Dim UsedLayerDict As New Dictionary(Of String, Boolean)
         Dim ObjectList As New List(Of String)
@@ -201,7 +202,7 @@ Public Class frmQA198
             gsStatus(Me, "")
         End Try
 
-        ' When nothing matched, the grid keeps its previous rows.
+        ' When nothing matched, the grid is left with no data rows.
         If _ObjectListDict.Count = 0 Then
             Exit Sub
         End If
