@@ -266,7 +266,7 @@ Namespace Sol
 
             Dim LineList As List(Of ObjectId)
 
-            LineList = Me.GetObjectIdList_AfterWork1_2_3_6(tscWorkArea.SelectedIndex, 1) 'before Run
+            LineList = Me.GetObjectIdList_AfterWork1_2_3_6(tscWorkArea.SelectedIndex, 3) 'before Run
             If LineList Is Nothing OrElse LineList.Count = 0 Then Exit Sub
             'function
             Dim oConcatLine As New RalriLia.cCmd_ConcatLine()
