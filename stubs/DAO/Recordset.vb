@@ -33,9 +33,12 @@ Namespace Microsoft.Office.Interop.Access.Dao
         Private _editRow As Row
         Private _defaults() As Object
         Private _native() As Object
+        Private ReadOnly _params As IDictionary(Of String, Object)
 
-        Friend Sub New(ByVal db As Database, ByVal table As String, ByVal sql As String)
+        ' params: the values of a QueryDef's parameters ([name] in sql); Nothing for plain SQL.
+        Friend Sub New(ByVal db As Database, ByVal table As String, ByVal sql As String, Optional ByVal params As IDictionary(Of String, Object) = Nothing)
             Me.Db = db
+            _params = params
             If table IsNot Nothing Then
                 _isTable = True
                 _table = db.TableDefs(table).Name
@@ -61,7 +64,7 @@ Namespace Microsoft.Office.Interop.Access.Dao
             If _isTable Then
                 sql = "SELECT rowid AS __rid, * FROM """ & _table & """"
             Else
-                sql = DaoCore.Translate(_sql, Nothing)
+                sql = DaoCore.Translate(_sql, If(_params Is Nothing, Nothing, _params.Keys))
                 If _table IsNot Nothing Then sql = Regex.Replace(sql, "^\s*select\s+", "SELECT rowid AS __rid, ", RegexOptions.IgnoreCase)
             End If
             Dim schema As New Dictionary(Of String, Field)(StringComparer.OrdinalIgnoreCase)
@@ -72,6 +75,11 @@ Namespace Microsoft.Office.Interop.Access.Dao
             End If
             Dim rows As New List(Of Row)
             Dim cmd As SqliteCommand = Db.Conn.Cmd(sql)
+            If _params IsNot Nothing AndAlso Not _isTable Then
+                For Each kv In _params
+                    cmd.Parameters.AddWithValue("@" & DaoCore.ParamId(kv.Key), DaoCore.ToDb(If(kv.Value, DBNull.Value)))
+                Next
+            End If
             Dim r As SqliteDataReader
             Try
                 r = cmd.ExecuteReader()

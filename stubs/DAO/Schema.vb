@@ -613,6 +613,14 @@ Namespace Microsoft.Office.Interop.Access.Dao
             _db.RunSql(_sql, names, values)
         End Sub
 
+        Public Function OpenRecordset(Optional ByVal Type As Object = Nothing, Optional ByVal Options As Object = Nothing, Optional ByVal LockEdit As Object = Nothing) As Recordset
+            Dim values As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
+            For Each p As Parameter In _params.Items
+                values(p.Name) = p.Value
+            Next
+            Return New Recordset(_db, Nothing, _sql, values)
+        End Function
+
         Public Sub Close()
         End Sub
     End Class

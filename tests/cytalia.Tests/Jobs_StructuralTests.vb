@@ -415,7 +415,9 @@ Public Class Jobs_StructuralTests
 
     <Fact>
     Public Sub J19_Member_composition_forms_write_labels_thickness_and_entry()
-        Dim r As New HostRun(VarDic("C1 CX=0.4", "G1 X=1", "S1 X=1", "W1 X=1"), "LAYER name=-0002 color=2", "LAYER name=-0003 color=3",
+        Dim vd = VarDic("C1 CX=0.4", "G1 X=1", "S1 X=1", "W1 X=1"), mdb = vd.Split(""""c)(1).Replace("\\", "\")
+        Dim db = New Dao.DBEngine().OpenDatabase(mdb) : db.Execute("UPDATE 변수 SET 화면순서 = 7") : db.Close()
+        Dim r As New HostRun(vd, "LAYER name=-0002 color=2", "LAYER name=-0003 color=3",
                              "LAYER name=-0004 color=4", "LAYER name=-0005 color=5", "LAYER name=!솔부호 color=7",
                              "LWPOLYLINE handle=A1 layer=-0002 closed=1 pts=600,1000;600,1600;1000,1600;1000,1000",
                              "LWPOLYLINE handle=A2 layer=-0002 closed=1 pts=5600,1000;5600,1600;6000,1600;6000,1000",
@@ -438,5 +440,10 @@ Public Class Jobs_StructuralTests
             Assert.Equal({"5", "7", "8"}, {&HA2, &HA3, &HA4}.Select(Function(h) cytalia.Admin.AutoCad.ExtDict.GetEntityValue_Entry(tr, byHandle(h))))
         End Using
         Assert.Equal({"C1", "C2", "G1", "S1", "W2"}, Texts(r, "!솔부호").OrderBy(Function(t) t))
+        ' the column size variables (edit menu): the new height variable goes right after its own list's last variable
+        r.Run("qa204", ":click mnuEdit_MakeVarValue", ":close")
+        db = New Dao.DBEngine().OpenDatabase(mdb)
+        Assert.Equal(8, CInt(db.OpenRecordset("Select 화면순서 From 변수 Where 목록키 = 1 And 변수 = 'CY'").Fields(0).Value))
+        db.Close()
     End Sub
 End Class

@@ -566,8 +566,10 @@ Public Class frmQA204
         Dim rs As Microsoft.Office.Interop.Access.Dao.Recordset
         sqlstr = ""
 
-        sqlstr = "Select 명칭 From 목록 Order By 명칭"
-        rs = _DB.OpenRecordset(sqlstr)
+        sqlstr = "Select Max(화면순서) From 변수 Where 목록키 = [pListKey]"
+        Dim qd As Microsoft.Office.Interop.Access.Dao.QueryDef = _DB.CreateQueryDef("", sqlstr)
+        qd.Parameters("pListKey").Value = ListKey
+        rs = qd.OpenRecordset()
 
         ' DAO gives an exact RecordCount only after the cursor has reached the last row, hence
         ' MoveLast before reading it. MoveFirst just rewinds. An empty result gives 0.
@@ -578,7 +580,7 @@ Public Class frmQA204
         Else
             rs.MoveLast()
             rs.MoveFirst()
-            ReturnValue = rs.RecordCount
+            If Not IsDBNull(rs.Fields(0).Value) Then ReturnValue = CInt(rs.Fields(0).Value)
             rs.Close()
             rs = Nothing
         End If
