@@ -126,10 +126,10 @@ Public Class frmQA205
 
         v_var = lsVal.Split("|")
 
-        ' Resizing to exactly two entries keeps the loop below from writing past column 2,
-        ' whatever the stored string held.
+        ' A stored string without exactly two entries falls back to the default, which keeps the
+        ' loop below from writing past column 2 or setting a width of zero.
         If Not (v_var.Length = 2) Then
-            ReDim Preserve v_var(1)
+            v_var = "100|100".Split("|")
         End If
         For v_cnt = 0 To v_var.Length - 1
             grdList.ColWidth(v_cnt + 1) = Dpi.ConvertDpi(v_var(v_cnt))

@@ -104,8 +104,9 @@ Public Class frmQA206
         Dim vWidths() As String
         ' When nothing is stored yet, both columns start at 100.
         vWidths = Microsoft.VisualBasic.GetSetting("SOLNETAPI", _CommandKey, _REG_KEY_COLWIDTH, "100|100").Split("|")
-        ' Forces exactly two entries, one per data column. Extra parts are dropped.
-        If vWidths.Length <> 2 Then ReDim Preserve vWidths(1)
+        ' Forces exactly two entries, one per data column. A stored entry without exactly two
+        ' values falls back to the default.
+        If vWidths.Length <> 2 Then vWidths = "100|100".Split("|")
         For i As Integer = 0 To vWidths.Length - 1
             ' Widths are stored DPI-independent. SaveColWidthGrid applies the inverse conversion.
             grdList.ColWidth(i + 1) = Common.Windows.Dpi.ConvertDpi(CInt(vWidths(i)))

@@ -131,9 +131,9 @@ Public Class frmQA204
 
         Dim ColWidthItem As String = GetSetting("SOLNETAPI", _CommandKey, _REG_KEY_COLWIDTH, "100|100|100")
         Dim ColWidths() As String = ColWidthItem.Split("|")
-        ' There are always three widths, for grid columns 1 to 3, and extra stored entries are
-        ' dropped.
-        If ColWidths.Length <> 3 Then ReDim Preserve ColWidths(2)
+        ' There are always three widths, for grid columns 1 to 3. A stored entry without exactly
+        ' three values falls back to the default.
+        If ColWidths.Length <> 3 Then ColWidths = "100|100|100".Split("|")
 
         For Idx As Integer = 0 To ColWidths.Length - 1
             grdList.ColWidth(Idx + 1) = Common.Windows.Dpi.ConvertDpi(CInt(ColWidths(Idx)))

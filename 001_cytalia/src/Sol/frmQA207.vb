@@ -109,7 +109,7 @@ Namespace Sol
             ' values, e.g. "100|120|80". Column 0 keeps gCOLWIDTH and is never stored.
             Dim arSplit = GetSetting("SOLNETAPI", _CommandKey, _REG_KEY_COLWIDTH, "100|100|100").Split({"|"}, StringSplitOptions.None)
 
-            If arSplit.Length <> 3 Then ReDim Preserve arSplit(1)
+            If arSplit.Length <> 3 Then arSplit = "100|100|100".Split({"|"}, StringSplitOptions.None)
 
             For i = 0 To arSplit.Length - 1
                 grdList.ColWidth(i + 1) = Common.Windows.Dpi.ConvertDpi(CInt(arSplit(i)))
