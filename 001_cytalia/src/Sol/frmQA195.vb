@@ -392,7 +392,7 @@ Public Class frmQA195
             Else
                 ' Val keeps only the leading numeric part: "12abc" becomes "12", "abc" becomes
                 ' "0", and "3.50" becomes "3.5".
-                sEntry = Val(sEntry)
+                sEntry = Val(sEntry).ToString(System.Globalization.CultureInfo.InvariantCulture)
             End If
 
             ' A row is queued only if it has a valid number, an entry, or both. The four lists

@@ -88,6 +88,7 @@ Public Class frmQA233
         Else
             _ObjectListDict.Clear()
         End If
+        grdList.Rows = grdList.FixedRows
         Dim SearchList As New List(Of String)
 
         Try
@@ -163,7 +164,7 @@ Public Class frmQA233
             End Using
         Catch ex As System.Exception
             ' Only errors outside the transaction end here, and they exit before the grid is
-            ' touched.
+            ' filled.
             gsStatus(Me, ex.Message)
             Exit Sub
         Finally
@@ -251,7 +252,7 @@ Public Class frmQA233
             Else
                 ' ItemValue is a String, so the parsed Double is stored back as text and parsed
                 ' again before writing.
-                ItemValue = Convert.ToDouble(Val(ItemValueText))
+                ItemValue = Convert.ToDouble(Val(ItemValueText)).ToString(System.Globalization.CultureInfo.InvariantCulture)
             End If
 
             LayerNameBlockNameList.Add(grdList.RowData(RowIndex))
