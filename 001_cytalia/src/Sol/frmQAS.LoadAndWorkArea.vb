@@ -212,6 +212,7 @@ Partial Public Class frmQAS
             Try
                 Dim SelectedEntList As List(Of Entity) = GetSolKnown(Editor, Trans)
                 If SelectedEntList.Count = 0 Then
+                    grdList.Rows = grdList.FixedRows
                     Exit Sub
                 End If
 
@@ -272,8 +273,9 @@ Partial Public Class frmQAS
             gsStatus(Me, String.Empty)
         End Try
 
-        ' When nothing passed the filters, this returns before the grid is touched.
+        ' When nothing passed the filters, the earlier data rows are removed and this returns.
         If _LayerPerEntityListDict.Count = 0 Then
+            grdList.Rows = grdList.FixedRows
             Exit Sub
         End If
 
@@ -375,6 +377,7 @@ Partial Public Class frmQAS
             End If
             tscWorkArea.SelectedIndex = SelectedIndex
         Catch ex As System.Exception
+            MessageBox.Show(ex.Message)
 
         Finally
             Trans.Dispose()
