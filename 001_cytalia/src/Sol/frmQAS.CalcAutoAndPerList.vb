@@ -165,9 +165,8 @@ Partial Public Class frmQAS
         End With
 
 
-        ' Returning here also skips the zeroing below, so items without a matching floor keep
-        ' their old quantity unless at least one other item matched.
-        If ObjOper_SanList.Count = 0 Then
+        ' Returns only when no item has a remark to calculate or to reset.
+        If ObjOper_SanList.Count = 0 AndAlso NotObjOper_SanList_Ext.Count = 0 Then
             Return
         End If
 
@@ -178,7 +177,11 @@ Partial Public Class frmQAS
 
         ' Must run before the loop below, because it fills the builders that the formulas are read
         ' from.
-        CalcCadLayer(LayerUnitDict, WorkColorIndex, Extension)
+        Try
+            CalcCadLayer(LayerUnitDict, WorkColorIndex, Extension)
+        Catch
+            Return
+        End Try
 
 
         ' psListUpPerList leaves the index on sIndex2, so sIndex1 must be set again before seeking
@@ -660,9 +663,10 @@ Partial Public Class frmQAS
 
         Catch ex As Exception
 
-            ' After an error the builders may be only partly filled. The caller still builds and
-            ' writes formulas from them.
+            ' After an error the builders may be only partly filled, so the error is passed on
+            ' and the caller writes nothing.
             MessageBox.Show(ex.Message, NameOf(CalcCadLayer))
+            Throw
 
         Finally
 
