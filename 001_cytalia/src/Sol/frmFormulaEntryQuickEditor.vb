@@ -648,7 +648,7 @@ Public Class frmFormulaEntryQuickEditor
                 Exit Sub
             End If
 
-            If .Row < .FixedRows - 1 Then
+            If .Row < .FixedRows Then
                 Exit Sub
             End If
 
@@ -668,7 +668,7 @@ Public Class frmFormulaEntryQuickEditor
                 Exit Sub
             End If
 
-            If .Row < .FixedRows - 1 Then
+            If .Row < .FixedRows Then
                 Exit Sub
             End If
 

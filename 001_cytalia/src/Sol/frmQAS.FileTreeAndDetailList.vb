@@ -237,7 +237,7 @@ Partial Public Class frmQAS
     Private Sub psListUpPerDetailList()
         Dim ItemCode As String
         With grdPerList
-            If .Row < .FixedRows - 1 Then
+            If .Row < .FixedRows Then
                 ItemCode = String.Empty
             Else
                 ItemCode = .TextMatrix(.Row, _GridPerCol_ItemCode)
