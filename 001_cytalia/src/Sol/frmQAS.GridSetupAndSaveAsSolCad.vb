@@ -127,7 +127,7 @@ Partial Public Class frmQAS
                     ' loads and saves always find three values.
                     fd.Fields(e.Name).Properties.Append(e.CreateProperty("MColWidth", Dao.DataTypeEnum.dbText,
                         $"{DefaultWidth}|{DefaultWidth}|{DefaultWidth}"))
-                    .ColWidth(Col) = DefaultWidth
+                    .ColWidth(Col) = Dpi.ConvertDpi(DefaultWidth)
                 End If
             Next
         End With
@@ -159,7 +159,7 @@ Partial Public Class frmQAS
                 Else
                     fd.Fields(e.Name).Properties.Append(e.CreateProperty("MColWidth", Dao.DataTypeEnum.dbText,
                         $"{DefaultWidth}|{DefaultWidth}|{DefaultWidth}"))
-                    .ColWidth(Col) = DefaultWidth
+                    .ColWidth(Col) = Dpi.ConvertDpi(DefaultWidth)
                 End If
             Next
         End With
@@ -351,7 +351,7 @@ Partial Public Class frmQAS
         ' Confirmation is asked only at kind level. DefaultButton2 makes No the default, so
         ' pressing Enter cancels.
         If _IsKindLevel = True AndAlso MsgBox("선택한 행을 규격 계산 하겠습니까?",
-                            MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Question, "규격 계산") = MsgBoxResult.No Then
+                            MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Question, "규격 계산") = MsgBoxResult.No Then
             Return
         End If
 
@@ -415,7 +415,7 @@ Partial Public Class frmQAS
             End If
 
             If MsgBox($"선택한 행을 {stStatus} 하겠습니까?",
-                 MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Question, "규격 계산") = MsgBoxResult.No Then
+                 MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Question, "규격 계산") = MsgBoxResult.No Then
                 Return False
             End If
         End If
