@@ -25,9 +25,9 @@ Partial Public Class frmQAS
         sKeepSan = String.Empty
         With Grid
             KeepRow = .Row
-            ' Both recordsets count as the same table when their DateCreated values match. In that
+            ' Both recordsets count as the same table when their names and DateCreated values match. In that
             ' case fields are copied by position, and no name set or side table is touched.
-            IsMain = IIf(SourceRS.DateCreated = TargetRS.DateCreated, True, False)
+            IsMain = IIf(SourceRS.Name = TargetRS.Name AndAlso SourceRS.DateCreated = TargetRS.DateCreated, True, False)
             Dim IsSanExt As Boolean = gfIsThere(TargetRS.Fields, "산식")
             Dim NewCodeIsRent As Boolean = cytalia.Admin.Rent.IsRentCodeMain(NewItemCode)
             ' Name sets are only looked up when copying from a different table and the new code is
