@@ -189,6 +189,10 @@ Public Class Jobs_FormulaRebarTests
                       "20000,1000-21000,1000", "20000,2000-21000,2000", "3000,0-3000,3000"}, Bars(r, "-0010"))
         Assert.Equal(6, Bars(r, "-0002").Length)
         Assert.Equal({"10000,1000-12000,1000", "10000,1000-12000,1000"}, Bars(r, "-0003"))
+        ' no bar direction ticked, then SOLID (which needs none): OK works and fills the area; the last run puts USER back
+        r.Run("qa228", "1500,1500", ":set chkHoriReBar 0", ":set chkVertReBar 0", ":set optSolid 1", ":click btnOk", "*cancel*",
+              "qa228", "1500,1500", ":set optUser 1", ":click btnCancel")
+        Assert.Single(r.Entities().OfType(Of Hatch)().Where(Function(h) h.Layer = "-0001"))
     End Sub
 
     <Fact>

@@ -275,6 +275,7 @@ Public Class frmReBar
 
     Private Sub optUser_CheckedChanged(sender As Object, e As EventArgs) Handles optUser.CheckedChanged, optSolid.CheckedChanged
         psCheckOption()
+        chk_CheckedChanged(sender, e)
 
     End Sub
 
