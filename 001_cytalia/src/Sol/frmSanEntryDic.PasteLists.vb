@@ -75,11 +75,15 @@ Partial Public Class frmSanEntryDic
                             _ListRS.Fields("명칭").Value = sName
                             _ListRS.Fields("화면순서").Value = 0
                             _ListRS.Update()
-                            psPaste_ListOther_Dic(db, nKey, nNewKey)
+                            Try
+                                psPaste_ListOther_Dic(db, nKey, nNewKey)
+                            Catch exDic As Exception
+                                MsgBox(exDic.Message, MsgBoxStyle.ApplicationModal)
+                            End Try
                             nCount += 1
                         Catch ex As Exception
-                            ' A failed insert or dictionary copy skips the entry: no grid row is
-                            ' added and it is not counted.
+                            ' A failed insert skips the entry: no grid row is added and it is not
+                            ' counted. A failed dictionary copy is reported and the entry is kept.
                             Continue For
                         End Try
                         ' Tab-separated values fill the class key, key, name and display-order
@@ -174,7 +178,11 @@ Partial Public Class frmSanEntryDic
                             _ListRS.Fields("명칭").Value = sNewName
                             _ListRS.Fields("화면순서").Value = 0
                             _ListRS.Update()
-                            psPaste_List_Dic(nKey, nNewKey)
+                            Try
+                                psPaste_List_Dic(nKey, nNewKey)
+                            Catch exDic As Exception
+                                MsgBox(exDic.Message, MsgBoxStyle.ApplicationModal)
+                            End Try
                             nCount += 1
                         Catch ex As Exception
                             Continue For
@@ -292,7 +300,7 @@ Partial Public Class frmSanEntryDic
                     Catch ex As Exception
                         Continue For
                     End Try
-                    grd.AddItem(nNewKey & vbTab & sName & vbTab & "0", nRow)
+                    grd.AddItem(vbTab & nNewKey & vbTab & sName & vbTab & "0", nRow)
                     nLastRow = nRow
                     nRow += 1
                 End If
