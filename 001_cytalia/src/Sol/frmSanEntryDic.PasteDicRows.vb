@@ -47,6 +47,7 @@ Partial Public Class frmSanEntryDic
             ' Redraw stays off until all rows are added, so the grid is not repainted for each
             ' row.
             .Redraw = RedrawSettings.flexRDNone
+            Try
             For Each I As CODECOLORSTRU In _Clip.DicList
                 ' Clip entries with no matching code and colour in the source are skipped without
                 ' notice.
@@ -77,6 +78,8 @@ Partial Public Class frmSanEntryDic
                         _DicRS.Update(1)
                         aCount += 1
                     Catch ex As Exception
+                        If _DicRS.EditMode <> Microsoft.Office.Interop.Access.Dao.EditModeEnum.dbEditNone Then _DicRS.CancelUpdate()
+                        MsgBox(ex.Message)
                         Continue For
                     End Try
                     ' The leading tab leaves column 0 empty for the picture set below.
@@ -96,12 +99,14 @@ Partial Public Class frmSanEntryDic
 
                 End If
             Next
+            Finally
             .Redraw = RedrawSettings.flexRDDirect
             gGridListing = False
             aRS.Close()
             _DB.Close()
             aRS = Nothing
             _DB = Nothing
+            End Try
 
             If aCount > 0 Then
                 ' Clearing the flag makes psSortSeq sort again after the 화면순서 = 0 rows are added.
@@ -196,6 +201,7 @@ Partial Public Class frmSanEntryDic
 
             gGridListing = True
             .Redraw = RedrawSettings.flexRDNone
+            Try
             For Each I As CODECOLORSTRU In _Clip.DicList
                 _DicRS.Index = "자재코드색상"
                 ' Reset on every pass because GetNewColor leaves _DicRS on the 요소색상 index and on
@@ -228,6 +234,8 @@ Partial Public Class frmSanEntryDic
                         _DicRS.Update(1)
                         aCount += 1
                     Catch ex As Exception
+                        If _DicRS.EditMode <> Microsoft.Office.Interop.Access.Dao.EditModeEnum.dbEditNone Then _DicRS.CancelUpdate()
+                        MsgBox(ex.Message)
                         Continue For
                     End Try
 
@@ -247,8 +255,10 @@ Partial Public Class frmSanEntryDic
                     isr += 1
                 End If
             Next
+            Finally
             gGridListing = False
             .Redraw = RedrawSettings.flexRDDirect
+            End Try
             If aCount > 0 Then
                 Me._IsSorted_Dic = False : psSortSeq(Me.grdDic)
                 .Select(aSeq, .Col, aSR, .Col)
