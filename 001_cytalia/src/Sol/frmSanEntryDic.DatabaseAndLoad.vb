@@ -202,6 +202,9 @@ Partial Public Class frmSanEntryDic
         ' exit that did not finish cleanly.
         sLdbFile = IO.Path.GetDirectoryName(sFile) + _
                    "\" + IO.Path.GetFileNameWithoutExtension(sFile) + ".ldb"
+        If _Opened AndAlso String.Equals(_DBName, sFile, StringComparison.OrdinalIgnoreCase) Then
+            psCloseDB()
+        End If
         If IO.File.Exists(sLdbFile) Then
             'ldb 파일 삭제 - App 종료 후 실행되므로
             Try
