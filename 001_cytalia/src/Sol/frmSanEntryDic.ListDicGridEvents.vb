@@ -60,7 +60,7 @@ Handles grdList.BeforeEdit
     Private Sub grdList_BeforeResizeColumn(ByVal sender As Object, e As C1.Win.C1FlexGrid.RowColEventArgs) _
 Handles grdList.BeforeResizeColumn
 
-        If e.Col < grdDic.FixedCols Then e.Cancel = True
+        If e.Col < grdList.FixedCols Then e.Cancel = True
 
     End Sub
 
@@ -263,7 +263,7 @@ Handles grdDic.AfterEdit
                             If ResultAdd = 1 OrElse ResultAdd = 2 Then
                                 .TextMatrix(RowIndex, Col) = Value
                             Else
-                                .Text = gBeforeText
+                                ' The row that was not written keeps its own stored text.
                             End If
                             ' Once any row returns 2 it stays 2, so one such row is enough to
                             ' trigger the reload below.
