@@ -188,7 +188,7 @@ Partial Public Class frmSanEntryDic
 
         Try
             ' Three recordsets are updated in turn. An exception in one leaves the rest unchanged
-            ' and is swallowed.
+            ' and is passed to the caller.
             For i = 1 To 3
                 Select Case i
                     Case 1
@@ -218,7 +218,7 @@ Partial Public Class frmSanEntryDic
                 sRS = Nothing
             Next
         Catch EX As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -265,7 +265,7 @@ Partial Public Class frmSanEntryDic
                 sRS = Nothing
             Next
         Catch EX As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -313,7 +313,7 @@ Partial Public Class frmSanEntryDic
             Loop
             sRS = Nothing
         Catch EX As Exception
-
+            Throw
         End Try
 
     End Sub
