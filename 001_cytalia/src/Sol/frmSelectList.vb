@@ -80,7 +80,9 @@ Public Class frmSelectList
 
     Private Sub btnOk_Click(sender As Object, e As EventArgs) Handles btnOk.Click
         ' Cancel leaves _ChoiceListKey unchanged.
-        CObj(Owner)._ChoiceListKey = grdList.RowData(grdList.Row)
+        If grdList.Row >= grdList.FixedRows AndAlso grdList.Row < grdList.Rows Then
+            CObj(Owner)._ChoiceListKey = grdList.RowData(grdList.Row)
+        End If
 
         Me.Close()
     End Sub
