@@ -114,6 +114,37 @@ Public Class Jobs_DictionaryDialogsTests
     End Sub
 
     <Fact>
+    Public Sub J156_Qad_refreshes_part_and_name_from_the_entry_dictionary_and_saves_as_onto_the_open_file()
+        Dim r0 As New HostRun()
+        Dim dic = MakeDictionary(r0.Folder)
+        Using e As New frmSanEntryDic()
+            GetType(frmSanEntryDic).GetField("_AppPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(e, r0.Folder)
+            Member(e, "pfCreateNewDB", "시험")
+        End Using
+        Dim san = Path.Combine(r0.Folder, "산출사전", "시험.mdb")
+        Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(san)
+        db.Execute("INSERT INTO 사전 (목록키, 자재코드, 명칭, 규격, 단위, 요소, 색상, 속성, 화면순서) VALUES (1, 'M1', '기둥', '400X400', 'M3', 'C1', 1, '4', 1)")
+        db.Close()
+        db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(dic)
+        db.Execute("INSERT INTO 산식 (목록키, 요소, 부위, 명칭, 산식, 화면순서) SELECT 키, 'C1', '', '옛', '1', 1 FROM 목록")
+        db.Close()
+        Dim r As New HostRun(Drawing(dic, "새목록=x").Concat({"XRECORD handle=F1 owner=5 entry=SOLCAD_MDBFILE_ENTRYDIC 1=""" & san & """"}).ToArray())
+        r.Run(":select h B0", "qad", ":click mnuTool_FormulaPartNameRefreshBySanEntryDic", ":click OK")
+        Dim f = Application.OpenForms.OfType(Of frmVarDic)().Last()
+        Assert.Equal("부위/명칭 갱신완료! (1 개)", f.tsStatus.Text)
+        ' "save as" onto the open dictionary itself
+        r.Run(":click mnuFile_SaveAs", ":file " & dic, ":click OK")
+        Assert.Equal("다른 이름으로 저장 완료!", f.tsStatus.Text)
+        r.Run(":close")
+        db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(dic)
+        Dim rs = db.OpenRecordset("Select 부위,명칭 From 산식")
+        Dim row = rs.Fields("부위").Value & " | " & rs.Fields("명칭").Value
+        db.Close()
+        ' the part/name item puts the entry's name in 부위 and its size and unit in 명칭
+        Assert.Equal("기둥 | 400X400 / M3", row)
+    End Sub
+
+    <Fact>
     Public Sub J152_Copy_and_move_go_to_the_AutoCAD_commands()
         Dim r As New HostRun("LINE handle=A1 layer=0 start=0,0 end=100,0", "CIRCLE handle=A2 layer=0 center=50,50 radius=5")
         Dim out = r.Run("qa231", "h A1 A2", "0,0", "10,0", "20,0", "", "qa232", "h A1", "0,0", "0,5", "qa232", "")

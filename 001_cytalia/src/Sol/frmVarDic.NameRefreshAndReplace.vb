@@ -25,15 +25,15 @@ Partial Public Class frmVarDic
         Select Case sender.Name
             Case mnuTool_FormulaNameRefreshBySanEntryDic.Name
                 '산출사전(규격+단위)으로 산식(명칭) 갱신
-                nProc = 0
+                nProc = 1
                 sCaption = "산출사전(규격+단위)으로 산식(명칭) 갱신"
             Case mnuTool_FormulaNameRefreshBySanEntryDicPlus.Name
                 '산출사전(명칭+규격+단위)으로 산식(명칭) 갱신
-                nProc = 1
+                nProc = 2
                 sCaption = "산출사전(명칭+규격+단위)으로 산식(명칭) 갱신"
             Case mnuTool_FormulaPartNameRefreshBySanEntryDic.Name
                 '산출사전(명칭/규격+단위)으로 산식(부위/명칭) 갱신
-                nProc = 2
+                nProc = 3
                 sCaption = "산출사전(명칭/규격+단위)으로 산식(부위/명칭) 갱신"
             Case Else
                 Exit Sub
@@ -373,8 +373,8 @@ Partial Public Class frmVarDic
 
     Private Sub psDiaplaySanDic()
 
-        ' Stops only when the grid has fewer rows than its fixed rows.
-        If grdFormula.Rows < grdFormula.FixedRows Then Exit Sub
+        ' Stops when the grid has no rows beyond its fixed rows.
+        If grdFormula.Rows <= grdFormula.FixedRows Then Exit Sub
 
         Dim nElementColumn As Integer = gfGridCol(Me.grdFormula, "요소")
         Dim nCurrentRow As Integer = Me.grdFormula.Row
