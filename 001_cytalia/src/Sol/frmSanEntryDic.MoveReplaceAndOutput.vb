@@ -425,7 +425,9 @@ Partial Public Class frmSanEntryDic
 
             ' The copy overwrites an existing file of that name. _DBName is unchanged, so the form
             ' keeps working on the original database, not the copy.
-            System.IO.File.Copy(_DBName, sSelFile, True)
+            If Not String.Equals(IO.Path.GetFullPath(_DBName), IO.Path.GetFullPath(sSelFile), StringComparison.OrdinalIgnoreCase) Then
+                System.IO.File.Copy(_DBName, sSelFile, True)
+            End If
 
         End With
 

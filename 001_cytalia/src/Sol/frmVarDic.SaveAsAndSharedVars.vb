@@ -32,7 +32,9 @@ Partial Public Class frmVarDic
             Dim tFullFilename As String = tFD.FileName
             ' The database file on disk is copied as is, and an existing target file is
             ' overwritten.
-            File.Copy(_DBName, tFullFilename, True)
+            If Not String.Equals(Path.GetFullPath(_DBName), Path.GetFullPath(tFullFilename), StringComparison.OrdinalIgnoreCase) Then
+                File.Copy(_DBName, tFullFilename, True)
+            End If
             Prinevik.PrinevikGeneral.gsStatus(Me, "다른 이름으로 저장 완료!")
         End If
     End Sub
