@@ -233,6 +233,7 @@ Partial Public Class frmVarDic
                 System.Windows.Forms.Cursor.Current = Cursors.Default
 
                 If iRec > 0 Then
+                    pfLoadVar()
                     gsStatus(Me, "엑셀 가져오기(변수값) 완료 (" & iRec.ToString & " 개)")
                 Else
                     gsStatus(Me, "엑셀 가져오기(변수값) 값 없음")
@@ -336,9 +337,8 @@ Partial Public Class frmVarDic
                 With DicVar
                     .Name = vName : .Formula = vFormula
                 End With
-                ' Dictionary.Add throws on a repeated variable text, so every row of the variable
-                ' column must be unique, blanks included.
-                VarHash.Add(vVar, DicVar)
+                ' A repeated variable text, blanks included, keeps the entry of its first row.
+                If Not VarHash.ContainsKey(vVar) Then VarHash.Add(vVar, DicVar)
             Next
         End With
 
@@ -498,7 +498,7 @@ Partial Public Class frmVarDic
 
     Private Sub spcLabel_Panel2_Paint(ByVal sender As Object, _
                                       ByVal e As System.Windows.Forms.PaintEventArgs) _
-                                Handles spcLabel.Paint
+                                Handles spcLabel.Panel2.Paint
 
         ' Panel2 is sized to the width the legend reports, e.g. container 800, splitter 4 and
         ' legend 200 give a distance of 596. Setting it only on change keeps each paint from
