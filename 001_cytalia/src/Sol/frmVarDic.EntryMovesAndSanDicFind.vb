@@ -219,7 +219,7 @@ Partial Public Class frmVarDic
                 RowNo += 1
                 Dim TextArr(ColCount) As String
                 For sCol As Integer = 0 To ColCount
-                    TextArr(sCol) = $"{rows(sCol, 0)}"
+                    TextArr(sCol) = $"{rows(sCol + If(sFindTable = "목록", 1, 0), 0)}"
                 Next
                 .AddItem(RowNo & vbTab & Join(TextArr, vbTab))
                 ' RowNo matches the grid row because the result grid has exactly one fixed row.
