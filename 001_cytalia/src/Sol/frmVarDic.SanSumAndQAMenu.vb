@@ -60,6 +60,10 @@ Partial Public Class frmVarDic
         dbRslt = _DB.OpenRecordset(SelectString)
         If cytalia.Common.Database.MDB.NoRecord(dbRslt) = True Then
             MessageBox.Show("작업할 내용이 없습니다.", "산신 산목 풀기(전체)", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            dbRslt.Close() : dbRslt = Nothing
+            SanSumRS.Close() : SanSumRS = Nothing
+            SanDicRS.Close() : SanDicRS = Nothing
+            dbMainSub.Close() : dbMainSub = Nothing
             Exit Sub
         End If
         Try
@@ -105,7 +109,7 @@ Partial Public Class frmVarDic
             Dim iListKey As Integer
             iListKey = ListKeys(0, i)
 
-            SelectString = "Select 요소,산식,화면순서 From 산식 Where 목록키=" & iListKey
+            SelectString = "Select 요소,산식,화면순서 From 산식 Where 목록키=" & iListKey & " Order By 화면순서"
             Dim FormulaRS As Microsoft.Office.Interop.Access.Dao.Recordset
             FormulaRS = _DB.OpenRecordset(SelectString)
             If FormulaRS.RecordCount = 0 Then
@@ -309,7 +313,7 @@ Partial Public Class frmVarDic
             iListKey = ListKeys(0, i)
 
             ' 키 is selected so the rows found here can be located again for deletion.
-            SelectString = "Select 키,요소,화면순서 From 산식 Where 목록키=" & iListKey
+            SelectString = "Select 키,요소,화면순서 From 산식 Where 목록키=" & iListKey & " Order By 화면순서"
             Dim FormulaRS As Microsoft.Office.Interop.Access.Dao.Recordset
             FormulaRS = _DB.OpenRecordset(SelectString)
             If FormulaRS.RecordCount = 0 Then
