@@ -118,11 +118,14 @@ Partial Public Class frmVarDic
             _IsSanDicOpened = _OPENENUM.NONE
             Return
         End If
-        ' A leftover Access lock file is deleted before opening. This delete sits outside the Try,
-        ' so its exceptions are not caught here.
+        ' A leftover Access lock file is deleted before opening. A lock file still in use by
+        ' another process is left in place.
         Dim LDBFile As String = Path.GetDirectoryName(FileName) & "\" & Path.GetFileNameWithoutExtension(FileName) & ".ldb"
         If File.Exists(LDBFile) Then
-            File.Delete(LDBFile)
+            Try
+                File.Delete(LDBFile)
+            Catch ex As IOException
+            End Try
         End If
         Try
             _SanDicDB = MDB.DaoDBEngine.OpenDatabase(FileName)
@@ -169,7 +172,10 @@ Partial Public Class frmVarDic
         End If
         Dim LDBFile As String = gAppPath & "\공용변수사전\공용변수사전.ldb"
         If File.Exists(LDBFile) Then
-            File.Delete(LDBFile)
+            Try
+                File.Delete(LDBFile)
+            Catch ex As IOException
+            End Try
         End If
         Try
             ' The file is upgraded before it is opened. If the upgrade fails, nothing is opened
