@@ -394,8 +394,8 @@ Partial Public Class frmSanEntryDic
         ' If no category row is selected, the list grid stays empty.
         If aRow < Me.grdClass.FixedRows Then Exit Sub
 
-        ' The 분류키 cell must hold a number, or CInt throws.
-        aKey = CInt(Me.grdClass.TextMatrix(aRow, gfGridCol(Me.grdClass, "분류키")))
+        ' The 키 cell must hold a number, or CInt throws.
+        aKey = CInt(Me.grdClass.TextMatrix(aRow, gfGridCol(Me.grdClass, "키")))
 
         ' aKey is an Integer, so only digits reach the SQL text.
         aSQL = "Select 분류키,키,명칭,화면순서 From 목록" + _

@@ -112,7 +112,7 @@ Partial Public Class frmVarDic
 
         ' If no class data row is selected, the list grid stays empty.
         If grdClass.Row < grdClass.FixedRows Then Exit Sub
-        Dim liClassKey As Integer = CType(grdClass.TextMatrix(grdClass.Row, gfGridCol(grdClass, "분류키")), Integer)
+        Dim liClassKey As Integer = CType(grdClass.TextMatrix(grdClass.Row, gfGridCol(grdClass, "키")), Integer)
         ' The key is an Integer, so it goes into the SQL as a plain numeric literal.
         Dim lsSQL As String = "Select 분류키,키,명칭,화면순서 From 목록 Where 분류키=" & liClassKey & " Order By 화면순서"
 

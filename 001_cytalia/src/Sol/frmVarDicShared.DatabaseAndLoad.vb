@@ -315,7 +315,7 @@ Partial Public Class frmVarDicShared
         ' does the variable grid.
         If grdClass.Row < grdClass.FixedRows Then Exit Sub
 
-        Dim idx As Integer = gfGridCol(grdClass, "분류키")
+        Dim idx As Integer = gfGridCol(grdClass, "키")
 		' The cell text is converted implicitly to Integer, so a blank or non-numeric key cell
 		' throws here.
 		Dim dbClass As Integer = grdClass.TextMatrix(grdClass.Row, idx)
