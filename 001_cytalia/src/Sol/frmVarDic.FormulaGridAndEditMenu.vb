@@ -48,7 +48,7 @@ Partial Public Class frmVarDic
                         _VarRS.Index = "키"
                         _VarRS.Seek("=", nVarkey)
                         If _VarRS.NoMatch = False Then
-                            ' A failed variable update is silently ignored. The grid's 함수 cell
+                            ' A failed variable update is shown in the status bar. The grid's 함수 cell
                             ' changes only after Update succeeds.
                             Try
                                 _VarRS.Edit()
@@ -56,7 +56,9 @@ Partial Public Class frmVarDic
                                 _VarRS.Update()
                                 grdVar.TextMatrix(nRow, nFuncCol) = sFunction
                             Catch ex As Exception
-
+                                If _VarRS.EditMode <> DAO.EditModeEnum.dbEditNone Then _VarRS.CancelUpdate()
+                                Dim sObject As Object = Me
+                                gsStatus(sObject, ex.Message)
                             End Try
                         End If
                     End If
