@@ -446,15 +446,14 @@ Handles grdDic.GotFocus
 
     End Sub
     ''' <summary>
-    ''' If the current column is hidden, moves right to the first visible column. This relies on a
-    ''' visible column existing to the right.
+    ''' If the current column is hidden, moves right to the first visible column, if any.
     ''' </summary>
     Private Sub psGridSetCol(ByRef sGrid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)
         With sGrid
             If .Row >= .FixedRows Then
                 Dim Col As Integer = .Col
                 If .ColHidden(Col) Then
-                    Do
+                    Do While Col < .Cols
                         If .ColHidden(Col) = False Then
                             ' gGridListing makes the EnterCell handlers ignore this move, so the
                             ' dictionary is not reloaded.

@@ -127,7 +127,7 @@ Partial Public Class frmVarDic
             If Not .ColHidden(nCurrCol) Then
                 Exit Sub
             End If
-            While (True)
+            While nCurrCol < .Cols - 1
                 nCurrCol += 1
                 If Not .ColHidden(nCurrCol) Then
                     gGridListing = True

@@ -439,8 +439,7 @@ Partial Public Class frmVarDicShared
 	End Sub
 
 	''' <summary>
-	''' If the current cell is in a hidden column, moves right to the first visible one. The loop
-	''' has no end check, so a visible column must exist to the right.
+	''' If the current cell is in a hidden column, moves right to the first visible one, if any.
 	''' </summary>
 	Private Sub psGridSetCol(ByRef sGrid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)
 		Dim Row, Col As Integer
@@ -456,7 +455,7 @@ Partial Public Class frmVarDicShared
 				Exit Sub
 			End If
 
-			Do While True
+			Do While Col < .Cols
 				If Not .ColHidden(Col) Then
 					gGridListing = True
 					.Col = Col
