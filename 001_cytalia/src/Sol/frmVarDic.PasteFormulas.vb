@@ -121,7 +121,7 @@ Partial Public Class frmVarDic
         If MoveCount > 0 Then
             _IsSorted_Formula = False
             Call psSortSeq(Grid, Me._FormulaRS)
-            Grid.Select(RowI, Grid.Col, IRow, Grid.Col)
+            Grid.Select(RowI, Grid.Col, IRow - 1, Grid.Col)
         End If
 
         Call gsStatus(Me, "산식 붙이기 완료! (" & MoveCount & " 개)")
@@ -226,7 +226,7 @@ Partial Public Class frmVarDic
         If MoveCount > 0 Then
             _IsSorted_Formula = False
             Call psSortSeq(Grid, Me._FormulaRS)
-            Grid.Select(RowI, Grid.Col, IRow, Grid.Col)
+            Grid.Select(RowI, Grid.Col, IRow - 1, Grid.Col)
         End If
 
         Call gsStatus(Me, "산식 붙이기 완료! (" & MoveCount & " 개)")
