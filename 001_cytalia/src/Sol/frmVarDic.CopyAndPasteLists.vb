@@ -299,6 +299,7 @@ NONE_CLIP:
 
                     _ListRS.Seek("=", sNewListName)
                     If _ListRS.NoMatch Then
+                        Dim bStored As Boolean = False
                         Try
                             _ListRS.AddNew()
                             _ListRS.Fields("분류키").Value = nCurrClassKey
@@ -308,15 +309,16 @@ NONE_CLIP:
                             _ListRS.Fields("명칭").Value = sNewListName
                             _ListRS.Fields("화면순서").Value = 0
                             _ListRS.Update()
+                            bStored = True
+                            nCount += 1
 
                             psPaste_ListOther_Var(nDB, i, nNewListKey)
                             psPaste_ListOther_Formula(nDB, i, nNewListKey)
-
-                            nCount += 1
                         Catch ex As Exception
-                            ' A failed list gets no grid row and is not counted; the loop goes on
-                            ' with the next key.
-                            Continue For
+                            ' A failed list insert gets no grid row and is not counted; the loop
+                            ' goes on with the next key. A failed copy of a stored list is reported.
+                            If Not bStored Then Continue For
+                            MsgBox(ex.Message)
                         End Try
 
                         .AddItem(nCurrClassKey & vbTab & nNewListKey & vbTab & sNewListName & vbTab & 0, nInsertRow)
@@ -410,6 +412,7 @@ NONE_CLIP:
                         _ListRS.Seek("=", sNewListName)
                     Loop While Not _ListRS.NoMatch
 
+                    Dim bStored As Boolean = False
                     Try
                         _ListRS.AddNew()
                         _ListRS.Fields("분류키").Value = nCurrClassKey
@@ -417,13 +420,14 @@ NONE_CLIP:
                         _ListRS.Fields("명칭").Value = sNewListName
                         _ListRS.Fields("화면순서").Value = 0
                         _ListRS.Update()
+                        bStored = True
+                        nCount += 1
 
                         psPaste_List_Var(i, nNewListKey)
                         psPaste_List_Formula(i, nNewListKey)
-
-                        nCount += 1
                     Catch ex As Exception
-                        Continue For
+                        If Not bStored Then Continue For
+                        MsgBox(ex.Message)
                     End Try
 
                     .AddItem(nCurrClassKey & vbTab & nNewListKey & vbTab & sNewListName & vbTab & 0, nInsertRow)

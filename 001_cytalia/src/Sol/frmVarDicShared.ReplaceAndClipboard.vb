@@ -439,6 +439,7 @@ Partial Public Class frmVarDicShared
                             _ListRS.Seek("=", sNewName)
                         Loop Until _ListRS.NoMatch = True
                         Dim iNewKey As Integer
+                        Dim bSaved As Boolean = False
                         Try
                             _ListRS.AddNew()
                             _ListRS.Fields("분류키").Value = iClassKey
@@ -448,12 +449,13 @@ Partial Public Class frmVarDicShared
                             _ListRS.Fields("명칭").Value = sNewName
                             _ListRS.Fields("화면순서").Value = 0
                             _ListRS.Update()
+                            bSaved = True
+                            iCount += 1
 
                             psPaste_List_Var(iKey, iNewKey)
-
-                            iCount += 1
                         Catch ex As Exception
-                            Continue For
+                            If Not bSaved Then Continue For
+                            MsgBox(ex.Message, MsgBoxStyle.ApplicationModal)
                         End Try
                         .AddItem(iClassKey & vbTab & iNewKey & vbTab & sNewName & vbTab & "0", iRow)
                         .Row = iRow
