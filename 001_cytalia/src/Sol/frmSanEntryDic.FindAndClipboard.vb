@@ -155,6 +155,10 @@ Partial Public Class frmSanEntryDic
     ByRef sFindForm As frmFind)
 
         '결과 없음
+        If sRS IsNot Nothing AndAlso sRS.EOF Then
+            sRS.Close()
+            sRS = Nothing
+        End If
         If sRS Is Nothing Then
             psFind_NotFindMsg(sFindForm)
             Exit Sub

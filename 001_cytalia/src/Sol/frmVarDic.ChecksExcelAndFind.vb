@@ -561,6 +561,10 @@ Partial Public Class frmVarDic
                               ByRef sRS As Recordset, _
                               ByRef sFindForm As frmFind)
 
+        If sRS IsNot Nothing AndAlso sRS.EOF Then
+            sRS.Close()
+            sRS = Nothing
+        End If
         If sRS Is Nothing Then
 
             Call psFind_NotFindMsg(sFindForm)
@@ -635,8 +639,8 @@ Partial Public Class frmVarDic
                           " From " & sFindTable & _
                           " Where " & vFind & _
                           " Order By 화면순서"
-        ' A query with no matches still returns an open recordset, so the result grid just gets no
-        ' rows.
+        ' A query with no matches still returns an open recordset; psFind_Result reports it as not
+        ' found.
         Return _DB.OpenRecordset(F)
 
     End Function

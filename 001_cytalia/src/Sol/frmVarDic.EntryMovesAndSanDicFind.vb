@@ -198,6 +198,10 @@ Partial Public Class frmVarDic
                                     ByRef sRS As Dao.Recordset,
                                     ByRef sFindForm As frmFind)
 
+        If sRS IsNot Nothing AndAlso sRS.EOF Then
+            sRS.Close()
+            sRS = Nothing
+        End If
         If IsNothing(sRS) Then
             psFind_NotFindMsg(sFindForm)
             Return

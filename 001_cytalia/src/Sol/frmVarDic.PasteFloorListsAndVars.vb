@@ -220,6 +220,8 @@ Partial Public Class frmVarDic
 
 								lRow += 1
 							Catch ex As Exception
+								If _VarRS.EditMode <> DAO.EditModeEnum.dbEditNone Then _VarRS.CancelUpdate()
+								MsgBox(ex.Message)
 								Continue For
 							End Try
 
@@ -308,6 +310,8 @@ Partial Public Class frmVarDic
 
 							lRow += 1
 						Catch ex As Exception
+							If _VarRS.EditMode <> DAO.EditModeEnum.dbEditNone Then _VarRS.CancelUpdate()
+							MsgBox(ex.Message)
 							Continue For
 						End Try
 

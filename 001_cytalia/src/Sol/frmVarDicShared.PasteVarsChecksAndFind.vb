@@ -98,8 +98,10 @@ Partial Public Class frmVarDicShared
                             _VarRS.Update(Dao.UpdateCriteriaEnum.dbUpdateRegular)
                             nCnt += 1
                         Catch ex As Exception
-                            ' A record that fails to move is skipped, gets no grid row and is not
-                            ' counted.
+                            ' A record that fails to move is reported and skipped, gets no grid
+                            ' row and is not counted.
+                            If _VarRS.EditMode <> Dao.EditModeEnum.dbEditNone Then _VarRS.CancelUpdate()
+                            MsgBox(ex.Message)
                             Continue For
                         Finally
                         End Try
@@ -153,6 +155,8 @@ Partial Public Class frmVarDicShared
                             _VarRS.Update(Dao.UpdateCriteriaEnum.dbUpdateRegular)
                             nCnt += 1
                         Catch ex As Exception
+                            If _VarRS.EditMode <> Dao.EditModeEnum.dbEditNone Then _VarRS.CancelUpdate()
+                            MsgBox(ex.Message)
                             Continue For
                         Finally
                         End Try
@@ -313,6 +317,10 @@ Partial Public Class frmVarDicShared
 
     Private Sub psFind_Result(ByVal sFindTable As String, ByRef sFieldNames As String(), _
                               ByRef sRS As Dao.Recordset, ByRef sFindForm As frmFind)
+        If sRS IsNot Nothing AndAlso sRS.EOF Then
+            sRS.Close()
+            sRS = Nothing
+        End If
         If sRS Is Nothing Then
             psFind_NotFindMsg(sFindForm)
             Exit Sub
