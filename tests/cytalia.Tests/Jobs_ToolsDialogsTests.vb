@@ -294,6 +294,25 @@ Public Class Jobs_ToolsDialogsTests
         RemoveHandler Application.Idle, read
         Assert.Equal({"C1 0.4 0.6 8 22", "C2 0.5 0.7"}, rows)
         Assert.Equal({1, 2, 3, 1, 2}, r.Entities().Select(Function(e) e.ColorIndex))
+        ' saved into a new dictionary: each new list numbers its variables from 1
+        Dim dic As String
+        Using f As New cytalia.Sol.frmVarDic()
+            Dim fl = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            GetType(cytalia.Sol.frmVarDic).GetField("_AppPath", fl).SetValue(f, r.Folder)
+            GetType(cytalia.Sol.frmVarDic).GetMethod("pfCreateNewDB", fl).Invoke(f, {"시험"})
+            dic = CStr(GetType(cytalia.Sol.frmVarDic).GetField("_DBName", fl).GetValue(f))
+        End Using
+        Dim r2 As New HostRun({"XRECORD entry=SOLCAD_MDBFILE_VARDIC 1=""" & dic.Replace("\", "\\") & """"}.Concat(IO.File.ReadAllLines(Path.Combine(r.Folder, "drawing.txt"))).ToArray())
+        r2.Run("QA85", "h A1 A2 A3", "QA85", "h B1 B2", "QA86", "h A1 A2 A3 B1 B2", ":click btnSave", ":click btnCancel")
+        Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(dic)
+        Dim rs = db.OpenRecordset("Select 목록.명칭, 변수.변수, 변수.화면순서 From 목록, 변수 Where 목록.키 = 변수.목록키 Order By 목록.명칭, 변수.화면순서")
+        Dim saved As New List(Of String)
+        Do Until rs.EOF
+            saved.Add(rs.Fields(0).Value & " " & rs.Fields(1).Value & rs.Fields(2).Value)
+            rs.MoveNext()
+        Loop
+        db.Close()
+        Assert.Equal({"C1 A1", "C1 B2", "C1 C3", "C1 D4", "C2 A1", "C2 B2"}, saved)
     End Sub
 
     <Fact>

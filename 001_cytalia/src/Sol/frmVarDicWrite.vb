@@ -43,6 +43,7 @@ Public Class frmVarDicWrite
 
             Call psSave()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "변수사전 저장", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
             ' Runs whether the save finishes, exits early or throws, so the database is never left
@@ -57,6 +58,7 @@ Public Class frmVarDicWrite
 
             Call psSaveRef()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "변수사전 저장", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
             Call psVarDicClose()
@@ -144,6 +146,12 @@ Public Class frmVarDicWrite
         End If
 
         Dim WriteColList As Integer() = GetWriteColList()
+        If WriteColList Is Nothing Then
+            lblStatus.ForeColor = Color.Red
+            lblStatus.Text = "저장할 내용이 없음"
+
+            Exit Sub
+        End If
         Dim WriteColCount As Integer = WriteColList.Length - 1
         Dim WriteRowCount As Integer = WriteRowList.Length - 1
 
@@ -242,6 +250,12 @@ Public Class frmVarDicWrite
         End If
 
         Dim WriteColList As Integer() = GetWriteColList()
+        If WriteColList Is Nothing Then
+            lblStatus.ForeColor = Color.Red
+            lblStatus.Text = "저장할 내용이 없음"
+
+            Exit Sub
+        End If
         Dim WriteColCount As Integer = WriteColList.Length - 1
         Dim WriteRowCount As Integer = WriteRowList.Length - 1
         Dim SetCount As Integer
@@ -329,15 +343,17 @@ Public Class frmVarDicWrite
         Return SEQ
     End Function
     Private Function GetVarSeq(ListKey As Integer) As Integer
-        ' Static keeps the counter per form instance. Only the first call counts rows, and that
-        ' count is for the first ListKey passed. Later calls just add 1 whatever ListKey is given.
+        ' Static keeps the counter per form instance. Rows are counted on the first call and
+        ' whenever ListKey differs from the previous call; otherwise the counter just adds 1.
         Static SEQ As Integer
+        Static SEQListKey As Integer
 
-        If SEQ > 0 Then
+        If SEQ > 0 AndAlso SEQListKey = ListKey Then
             SEQ += 1
             Return SEQ
         End If
 
+        SEQListKey = ListKey
         Dim sql As String = "Select Count(*) From 변수 Where 목록키=" & CStr(ListKey)
         Dim rs As Recordset = _DB.OpenRecordset(sql)
 
@@ -499,6 +515,7 @@ Public Class frmVarDicWrite
                     .Text = gBeforeText
                     MessageBox.Show("목록명칭에 사용할 수 없는 문자가 있는지 확인하세요." & ControlChars.CrLf & "제한문자(" & CType(gFAULT_VARDIC_LISTNAME, String) & ")",
                                     "제한문자 사용!")
+                    .Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDDirect
                     Exit Sub
                 End If
             Else
@@ -507,6 +524,7 @@ Public Class frmVarDicWrite
                         .Text = gBeforeText
                         MessageBox.Show("추가변수 형식의 변수명을 사용할 수 없습니다.",
                                         "변수 형식 오류!")
+                        .Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDDirect
                         Exit Sub
                     End If
 
@@ -514,6 +532,7 @@ Public Class frmVarDicWrite
                         .Text = gBeforeText
                         MessageBox.Show("변수에 사용할 수 없는 문자가 있는지 확인하세요." & ControlChars.CrLf & "제한문자(" & CType(gFAULT_VARDIC_VARNAME, String) & ")",
                                         "제한문자 사용!")
+                        .Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDDirect
                         Exit Sub
                     End If
                 End If
