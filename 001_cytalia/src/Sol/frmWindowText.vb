@@ -28,6 +28,7 @@ Namespace Sol
         ''' </summary>
         Private _RunningCommand As Boolean
         Private _BeforeText As String
+        Private _SelectEventDoc As Document
 
         Public Property WindowTextList As List(Of WindowText)
 
@@ -67,7 +68,8 @@ Namespace Sol
             Try
                 ' With no drawing open, MdiActiveDocument fails and the error is swallowed, so no
                 ' handler is attached.
-                AddHandler Application.DocumentManager.MdiActiveDocument.ImpliedSelectionChanged, AddressOf EnabledSelectEntity
+                _SelectEventDoc = Application.DocumentManager.MdiActiveDocument
+                AddHandler _SelectEventDoc.ImpliedSelectionChanged, AddressOf EnabledSelectEntity
             Catch ex As Exception
 
             End Try
@@ -76,7 +78,7 @@ Namespace Sol
         '--------------------------------------------------------------------------------
         Private Sub RemoveSelectEvent()
             Try
-                RemoveHandler Application.DocumentManager.MdiActiveDocument.ImpliedSelectionChanged, AddressOf EnabledSelectEntity
+                RemoveHandler _SelectEventDoc.ImpliedSelectionChanged, AddressOf EnabledSelectEntity
             Catch ex As Exception
 
             End Try
@@ -803,7 +805,7 @@ Namespace Sol
 
             Dim rowList As List(Of Integer) = GetRowList(grdList, rowRange, False)
 
-            Call SetConvertWindowText(mnuEdit_ChangeMeterSelect.Text, rowList)
+            Call SetConvertWindowText(sender.Text, rowList)
 
         End Sub
         Private Sub SetConvertWindowText(CommandDescription As String, RowList As List(Of Integer))
