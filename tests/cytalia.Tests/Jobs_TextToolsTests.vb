@@ -137,6 +137,15 @@ Public Class Jobs_TextToolsTests
         Dim written = r.Entities().OfType(Of DBText)().Last()
         Assert.Equal("12A", written.TextString)
         Assert.Equal(500.0, written.Position.X)
+        ' the form opens again with the value typed last time
+        r.Run("qa415", "600,600")
+        form = OpenForm(Of cytalia.Sol.frmWriteText)()
+        System.Windows.Forms.Application.DoEvents()
+        Try
+            Assert.Equal("12 a", form.Controls.Find("txtValue", True)(0).Text)
+        Finally
+            form.Close()
+        End Try
     End Sub
 
     <Fact>

@@ -162,7 +162,7 @@ Public Class frmWriteText
 
         With Me
 
-            SaveSetting("RALVIVAN", .Name, RegName_Value, .txtFormula.Text)
+            SaveSetting("RALVIVAN", .Name, RegName_Value, .txtValue.Text)
             SaveSetting("RALVIVAN", .Name, RegName_Formula, .txtFormula.Text)
 
             SaveSetting("RALVIVAN", .Name, RegName_Dec, .cboDec.Text)
