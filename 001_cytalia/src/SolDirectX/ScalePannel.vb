@@ -817,8 +817,9 @@ Dodraw:
             ' Called again after every Reset; SlimDX errors are rethrown to the caller.
             Try
 
-                Dim TahomaFont As New Drawing.Font("굴림체", _FontSize_Inform)
-                _Font = New SlimDX.Direct3D9.Font(_Device, TahomaFont)
+                Using TahomaFont As New Drawing.Font("굴림체", _FontSize_Inform)
+                    _Font = New SlimDX.Direct3D9.Font(_Device, TahomaFont)
+                End Using
 
                 Return True
 
