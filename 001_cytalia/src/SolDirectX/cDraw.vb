@@ -356,8 +356,11 @@ Namespace SolDirectX
                             APTemp += Angle
                             Me.Points(n) = gfGetCADPointFromAnglePoint(Me.Position, APTemp, RPTemp)
                         Next
-                        Me.MinPoint = New Vector3(Extents3D.MinPoint.X, Extents3D.MinPoint.Y, 0)
-                        Me.MaxPoint = New Vector3(Extents3D.MaxPoint.X, Extents3D.MaxPoint.Y, 0)
+                        Me.MinPoint = New Vector3(Me.Points(0).X, Me.Points(0).Y, 0) : Me.MaxPoint = Me.MinPoint
+                        For Each P As Vector3 In Me.Points
+                            Me.MinPoint = New Vector3(Math.Min(Me.MinPoint.X, P.X), Math.Min(Me.MinPoint.Y, P.Y), 0)
+                            Me.MaxPoint = New Vector3(Math.Max(Me.MaxPoint.X, P.X), Math.Max(Me.MaxPoint.Y, P.Y), 0)
+                        Next
                         Me.BoundingBox = New BoundingBox(Me.MinPoint, Me.MaxPoint)
                     End If
 
