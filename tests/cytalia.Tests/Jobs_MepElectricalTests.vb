@@ -323,6 +323,12 @@ Public Class Jobs_MepElectricalTests
                              "-0003|1500,-1000;1500,-10", "-0003|3000,1000;2000,1000", "-0003|500,1000;500,10"}), Made(r, "A1", "B1", "B2", "B3"))
         r.Run("qaa", "*cancel*")
         Assert.Equal(6, Made(r, "A1", "B1", "B2", "B3").Length)
+        ' a panel whose arrow meets the base line at the origin gets its branch and trunk as well
+        Dim o As New HostRun("LAYER name=-0001 color=1", "LAYER name=-0010 color=3", "BLOCK_RECORD handle=C0 name=PANEL",
+                             "LWPOLYLINE owner=C0 closed=1 pts=-50,-50;50,-50;50,50;-50,50", "LWPOLYLINE handle=A1 layer=-0001 pts=0,-1000;0,1000",
+                             "INSERT handle=B1 layer=-0010 block=PANEL pos=-1000,0 rotation=0")
+        o.Run("qaa", "all", ":click tsbSave")
+        Assert.Equal({"-0002|0,-1000;0,0", "-0003|-1000,0;0,0"}, Made(o, "A1", "B1"))
     End Sub
 
     <Fact>

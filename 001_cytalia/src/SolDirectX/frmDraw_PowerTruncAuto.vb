@@ -143,12 +143,12 @@ Class frmDraw_PowerTruncAuto
         Dim aOldSize() As String = GetSetting("SOLNETAPI", Me.Name, "FormSize", sOldSize).Split("|")
 
         Try
-            For i = 0 To aOldSize.Length - 1
+            For i = 1 To aOldSize.Length - 1
                 aOldSize(i) = Common.Windows.Dpi.ConvertDpi(aOldSize(i))
             Next
 
             Me.Location = New Point(CInt(aOldSize(1)), CInt(aOldSize(2)))
-            Me.ClientSize = New Size(CInt(aOldSize(3)), CInt(aOldSize(4)))
+            Me.Size = New Size(CInt(aOldSize(3)), CInt(aOldSize(4)))
             ' WindowState is applied last, so the stored normal bounds are in place before a
             ' maximize. Any parse error leaves the designer layout.
             Me.WindowState = CInt(aOldSize(0))
@@ -283,7 +283,9 @@ Class frmDraw_PowerTruncAuto
                     End If
                 End If
 
-                Dim Ent = CType(Trans.GetObject(ObjectIds(i), OpenMode.ForWrite), Entity)
+                ' Opened for write, as a block's rotation is set to zero for a moment while it is measured;
+                ' forced, so that an entity on a locked layer opens too.
+                Dim Ent = CType(Trans.GetObject(ObjectIds(i), OpenMode.ForWrite, False, True), Entity)
                 Select Case True
                     Case TypeOf Ent Is Polyline
                         Dim PL = CType(Ent, Polyline)
@@ -307,10 +309,10 @@ Class frmDraw_PowerTruncAuto
             Next
 
         Catch ex As Exception
-
+            Throw
         Finally
             ' Disposing without Commit aborts the transaction, so nothing opened here is changed
-            ' in the drawing. An error stops the read but keeps what was already read.
+            ' in the drawing. An error stops the read and is passed on to the caller.
             Trans.Dispose()
             If ProcessProgress = True Then gsProgressOn(Me, False)
         End Try
@@ -536,7 +538,7 @@ Class frmDraw_PowerTruncAuto
         Next
 
         ' A block whose ray crosses no polyline gets no NodeLine and produces no trunk or branch.
-        If Not MinPoint = Nothing Then
+        If MinDistance < Single.MaxValue Then
             Dim NodeLine As New cDraw_PowerTruncAuto.NodeLine(Point1, MinPoint, MinBoundarys, MinIndex, IsLeft)
             Block.NodeLine = NodeLine
             _BasePolylines.Item(MinIndexPolyline).NodeLineList.Add(NodeLine)
