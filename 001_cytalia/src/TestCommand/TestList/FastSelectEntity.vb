@@ -128,9 +128,11 @@ Namespace TestCommand.TestList
                 Dim fltEntities As New Dictionary(Of Entity, Boolean)
 
                 For Each enti As Entity In Entities
+                    Dim Ext As Extents3d? = enti.Bounds
+                    If Not Ext.HasValue Then Continue For
                     ' An entity counts only when both corners of its extents pass IsContain.
-                    If Area.IsContain(enti.GeometricExtents.MinPoint) Then
-                        If Area.IsContain(enti.GeometricExtents.MaxPoint) Then
+                    If Area.IsContain(Ext.Value.MinPoint) Then
+                        If Area.IsContain(Ext.Value.MaxPoint) Then
                             If fltEntities.ContainsKey(enti) = False Then
                                 fltEntities.Add(enti, True)
                                 res += 1
