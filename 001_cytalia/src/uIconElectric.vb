@@ -60,6 +60,7 @@ Friend Class uIconElectric
         ' The name must stay "btn" plus a number; btn82 sends "QA82". The line feed ends the
         ' command, and the call needs an open drawing.
         Dim strCommand As String = "QA" & btnName.Remove(0, 3)
+        If Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument Is Nothing Then Return
         Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.Document.SendStringToExecute(strCommand & vbLf, True, False, True)
     End Sub
 
@@ -88,7 +89,7 @@ Friend Class uIconElectric
         g.DrawLine(Myline, _LeftPoint, _RightPoint)
         ' Each button takes its own image from the bitmap's current contents before the bitmap is
         ' cleared for the next icon.
-        Me.btn159.Image = Drawing.Image.FromHbitmap(bm.GetHbitmap)
+        Me.btn159.Image = New Bitmap(bm)
         Me.btn159.Text = ""
 
         '' Draw Button2
@@ -105,7 +106,7 @@ Friend Class uIconElectric
         g.DrawLine(Myline, New Point(block1.X + 3, block1.Y - 8), New Point(block2.X - 3, block2.Y - 8))
         g.DrawArc(Myline, New Rectangle(New Point(block2.X - 6, block2.Y - 8), New Size(6, 6)), 270, 90)
         g.DrawLine(Myline, New Point(block2.X, block1.Y - 6), block2)
-        Me.btn176.Image = Drawing.Image.FromHbitmap(bm.GetHbitmap)
+        Me.btn176.Image = New Bitmap(bm)
         Me.btn176.Text = ""
 
         '' Draw Button3
@@ -126,7 +127,7 @@ Friend Class uIconElectric
         g.DrawLine(Myline, New Point(block1.X + 3, block1.Y - 8), New Point(block2.X - 3, block2.Y - 8))
         g.DrawArc(Myline, New Rectangle(New Point(block2.X - 6, block2.Y - 8), New Size(6, 6)), 270, 90)
         g.DrawLine(Myline, New Point(block2.X, block1.Y - 6), block2)
-        Me.btn179.Image = Drawing.Image.FromHbitmap(bm.GetHbitmap)
+        Me.btn179.Image = New Bitmap(bm)
         Me.btn179.Text = ""
 
         '' Draw Button4
@@ -145,7 +146,7 @@ Friend Class uIconElectric
         g.DrawLine(Myline, New Point(block1.X + 3, block1.Y - 8), New Point(block2.X - 3, block2.Y - 8))
         g.DrawArc(Myline, New Rectangle(New Point(block2.X - 6, block2.Y - 8), New Size(6, 6)), 270, 90)
         g.DrawLine(Myline, New Point(block2.X, block1.Y - 6), block2)
-        Me.btn177.Image = Drawing.Image.FromHbitmap(bm.GetHbitmap)
+        Me.btn177.Image = New Bitmap(bm)
         Me.btn177.Text = ""
 
         '' Draw Button4
@@ -162,7 +163,7 @@ Friend Class uIconElectric
         g.DrawLine(Myline, New Point(block1.X + 3, block1.Y - 8), New Point(block2.X - 3, block2.Y - 8))
         g.DrawArc(Myline, New Rectangle(New Point(block2.X - 6, block2.Y - 8), New Size(6, 6)), 270, 90)
         g.DrawLine(Myline, New Point(block2.X, block1.Y - 6), block2)
-        Me.btn178.Image = Drawing.Image.FromHbitmap(bm.GetHbitmap)
+        Me.btn178.Image = New Bitmap(bm)
         Me.btn178.Text = ""
 
         '' Draw Button5 
@@ -191,7 +192,7 @@ Friend Class uIconElectric
         g.DrawArc(Myline, New Rectangle(New Point(block1.X, block5.Y), New Size(6, 6)), 180, 90)
         g.DrawArc(Myline, New Rectangle(New Point(block2.X - 6, block5.Y - 6), New Size(6, 6)), 0, 90)
         g.DrawArc(Myline, New Rectangle(New Point(block2.X - 6, block5.Y), New Size(6, 6)), 270, 90)
-        Me.btn160.Image = Drawing.Image.FromHbitmap(bm.GetHbitmap)
+        Me.btn160.Image = New Bitmap(bm)
         Me.btn160.Text = ""
 
         '' Draw Button6
@@ -222,7 +223,7 @@ Friend Class uIconElectric
         g.DrawArc(Myline, New Rectangle(New Point(block2.X - 6, block5.Y - 6), New Size(6, 6)), 0, 90)
         g.DrawArc(Myline, New Rectangle(New Point(block2.X - 6, block5.Y), New Size(6, 6)), 270, 90)
 
-        Me.btn161.Image = Drawing.Image.FromHbitmap(bm.GetHbitmap)
+        Me.btn161.Image = New Bitmap(bm)
         Me.btn161.Text = ""
 
         '' Draw Button7, 8 
@@ -236,7 +237,7 @@ Friend Class uIconElectric
         DrawCircle(g, block3)
 
         g.DrawLine(Myline, _LeftPoint, _RightPoint)
-        Me.btn215.Image = Drawing.Image.FromHbitmap(bm.GetHbitmap)
+        Me.btn215.Image = New Bitmap(bm)
         Me.btn215.Text = ""
 
         g.Dispose()
@@ -253,12 +254,14 @@ Friend Class uIconElectric
         ' Draws a 6-by-6 square centred on the point.
         Dim ArcRect As Rectangle = New Rectangle(Point.X - _ARC_LEN, Point.Y - _ARC_LEN, _ARC_LEN * 2, _ARC_LEN * 2)
         g.DrawRectangle(ArcLine, ArcRect)
+        ArcLine.Dispose()
     End Sub
     Private Sub DrawCircle(ByVal g As Graphics, ByVal Point As Point)
         Dim ArcLine As New Pen(Color.Cyan)
         Dim ArcRect As Rectangle = New Rectangle(Point.X - _ARC_LEN, Point.Y - _ARC_LEN, _ARC_LEN * 2, _ARC_LEN * 2)
 
         g.DrawEllipse(ArcLine, ArcRect)
+        ArcLine.Dispose()
     End Sub
 
     Private Sub DrawArc(ByVal g As Graphics, ByVal Point As Point)
@@ -268,5 +271,6 @@ Friend Class uIconElectric
         ' The arc starts at 60 degrees and sweeps 240 clockwise, leaving a 120-degree gap on the
         ' right between -60 and 60 degrees.
         g.DrawArc(ArcLine, ArcRect, 60, 240)
+        ArcLine.Dispose()
     End Sub
 End Class
