@@ -25,6 +25,7 @@ Friend Class uIconArch
 
     Private Shared Sub btnClick(sender As Object, e As EventArgs)
         ' The line feed submits the command.
+        If Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument Is Nothing Then Exit Sub
         Autodesk.AutoCAD.ApplicationServices.Core.Application _
              .DocumentManager.MdiActiveDocument _
              .Editor.Document.SendStringToExecute("QA" & CType(sender, Button).Name.Remove(0, 3) & vbLf, True, False, True)

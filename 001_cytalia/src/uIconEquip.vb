@@ -27,9 +27,11 @@ Friend Class uIconEquip
         ' "btn155" runs "QA155", the same key its tooltip came from.
         Dim btnName As String = "QA" & btn.Remove(0, 3)
         ' Trailing line feed submits the command, like pressing Enter.
-        Autodesk.AutoCAD.ApplicationServices.Core.Application _
-             .DocumentManager.MdiActiveDocument _
-             .Editor.Document.SendStringToExecute(btnName & vbLf, True, False, True)
+        Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = _
+            Autodesk.AutoCAD.ApplicationServices.Core.Application _
+             .DocumentManager.MdiActiveDocument
+        If doc Is Nothing Then Exit Sub
+        doc.Editor.Document.SendStringToExecute(btnName & vbLf, True, False, True)
     End Sub
 
 End Class

@@ -37,6 +37,7 @@ Friend Class uIconSet
         Dim strCmd As String = If(IsNumeric(textKey), "QA" + textKey, textKey)
 
         'run command
+        If AcApp.DocumentManager.MdiActiveDocument Is Nothing Then Exit Sub
         AcApp.DocumentManager.MdiActiveDocument.Editor.Document.SendStringToExecute(strCmd + vbLf, True, False, True)
 
     End Sub

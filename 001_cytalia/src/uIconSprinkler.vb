@@ -25,6 +25,7 @@ Friend Class uIconSprinkler
         Dim myIcon As String = btn.Name
         ' "btn82" becomes command "QA82".
         Dim cmdName As String = "QA" & myIcon.Remove(0, 3)
+        If Application.DocumentManager.MdiActiveDocument Is Nothing Then Exit Sub
         ' The trailing line feed submits the command like pressing Enter.
         Application.DocumentManager.MdiActiveDocument.Editor.Document.SendStringToExecute(cmdName & vbLf, True, False, True)
     End Sub
