@@ -298,22 +298,7 @@ Namespace RalriLia.SanInfo
                 Return False
             Finally
                 Editor.SetCurrentView(SavedView)
-                If (_ForRS IsNot Nothing) Then
-                    _ForRS.Close()
-                    _ForRS = Nothing
-                End If
-                If (_VarRS IsNot Nothing) Then
-                    _VarRS.Close()
-                    _VarRS = Nothing
-                End If
-                If (_ListRS IsNot Nothing) Then
-                    _ListRS.Close()
-                    _ListRS = Nothing
-                End If
-                If (_DB IsNot Nothing) Then
-                    _DB.Close()
-                    _DB = Nothing
-                End If
+                CloseMasterDB()
                 If (_SanDicRS IsNot Nothing) Then
                     _SanDicRS.Close()
                     _SanDicRS = Nothing

@@ -223,25 +223,7 @@ Namespace RalriLia.SanInfo
                 _Editor.WriteMessage(vbLf & msgHead & " 오류! " & ex.Message)
                 Return -1
             Finally
-                If _ForRS IsNot Nothing Then
-                    _ForRS.Close()
-                    _ForRS = Nothing
-                End If
-
-                If _VarRS IsNot Nothing Then
-                    _VarRS.Close()
-                    _VarRS = Nothing
-                End If
-
-                If _ListRS IsNot Nothing Then
-                    _ListRS.Close()
-                    _ListRS = Nothing
-                End If
-
-                If _VarDB IsNot Nothing Then
-                    _VarDB.Close()
-                    _VarDB = Nothing
-                End If
+                CloseVarDB()
 
                 If _SanDicRS IsNot Nothing Then
                     _SanDicRS.Close()
