@@ -376,8 +376,7 @@ Namespace RalriLia
                 New Autodesk.AutoCAD.DatabaseServices.TypedValue(CInt(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator), "and>")
             }
             Dim SolAreaBox As New Admin.AutoCad.SolAreaBox(MinPoint, MaxPoint)
-            Using Polyline As Autodesk.AutoCAD.DatabaseServices.Polyline = Admin.AutoCad.Geometry.MakePolyline(SolAreaBox)
-            Dim SelectionResult As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = Common.AutoCad.Selection.SelectByPolygon(Editor, True, Polyline, Common.AutoCad.Selection.PolygonSelectionMode.Window, TypeArray.ToArray)
+            Dim SelectionResult As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = Admin.AutoCad.Geometry.SelectByArea(Editor, True, SolAreaBox, Common.AutoCad.Selection.PolygonSelectionMode.Window, TypeArray.ToArray)
             If SelectionResult.Status = Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then
                 If SelectionResult.Value.Count = 0 Then
                     Return Nothing
@@ -387,7 +386,6 @@ Namespace RalriLia
             Else
                 Return Nothing
             End If
-            End Using
         End Function
 
         ' 오토캐드 Editor에서 객체 선택 함수 

@@ -462,14 +462,12 @@ Polyline_Pass:
                     New TypedValue(-4, "or>"),
                     New TypedValue(-4, "and>")
                 }
-            Using AreaPoly As Polyline = Admin.AutoCad.Geometry.MakePolyline(Area)
-            Dim r As PromptSelectionResult = Common.AutoCad.Selection.SelectByPolygon(Editor, True,
-                                                                                      AreaPoly,
+            Dim r As PromptSelectionResult = Admin.AutoCad.Geometry.SelectByArea(Editor, True,
+                                                                                      Area,
                                                                                       Area.SelectionMode,
                                                                                       flt.ToArray)
             If r.Status <> PromptStatus.OK Then Return Nothing
             Return r.Value
-            End Using
 
         End Function
 

@@ -363,15 +363,13 @@ Class cCmd_MakeSanBlock_Simple
             New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator, "and>"),
             New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator, "or>")}
         ' Window mode keeps only entities lying fully inside the area outline.
-        Using AreaPoly As Autodesk.AutoCAD.DatabaseServices.Polyline = Admin.AutoCad.Geometry.MakePolyline(Area)
-        Dim PromptSelectionResult As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = Common.AutoCad.Selection.SelectByPolygon(Editor, False, AreaPoly, Common.AutoCad.Selection.PolygonSelectionMode.Window, TypedValueList.ToArray)
+        Dim PromptSelectionResult As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = Admin.AutoCad.Geometry.SelectByArea(Editor, False, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, TypedValueList.ToArray)
         If (PromptSelectionResult.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK) Then Return FindDict
         If PromptSelectionResult.Value Is Nothing Then Return FindDict
         For Each ObjId As Autodesk.AutoCAD.DatabaseServices.ObjectId In PromptSelectionResult.Value.GetObjectIds
             FindDict.Add(ObjId, True)
         Next
         Return FindDict
-        End Using
 
     End Function
 
@@ -392,12 +390,10 @@ Class cCmd_MakeSanBlock_Simple
             New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start, "Text"),
             New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator, "or>"),
             New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator, "and>")}
-        Using AreaPoly As Autodesk.AutoCAD.DatabaseServices.Polyline = Admin.AutoCad.Geometry.MakePolyline(Area)
-        Dim PromptSelectionResult As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = Common.AutoCad.Selection.SelectByPolygon(Editor, False, AreaPoly, Common.AutoCad.Selection.PolygonSelectionMode.Window, TypedValueList.ToArray)
+        Dim PromptSelectionResult As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = Admin.AutoCad.Geometry.SelectByArea(Editor, False, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, TypedValueList.ToArray)
         If (PromptSelectionResult.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK) Then Return New List(Of Autodesk.AutoCAD.DatabaseServices.Entity)
         If PromptSelectionResult.Value Is Nothing Then Return New List(Of Autodesk.AutoCAD.DatabaseServices.Entity)
         Return Common.AutoCad.Entity.GetEntities(Trans, PromptSelectionResult.Value.GetObjectIds, Nothing)
-        End Using
 
     End Function
 
@@ -411,12 +407,10 @@ Class cCmd_MakeSanBlock_Simple
             New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start, "Text"),
             New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.LayerName, "!솔부호"),
             New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator, "and>")}
-        Using AreaPoly As Autodesk.AutoCAD.DatabaseServices.Polyline = Admin.AutoCad.Geometry.MakePolyline(Area)
-        Dim PromptSelectionResult As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = Common.AutoCad.Selection.SelectByPolygon(Editor, False, AreaPoly, Common.AutoCad.Selection.PolygonSelectionMode.Window, TypedValueList.ToArray)
+        Dim PromptSelectionResult As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = Admin.AutoCad.Geometry.SelectByArea(Editor, False, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, TypedValueList.ToArray)
         If (PromptSelectionResult.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK) Then Return New List(Of Autodesk.AutoCAD.DatabaseServices.DBText)
         If PromptSelectionResult.Value Is Nothing Then Return New List(Of Autodesk.AutoCAD.DatabaseServices.DBText)
         Return Common.AutoCad.Entity.GetTexts(Trans, PromptSelectionResult.Value.GetObjectIds, ObjectIdDict)
-        End Using
 
     End Function
 

@@ -784,10 +784,7 @@ Friend Class cCmd_MakeSanBlock_SimpleOld1
         FilterList.Add(New TypedValue(DxfCode.Operator, "or>")) '종료
         FilterList.Add(New TypedValue(DxfCode.Operator, "and>")) '종료
         FilterList.Add(New TypedValue(DxfCode.Operator, "or>")) '종료
-        Dim Result As PromptSelectionResult
-        Using AreaPoly As Polyline = Area.MakePolyline()
-            Result = SelectByPolygon(Editor, False, AreaPoly, PolygonSelectionMode.Window, FilterList.ToArray)
-        End Using
+        Dim Result As PromptSelectionResult = Admin.AutoCad.Geometry.SelectByArea(Editor, False, Area, PolygonSelectionMode.Window, FilterList.ToArray)
         If Result.Status <> PromptStatus.OK Then Return ObjectdIdDictionary
         If Result.Value Is Nothing Then Return ObjectdIdDictionary
 
@@ -817,10 +814,7 @@ Friend Class cCmd_MakeSanBlock_SimpleOld1
         FilterList.Add(New TypedValue(DxfCode.Start, "Text")) '선택 개체 타입
         FilterList.Add(New TypedValue(DxfCode.Operator, "or>")) '종료
         FilterList.Add(New TypedValue(DxfCode.Operator, "and>")) '종료
-        Dim Result As PromptSelectionResult
-        Using AreaPoly As Polyline = Area.MakePolyline()
-            Result = SelectByPolygon(Editor, False, AreaPoly, PolygonSelectionMode.Window, FilterList.ToArray)
-        End Using
+        Dim Result As PromptSelectionResult = Admin.AutoCad.Geometry.SelectByArea(Editor, False, Area, PolygonSelectionMode.Window, FilterList.ToArray)
         If Result.Status <> PromptStatus.OK Then Return New List(Of Entity)
         If Result.Value Is Nothing Then Return New List(Of Entity)
 
@@ -835,10 +829,7 @@ Friend Class cCmd_MakeSanBlock_SimpleOld1
         FilterList.Add(New TypedValue(DxfCode.Start, "Text")) '선택 개체 타입
         FilterList.Add(New TypedValue(DxfCode.LayerName, "!솔부호")) 'AND
         FilterList.Add(New TypedValue(DxfCode.Operator, "and>")) '종료
-        Dim Result As PromptSelectionResult
-        Using AreaPoly As Polyline = Area.MakePolyline()
-            Result = SelectByPolygon(Editor, False, AreaPoly, PolygonSelectionMode.Window, FilterList.ToArray)
-        End Using
+        Dim Result As PromptSelectionResult = Admin.AutoCad.Geometry.SelectByArea(Editor, False, Area, PolygonSelectionMode.Window, FilterList.ToArray)
         If Result.Status <> PromptStatus.OK Then Return New List(Of DBText)
         If Result.Value Is Nothing Then Return New List(Of DBText)
 
@@ -1160,10 +1151,7 @@ Friend Class cCmd_MakeSanBlock_SimpleOld1
         FilterList.Add(New TypedValue(DxfCode.Color, 190))
         FilterList.Add(New TypedValue(DxfCode.Operator, "and>")) '종료
 
-        Dim Result As PromptSelectionResult
-        Using AreaPoly As Polyline = Area.MakePolyline()
-            Result = SelectByPolygon(Editor, False, AreaPoly, PolygonSelectionMode.Window, FilterList.ToArray)
-        End Using
+        Dim Result As PromptSelectionResult = Admin.AutoCad.Geometry.SelectByArea(Editor, False, Area, PolygonSelectionMode.Window, FilterList.ToArray)
         If Result.Status <> PromptStatus.OK Then Return Nothing
         If Result.Value.Count = 0 Then Return Nothing
         Return Result.Value

@@ -129,19 +129,17 @@ Public Class cQa440
              New TypedValue(DxfCode.Operator, "and>")}   '------------
         '--------------------------------
         'Select Sol Type Block
-        Using AreaPoly As Polyline = Admin.AutoCad.Geometry.MakePolyline(New Admin.AutoCad.SolAreaBox(MinPoint, MaxPoint))
         Dim ProSelResults As PromptSelectionResult = _
-        Common.AutoCad.Selection.SelectByPolygon(
+        Admin.AutoCad.Geometry.SelectByArea(
                                  Editor,
                                  True,
-                                 AreaPoly,
+                                 New Admin.AutoCad.SolAreaBox(MinPoint, MaxPoint),
                                  Common.AutoCad.Selection.PolygonSelectionMode.Window,
                                  FilterList.ToArray
                                  )
         If Not ProSelResults.Status = PromptStatus.OK Then Return Nothing
         If ProSelResults.Value.Count = 0 Then Return Nothing
         Return ProSelResults.Value
-        End Using
     End Function
 
     ''' <summary>

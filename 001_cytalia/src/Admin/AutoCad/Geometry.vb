@@ -316,6 +316,16 @@ Namespace Admin.AutoCad
         End Function
 
         ''' <summary>
+        ''' Selects by the area's outline, as SelectByPolygon does with MakePolyline's polyline. The
+        ''' outline is only a temporary boundary, so it is disposed after the selection.
+        ''' </summary>
+        Friend Shared Function SelectByArea(Editor As Autodesk.AutoCAD.EditorInput.Editor, ViewReset As Boolean, Area As SolAreaBox, Mode As Common.AutoCad.Selection.PolygonSelectionMode, ParamArray Filter() As TypedValue) As PromptSelectionResult
+            Using AreaPoly As Polyline = MakePolyline(Area)
+                Return Common.AutoCad.Selection.SelectByPolygon(Editor, ViewReset, AreaPoly, Mode, Filter)
+            End Using
+        End Function
+
+        ''' <summary>
         ''' Segments are compared by index, so a match also needs the same start vertex and
         ''' direction. All comparisons are exact, and any exception counts as no match.
         ''' </summary>

@@ -62,10 +62,7 @@ Public Class SearchPattern
             New TypedValue(CInt(DxfCode.Operator), "or>")
             }
         ' Window mode keeps only entities lying wholly inside the area's outline.
-        Dim res4 As PromptSelectionResult
-        Using AreaPoly As Polyline = Geometry.MakePolyline(Area)
-            res4 = Selection.SelectByPolygon(Editor, True, AreaPoly, Selection.PolygonSelectionMode.Window, f1.ToArray)
-        End Using
+        Dim res4 As PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Selection.PolygonSelectionMode.Window, f1.ToArray)
         ' Cancel, an empty result or an error all return Nothing, so callers must check for it.
         If res4.Status <> PromptStatus.OK Then
             Return Nothing

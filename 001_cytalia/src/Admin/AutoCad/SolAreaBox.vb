@@ -357,16 +357,14 @@ Public Class SolAreaBox
         TypVals.Add(New TypedValue(DxfCode.LayerName, "-Sol-FH"))
         TypVals.Add(New TypedValue(DxfCode.Operator, "and>"))
 
-        Using AreaPoly As Polyline = Geometry.MakePolyline(Area)
         Dim Result As PromptSelectionResult =
-            Common.AutoCad.Selection.SelectByPolygon(Editor, False, AreaPoly, PolygonSelectionMode.Window, TypVals.ToArray)
+            Geometry.SelectByArea(Editor, False, Area, PolygonSelectionMode.Window, TypVals.ToArray)
 
         If Result.Status <> PromptStatus.OK Then
             Return Nothing
         End If
 
         Return Result.Value
-        End Using
     End Function
 
     ''' <summary>

@@ -30,7 +30,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Text, LikeTextString))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Area.SelectionMode, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Area.SelectionMode, typeVals.ToArray())
 
         ' Any non-OK status yields an empty list rather than Nothing, so callers can iterate
         ' without a null check.
@@ -58,7 +58,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.LayerName, "!솔부호"))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.DBText)
         If Results.Value Is Nothing Then Return New List(Of AcDb.DBText)
@@ -147,7 +147,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "or>"))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -228,7 +228,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "or>"))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -251,7 +251,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
@@ -307,7 +307,7 @@ Friend Class SolSelect
                 New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>")
             }
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
@@ -344,7 +344,7 @@ Friend Class SolSelect
             New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>")
         }
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -375,7 +375,7 @@ Friend Class SolSelect
             New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>")
         }
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -643,7 +643,7 @@ Friend Class SolSelect
             New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>")
         }
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return Nothing
         If Results.Value.Count = 0 Then Return Nothing
@@ -667,7 +667,7 @@ Friend Class SolSelect
             New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>")
         }
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1310,7 +1310,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.LayerName, LayerName))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1334,7 +1334,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Color, ColorIndex))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1362,7 +1362,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Color, ColorIndex))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1382,7 +1382,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1404,7 +1404,7 @@ Friend Class SolSelect
             New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>")
         }
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Crossing, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Crossing, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1453,7 +1453,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1472,7 +1472,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Start, "Text"))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1517,7 +1517,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.TxtSize, TextHeight))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1550,7 +1550,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1572,8 +1572,8 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Start, "Text"))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor,
-                                                                                             Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor,
+                                                                                             True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1596,8 +1596,8 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Text, Text))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor,
-                                                                                             Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor,
+                                                                                             True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1618,7 +1618,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Start, "Line"))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1641,7 +1641,7 @@ Friend Class SolSelect
             New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>")
         }
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1724,7 +1724,7 @@ Friend Class SolSelect
             New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>")
         }
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1743,7 +1743,7 @@ Friend Class SolSelect
             New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>")
         }
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1763,7 +1763,7 @@ Friend Class SolSelect
             New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>")
         }
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1783,7 +1783,7 @@ Friend Class SolSelect
             New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>")
         }
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1805,7 +1805,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.TxtSize, TextHeight))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1831,7 +1831,7 @@ Friend Class SolSelect
                 New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>")
                 }
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1856,7 +1856,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Start, "Line"))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -1892,7 +1892,7 @@ Friend Class SolSelect
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
 
 
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
 
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
@@ -2083,7 +2083,7 @@ Friend Class SolSelect
             New AcDb.TypedValue(AcDb.DxfCode.Start, "LWPolyline"),
             New AcDb.TypedValue(AcDb.DxfCode.Operator, "or>")
         }
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
         Return Common.AutoCad.Entity.GetEntities(Trans, Results.Value.GetObjectIds(), Nothing)
@@ -2104,7 +2104,7 @@ Friend Class SolSelect
             New AcDb.TypedValue(AcDb.DxfCode.Operator, "or>"),
             New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>")
         }
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
         Return Common.AutoCad.Entity.GetEntities(Trans, Results.Value.GetObjectIds(), Nothing)
@@ -2123,7 +2123,7 @@ Friend Class SolSelect
         If ColorIndex > -1 Then typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Color, ColorIndex))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Start, DxfTypeName))
         typeVals.Add(New AcDb.TypedValue(AcDb.DxfCode.Operator, "and>"))
-        Dim Results As AcEd.PromptSelectionResult = SelectByArea(Editor, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
+        Dim Results As AcEd.PromptSelectionResult = Geometry.SelectByArea(Editor, True, Area, Common.AutoCad.Selection.PolygonSelectionMode.Window, typeVals.ToArray())
         If Results.Status <> AcEd.PromptStatus.OK Then Return New List(Of AcDb.Entity)
         If Results.Value Is Nothing Then Return New List(Of AcDb.Entity)
         Return Common.AutoCad.Entity.GetEntities(Trans, Results.Value.GetObjectIds(), Nothing)
@@ -2141,13 +2141,6 @@ Friend Class SolSelect
 
     Public Function GetPolylineEntityList(ByVal Editor As AcEd.Editor, ByVal Trans As AcDb.Transaction, ByVal Area As SolAreaBox, ByVal LayerName As String, ByVal ColorIndex As Integer) As List(Of AcDb.Entity)
         Return GetEntityList(Editor, Trans, Area, LayerName, ColorIndex, "LWPolyline")
-    End Function
-
-    ' Selects by the area's outline. The outline is a temporary polyline, disposed after the selection.
-    Private Shared Function SelectByArea(ByVal Editor As AcEd.Editor, ByVal Area As SolAreaBox, ByVal Mode As Common.AutoCad.Selection.PolygonSelectionMode, ByVal Filter As AcDb.TypedValue()) As AcEd.PromptSelectionResult
-        Using AreaPoly As AcDb.Polyline = Geometry.MakePolyline(Area)
-            Return Common.AutoCad.Selection.SelectByPolygon(Editor, True, AreaPoly, Mode, Filter)
-        End Using
     End Function
 
 End Class

@@ -537,14 +537,12 @@ Partial Class WriteSolBoxPack
         Dim PromptSelectionResult As PromptSelectionResult
 
 
-        Using AreaPoly As Polyline = Admin.AutoCad.Geometry.MakePolyline(WorkArea)
-        PromptSelectionResult = cytalia.Common.AutoCad.Selection.SelectByPolygon( _
+        PromptSelectionResult = Admin.AutoCad.Geometry.SelectByArea( _
                                      Editor, _
                                      False, _
-                                     AreaPoly, _
+                                     WorkArea, _
                                      cytalia.Common.AutoCad.Selection.PolygonSelectionMode.Window, _
                                      New TypedValue() {})
-        End Using
 
 
         ' A cancelled or empty window selection returns 0 and leaves every output list untouched.

@@ -452,13 +452,11 @@ Namespace RalriLia.SanInfo
             typedValueList(2) = New TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start, "Text")
             typedValueList(3) = New TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator, "and>")
 
-            Using AreaPoly As Polyline = Admin.AutoCad.Geometry.MakePolyline(WorkArea)
-            Dim res As PromptSelectionResult = Common.AutoCad.Selection.SelectByPolygon(Editor, False, AreaPoly, Common.AutoCad.Selection.PolygonSelectionMode.Window, typedValueList)
+            Dim res As PromptSelectionResult = Admin.AutoCad.Geometry.SelectByArea(Editor, False, WorkArea, Common.AutoCad.Selection.PolygonSelectionMode.Window, typedValueList)
             If res.Status <> PromptStatus.OK Then Return Nothing
             If res.Value.Count = 0 Then Return Nothing
 
             Return res.Value
-            End Using
         End Function
 
         Private Function GetItemSelection(Editor As Editor, WorkArea As SolAreaBox) As SelectionSet
@@ -481,13 +479,11 @@ Namespace RalriLia.SanInfo
             typedValueList(11) = New TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator, "or>")
             typedValueList(12) = New TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator, "and>")
 
-            Using AreaPoly As Polyline = Admin.AutoCad.Geometry.MakePolyline(WorkArea)
-            Dim res As PromptSelectionResult = Common.AutoCad.Selection.SelectByPolygon(Editor, False, AreaPoly, Common.AutoCad.Selection.PolygonSelectionMode.Window, typedValueList)
+            Dim res As PromptSelectionResult = Admin.AutoCad.Geometry.SelectByArea(Editor, False, WorkArea, Common.AutoCad.Selection.PolygonSelectionMode.Window, typedValueList)
             If res.Status <> PromptStatus.OK Then Return Nothing
             If res.Value.Count = 0 Then Return Nothing
 
             Return res.Value
-            End Using
         End Function
 
 #Region "AreaBox 산출물의 체적"

@@ -195,8 +195,7 @@ Namespace RalriLia.SanInfo
 
             ' Window mode keeps only objects lying completely inside the work area boundary.
             ' Objects that cross the boundary are left without a label.
-            Using AreaPoly As Polyline = cytalia.Admin.AutoCad.Geometry.MakePolyline(WorkArea)
-            Dim PSR As PromptSelectionResult = cytalia.Common.AutoCad.Selection.SelectByPolygon(Editor, False, AreaPoly, cytalia.Common.AutoCad.Selection.PolygonSelectionMode.Window, SelectFilter)
+            Dim PSR As PromptSelectionResult = cytalia.Admin.AutoCad.Geometry.SelectByArea(Editor, False, WorkArea, cytalia.Common.AutoCad.Selection.PolygonSelectionMode.Window, SelectFilter)
 
             ' A cancelled or failed prompt and an empty result both return Nothing.
             ' GetWorkAreaInItem turns that into an empty list, so the caller never has to handle
@@ -205,7 +204,6 @@ Namespace RalriLia.SanInfo
             If PSR.Value.Count = 0 Then Return Nothing
 
             Return PSR.Value
-            End Using
         End Function
 
         ''' <summary>

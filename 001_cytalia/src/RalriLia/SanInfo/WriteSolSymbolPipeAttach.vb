@@ -647,8 +647,7 @@ Friend Class WriteSolSymbolPipeAttach
     Public Function GetAllItemClassification(Editor As Autodesk.AutoCAD.EditorInput.Editor, WorkArea As Admin.AutoCad.SolAreaBox, SolTypeLineAllList As List(Of Line), TempTextLineAllList As List(Of Line), SolE1BlockAllList As List(Of BlockReference), SolTypeBlockAllList As List(Of BlockReference)) As Integer
         '전체지도 그룹과 비교
         Dim AllCount As Integer
-        Using AreaPoly As Polyline = Admin.AutoCad.Geometry.MakePolyline(WorkArea)
-        Dim PromptResult As PromptSelectionResult = Common.AutoCad.Selection.SelectByPolygon(Editor, False, AreaPoly, Common.AutoCad.Selection.PolygonSelectionMode.Window)
+        Dim PromptResult As PromptSelectionResult = Admin.AutoCad.Geometry.SelectByArea(Editor, False, WorkArea, Common.AutoCad.Selection.PolygonSelectionMode.Window)
         Dim SelectionResult As SelectionSet
         If PromptResult.Status <> PromptStatus.OK Then
             Return 0
@@ -679,7 +678,6 @@ Friend Class WriteSolSymbolPipeAttach
             End Select
         Next
         Return AllCount
-        End Using
 
     End Function
 

@@ -90,10 +90,7 @@ Class SetLayerNumber
             New ACDB.TypedValue(ACDB.DxfCode.Operator, "or>")
         }
 
-        Dim res As ACED.PromptSelectionResult
-        Using AreaPoly As ACDB.Polyline = Geometry.MakePolyline(Area)
-            res = Selection.SelectByPolygon(Editor, True, AreaPoly, Area.SelectionMode, vtl.ToArray)
-        End Using
+        Dim res = Geometry.SelectByArea(Editor, True, Area, Area.SelectionMode, vtl.ToArray)
 
         If res.Status <> ACED.PromptStatus.OK Then
             Return Nothing

@@ -253,8 +253,7 @@ Namespace Admin.AutoCad.Util
             Dim SolArea As New SolAreaBox(MinPoint, MaxPoint)
             ' Window mode takes only objects lying wholly inside the rectangle. That rectangle is
             ' the area's bounding box, not the polyline's own outline.
-            Using AreaPoly As Polyline = Geometry.MakePolyline(SolArea)
-            Dim PR As PromptSelectionResult = SelectByPolygon(Editor, True, AreaPoly, PolygonSelectionMode.Window, TVs.ToArray)
+            Dim PR As PromptSelectionResult = Geometry.SelectByArea(Editor, True, SolArea, PolygonSelectionMode.Window, TVs.ToArray)
             If PR.Status <> PromptStatus.OK Then
                 Return Nothing
             ElseIf PR.Value.Count = 0 Then
@@ -262,7 +261,6 @@ Namespace Admin.AutoCad.Util
             Else
                 Return PR.Value
             End If
-            End Using
         End Function
 
         Private Shared Function GetSolWDAreaSelection(Editor As Autodesk.AutoCAD.EditorInput.Editor) As SelectionSet
