@@ -279,19 +279,16 @@ Public Class Jobs_ToolsDialogsTests
         Dim r As New HostRun("TEXT handle=A1 layer=0 pos=0,0 height=10 text=""c 1""", "TEXT handle=A2 layer=0 pos=0,-20 height=10 text=400x600",
                              "TEXT handle=A3 layer=0 pos=0,-40 height=10 text=""8-D22""", "TEXT handle=B1 layer=0 pos=100,0 height=10 text=C2",
                              "TEXT handle=B2 layer=0 pos=100,-20 height=10 text=500x700")
-        ' the dialog the values go to is read by the test while it is up
+        ' the dialog the values go to is read by the test while it is up: just before the host takes the line that closes it
         Dim rows As New List(Of String)
-        Dim read As EventHandler = Sub()
-                                       Dim f = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(x) x.Name = "frmVarDicWrite" AndAlso x.Visible)
-                                       If f Is Nothing OrElse rows.Count > 0 Then Return
-                                       Dim g As Object = f.Controls.Find("grdWriteList", True)(0)
-                                       For i = 1 To g.Rows - 1
-                                           rows.Add(String.Join(" ", Enumerable.Range(0, g.Cols).Select(Function(c) CStr(g.TextMatrix(i, c))).Where(Function(x) x <> "")))
-                                       Next
-                                   End Sub
-        AddHandler Application.Idle, read
-        Dim out = r.Run("QA85", "", "QA85", "h A1 A2 A3", "QA85", "h B1 B2", "QA86", "h A1 A2 A3 B1 B2", ":click btnCancel")
-        RemoveHandler Application.Idle, read
+        Dim read As Action = Sub()
+                                 Dim f = Application.OpenForms.OfType(Of Form)().First(Function(x) x.Name = "frmVarDicWrite" AndAlso x.Visible)
+                                 Dim g As Object = f.Controls.Find("grdWriteList", True)(0)
+                                 For i = 1 To g.Rows - 1
+                                     rows.Add(String.Join(" ", Enumerable.Range(0, g.Cols).Select(Function(c) CStr(g.TextMatrix(i, c))).Where(Function(x) x <> "")))
+                                 Next
+                             End Sub
+        r.Host.Run(New ReaderBeforeLine(String.Join(vbLf, "QA85", "", "QA85", "h A1 A2 A3", "QA85", "h B1 B2", "QA86", "h A1 A2 A3 B1 B2", ":click btnCancel"), ":click btnCancel", read))
         Assert.Equal({"C1 0.4 0.6 8 22", "C2 0.5 0.7"}, rows)
         Assert.Equal({1, 2, 3, 1, 2}, r.Entities().Select(Function(e) e.ColorIndex))
         ' saved into a new dictionary: each new list numbers its variables from 1
@@ -337,5 +334,20 @@ Public Class Jobs_ToolsDialogsTests
         Assert.Equal({"-0003 선 (2)", "-0012 다각선 (1)"}, Enumerable.Range(1, g.Rows - 1).Select(Function(i) g.TextMatrix(i, 1) & " " & g.TextMatrix(i, 2)))
         f.Close()
     End Sub
+
+    ''' <summary>Input lines that run an action just before the given line is read.</summary>
+    Private Class ReaderBeforeLine
+        Inherits StringReader
+        Private ReadOnly _line As String, _action As Action
+        Public Sub New(text As String, line As String, action As Action)
+            MyBase.New(text)
+            _line = line : _action = action
+        End Sub
+        Public Overrides Function ReadLine() As String
+            Dim l = MyBase.ReadLine()
+            If l = _line Then _action()
+            Return l
+        End Function
+    End Class
 
 End Class
