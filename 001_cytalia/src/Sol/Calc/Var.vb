@@ -74,7 +74,7 @@ Namespace Sol.Calc
                 Catch
                 End Try
                 While Not .EOF
-                    ListNameDic.Add(CInt(CType(.Fields.Item("키"), Dao.Field).Value), String.Empty & CType(.Fields.Item("명칭"), Dao.Field).Value)
+                    ListNameDic.Add(CInt(.Fields.Item("키").Value), String.Empty & .Fields.Item("명칭").Value)
                     .MoveNext()
                 End While
             End With
@@ -90,20 +90,20 @@ Namespace Sol.Calc
                         Continue For
                     End If
                     While Not .EOF
-                        If CType(.Fields.Item("목록키"), Dao.Field).Value <> ListKey Then
+                        If .Fields.Item("목록키").Value <> ListKey Then
                             Exit While
                         End If
                         '함수 및 산식 추출
-                        Dim Func As String = String.Empty & CType(.Fields.Item("함수"), Dao.Field).Value
+                        Dim Func As String = String.Empty & .Fields.Item("함수").Value
                         ' "=REF" variables are never added to the hash, so references to them
                         ' evaluate to "0".
                         If Func.StartsWith("=REF") Then
                             .MoveNext()
                             Continue While
                         End If
-                        Dim Var As Integer = CInt(CType(.Fields.Item("키"), Dao.Field).Value)
-                        Dim VarName As String = String.Empty & CType(.Fields.Item("변수"), Dao.Field).Value
-                        Dim Formula As String = String.Empty & CType(.Fields.Item("산식"), Dao.Field).Value
+                        Dim Var As Integer = CInt(.Fields.Item("키").Value)
+                        Dim VarName As String = String.Empty & .Fields.Item("변수").Value
+                        Dim Formula As String = String.Empty & .Fields.Item("산식").Value
                         If Func.StartsWith("=") Then
                             Dim RealFunc As String = Func.Remove(0, 1).Replace(" ", String.Empty)
                             ' Unbalanced parentheses make the variable 0. It is marked calculated
@@ -166,7 +166,7 @@ Namespace Sol.Calc
                         WriteCount += 1
                         .Edit()
                         ' The result, or the cycle error text, replaces the stored value.
-                        CType(.Fields("산식"), Dao.Field).Value = VarItem.Value
+                        .Fields("산식").Value = VarItem.Value
                         .Update()
                     End If
                 Next
@@ -186,7 +186,7 @@ Namespace Sol.Calc
                 Catch
                 End Try
                 While Not .EOF
-                    ListNameDic.Add(CInt(CType(.Fields.Item("키"), Dao.Field).Value), String.Empty & CType(.Fields.Item("명칭"), Dao.Field).Value)
+                    ListNameDic.Add(CInt(.Fields.Item("키").Value), String.Empty & .Fields.Item("명칭").Value)
                     .MoveNext()
                 End While
             End With
@@ -200,18 +200,18 @@ Namespace Sol.Calc
                         Continue For
                     End If
                     While Not .EOF
-                        If CType(.Fields.Item("목록키"), Dao.Field).Value <> ListKey Then
+                        If .Fields.Item("목록키").Value <> ListKey Then
                             Exit While
                         End If
                         '함수 및 산식 추출
-                        Dim Func As String = String.Empty & CType(.Fields.Item("함수"), Dao.Field).Value
+                        Dim Func As String = String.Empty & .Fields.Item("함수").Value
                         If Func.StartsWith("=REF") Then
                             .MoveNext()
                             Continue While
                         End If
-                        Dim Var As Integer = CInt(CType(.Fields.Item("키"), Dao.Field).Value)
-                        Dim VarName As String = String.Empty & CType(.Fields.Item("변수"), Dao.Field).Value
-                        Dim Formula As String = String.Empty & CType(.Fields.Item("산식"), Dao.Field).Value
+                        Dim Var As Integer = CInt(.Fields.Item("키").Value)
+                        Dim VarName As String = String.Empty & .Fields.Item("변수").Value
+                        Dim Formula As String = String.Empty & .Fields.Item("산식").Value
                         If Func.StartsWith("=") Then
                             ' F8 only: a function text containing ":" is used as-is, with no
                             ' function name and no qualification step. Its tokens must match
@@ -276,7 +276,7 @@ Namespace Sol.Calc
                         .Seek("=", VarItem.RecordKey)
                         WriteCount += 1
                         .Edit()
-                        CType(.Fields("산식"), Dao.Field).Value = VarItem.Value
+                        .Fields("산식").Value = VarItem.Value
                         .Update()
                     End If
                 Next
@@ -588,13 +588,13 @@ Namespace Sol.Calc
                     If .NoMatch Then
                         Return Nothing
                     End If
-                    Dim ListKey As Integer = CType(.Fields.Item("키"), Dao.Field).Value
+                    Dim ListKey As Integer = .Fields.Item("키").Value
                     With CorrVarRS
                         .Seek("=", ListKey, Var)
                         If .NoMatch Then
                             Return Nothing
                         End If
-                        Dim Formula As String = String.Empty & CType(.Fields.Item("산식"), Dao.Field).Value
+                        Dim Formula As String = String.Empty & .Fields.Item("산식").Value
                         Return SetDecimalPoint(gCalc.Evaluate(Formula), _DECIMALPOINT)
                     End With
                 End With
