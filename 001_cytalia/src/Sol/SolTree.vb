@@ -25,15 +25,15 @@ Namespace Sol
         ''' </summary>
         Public Function gfTreeFindKey(ByVal tNode As TreeNode, ByVal sNodeKey As String) As TreeNode
             Dim ix As Integer
-            Dim ZZ As TreeNode
+            Dim FoundNode As TreeNode
 
             For ix = 0 To tNode.GetNodeCount(False) - 1
                 If tNode.Nodes(ix).Name = sNodeKey Then
                     Return tNode.Nodes(ix)
                 ElseIf tNode.Nodes(ix).Nodes.Count > 0 Then
-                    ZZ = gfTreeFindKey(tNode.Nodes(ix), sNodeKey)
-                    If Not ZZ Is Nothing Then
-                        Return ZZ
+                    FoundNode = gfTreeFindKey(tNode.Nodes(ix), sNodeKey)
+                    If Not FoundNode Is Nothing Then
+                        Return FoundNode
                     End If
                 End If
             Next
@@ -45,13 +45,13 @@ Namespace Sol
         ''' space.
         ''' </summary>
         Public Function gfTreeFullPath(ByVal TreeFullPathName As String) As String
-            Dim Dim_ As Integer
+            Dim i As Integer
             Dim strPath() As String = New String() {""}
             strPath = TreeFullPathName.Split("\")
 
             Dim FullPath As String = "\"
-            For Dim_ = LBound(strPath) + 1 To UBound(strPath)
-                FullPath = FullPath & Left(strPath(Dim_), InStr(strPath(Dim_), " ") - 1) & "\"
+            For i = LBound(strPath) + 1 To UBound(strPath)
+                FullPath = FullPath & Left(strPath(i), InStr(strPath(i), " ") - 1) & "\"
             Next
             Return FullPath
         End Function

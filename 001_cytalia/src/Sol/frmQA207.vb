@@ -230,22 +230,22 @@ Namespace Sol
                     Dim DbObject As Entity = Tr.GetObject(item.ObjectId, OpenMode.ForRead)
 
                     '                                           '유효배부두께
-                    Dim ss As cPolyline = Nothing
+                    Dim WallLine As cPolyline = Nothing
                     Dim Thick As Double
                     If TypeOf DbObject Is Polyline Then
-                        ss = New cPolyline(CType(DbObject, Polyline))
+                        WallLine = New cPolyline(CType(DbObject, Polyline))
                         ' Thickness is shown in drawing units divided by Unit.Length, and CaseRun
                         ' multiplies it back. If Unit.Length were 1000, a thickness of 300 would
                         ' show as 0.3.
                         Thick = CDec(CDbl(CType(DbObject, Polyline).Thickness) / Unit.Length)
 
                     ElseIf TypeOf DbObject Is Arc Then
-                        ss = New cPolyline(CType(DbObject, Arc))
+                        WallLine = New cPolyline(CType(DbObject, Arc))
                         Thick = CDec(CDbl(CType(DbObject, Arc).Thickness) / Unit.Length)
                     End If
                     '---------------------------
 
-                    Dim ItemName As String = FindTextAtGirderAndWall(ss, arSymbol)
+                    Dim ItemName As String = FindTextAtGirderAndWall(WallLine, arSymbol)
 
                     If ItemName.Length > 0 Then
                         _ListRS.Seek("=", ItemName)
@@ -351,25 +351,25 @@ Namespace Sol
 
                         Dim DbObject As Entity = CType(Tr.GetObject(oId, OpenMode.ForWrite), Entity)
 
-                        Dim ss As cPolyline = Nothing
+                        Dim WallLine As cPolyline = Nothing
 
                         If TypeOf DbObject Is Polyline Then
                             Dim pline = CType(DbObject, Polyline)
-                            ss = New cPolyline(pline)
+                            WallLine = New cPolyline(pline)
                             pline.Thickness = Thick
                         ElseIf TypeOf DbObject Is Arc Then
                             Dim arc = CType(DbObject, Arc)
-                            ss = New cPolyline(arc)
+                            WallLine = New cPolyline(arc)
                             arc.Thickness = Thick
                         End If
 
-                        Dim p1 As Point3d = ss.GetPercentOnPoint(0.493)
+                        Dim p1 As Point3d = WallLine.GetPercentOnPoint(0.493)
 
                         '아이템  글씨 속성
                         For k As Integer = _SymbolTextList.Count - 1 To 0 Step -1
                             Dim OP = _SymbolTextList(k)
 
-                            If ss.IsOnPoint(OP.Position) Then
+                            If WallLine.IsOnPoint(OP.Position) Then
                                 Erases.Add(OP.ObjectId)
                                 _SymbolTextList.RemoveAt(k)
                             End If

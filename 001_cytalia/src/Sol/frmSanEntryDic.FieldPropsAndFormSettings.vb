@@ -29,27 +29,27 @@ Partial Public Class frmSanEntryDic
         gsStatus(Me, "자료 로딩...")
 
 
-        Dim ss As DAO.Recordset
+        Dim RS As DAO.Recordset
         Dim iRecordCount As Integer
         Dim asList As Object(,)
 
-        ss = _DB.OpenRecordset(sSQL)
-        iRecordCount = ss.RecordCount
+        RS = _DB.OpenRecordset(sSQL)
+        iRecordCount = RS.RecordCount
         ' With no matching rows the recordset is closed and the grid stays empty.
         If iRecordCount < 1 Then
-            ss.Close()
-            ss = Nothing
+            RS.Close()
+            RS = Nothing
         Else
             ' A DAO RecordCount only reaches the full count after MoveLast; MoveFirst then returns
             ' to the start so GetRows reads every row.
-            ss.MoveLast()
-            ss.MoveFirst()
-            iRecordCount = ss.RecordCount
+            RS.MoveLast()
+            RS.MoveFirst()
+            iRecordCount = RS.RecordCount
             ' GetRows returns the array as (field, row), so asList(f, i) is field f of record i in
             ' SELECT order.
-            asList = ss.GetRows(iRecordCount)
-            ss.Close()
-            ss = Nothing
+            asList = RS.GetRows(iRecordCount)
+            RS.Close()
+            RS = Nothing
 
             Dim i As Integer
 
