@@ -237,11 +237,11 @@ Namespace Sol
                         ' Thickness is shown in drawing units divided by Unit.Length, and CaseRun
                         ' multiplies it back. If Unit.Length were 1000, a thickness of 300 would
                         ' show as 0.3.
-                        Thick = CDec(CDbl(CType(DbObject, Polyline).Thickness) / Unit.Length)
+                        Thick = CDec(CType(DbObject, Polyline).Thickness / Unit.Length)
 
                     ElseIf TypeOf DbObject Is Arc Then
                         WallLine = New cPolyline(CType(DbObject, Arc))
-                        Thick = CDec(CDbl(CType(DbObject, Arc).Thickness) / Unit.Length)
+                        Thick = CDec(CType(DbObject, Arc).Thickness / Unit.Length)
                     End If
                     '---------------------------
 
