@@ -234,15 +234,15 @@ Public Class frmQA198
             ItemCount = ItemCount + 1
             Select Case TypeCode
                 Case _EntityType.Line
-                    ' Chr(9) separates the columns: row number, detail, type name with count, and
+                    ' vbTab separates the columns: row number, detail, type name with count, and
                     ' an empty input cell.
-                    grdList.AddItem(ItemCount & Chr(9) & temp(2) & Chr(9) & EntityName & " (" & ObjectIdCount & ")" & Chr(9) & "")
+                    grdList.AddItem(ItemCount & vbTab & temp(2) & vbTab & EntityName & " (" & ObjectIdCount & ")" & vbTab & "")
                 Case _EntityType.Arc
-                    grdList.AddItem(ItemCount & Chr(9) & "반지름(" & temp(2) & "), 호각(" & temp(3) & ")" & Chr(9) & EntityName & " (" & ObjectIdCount & ")" & Chr(9) & "")
+                    grdList.AddItem(ItemCount & vbTab & "반지름(" & temp(2) & "), 호각(" & temp(3) & ")" & vbTab & EntityName & " (" & ObjectIdCount & ")" & vbTab & "")
                 Case _EntityType.Circle
-                    grdList.AddItem(ItemCount & Chr(9) & "반지름(" & temp(2) & ")" & Chr(9) & EntityName & " (" & ObjectIdCount & ")" & Chr(9) & "")
+                    grdList.AddItem(ItemCount & vbTab & "반지름(" & temp(2) & ")" & vbTab & EntityName & " (" & ObjectIdCount & ")" & vbTab & "")
                 Case _EntityType.Blockreference
-                    grdList.AddItem(ItemCount & Chr(9) & temp(2) & Chr(9) & EntityName & " (" & ObjectIdCount & ")" & Chr(9) & "")
+                    grdList.AddItem(ItemCount & vbTab & temp(2) & vbTab & EntityName & " (" & ObjectIdCount & ")" & vbTab & "")
             End Select
 
             If TypeCode = _EntityType.Blockreference Then

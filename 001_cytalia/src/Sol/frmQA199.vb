@@ -130,12 +130,12 @@ Namespace Sol
             Dim iChangePipeAttachLayerInBlock As Boolean = CBool(GetSetting("SOLNETAPI", Me.Name, _REG_KEY_6, CStr(False)))
 
             'Assign combobox value
-            grdList.AddItem("1" & Chr(9) & iConcatLines & Chr(9) & _CommandName1)
-            grdList.AddItem("2" & Chr(9) & iBlockCenterTakeLine & Chr(9) & _CommandName2)
-            grdList.AddItem("3" & Chr(9) & iDrawHeadCapLine & Chr(9) & _CommandName3)
-            grdList.AddItem("4" & Chr(9) & iPipeAutoInsert & Chr(9) & _CommandName4)
-            grdList.AddItem("5" & Chr(9) & iSplitLinebyPipe & Chr(9) & _CommandName5)
-            grdList.AddItem("6" & Chr(9) & iChangePipeAttachLayerInBlock & Chr(9) & _CommandName6)
+            grdList.AddItem("1" & vbTab & iConcatLines & vbTab & _CommandName1)
+            grdList.AddItem("2" & vbTab & iBlockCenterTakeLine & vbTab & _CommandName2)
+            grdList.AddItem("3" & vbTab & iDrawHeadCapLine & vbTab & _CommandName3)
+            grdList.AddItem("4" & vbTab & iPipeAutoInsert & vbTab & _CommandName4)
+            grdList.AddItem("5" & vbTab & iSplitLinebyPipe & vbTab & _CommandName5)
+            grdList.AddItem("6" & vbTab & iChangePipeAttachLayerInBlock & vbTab & _CommandName6)
 
             'Size of Grid and Column
             grdList.ColWidth(0) = gCOLWIDTH

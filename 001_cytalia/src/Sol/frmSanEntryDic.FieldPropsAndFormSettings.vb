@@ -59,7 +59,7 @@ Partial Public Class frmSanEntryDic
                 For i = 0 To iRecordCount - 1
                     ' The leading tab fills the fixed column 0, so the ten SELECT fields fall into
                     ' grid columns 1 to 10 in the order set up by pfLoadFieldProp_Dic.
-                    .AddItem(Chr(9) & asList(0, i) & Chr(9) & asList(1, i) & Chr(9) & asList(2, i) & Chr(9) & asList(3, i) & Chr(9) & asList(4, i) & Chr(9) & asList(5, i) & Chr(9) & asList(6, i) & Chr(9) & asList(7, i) & Chr(9) & asList(8, i) & Chr(9) & asList(9, i))
+                    .AddItem(vbTab & asList(0, i) & vbTab & asList(1, i) & vbTab & asList(2, i) & vbTab & asList(3, i) & vbTab & asList(4, i) & vbTab & asList(5, i) & vbTab & asList(6, i) & vbTab & asList(7, i) & vbTab & asList(8, i) & vbTab & asList(9, i))
                 Next
                 .Redraw = C1.Win.C1FlexGrid.Classic.RedrawSettings.flexRDDirect
 
