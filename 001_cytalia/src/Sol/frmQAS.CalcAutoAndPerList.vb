@@ -389,7 +389,7 @@ Partial Public Class frmQAS
                         ' Field order must match the grid columns: column 0 for the icon, then
                         ' remark, kind code, item code, name, size, unit, quantity, formula,
                         ' property.
-                        Dim TEMP As String = String.Empty _
+                        Dim RowText As String = String.Empty _
                             & vbTab _
                             & String.Empty _
                             & vbTab _
@@ -409,7 +409,7 @@ Partial Public Class frmQAS
                             & vbTab _
                             & Prop
 
-                        .AddItem(TEMP)
+                        .AddItem(RowText)
 
                     Else
 
@@ -442,7 +442,7 @@ Partial Public Class frmQAS
                         Dim Remark As String = String.Empty & gMainSanRS.Fields("비고").Value
 
 
-                        Dim TEMP As String = String.Empty _
+                        Dim RowText As String = String.Empty _
                             & vbTab _
                             & Remark _
                             & vbTab _
@@ -462,7 +462,7 @@ Partial Public Class frmQAS
                             & vbTab _
                             & Prop
 
-                        .AddItem(TEMP)
+                        .AddItem(RowText)
 
                     End If
 
