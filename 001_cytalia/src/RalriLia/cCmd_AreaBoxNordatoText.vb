@@ -284,7 +284,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             Case ExcelOption.ComplexPerColorIndex, ExcelOption.Construct
                 _LevelList = New List(Of _Level)
                 For Each ColorIndex As Integer In _LevelHash.Keys
-                    Dim Level As Integer = CType(_LevelHash(ColorIndex), Integer)
+                    Dim Level As Integer = _LevelHash(ColorIndex)
                     ' A level of -1 means no text of that color fell inside a kind box, so that
                     ' color gets no summary level.
                     If Level > 0 Then
@@ -298,7 +298,7 @@ Partial Friend Class cCmd_AreaBoxNordatoText
             Case ExcelOption.ComplexPerEntry
                 _LevelList = New List(Of _Level)
                 For Each Entry As String In _LevelHash.Keys
-                    Dim Level As Integer = CType(_LevelHash(Entry), Integer)
+                    Dim Level As Integer = _LevelHash(Entry)
                     If Level > 0 Then
                         Dim o As New _Level(0, Entry, Level)
                         _LevelList.Add(o)

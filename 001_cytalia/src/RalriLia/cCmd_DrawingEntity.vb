@@ -116,7 +116,7 @@ Friend Class cCmd_DrawingEntity
         End If
         ' The entry goes through Evaluate, so the check below applies to the evaluated result, not
         ' the raw text. A result of zero or less is rejected.
-        Dim cx As Double = CDbl(Sol.SolGlobal.gCalc.Evaluate(v))
+        Dim cx As Double = Sol.SolGlobal.gCalc.Evaluate(v)
         If cx <= 0 Then
             _IsOK = False
             Return _IsOK
@@ -127,7 +127,7 @@ Friend Class cCmd_DrawingEntity
             _IsOK = False
             Return _IsOK
         End If
-        Dim cy As Double = CDbl(Sol.SolGlobal.gCalc.Evaluate(v))
+        Dim cy As Double = Sol.SolGlobal.gCalc.Evaluate(v)
         If cy <= 0 Then
             _IsOK = False
             Return _IsOK
