@@ -277,8 +277,7 @@ Module RalriLiaGeometry
 
     ' 두 각도(Degree) 차이를 0 이상 180 미만으로 (방향 무시)
     Private Function AngleDiff180(ByVal Angle1 As Double, ByVal Angle2 As Double) As Double
-        Dim d As Double = Math.Abs(Angle1 - Angle2) Mod 180
-        Return d
+        Return Math.Abs(Angle1 - Angle2) Mod 180
     End Function
 
     Public Function gfIsAngle0(ByVal Angle1 As Double, ByVal Angle2 As Double) As Boolean
