@@ -218,7 +218,6 @@ Partial Friend Class cCmd_AreaNordatoTextItem
                                     gNordaToRecord.Code = CodeStru.Code
                                     gNordaToRecord.Prop = CodeStru.Prop
                                     gNordaToRecord.ListKey = CStr(CodeStru.ListKey)
-                                    Dim h1 As Dictionary(Of String, Integer) = New Dictionary(Of String, Integer) From {{Summary, 0}}
                                     HashCount += 1
                                     HashSumList.Add(Summary, HashCount)
                                     gNordaToDataList(LastPartTotalIndex).Record.Add(gNordaToRecord)
