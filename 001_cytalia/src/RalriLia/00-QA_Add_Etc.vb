@@ -114,11 +114,10 @@ Namespace RalriLia
                 Dim sx As Double = cell.MaxPoint.X + cell.Width
                 Dim ex As Double = sx + (MyTable.Rows + 1) * cell.Width
 
-                ' CadX holds a Y coordinate and CadY an X coordinate. TotalLength accumulates the
-                ' level heights from this base.
-                Dim CadX As Double = cell.MinPoint.Y
-                Dim CadY As Double = sx
-                Dim TotalLength As Double = CadX
+                ' TotalLength accumulates the level heights from this base.
+                Dim LeaderBaseY As Double = cell.MinPoint.Y
+                Dim LeaderX As Double = sx
+                Dim TotalLength As Double = LeaderBaseY
 
                 '최 상단에 선 긋기
                 Dim dLine As New Line(New Point3d(sx, TotalLength, 0), New Point3d(ex, TotalLength, 0))
@@ -173,7 +172,7 @@ Namespace RalriLia
                     TotalLength += CellLevel
                     ' Each row's leader is one cell width further right, the first at sx plus one
                     ' width.
-                    CadY += cell.Width
+                    LeaderX += cell.Width
 
                     '선 긋기
                     dLine = New Line(New Point3d(sx, TotalLength, 0), New Point3d(ex, TotalLength, 0))
@@ -189,7 +188,7 @@ Namespace RalriLia
                         cIndex = 3
                     End If
 
-                    Dim sp As New Point3d(CadY, TotalLength, 0)
+                    Dim sp As New Point3d(LeaderX, TotalLength, 0)
                     Dim ep As Point3d
                     Dim ip As Point3d
 
@@ -198,13 +197,13 @@ Namespace RalriLia
                     newPline.SetDatabaseDefaults()
 
                     ' A marker row's leader runs down to the reference cell's bottom and moves
-                    ' CadX to this row's level. Following rows then start their leaders there
+                    ' LeaderBaseY to this row's level. Following rows then start their leaders there
                     ' instead of at the base.
                     If CellisMaker = True Then
-                        ep = New Point3d(CadY, cell.MinPoint.Y, 0)
-                        CadX = sp.Y
+                        ep = New Point3d(LeaderX, cell.MinPoint.Y, 0)
+                        LeaderBaseY = sp.Y
                     Else
-                        ep = New Point3d(CadY, CadX, 0)
+                        ep = New Point3d(LeaderX, LeaderBaseY, 0)
                     End If
 
                     ip = New Point3d(sp.X, sp.Y, 0)
@@ -268,7 +267,7 @@ Namespace RalriLia
                     myT.AddNewlyCreatedDBObject(TBL1, True)
 
                     ' Texts are laid left to right from the leader's X, at this row's level.
-                    Dim CyN As Double = sp.X
+                    Dim TextX As Double = sp.X
                     For c = 0 To MyTable.Cols - 1
                         'DBText 삽입
                         Dim Ocell As Admin.AutoCad.DBTextCell = MyTable.Cells(r, c)
@@ -285,7 +284,7 @@ Namespace RalriLia
                                 .ColorIndex = ot.ColorIndex
                                 .TextString = ot.TextString
                                 .Height = ot.Height
-                                .Position = New Point3d(CyN, sp.Y, 0)
+                                .Position = New Point3d(TextX, sp.Y, 0)
                                 Common.AutoCad.Version.SetTextStyleId(BText, textStyleId)
                             End With
                             acBlkTblRec.AppendEntity(BText)
@@ -293,7 +292,7 @@ Namespace RalriLia
                         End If
                         ' The position advances even for empty cells, so columns stay aligned with
                         ' the source table.
-                        CyN += Ocell.Width
+                        TextX += Ocell.Width
                     Next
 
                     CCount += 1
