@@ -431,7 +431,7 @@ Friend Class cCmd_ConcatLine
         Admin.AutoCad.Editor.WriteMessage(Editor, CommandName)
 
         ' Running total of drawn lines across rounds. It is reset only on error.
-        Dim KillOut As Integer
+        Dim DrawnLineCount As Integer
         Dim Database As Database = Editor.Document.Database
 
         Dim PointComparer As New _PointLeftTop_Sorter
@@ -499,21 +499,21 @@ NewRun:
                     TableRecord.AppendEntity(NewLine)
                     Trans.AddNewlyCreatedDBObject(NewLine, True)
 
-                    KillOut += 1
+                    DrawnLineCount += 1
                 Next
 
                 Trans.Commit()
             Catch ex As Exception
                 ' The count is cleared so Finally prints nothing, and Exit Sub ends the repeat.
-                KillOut = 0
+                DrawnLineCount = 0
                 Admin.AutoCad.Editor.WriteMessageError(Editor, CommandName, ex)
 
                 Exit Sub
             Finally
                 ' Finally also runs when a prompt is cancelled inside Try, so the running total is
                 ' printed again then.
-                If (KillOut > 0) Then
-                    Editor.WriteMessage(vbLf & CommandName & " 완료! (" & KillOut.ToString & " 개)")
+                If (DrawnLineCount > 0) Then
+                    Editor.WriteMessage(vbLf & CommandName & " 완료! (" & DrawnLineCount.ToString & " 개)")
                 End If
             End Try
         End Using
@@ -533,7 +533,7 @@ NewRun:
         Dim CommandName As String = "설비 기초선 만들기"
         Admin.AutoCad.Editor.WriteMessage(Editor, CommandName)
 
-        Dim KillOut As Integer
+        Dim DrawnLineCount As Integer
         Dim Database As Database = Editor.Document.Database
 
         Dim PointComparer As New _PointLeftTop_Sorter
@@ -607,17 +607,17 @@ NewRun:
                     TableRecord.AppendEntity(NewLine)
                     Trans.AddNewlyCreatedDBObject(NewLine, True)
 
-                    KillOut += 1
+                    DrawnLineCount += 1
                 Next
                 Trans.Commit()
             Catch ex As Exception
-                KillOut = 0
+                DrawnLineCount = 0
                 Admin.AutoCad.Editor.WriteMessageError(Editor, CommandName, ex)
 
                 Exit Sub
             Finally
-                If (KillOut > 0) Then
-                    Editor.WriteMessage(vbLf & CommandName & " 완료! (" & KillOut.ToString & " 개)")
+                If (DrawnLineCount > 0) Then
+                    Editor.WriteMessage(vbLf & CommandName & " 완료! (" & DrawnLineCount.ToString & " 개)")
                 End If
             End Try
         End Using
