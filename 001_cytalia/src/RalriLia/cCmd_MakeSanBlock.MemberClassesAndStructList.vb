@@ -612,18 +612,18 @@ Partial Friend Class cCmd_MakeSanBlock
 
             _SanBlockQtyDecPoint = SanBlockQtyDecPoint
 
-            Dim Val_ As String
+            Dim SettingText As String
             ' Registry values under SOLNETAPI\Config. The defaults 2000 and 2 apply when a key is
             ' absent. Val turns non-numeric text into 0.
-            Val_ = GetSetting("SOLNETAPI", "Config", "Find_Offset_Girder", 2000)
-            _FindOffsetGirder = Val(Val_)
+            SettingText = GetSetting("SOLNETAPI", "Config", "Find_Offset_Girder", 2000)
+            _FindOffsetGirder = Val(SettingText)
 
-            Val_ = GetSetting("SOLNETAPI", "Config", "Find_Offset_GirderWidth", 2)
-            Dim Val_1 As Double
-            Val_1 = Val(Val_)
+            SettingText = GetSetting("SOLNETAPI", "Config", "Find_Offset_GirderWidth", 2)
+            Dim GirderWidthSetting As Double
+            GirderWidthSetting = Val(SettingText)
 
             ' Only half of the configured width is kept. For example, the default 2 gives 1.
-            _FindOffsetGirderHalfWidth = Val_1 / 2
+            _FindOffsetGirderHalfWidth = GirderWidthSetting / 2
         End Sub
 
         ''' <summary>
