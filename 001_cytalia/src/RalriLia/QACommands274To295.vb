@@ -291,8 +291,8 @@ Public Class cQa290 'QA 벽체선 같은색상 선택명령(솔영역내 동일�
                     If WorkArea Is Nothing Then
                         Editor.WriteMessage(vbLf & sCmdText & " - 작업 영역이 없습니다.")
                     Else
-                        Dim one = New SolSelect
-                        EntityList = one.GetEntityList(Editor, Trans, WorkArea, ColorIndex)
+                        Dim Selector = New SolSelect
+                        EntityList = Selector.GetEntityList(Editor, Trans, WorkArea, ColorIndex)
                         If EntityList.Count = 0 Then
                             Editor.WriteMessage(vbLf & sCmdText & " - 일치하는 색상이 없습니다.")
                         Else

@@ -238,13 +238,13 @@ Partial Friend Class cCmd_AreaNordatoTextItem
                                 hashPartList.Add(elementPart, PartNo)  'pLayerItem 검색하면 자재의 아이템 위치값읠 뱉어낸다
                                 HashCount += 1
                                 HashSumList.Add(Summary, HashCount)
-                                Dim g1 As gNordaToDataStru
-                                g1.ElementName = elementStru.Element
-                                g1.Record = New List(Of gNordaToRecordStru)
-                                g1.Record.Add(gNordaToRecord)
-                                g1.RecordHash = New Dictionary(Of String, Integer)
-                                g1.RecordHash.Add(Summary, 0)
-                                gNordaToDataList.Add(g1)
+                                Dim NewElementData As gNordaToDataStru
+                                NewElementData.ElementName = elementStru.Element
+                                NewElementData.Record = New List(Of gNordaToRecordStru)
+                                NewElementData.Record.Add(gNordaToRecord)
+                                NewElementData.RecordHash = New Dictionary(Of String, Integer)
+                                NewElementData.RecordHash.Add(Summary, 0)
+                                gNordaToDataList.Add(NewElementData)
                             End If
 
                             ' This runs for every matched text, repeats included, to build the

@@ -369,9 +369,9 @@ Friend Class cCmd_DrawingCGWS
             '벽라인 및 센터라인 분리
             Dim CrossLine As New List(Of _LINESTRU)
 
-            ' O marks where the Y-line spans start in _CenterLineList; the loop below only looks
-            ' at those.
-            Dim O As Integer = _CenterLineList.Count()
+            ' YLineStartIndex marks where the Y-line spans start in _CenterLineList; the loop below
+            ' only looks at those.
+            Dim YLineStartIndex As Integer = _CenterLineList.Count()
             For jj As Integer = 0 To YLineCount
                 Dim Y As _BOXSTRU = YLine(jj)
                 Y.CrossPoints.Sort(XY)
@@ -395,7 +395,7 @@ Friend Class cCmd_DrawingCGWS
                 YLine(jj) = Y
             Next
 
-            For jj As Integer = O To _CenterLineList.Count - 1
+            For jj As Integer = YLineStartIndex To _CenterLineList.Count - 1
 
                 '벽라인을 기준으로 통로라인 계산
                 Dim aLine As _LINESTRU = _CenterLineList.Item(jj)
