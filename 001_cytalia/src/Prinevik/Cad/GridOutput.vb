@@ -56,7 +56,7 @@ Namespace Prinevik.Cad
                     Dim ExportPoint = New Autodesk.AutoCAD.Geometry.Point3d(RectangleLeftTop.X, RectangleLeftTop.Y, 0) : Dim TextStylePrinevikArialId = cytalia.Admin.AutoCad.SolTextStyle.CreateStyleSolArial(objTransaction, ThisDrawing.TextStyleTableId)
                     Dim LayerTable = CType(objTransaction.GetObject(ThisDrawing.LayerTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.LayerTable)
                     Dim Btr = CType(objTransaction.GetObject(ThisDrawing.CurrentSpaceId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.BlockTableRecord)
-                    Dim VerticalInterval As Double = 200 : Dim ColProperty As Integer = Sol.SolGrid.gfGridCol(_Grid, "속성") : Dim ColCode As Integer = Sol.SolGrid.gfGridCol(_Grid, "자재코드") : Dim ColClass As Integer = Sol.SolGrid.gfGridCol(_Grid, "명칭") : Dim ColSize As Integer = Sol.SolGrid.gfGridCol(_Grid, "규격") : Dim ColUnit As Integer = Sol.SolGrid.gfGridCol(_Grid, "단위") : Dim ColSan As Integer = Sol.SolGrid.gfGridCol(_Grid, "산식") : Dim ColElement As Integer = Sol.SolGrid.gfGridCol(_Grid, "요소")
+                    Dim VerticalInterval As Double = 200 : Dim ColProperty As Integer = Sol.SolGrid.gfGridCol(_Grid, "속성") : Dim ColCode As Integer = Sol.SolGrid.gfGridCol(_Grid, "자재코드") : Dim ColName As Integer = Sol.SolGrid.gfGridCol(_Grid, "명칭") : Dim ColSize As Integer = Sol.SolGrid.gfGridCol(_Grid, "규격") : Dim ColUnit As Integer = Sol.SolGrid.gfGridCol(_Grid, "단위") : Dim ColSan As Integer = Sol.SolGrid.gfGridCol(_Grid, "산식") : Dim ColElement As Integer = Sol.SolGrid.gfGridCol(_Grid, "요소")
                     ' The first label sits one interval below the top-left corner of the visible
                     ' view.
                     Dim ItemStartX As Double = ExportPoint.X : Dim ItemStartY As Double = ExportPoint.Y - VerticalInterval : Dim ItemStartZ As Double = ExportPoint.Z
@@ -75,18 +75,18 @@ Namespace Prinevik.Cad
                                 Case "3"c : CheckProperty = Sep3
                             End Select
                             Dim Code As String = .TextMatrix(r, ColCode)
-                            Dim AwayLow As String = If(.TextMatrix(r, ColClass) Is Nothing, "", .TextMatrix(r, ColClass))
-                            Dim Hwasik As String = If(.TextMatrix(r, ColSize) Is Nothing, "", .TextMatrix(r, ColSize))
-                            Dim Ratio As String = If(.TextMatrix(r, ColUnit) Is Nothing, "", .TextMatrix(r, ColUnit))
+                            Dim ItemName As String = If(.TextMatrix(r, ColName) Is Nothing, "", .TextMatrix(r, ColName))
+                            Dim ItemSize As String = If(.TextMatrix(r, ColSize) Is Nothing, "", .TextMatrix(r, ColSize))
+                            Dim ItemUnit As String = If(.TextMatrix(r, ColUnit) Is Nothing, "", .TextMatrix(r, ColUnit))
                             Dim Sanship As String = If(.TextMatrix(r, ColSan) Is Nothing, "", .TextMatrix(r, ColSan)) : Sanship = Sanship.Trim()
-                            Dim LoadNumberUnit As String = If(.TextMatrix(r, ColElement) Is Nothing, "", .TextMatrix(r, ColElement)) : LoadNumberUnit = LoadNumberUnit.Trim()
-                            AwayLow = cytalia.Common.AutoCad.LayerTool.GetLayerCheckName(AwayLow.Replace(CheckProperty, "").Replace(vbCr, "").Replace(vbLf, ""))
-                            Hwasik = cytalia.Common.AutoCad.LayerTool.GetLayerCheckName(Hwasik.Replace(CheckProperty, "").Replace(vbCr, "").Replace(vbLf, ""))
-                            Ratio = cytalia.Common.AutoCad.LayerTool.GetLayerCheckName(Ratio.Replace(CheckProperty, "").Replace(vbCr, "").Replace(vbLf, ""))
+                            Dim ElementName As String = If(.TextMatrix(r, ColElement) Is Nothing, "", .TextMatrix(r, ColElement)) : ElementName = ElementName.Trim()
+                            ItemName = cytalia.Common.AutoCad.LayerTool.GetLayerCheckName(ItemName.Replace(CheckProperty, "").Replace(vbCr, "").Replace(vbLf, ""))
+                            ItemSize = cytalia.Common.AutoCad.LayerTool.GetLayerCheckName(ItemSize.Replace(CheckProperty, "").Replace(vbCr, "").Replace(vbLf, ""))
+                            ItemUnit = cytalia.Common.AutoCad.LayerTool.GetLayerCheckName(ItemUnit.Replace(CheckProperty, "").Replace(vbCr, "").Replace(vbLf, ""))
                             ' Layer name has the shape S Code S Name S Size S Unit S, with S the
                             ' separator for the row's property. Name, size and unit have S and
                             ' line breaks removed first, so they cannot add fields.
-                            Dim LayerName As String = CheckProperty & Code & CheckProperty & AwayLow & CheckProperty & Hwasik & CheckProperty & Ratio & CheckProperty
+                            Dim LayerName As String = CheckProperty & Code & CheckProperty & ItemName & CheckProperty & ItemSize & CheckProperty & ItemUnit & CheckProperty
                             ' Colours cycle through 1..255 by selection position, never 0, which
                             ' is ByBlock. For example, c=0 gives 1, c=253 gives 254, c=254 gives
                             ' 255 Mod 255 = 0 and so 255, and c=255 wraps back to 1.
@@ -98,22 +98,22 @@ Namespace Prinevik.Cad
                             ' first selected row wins. An empty element is a key too, so at most
                             ' one empty label is written.
                             If IsNoDuplication = True Then
-                                If CopyCheck.ContainsKey(LoadNumberUnit) = True Then
+                                If CopyCheck.ContainsKey(ElementName) = True Then
                                     Continue For
                                 Else
-                                    CopyCheck.Add(LoadNumberUnit, 0)
+                                    CopyCheck.Add(ElementName, 0)
                                 End If
                             End If
                             ' Text height equals the interval (200) while Y drops by twice that
                             ' (400), so each label is followed by one empty line. Only kept rows
                             ' move Y down, so skipped duplicates leave no gaps.
-                            Dim NewText As New _Text : NewText.LayerName = LayerName : NewText.TextStyleId = TextStylePrinevikArialId : NewText.ColorIndex = ColorIndex : NewText.TextString = LoadNumberUnit : NewText.Height = VerticalInterval : NewText.Position = New Autodesk.AutoCAD.Geometry.Point3d(ItemStartX, ItemStartY, ItemStartZ) : ItemStartY -= VerticalInterval * 2
+                            Dim NewText As New _Text : NewText.LayerName = LayerName : NewText.TextStyleId = TextStylePrinevikArialId : NewText.ColorIndex = ColorIndex : NewText.TextString = ElementName : NewText.Height = VerticalInterval : NewText.Position = New Autodesk.AutoCAD.Geometry.Point3d(ItemStartX, ItemStartY, ItemStartZ) : ItemStartY -= VerticalInterval * 2
                             CollectionList.Add(NewText)
                         Next
                         For Each Item In CollectionList
                             OutputCount += 1
-                            Dim OutLoadNumberUnit As New Autodesk.AutoCAD.DatabaseServices.DBText
-                            OutLoadNumberUnit.Layer = Item.LayerName : cytalia.Common.AutoCad.Version.SetTextStyleId(OutLoadNumberUnit, Item.TextStyleId) : OutLoadNumberUnit.ColorIndex = Item.ColorIndex : OutLoadNumberUnit.TextString = Item.TextString : OutLoadNumberUnit.Height = Item.Height : OutLoadNumberUnit.Position = Item.Position : Btr.AppendEntity(OutLoadNumberUnit) : objTransaction.AddNewlyCreatedDBObject(OutLoadNumberUnit, True)
+                            Dim ElementText As New Autodesk.AutoCAD.DatabaseServices.DBText
+                            ElementText.Layer = Item.LayerName : cytalia.Common.AutoCad.Version.SetTextStyleId(ElementText, Item.TextStyleId) : ElementText.ColorIndex = Item.ColorIndex : ElementText.TextString = Item.TextString : ElementText.Height = Item.Height : ElementText.Position = Item.Position : Btr.AppendEntity(ElementText) : objTransaction.AddNewlyCreatedDBObject(ElementText, True)
                         Next
                         CopyCheck.Clear() : CopyCheck = Nothing : CollectionList.Clear() : CollectionList = Nothing
                     End With
@@ -150,11 +150,11 @@ Namespace Prinevik.Cad
                 Dim ColLens() As Integer = {11, 40, 40, 10, 11, 3, 40}
                 Dim Buffer() As Byte
                 For r As Integer = 0 To EndRow
-                    Dim ceel As Integer = .SelectedRow(r)
+                    Dim row As Integer = .SelectedRow(r)
                     For c As Integer = 0 To LeftColCount
                         Dim ColNum As Integer = ColNumbers(c)
                         Dim ColLen As Integer = ColLens(c)
-                        Dim GridText As String = .TextMatrix(ceel, ColNum)
+                        Dim GridText As String = .TextMatrix(row, ColNum)
                         Buffer = cytalia.Common.Windows.Text.EncodingKorean().GetBytes(GridText)
                         ' Longer text is cut to the width in bytes; shorter text is padded with
                         ' zero bytes, which the next line trims.
@@ -329,10 +329,10 @@ Namespace Prinevik.Cad
                     ColNumbers(c) = Sol.SolGrid.gfGridCol(_Grid, ColNumberList(c))
                 Next
                 For r As Integer = 0 To EndRow
-                    Dim ceel As Integer = .SelectedRow(r)
+                    Dim row As Integer = .SelectedRow(r)
                     For c As Integer = 0 To LeftColCount
                         Dim ColNum As Integer = ColNumbers(c)
-                        DataArray(r, c) = .TextMatrix(ceel, ColNum)
+                        DataArray(r, c) = .TextMatrix(row, ColNum)
                     Next
                 Next
             End With
@@ -467,20 +467,20 @@ Namespace Prinevik.Cad
             ' A new class is added on every call, named 새분류 or 새분류 with a number, even when no
             ' entry ends up in it. A database without the option property gets it with value 2.
             Dim AddClassKey As Integer = GetAddClass(VariantClassRS, "") : If PrinevikGeneral.gfIsThere(db.Properties, "FormulaEntryEditOption") = False Then db.Properties.Append(db.CreateProperty("FormulaEntryEditOption", Microsoft.Office.Interop.Access.Dao.DataTypeEnum.dbInteger, 2))
-            Dim FormulaEntryEditOption As Integer = db.Properties("FormulaEntryEditOption").Value : Dim ColCode As Integer = Sol.SolGrid.gfGridCol(_Grid, "자재코드") : Dim ColClass As Integer = Sol.SolGrid.gfGridCol(_Grid, "명칭") : Dim ColSize As Integer = Sol.SolGrid.gfGridCol(_Grid, "규격") : Dim ColUnit As Integer = Sol.SolGrid.gfGridCol(_Grid, "단위") : Dim ColElement As Integer = Sol.SolGrid.gfGridCol(_Grid, "요소") : Dim ColSan As Integer = Sol.SolGrid.gfGridCol(_Grid, "산식")
+            Dim FormulaEntryEditOption As Integer = db.Properties("FormulaEntryEditOption").Value : Dim ColCode As Integer = Sol.SolGrid.gfGridCol(_Grid, "자재코드") : Dim ColName As Integer = Sol.SolGrid.gfGridCol(_Grid, "명칭") : Dim ColSize As Integer = Sol.SolGrid.gfGridCol(_Grid, "규격") : Dim ColUnit As Integer = Sol.SolGrid.gfGridCol(_Grid, "단위") : Dim ColElement As Integer = Sol.SolGrid.gfGridCol(_Grid, "요소") : Dim ColSan As Integer = Sol.SolGrid.gfGridCol(_Grid, "산식")
             ' Seek needs a table-type recordset with an active index; entries are looked up by
             ' code in the 명칭 index.
             Dim UnitScreenSeq As Integer = 0 : VariantUnitsRS.Index = "명칭"
             Try
             With _Grid
                 For cec As Integer = 0 To .SelectedRows - 1
-                    Dim cel As Integer = .SelectedRow(cec)
-                    Dim Code As String = .TextMatrix(cel, ColCode)
-                    Dim AwayLow As String = If(.TextMatrix(cel, ColClass) Is Nothing, "", .TextMatrix(cel, ColClass))
-                    Dim Hwasik As String = If(.TextMatrix(cel, ColSize) Is Nothing, "", .TextMatrix(cel, ColSize))
-                    Dim Ratio As String = If(.TextMatrix(cel, ColUnit) Is Nothing, "", .TextMatrix(cel, ColUnit))
-                    Dim Sanship As String = If(.TextMatrix(cel, ColSan) Is Nothing, "", .TextMatrix(cel, ColSan)) : Sanship = Sanship.Trim
-                    Dim LoadNumberUnit As String = If(.TextMatrix(cel, ColElement) Is Nothing, "", .TextMatrix(cel, ColElement)) : LoadNumberUnit = LoadNumberUnit.Trim
+                    Dim row As Integer = .SelectedRow(cec)
+                    Dim Code As String = .TextMatrix(row, ColCode)
+                    Dim ItemName As String = If(.TextMatrix(row, ColName) Is Nothing, "", .TextMatrix(row, ColName))
+                    Dim ItemSize As String = If(.TextMatrix(row, ColSize) Is Nothing, "", .TextMatrix(row, ColSize))
+                    Dim ItemUnit As String = If(.TextMatrix(row, ColUnit) Is Nothing, "", .TextMatrix(row, ColUnit))
+                    Dim Sanship As String = If(.TextMatrix(row, ColSan) Is Nothing, "", .TextMatrix(row, ColSan)) : Sanship = Sanship.Trim
+                    Dim ElementName As String = If(.TextMatrix(row, ColElement) Is Nothing, "", .TextMatrix(row, ColElement)) : ElementName = ElementName.Trim
                     ' A code already in the list is skipped entirely, so its formula is left as it
                     ' is. The counter counts only new entries and also serves as their screen
                     ' order.
@@ -491,20 +491,20 @@ Namespace Prinevik.Cad
                         ' field as soon as AddNew is called, so the formula row below can point at
                         ' it.
                         VariantUnitsRS.AddNew() : VariantUnitsRS.Fields("분류키").Value = AddClassKey : Dim VariantUnitsKey As Integer = CType(VariantUnitsRS.Fields("키").Value, Integer) : VariantUnitsRS.Fields("명칭").Value = Code : VariantUnitsRS.Fields("화면순서").Value = UnitScreenSeq : VariantUnitsRS.Update(1, False)
-                        VariantExpressionRS.AddNew() : VariantExpressionRS.Fields("목록키").Value = VariantUnitsKey : VariantExpressionRS.Fields("산식").Value = Sanship : VariantExpressionRS.Fields("요소").Value = LoadNumberUnit : VariantExpressionRS.Fields("화면순서").Value = 1
+                        VariantExpressionRS.AddNew() : VariantExpressionRS.Fields("목록키").Value = VariantUnitsKey : VariantExpressionRS.Fields("산식").Value = Sanship : VariantExpressionRS.Fields("요소").Value = ElementName : VariantExpressionRS.Fields("화면순서").Value = 1
                         ' Option 1 stores the size as the name. Option 3 puts the name into 부위 and
                         ' the size into 명칭. Any other value, including the default 2, stores "name
                         ' / size", e.g. name A and size B give "A / B".
                         Select Case FormulaEntryEditOption
                             Case 1
                                 VariantExpressionRS.Fields("부위").Value = ""
-                                VariantExpressionRS.Fields("명칭").Value = Hwasik
+                                VariantExpressionRS.Fields("명칭").Value = ItemSize
                             Case 3
-                                VariantExpressionRS.Fields("부위").Value = AwayLow
-                                VariantExpressionRS.Fields("명칭").Value = Hwasik
+                                VariantExpressionRS.Fields("부위").Value = ItemName
+                                VariantExpressionRS.Fields("명칭").Value = ItemSize
                             Case Else
                                 VariantExpressionRS.Fields("부위").Value = ""
-                                VariantExpressionRS.Fields("명칭").Value = AwayLow & " / " & Hwasik
+                                VariantExpressionRS.Fields("명칭").Value = ItemName & " / " & ItemSize
                         End Select
                         VariantExpressionRS.Update(1, False)
                     End If
@@ -541,7 +541,7 @@ Namespace Prinevik.Cad
             End Try
             VariantUnitsRS.Index = "명칭"
             If PrinevikGeneral.gfIsThere(db.Properties, "FormulaEntryEditOption") = False Then db.Properties.Append(db.CreateProperty("FormulaEntryEditOption", Microsoft.Office.Interop.Access.Dao.DataTypeEnum.dbInteger, 2))
-            Dim FormulaEntryEditOption As Integer = db.Properties("FormulaEntryEditOption").Value : Dim ColClass As Integer = Sol.SolGrid.gfGridCol(_Grid, "명칭") : Dim ColKey As Integer = Sol.SolGrid.gfGridCol(_Grid, "키")
+            Dim FormulaEntryEditOption As Integer = db.Properties("FormulaEntryEditOption").Value : Dim ColName As Integer = Sol.SolGrid.gfGridCol(_Grid, "명칭") : Dim ColKey As Integer = Sol.SolGrid.gfGridCol(_Grid, "키")
             Dim UnitScreenSeq As Integer = 0
             Try
             With _Grid
@@ -549,7 +549,7 @@ Namespace Prinevik.Cad
                 For r As Integer = 0 To .SelectedRows - 1
                     Dim row As Integer = .SelectedRow(r)
                     Dim MokLokKey As Integer = CType(.TextMatrix(row, ColKey), Integer)
-                    Dim AwayLow As String = If(.TextMatrix(row, ColClass) Is Nothing, "", .TextMatrix(row, ColClass))
+                    Dim ItemName As String = If(.TextMatrix(row, ColName) Is Nothing, "", .TextMatrix(row, ColName))
                     With SanDicRS
                         ' The index orders by list key, then screen order. Seeking (key, -1) with
                         ' ">=" lands on the first formula of that key when it has any.
@@ -563,12 +563,12 @@ Namespace Prinevik.Cad
                     ' One class per selected row, named after the row's 명칭 and made unique by
                     ' GetAddClass. UnitScreenSeq counts these rows and is the return value.
                     ' UnitScreenSeq2 restarts at 1 in each class.
-                    Dim AddClassKey As Integer = GetAddClass(VariantClassRS, AwayLow) : UnitScreenSeq += 1 : Dim UnitScreenSeq2 As Integer = 0
+                    Dim AddClassKey As Integer = GetAddClass(VariantClassRS, ItemName) : UnitScreenSeq += 1 : Dim UnitScreenSeq2 As Integer = 0
                     With SanDicRS
                         Do Until .EOF = True
                             If .Fields("목록키").Value <> MokLokKey Then Exit Do
                             ' Prefixing "" turns Null field values into empty strings.
-                            Dim Code As String = .Fields("자재코드").Value : Dim AwayLow2 As String = "" & .Fields("명칭").Value : Dim Hwasik As String = "" & .Fields("규격").Value : Dim Ratio As String = "" & .Fields("단위").Value : Dim Sanship As String = ("" & .Fields("산식").Value).Trim : Dim ElementName As String = ("" & .Fields("요소").Value).Trim
+                            Dim Code As String = .Fields("자재코드").Value : Dim ItemName2 As String = "" & .Fields("명칭").Value : Dim ItemSize As String = "" & .Fields("규격").Value : Dim ItemUnit As String = "" & .Fields("단위").Value : Dim Sanship As String = ("" & .Fields("산식").Value).Trim : Dim ElementName As String = ("" & .Fields("요소").Value).Trim
                             VariantUnitsRS.Seek("=", Code)
                             If VariantUnitsRS.NoMatch = True Then
                                 UnitScreenSeq2 += 1
@@ -577,15 +577,15 @@ Namespace Prinevik.Cad
                                 Select Case FormulaEntryEditOption
                                     Case 1
                                         VariantExpressionRS.Fields("부위").Value = ""
-                                        VariantExpressionRS.Fields("명칭").Value = Hwasik
+                                        VariantExpressionRS.Fields("명칭").Value = ItemSize
                                     Case 3
                                         ' 부위 and 명칭 come from the formula record, not from the
                                         ' selected grid row.
-                                        VariantExpressionRS.Fields("부위").Value = AwayLow2
-                                        VariantExpressionRS.Fields("명칭").Value = Hwasik
+                                        VariantExpressionRS.Fields("부위").Value = ItemName2
+                                        VariantExpressionRS.Fields("명칭").Value = ItemSize
                                     Case Else
                                         VariantExpressionRS.Fields("부위").Value = ""
-                                        VariantExpressionRS.Fields("명칭").Value = AwayLow2 & " / " & Hwasik
+                                        VariantExpressionRS.Fields("명칭").Value = ItemName2 & " / " & ItemSize
                                 End Select
                                 VariantExpressionRS.Update(1, False)
                             End If
