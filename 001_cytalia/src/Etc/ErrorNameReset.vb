@@ -6,18 +6,18 @@ Class ErrorNameReset
     Sub Run()
 
         Dim dir = My.Application.Info.DirectoryPath
-        Dim ko As String = dir & "\셈플"
-        Dim cp949 As String = dir & "\샘플"
+        Dim OldSampleDir As String = dir & "\셈플"
+        Dim SampleDir As String = dir & "\샘플"
 
-        Dim kos As String = dir & "\임시\블럭표준.mdb"
-        Dim cp949s As String = dir & "\임시\블록표준.mdb"
+        Dim OldBlockStandardFile As String = dir & "\임시\블럭표준.mdb"
+        Dim BlockStandardFile As String = dir & "\임시\블록표준.mdb"
 
         Try
-            IO.File.Move(kos, cp949s)
+            IO.File.Move(OldBlockStandardFile, BlockStandardFile)
         Catch : End Try
 
         Try
-            IO.Directory.Move(ko, cp949)
+            IO.Directory.Move(OldSampleDir, SampleDir)
         Catch : End Try
 
     End Sub

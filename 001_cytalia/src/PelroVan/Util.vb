@@ -24,7 +24,7 @@ Friend Class Util
         End With
     End Function
 
-    Public Shared Sub SetImageNameToItem(ItemList As List(Of PathCodeColorIndexLayer), MetaName As Integer)
+    Public Shared Sub SetImageNameToItem(ItemList As List(Of PathCodeColorIndexLayer), MetaKey As Integer)
         Dim rs As Recordset = SolGlobal.gMetaLayerRS
         Dim Confirm As Boolean
         Dim msgResult As MsgBoxResult
@@ -37,7 +37,7 @@ Friend Class Util
                         .AddNew()
                         rs.Fields("경로명").Value = vItem.Path
                         rs.Fields("자재코드").Value = vItem.Code
-                        rs.Fields("파일명").Value = MetaName
+                        rs.Fields("파일명").Value = MetaKey
                         rs.Fields("소스갯수").Value = 0
                         rs.Fields("소스파일").Value = Nothing
                         rs.Fields("수동").Value = ""
@@ -53,7 +53,7 @@ Friend Class Util
                             .AddNew()
                             rs.Fields("경로명").Value = vItem.Path
                             rs.Fields("자재코드").Value = vItem.Code
-                            rs.Fields("파일명").Value = MetaName
+                            rs.Fields("파일명").Value = MetaKey
                             rs.Fields("소스갯수").Value = 0
                             rs.Fields("소스파일").Value = Nothing
                             rs.Fields("수동").Value = ""
@@ -65,7 +65,7 @@ Friend Class Util
                     End Try
                     Continue For
                 Else
-                    If Not MetaName.Equals(rs.Fields("파일명").Value) Then
+                    If Not MetaKey.Equals(rs.Fields("파일명").Value) Then
                         ' The first duplicate's answer is reused for every later duplicate in the
                         ' list.
                         If Not Confirm Then
@@ -88,7 +88,7 @@ Friend Class Util
                                 ' Overwriting clears the sources, formula, manual text, quantity
                                 ' and environment drawn for the earlier file.
                                 .Edit
-                                rs.Fields("파일명").Value = MetaName
+                                rs.Fields("파일명").Value = MetaKey
                                 rs.Fields("소스갯수").Value = 0
                                 rs.Fields("소스파일").Value = Nothing
                                 rs.Fields("수동").Value = ""

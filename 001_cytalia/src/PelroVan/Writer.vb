@@ -107,31 +107,31 @@ Namespace PelroVan
 
             For Each Sel As SelectedObject In Sels
                 ProgressMeter.MeterProgress()
-                Dim MyType As Entity = DirectCast(_Trans.GetObject(Sel.ObjectId, OpenMode.ForRead), Entity)
+                Dim Entity As Entity = DirectCast(_Trans.GetObject(Sel.ObjectId, OpenMode.ForRead), Entity)
                 ' Select Case True runs the first branch whose TypeOf test matches.
                 Select Case True
-                    Case TypeOf MyType Is Polyline
-                        Dim Pline As Polyline = DirectCast(MyType, Polyline)
+                    Case TypeOf Entity Is Polyline
+                        Dim Pline As Polyline = DirectCast(Entity, Polyline)
                         If WritePolyline(TotalBytes, Pline) Then
                             Count += 1
                         End If
-                    Case TypeOf MyType Is Line
-                        Dim Line As Line = DirectCast(MyType, Line)
+                    Case TypeOf Entity Is Line
+                        Dim Line As Line = DirectCast(Entity, Line)
                         If WriteLine(TotalBytes, Line) Then
                             Count += 1
                         End If
-                    Case TypeOf MyType Is Arc
-                        Dim Arc As Arc = DirectCast(MyType, Arc)
+                    Case TypeOf Entity Is Arc
+                        Dim Arc As Arc = DirectCast(Entity, Arc)
                         If WriteArc(TotalBytes, Arc) Then
                             Count += 1
                         End If
-                    Case TypeOf MyType Is Circle
-                        Dim Circle As Circle = DirectCast(MyType, Circle)
+                    Case TypeOf Entity Is Circle
+                        Dim Circle As Circle = DirectCast(Entity, Circle)
                         If WriteCircle(TotalBytes, Circle) Then
                             Count += 1
                         End If
-                    Case TypeOf MyType Is BlockReference
-                        Dim BlockRef As BlockReference = DirectCast(MyType, BlockReference)
+                    Case TypeOf Entity Is BlockReference
+                        Dim BlockRef As BlockReference = DirectCast(Entity, BlockReference)
                         If WriteBlock(TotalBytes, BlockRef) Then
                             ' Collects the definition after the reference record is written.
                             ' AddBlock also walks the block's contents so that their layers and
@@ -139,13 +139,13 @@ Namespace PelroVan
                             AddBlock(BlockRef.BlockTableRecord, BlockRef.Name)
                             Count += 1
                         End If
-                    Case TypeOf MyType Is DBText
-                        Dim Text As DBText = DirectCast(MyType, DBText)
+                    Case TypeOf Entity Is DBText
+                        Dim Text As DBText = DirectCast(Entity, DBText)
                         If WriteDBText(TotalBytes, Text, Trans) Then
                             Count += 1
                         End If
-                    Case TypeOf MyType Is MText
-                        Dim Text As MText = DirectCast(MyType, MText)
+                    Case TypeOf Entity Is MText
+                        Dim Text As MText = DirectCast(Entity, MText)
                         If WriteMText(TotalBytes, Text) Then
                             Count += 1
                         End If

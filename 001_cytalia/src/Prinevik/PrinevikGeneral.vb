@@ -212,12 +212,12 @@ Friend Module PrinevikGeneral
         ' the scale at the first call.
         If gImageList.Images.Count > 0 Then Exit Sub
 
-        Dim TreeImapeSizeScale As ColorDepth = ColorDepth.Depth16Bit
+        Dim ImageColorDepth As ColorDepth = ColorDepth.Depth16Bit
         Dim SizeW As Integer = Dpi.ConvertDpi(16)
         Dim size As New System.Drawing.Size(SizeW, SizeW)
 
         gImageList.ImageSize = size
-        gImageList.ColorDepth = TreeImapeSizeScale
+        gImageList.ColorDepth = ImageColorDepth
 
         gImageList.Images.Add("file", My.Resources.file)
         gImageList.Images.Add("fold", My.Resources.fold)
@@ -266,7 +266,7 @@ Friend Module PrinevikGeneral
         gImageList.Images.Add("shortsanname", My.Resources.shortsanname)
         '트리뷰 이미지 리스트
         gTreeviewImageList.ImageSize = size
-        gTreeviewImageList.ColorDepth = TreeImapeSizeScale
+        gTreeviewImageList.ColorDepth = ImageColorDepth
 
         gTreeviewImageList.Images.Add("file", My.Resources.file)
         gTreeviewImageList.Images.Add("fold", My.Resources.fold)
