@@ -499,7 +499,7 @@ Friend Module PrinevikGeneral
         ' double-byte character (Len differs from the byte count) or no "+" at all returns the
         ' input unchanged.
         If sSik.IndexOfAny(FaultChArr) > -1 Then Return sSik
-        If CInt(Len(sSik)) <> gfLenH(sSik) Then Return sSik
+        If Len(sSik) <> gfLenH(sSik) Then Return sSik
         If InStr(sSik, "+") < 1 Then Return sSik
 
         ' Line breaks are removed first so a term split across lines still compares equal.

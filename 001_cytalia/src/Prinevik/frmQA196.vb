@@ -61,7 +61,7 @@ Public Class frmQA196
     mnuAttachLineMoveBlockCenter.CheckOnClick = True
     ' These follow-up options are toggled in place and kept between sessions through
     ' CaseSaveOption and CaseLoadOption.
-    CType(mnuWorkAfterOption, ToolStripDropDownItem).DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {mnuConvertLineToPolyline, mnuJoinPolyline, mnuInsertionPointToCenter, mnuAttachLineMoveBlockCenter})
+    mnuWorkAfterOption.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {mnuConvertLineToPolyline, mnuJoinPolyline, mnuInsertionPointToCenter, mnuAttachLineMoveBlockCenter})
   End Sub
 
 

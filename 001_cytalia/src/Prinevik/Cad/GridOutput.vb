@@ -178,7 +178,7 @@ Namespace Prinevik.Cad
             If IO.File.Exists(TmpPath) = True Then IO.File.Delete(TmpPath)
             ' Written in the same Korean encoding the widths were measured in, so Notepad shows
             ' the columns aligned.
-            With CType(My.Computer.FileSystem.OpenTextFileWriter(TmpPath, False, cytalia.Common.Windows.Text.EncodingKorean()), IO.StreamWriter)
+            With My.Computer.FileSystem.OpenTextFileWriter(TmpPath, False, cytalia.Common.Windows.Text.EncodingKorean())
                 .Write(TextBuilder.ToString()) : .Close()
             End With
             TextBuilder.Length = 0 : TextBuilder = Nothing
