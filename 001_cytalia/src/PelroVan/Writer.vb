@@ -538,8 +538,7 @@ Namespace PelroVan
         End Sub
 
         Private Function GetObjectId(ObjectId As ObjectId) As Int64
-            Dim Result As Int64 = Convert.ToInt64(ObjectId.ToString.Trim(_ObjectIdTrimChar))
-            Return Result
+            Return Convert.ToInt64(ObjectId.ToString.Trim(_ObjectIdTrimChar))
         End Function
 
         ''' <summary>
