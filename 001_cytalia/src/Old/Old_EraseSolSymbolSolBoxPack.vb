@@ -32,7 +32,7 @@ Namespace Old
                     ' not counted.
                     Dim BoxCount As Integer = DeleteSolBoxAndInnerText(Editor, Trans, SolBoxList)
                     Trans.Commit()
-                    Editor.WriteMessage(Chr(10) & FunctionName & " " & "완료!" & " (" & BoxCount.ToString & ")")
+                    Editor.WriteMessage(vbLf & FunctionName & " " & "완료!" & " (" & BoxCount.ToString & ")")
 
                     Return True
                 Catch ex As System.Exception
@@ -141,7 +141,7 @@ Namespace Old
                     ' The helper commits Trans itself, so this routine must not commit it again.
                     Dim TotalCount As Integer = EntitiesForTrasactionOnly(Editor, Trans, SymbolList)
                     If TotalCount < 0 Then Return False
-                    Editor.WriteMessage(Chr(10) & FunctionName & " " & "완료!" & " (" & TotalCount.ToString & " 개)")
+                    Editor.WriteMessage(vbLf & FunctionName & " " & "완료!" & " (" & TotalCount.ToString & " 개)")
 
                     Return True
                 Catch ex As System.Exception
@@ -181,7 +181,7 @@ Namespace Old
                 Return cnt
 
             Catch ex As Exception
-                Editor.WriteMessage(Chr(10) & "Entity 삭제 오류: " + ex.Message)
+                Editor.WriteMessage(vbLf & "Entity 삭제 오류: " + ex.Message)
                 Return -1
             Finally
                 If LogOn Then
@@ -228,7 +228,7 @@ Namespace Old
                     Next
                     Trans.Commit()
                     Common.AutoCad.Erase.ReclaimMemory(Editor, objIds)
-                    Editor.WriteMessage(Chr(10) & FunctionName & " " & "완료!" & " (" & count.ToString & " 개)")
+                    Editor.WriteMessage(vbLf & FunctionName & " " & "완료!" & " (" & count.ToString & " 개)")
 
                     Return True
                 Catch ex As System.Exception
@@ -271,7 +271,7 @@ Namespace Old
                     Next
                     Trans.Commit()
                     Common.AutoCad.Erase.ReclaimMemory(Editor, objIds)
-                    Editor.WriteMessage(Chr(10) & FunctionName & " " & "완료!" & " (" & count.ToString & " 개)")
+                    Editor.WriteMessage(vbLf & FunctionName & " " & "완료!" & " (" & count.ToString & " 개)")
 
                     Return True
                 Catch ex As System.Exception
@@ -300,7 +300,7 @@ Namespace Old
             Values.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Text, LikeText), 4)
             Values.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator, "and>"), 5)
             Dim SelectionOptions As New Autodesk.AutoCAD.EditorInput.PromptSelectionOptions
-            SelectionOptions.MessageForAdding = Chr(10) & "'!솔박스'레이어 문자(크기: " & TextHeight & ") 선택: "
+            SelectionOptions.MessageForAdding = vbLf & "'!솔박스'레이어 문자(크기: " & TextHeight & ") 선택: "
             Dim SelectionFilter As New Autodesk.AutoCAD.EditorInput.SelectionFilter(Values)
 
             Dim PsRet As Autodesk.AutoCAD.EditorInput.PromptSelectionResult
