@@ -405,7 +405,7 @@ Public Class frmQA196
           ChangeCount = 0
           ' Type 0 is Line. Lines are only converted when that option is on; otherwise they fall
           ' through to the plain layer change below.
-          If EntityType = 0 AndAlso ConvertLineToPolyline Then
+          If EntityType = _EntityType.Line AndAlso ConvertLineToPolyline Then
 
             Dim PolylineLayerPerEntityList As New List(Of _LayerPerEntity)
 
@@ -442,7 +442,7 @@ Public Class frmQA196
 
             ' The new key uses the numbered layer, type 1 (Polyline) and its display name, and it
             ' merges with any polyline group already there.
-            LayerPerEntityKey = LayerName & "," & CStr(1) & "," & _EntityTypeName(1)
+            LayerPerEntityKey = LayerName & "," & CStr(_EntityType.Polyline) & "," & _EntityTypeName(_EntityType.Polyline)
 
             If Me._LayerPerEntityListDict.ContainsKey(LayerPerEntityKey) Then
               Me._LayerPerEntityListDict.Item(LayerPerEntityKey).AddRange(PolylineLayerPerEntityList)
