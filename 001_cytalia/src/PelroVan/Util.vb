@@ -343,10 +343,10 @@ Friend Class Util
     End Sub
 
     Public Shared Sub CalcAndSavePerLayerRecord(SolDrawItemList As List(Of SolDrawItem), Layer As SolCadLayer, ColorIndex As Short)
-        Dim CountFunc As Integer, OtherFunc As Integer, VFullName As String = gTmpPath & gDirSep & "Source.dat"
-        Dim sb As New StringBuilder, Unit As LayerValueKindEnum = GetLayerValueKind(Layer.Unit), PoorQty As Decimal, NewQty As Decimal
+        Dim CountFunc As Integer, SourceCount As Integer, VFullName As String = gTmpPath & gDirSep & "Source.dat"
+        Dim sb As New StringBuilder, Unit As LayerValueKindEnum = GetLayerValueKind(Layer.Unit), ManualQty As Decimal, NewQty As Decimal
 
-        ' With an empty list Source.dat is left alone. OtherFunc stays 0, so 소스파일 is cleared
+        ' With an empty list Source.dat is left alone. SourceCount stays 0, so 소스파일 is cleared
         ' rather than filled from an old file.
         If SolDrawItemList.Count > 0 Then
             Dim vStream As System.IO.FileStream = Nothing, BufferList As List(Of Byte) = Nothing
@@ -355,7 +355,7 @@ Friend Class Util
             BufferList.AddRange([Global].EncodingUnicode.GetBytes("2019.02.16"))
             For Each item As SolDrawItem In SolDrawItemList
                 If ColorIndex <= -1 OrElse item.ColorIndex = ColorIndex Then
-                    OtherFunc += 1
+                    SourceCount += 1
                     BufferList.AddRange(item.GetSaveData())
                     Select Case item.Func
                         Case DrawDataFunc.Count
@@ -370,9 +370,9 @@ Friend Class Util
                 End If
             Next
 
-            ' The header is always in the buffer, so OtherFunc decides whether items are written.
+            ' The header is always in the buffer, so SourceCount decides whether items are written.
             ' With no color match, Source.dat is left truncated to zero length.
-            If BufferList.Count > 0 AndAlso OtherFunc > 0 Then
+            If BufferList.Count > 0 AndAlso SourceCount > 0 Then
                 Dim btFile As Byte() = New Byte(BufferList.Count - 1) {}
                 BufferList.CopyTo(btFile)
                 BufferList.Clear()
@@ -410,22 +410,22 @@ Friend Class Util
             ' The layer row for Path and ItemCode must already exist. 수동 is read before Edit and
             ' is added only to Layer.Qty, so 수량 keeps the drawn part alone. For example, a drawn
             ' 5.5 and a 수동 of "2" store 5.5 and give Layer.Qty 7.5.
-            PoorQty = Convert.ToDecimal(SolGlobal.gCalc.Evaluate(Prinevik.PrinevikGeneral.gfRemoveForCalc("" & .Fields("수동").Value)))
+            ManualQty = Convert.ToDecimal(SolGlobal.gCalc.Evaluate(Prinevik.PrinevikGeneral.gfRemoveForCalc("" & .Fields("수동").Value)))
             .Edit()
-            .Fields("소스갯수").Value = OtherFunc
+            .Fields("소스갯수").Value = SourceCount
             .Fields("산식").Value = sb.ToString()
             ' Rounds to QtySanMinerity places with midpoints away from zero, so 2.345 at two
             ' places becomes 2.35.
             NewQty = Common.Util.MathUtil.Round(CDec(SolGlobal.gCalc.Evaluate(Prinevik.PrinevikGeneral.gfRemoveForCalc(sb.ToString()))), QtySanMinerity, MidpointRounding.AwayFromZero)
             .Fields("수량").Value = NewQty
-            If OtherFunc = 0 Then
+            If SourceCount = 0 Then
                 .Fields("소스파일").Value = Nothing
             Else
                 ' Writes into the record being edited, so it must come before Update.
                 Common.Util.SharpZip.WriteDBBinaryField(SolGlobal.gMetaLayerRS, VFullName)
             End If
             .Update()
-            Layer.Qty = NewQty + PoorQty
+            Layer.Qty = NewQty + ManualQty
             Layer.Formula = sb.ToString()
         End With
 

@@ -411,17 +411,17 @@ Public Class frmQA196
 
             For Each LayerPerEntity In _LayerPerEntityList
 
-              Dim linLayer As Line = Trans.GetObject(LayerPerEntity.ObjectId, OpenMode.ForRead)
+              Dim Line As Line = Trans.GetObject(LayerPerEntity.ObjectId, OpenMode.ForRead)
 
               ' The line is moved to the numbered layer before conversion, and ChangeCount counts
               ' only entities whose layer actually changed.
-              If linLayer.Layer <> LayerName Then
-                linLayer.UpgradeOpen()
-                linLayer.Layer = LayerName
+              If Line.Layer <> LayerName Then
+                Line.UpgradeOpen()
+                Line.Layer = LayerName
                 ChangeCount += 1
               End If
 
-              Dim plyPoly As Polyline = AutoCad.Geometry.ConvertToPolyline(linLayer)
+              Dim plyPoly As Polyline = AutoCad.Geometry.ConvertToPolyline(Line)
 
               currentSpace.AppendEntity(plyPoly)
 
@@ -432,7 +432,7 @@ Public Class frmQA196
 
               ' Source lines are only collected here. They are erased in one step after the loop,
               ' inside the same transaction.
-              LineIds.Add(linLayer.ObjectId)
+              LineIds.Add(Line.ObjectId)
 
             Next
 
@@ -476,11 +476,11 @@ Public Class frmQA196
           Else
             For Each LayerPerEntity In _LayerPerEntityList
 
-              Dim enEn As Entity = Trans.GetObject(LayerPerEntity.ObjectId, OpenMode.ForRead)
+              Dim Entity As Entity = Trans.GetObject(LayerPerEntity.ObjectId, OpenMode.ForRead)
 
-              If enEn.Layer <> LayerName Then
-                enEn.UpgradeOpen()
-                enEn.Layer = LayerName
+              If Entity.Layer <> LayerName Then
+                Entity.UpgradeOpen()
+                Entity.Layer = LayerName
                 ChangeCount += 1
               End If
 
