@@ -352,7 +352,7 @@ Friend Class Util
             Dim vStream As System.IO.FileStream = Nothing, BufferList As List(Of Byte) = Nothing
             vStream = New System.IO.FileStream(VFullName, System.IO.FileMode.Create)
             BufferList = New List(Of Byte)()
-            BufferList.AddRange([Global].EncodingUnicode.GetBytes("2019.02.16"))
+            BufferList.AddRange([Global].EncodingUnicode.GetBytes([Global].VersionSolDrawItem_Current))
             For Each item As SolDrawItem In SolDrawItemList
                 If ColorIndex <= -1 OrElse item.ColorIndex = ColorIndex Then
                     SourceCount += 1
