@@ -334,7 +334,7 @@ Public Class Jobs_ReportsTests
         db.Close()
         Windows.Forms.Clipboard.SetText("20001000001" & vbTab & "동선" & vbTab & "1.5SQ" & vbTab & "M" & vbTab & "5" & vbCrLf)
         r.Run("qa59", "*cancel*", "qa417", "0,-500")
-        ' the code sits only in 산목 (a 3-kind row): the command ends in "No current record" without the mend; 5 × 30 = 150
+        ' the code sits only in 산목 (a 3-kind row): the command must not end in "No current record"; 5 × 30 = 150
         Assert.Contains(vbLf & "20001000001|동선|1.5SQ|M|30|150|0|0|0|0|30|150" & vbLf, Table(r, "!임시텍스트"))
     End Sub
 End Class
