@@ -236,7 +236,7 @@ Namespace Autodesk.AutoCAD.EditorInput
                 Case 0 : Return e.GetRXClass().DxfName
                 Case 8 : Return e.Layer
                 Case 6 : Return e.Linetype
-                Case 62 : Return CInt(e.ColorIndex)
+                Case 62 : Return e.ColorIndex
                 Case 2
                     If TypeOf e Is BlockReference Then Return CType(e, BlockReference).Name
                     If TypeOf e Is Hatch Then Return CType(e, Hatch).PatternName
