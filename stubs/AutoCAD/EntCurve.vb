@@ -132,8 +132,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         ''' <summary>Pieces as separate lines and arcs (explode of polylines).</summary>
         Friend Shared Function SegToCurve(s As Seg) As Curve
             If Not s.IsArc Then Return New Line(s.PointAt(0), s.PointAt(1))
-            Dim a As New Arc(New Point3d(s.CX, s.CY, s.Z0), s.R, If(s.Sw > 0, s.A0, s.A0 + s.Sw), If(s.Sw > 0, s.A0 + s.Sw, s.A0))
-            Return a
+            Return New Arc(New Point3d(s.CX, s.CY, s.Z0), s.R, If(s.Sw > 0, s.A0, s.A0 + s.Sw), If(s.Sw > 0, s.A0 + s.Sw, s.A0))
         End Function
     End Class
 
