@@ -124,7 +124,7 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property CenterVertically As Boolean
         Public Property Draft As Boolean
         Public Property BlackAndWhite As Boolean
-        Public Property FirstPageNumber As Integer = -4105
+        Public Property FirstPageNumber As Integer = Constants.xlAutomatic
         Public Property Zoom As Object = 100
         Public Property FitToPagesWide As Object = 1
         Public Property FitToPagesTall As Object = 1
