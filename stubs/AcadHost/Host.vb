@@ -346,7 +346,7 @@ Public Class Host
                 Dim sp = ed.GetPoint(New Autodesk.AutoCAD.EditorInput.PromptPointOptions(vbLf & "Specify second point: ") With {.UseBasePoint = True, .BasePoint = bp.Value})
                 If sp.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then Return True
                 Dim move = Autodesk.AutoCAD.Geometry.Matrix3d.Displacement(sp.Value - bp.Value)
-                Using doc = Document.LockDocument(), tr = Document.Database.TransactionManager.StartTransaction()
+                Using docLock = Document.LockDocument(), tr = Document.Database.TransactionManager.StartTransaction()
                     For Each id In sel.Value.GetObjectIds()
                         Dim e = CType(tr.GetObject(id, OpenMode.ForWrite), Entity)
                         If copy Then
