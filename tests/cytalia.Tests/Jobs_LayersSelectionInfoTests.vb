@@ -253,11 +253,11 @@ Public Class Jobs_LayersSelectionInfoTests
                              "TEXT handle=E4 layer=ABC pos=0,-100 height=2.5 text=c1")
         Dim traces = Function() r.Entities().OfType(Of Line)().Where(Function(l) l.Layer = "!추적선").Count()
         Dim counts As New List(Of Integer)
-        For Each step1 In {({"qa19", "h E3"}), ({"qa43", "all", "-50,-50"}), ({"qa87", "all", "0,-200"}), ({"qa91", "h E1 E3"}),
+        For Each inputs In {({"qa19", "h E3"}), ({"qa43", "all", "-50,-50"}), ({"qa87", "all", "0,-200"}), ({"qa91", "h E1 E3"}),
                            ({"qa92", "h F1"}), ({"qa110", "h E4"}), ({":select h D1 D5", "qa266", "0,300"}), ({"qa293", "h D1"}),
                            ({"qa104", "all", "0,-300"}), ({"qa43", "*cancel*"})}
             Dim before = traces()
-            r.Run(step1)
+            r.Run(inputs)
             counts.Add(traces() - before)
         Next
         Assert.Equal({1, 2, 3, 1, 2, 1, 2, 1, 2, 0}, counts)
@@ -289,9 +289,9 @@ Public Class Jobs_LayersSelectionInfoTests
                              "INSERT handle=F1 layer=-Sol-E1 block=VALVE pos=300,0", "INSERT handle=F2 layer=-Sol-E1 block=VALVE pos=400,0",
                              "TEXT handle=E3 layer=!솔부호 pos=300,0 height=2.5 text=E-1", "TEXT handle=E4 layer=!솔부호 pos=400,0 height=2.5 text=T-1")
         Dim shown As New List(Of String)
-        For Each step1 In {({"qa245"}), ({"qa249"}), ({"qa240"}), ({"qa247"}), ({"qa257"}), ({"qa254"}),
+        For Each inputs In {({"qa245"}), ({"qa249"}), ({"qa240"}), ({"qa247"}), ({"qa257"}), ({"qa254"}),
                            ({"qa239", "c -10,290 60,360"}), ({":select h A1", "qa239"})}
-            r.Run(step1)
+            r.Run(inputs)
             shown.Add(Visible(r))
         Next
         Assert.Equal({"A1 B1 C1 B3", "A3 B2", "D1 E1", "D3 E2", "F1 E3", "F1 F2 E3 E4", "D3 E2", "A1 B1 C1 B3"}, shown)
