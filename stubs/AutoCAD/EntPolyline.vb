@@ -196,7 +196,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return New CircularArc3d(s.PointAt(0), s.PointAt(0.5), s.PointAt(1))
         End Function
 
-        ''' <summary>Whether pt lies on piece index (param receives its parameter).</summary>
+        ''' <summary>Whether pt lies on piece index.</summary>
         Public Function OnSegmentAt(index As Integer, pt2d As Point2d, value As Double) As Boolean
             Check(index)
             If index >= Pieces() Then Return False

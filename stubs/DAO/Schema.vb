@@ -343,7 +343,6 @@ Namespace Microsoft.Office.Interop.Access.Dao
             End If
         End Sub
 
-        ' The value a new record starts with (DefaultValue evaluated as a constant).
         ' What SQLite itself puts in the column when an INSERT leaves it out.
         Friend Function NativeDefault() As Object
             Dim r = Db.Conn.Rows("SELECT dflt_value FROM pragma_table_info(@p0) WHERE name=@p1", TableName, _name)
@@ -357,6 +356,7 @@ Namespace Microsoft.Office.Interop.Access.Dao
             End Try
         End Function
 
+        ' The value a new record starts with (DefaultValue evaluated as a constant).
         Friend Function NewValue() As Object
             Dim d As Object = DefaultValue
             If d Is Nothing OrElse CStr(d).Length = 0 Then Return DBNull.Value
