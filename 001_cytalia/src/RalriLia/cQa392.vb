@@ -45,7 +45,7 @@ Public Class cQa392
                     ' restarts at the first-point prompt. Nothing has been written yet, so leaving
                     ' the Using without Commit loses nothing.
                     If rstDict.Count > 2 Then
-                        oEditor.WriteMessage(Chr(10) & CommandText & " - " & rstDict.Count & "점이 검출 되었습니다. 두 점 만 가능합니다")
+                        oEditor.WriteMessage(vbLf & CommandText & " - " & rstDict.Count & "점이 검출 되었습니다. 두 점 만 가능합니다")
                         Continue While
                     End If
 
@@ -66,7 +66,7 @@ Public Class cQa392
                         ' the first area and is used for the new polyline.
                         layerName = SetPointDict(oTrans, ssSelectMatch2, rstDict, oInfo2)
                         If rstDict.Count <> 2 Then
-                            oEditor.WriteMessage(Chr(10) & CommandText & " - " & rstDict.Count & "점이 검출 되었습니다. 두 점 만 가능합니다")
+                            oEditor.WriteMessage(vbLf & CommandText & " - " & rstDict.Count & "점이 검출 되었습니다. 두 점 만 가능합니다")
                             Continue While
                         End If
                         ' Entities from the second area are added for joining only after the

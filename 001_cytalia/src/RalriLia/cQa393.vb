@@ -40,7 +40,7 @@ Public Class cQa393
                 ' Commit runs only after every polyline is checked. An exception skips it, so
                 ' Dispose in Finally discards every closing made in this run.
                 oTrans.Commit()
-                oEditor.WriteMessage(Chr(10) & CommandText & " 완료! (" & cnt & " 개)")
+                oEditor.WriteMessage(vbLf & CommandText & " 완료! (" & cnt & " 개)")
             Catch ex As Exception
                 AutoCad.Editor.WriteMessageError(oEditor, CommandText, ex)
             Finally

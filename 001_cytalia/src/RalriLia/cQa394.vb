@@ -46,7 +46,7 @@ Public Class cQa394
 
                 ' An exception skips Commit, so none of this run's changes are kept.
                 oTrans.Commit()
-                oEditor.WriteMessage(Chr(10) & CommandText & " 완료! (" & cnt & " 개)")
+                oEditor.WriteMessage(vbLf & CommandText & " 완료! (" & cnt & " 개)")
             Catch ex As Exception
                 AutoCad.Editor.WriteMessageError(oEditor, CommandText, ex)
             Finally

@@ -26,7 +26,7 @@ Public Class cQa396
                 ' When there are no slabs, this reports it and leaves; Finally disposes the
                 ' uncommitted transaction.
                 If oSlabList Is Nothing OrElse oSlabList.Count = 0 Then
-                    oEditor.WriteMessage(Chr(10) & CommandText & " 산출 내용이 없습니다")
+                    oEditor.WriteMessage(vbLf & CommandText & " 산출 내용이 없습니다")
                     Exit Sub
                 End If
 

@@ -75,7 +75,7 @@ Public Class cQa398
         lstType.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Operator, "or>"))
 
         Dim oOption As New Autodesk.AutoCAD.EditorInput.PromptSelectionOptions
-        oOption.MessageForAdding = Chr(10) & "벽체, 창호 문자와 -####' 선, 폴리선 선택: "
+        oOption.MessageForAdding = vbLf & "벽체, 창호 문자와 -####' 선, 폴리선 선택: "
         Dim oFilter As New Autodesk.AutoCAD.EditorInput.SelectionFilter(lstType.ToArray)
         Dim oPromptSelectionResult As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = Editor.GetSelection(oOption, oFilter)
         If oPromptSelectionResult.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then

@@ -20,7 +20,7 @@ Public Class cQa460
             Dim msg As String = "솔타입 문자 객체 테두리 폴리선 선택"
 
             Dim opt As New PromptEntityOptions("" & ControlChars.Lf & "" & msg)
-            opt.SetRejectMessage(Chr(10) & msg)
+            opt.SetRejectMessage(vbLf & msg)
             ' Exact match: only Polyline entities are accepted. Other picks show the reject
             ' message.
             opt.AddAllowedClass(GetType(Polyline), True)
