@@ -320,7 +320,7 @@ NEXT_OBJECT:
 			' where Dispose ends the transaction without committing.
 			Trans.Commit()
 			' Counts are reported in the order pillar, girder, slab, wall.
-			Editor.WriteMessage(ChrW(10) & CmdName & " 완료! (" & PillarPretyCount.ToString & "," & GirderPretyCount.ToString & "," & SlabPretyCount.ToString & "," & WallPretyCount.ToString & " 개)")
+			Editor.WriteMessage(vbLf & CmdName & " 완료! (" & PillarPretyCount.ToString & "," & GirderPretyCount.ToString & "," & SlabPretyCount.ToString & "," & WallPretyCount.ToString & " 개)")
 		Catch ex As Exception
 			Admin.AutoCad.Editor.WriteMessageError(Editor, CmdName, ex)
 		Finally
