@@ -364,7 +364,7 @@ Namespace RalriLia
 
                 Dim LayerSolPropText As _LayerSolPropText
                 Dim Value = Sol.SolGlobal.gCalc.Evaluate(_tt.GetValue("VALUE"))
-                Dim Multiply = CDbl(Math.Round(Value, DecPoint, MidpointRounding.AwayFromZero))
+                Dim Multiply = Math.Round(Value, DecPoint, MidpointRounding.AwayFromZero)
                 Dim PropertyText As String
                 ' A VALUE that rounds to 0 means no multiplier. The formula is just the segment
                 ' sum, not a product that would give zero.

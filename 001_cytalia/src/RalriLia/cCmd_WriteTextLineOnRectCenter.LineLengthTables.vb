@@ -365,7 +365,7 @@ Namespace RalriLia
             For Each lLine In LineList
                 Dim 길이배열() As Decimal = lLine.GetSegmentPerLengthArray(DecPoint)
                 Dim Length As String = If(길이배열.Length = 1, 길이배열(0).ToString, String.Join("+", 길이배열))
-                Dim 수량 As Double = CDbl(Math.Round(gCalc.Evaluate(lLine.GetValue("VALUE")), DecPoint, MidpointRounding.AwayFromZero))
+                Dim 수량 As Double = Math.Round(gCalc.Evaluate(lLine.GetValue("VALUE")), DecPoint, MidpointRounding.AwayFromZero)
 
                 Dim LineFormula As String
                 ' A VALUE that rounds to 0 is treated as "no multiplier", so the row shows the

@@ -314,7 +314,7 @@ Namespace RalriLia
         ''' </summary>
         Private Sub AddLengthDict(ByVal LengthDict As Dictionary(Of Decimal, Integer), ByVal Lengths As Decimal(), ByVal DecimalPoint As Integer)
             For Each t As Decimal In Lengths
-                Dim nt As Decimal = CType(Math.Round(t, DecimalPoint, MidpointRounding.AwayFromZero), Decimal)
+                Dim nt As Decimal = Math.Round(t, DecimalPoint, MidpointRounding.AwayFromZero)
                 If nt = 0 Then Continue For
                 If LengthDict.ContainsKey(nt) = True Then
                     LengthDict(nt) += 1
@@ -402,7 +402,7 @@ Namespace RalriLia
                 If ln.IsThereWindowText = True Then
                     ValueText &= ln.GetFullWindowText
                 End If
-                Dim WinAddToInt As Double = CDbl(Math.Round(gCalc.Evaluate(ln.GetValue("VALUE")), DecPoint, MidpointRounding.AwayFromZero))
+                Dim WinAddToInt As Double = Math.Round(gCalc.Evaluate(ln.GetValue("VALUE")), DecPoint, MidpointRounding.AwayFromZero)
 
                 Dim CalcText As String
                 ' A VALUE that evaluates to 0 leaves the formula unmultiplied. Any other value

@@ -152,7 +152,7 @@ Public Class cQa298 : Inherits MelteLorCommand
                     Dim Writer As New TextWriter(Trans, BlockRecord, TextHeight, TextStyleId)
                     '각 열의 X 위치
                     Dim lstXPos As Double() = New Double() {X1, X2, X3, X4, X5, X6}
-                    Dim maxIndex As Integer = CInt(lstXPos.Length - 1)
+                    Dim maxIndex As Integer = lstXPos.Length - 1
                     ' The header baseline is one text height below the insertion point. Each row
                     ' then steps down two heights, so with height 200 and Y 0 the rows fall at
                     ' -200, -600 and -1000.

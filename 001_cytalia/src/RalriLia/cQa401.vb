@@ -328,7 +328,7 @@ Public Class cQa401
         BlockRecord.AppendEntity(oDBText)
         Trans.AddNewlyCreatedDBObject(oDBText, True)
 
-        Dim rSum As Decimal = CDec(Math.Round(Sum, 3, MidpointRounding.AwayFromZero))
+        Dim rSum As Decimal = Math.Round(Sum, 3, MidpointRounding.AwayFromZero)
 
         oDBText = New DBText
         oDBText.TextString = CStr(rSum)

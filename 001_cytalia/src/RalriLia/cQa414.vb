@@ -472,7 +472,7 @@ Public Class cQa414
                     ' The dictionary holds 1-based box rows, so subtract one when adding StartRow.
                     ' Layer number 3 on box row index 1 is stored as 2, and with StartRow 10 the
                     ' reference becomes the Size-column cell of row 11.
-                    Dim TargetRow = CInt(DuplicateCheckDictionary(ContainsNumber)) + StartRow - 1
+                    Dim TargetRow = DuplicateCheckDictionary(ContainsNumber) + StartRow - 1
                     Dim Target = _PatternText & _ParenthesesLeft & ContainsNumber & _ParenthesesRight
                     Dim T1 = FormulaColumn & CStr(TargetRow)
                     If Formula.Contains(Target) Then

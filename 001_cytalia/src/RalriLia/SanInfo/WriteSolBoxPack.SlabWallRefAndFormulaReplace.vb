@@ -372,12 +372,12 @@ Namespace RalriLia.SanInfo
 			If IsNumeric(iCriterion(0)) Then
 				iFirst = CDbl(iCriterion(0))
 			Else
-				iFirst = CDbl(gCalc.Evaluate(gfReplaceFormula(iCriterion(0), sVarHash)))
+				iFirst = gCalc.Evaluate(gfReplaceFormula(iCriterion(0), sVarHash))
 			End If
 			If IsNumeric(iCriterion(2)) Then
 				iSecond = CDbl(iCriterion(2))
 			Else
-				iSecond = CDbl(gCalc.Evaluate(gfReplaceFormula(iCriterion(2), sVarHash)))
+				iSecond = gCalc.Evaluate(gfReplaceFormula(iCriterion(2), sVarHash))
 			End If
 
 			Dim iCriteriaYes As Boolean
@@ -404,13 +404,13 @@ Namespace RalriLia.SanInfo
 				If IsNumeric(sCriteria(1)) Then
 					iValue = CDbl(sCriteria(1))
 				Else
-					iValue = CDbl(gCalc.Evaluate(gfReplaceFormula(sCriteria(1), sVarHash)))
+					iValue = gCalc.Evaluate(gfReplaceFormula(sCriteria(1), sVarHash))
 				End If
 			Else
 				If IsNumeric(sCriteria(2)) Then
 					iValue = CDbl(sCriteria(2))
 				Else
-					iValue = CDbl(gCalc.Evaluate(gfReplaceFormula(sCriteria(2), sVarHash)))
+					iValue = gCalc.Evaluate(gfReplaceFormula(sCriteria(2), sVarHash))
 				End If
 			End If
 			Return iValue
