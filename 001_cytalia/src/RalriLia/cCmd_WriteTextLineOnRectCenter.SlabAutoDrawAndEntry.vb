@@ -416,8 +416,7 @@ Namespace RalriLia
                                 LengthOrArea = 0
                                 Try
                                     Dim bE = Common.AutoCad.Geometry.GeometryExtentsBestFit(BR)
-                                    Dim mc = Common.AutoCad.Geometry.GetCenter2d(bE.MinPoint, bE.MaxPoint)
-                                    CenterPosition = mc
+                                    CenterPosition = Common.AutoCad.Geometry.GetCenter2d(bE.MinPoint, bE.MaxPoint)
                                 Catch
                                     ' If the extents cannot be computed, the error is swallowed
                                     ' and this entity gets no label at all.
@@ -429,8 +428,7 @@ Namespace RalriLia
                                 LengthOrArea = 0
                                 Try
                                     Dim bE = _Hatch.GeometricExtents
-                                    Dim mc = Common.AutoCad.Geometry.GetCenter2d(bE.MinPoint, _Hatch.GeometricExtents.MaxPoint)
-                                    CenterPosition = mc
+                                    CenterPosition = Common.AutoCad.Geometry.GetCenter2d(bE.MinPoint, _Hatch.GeometricExtents.MaxPoint)
                                 Catch
                                     Continue For
                                 End Try

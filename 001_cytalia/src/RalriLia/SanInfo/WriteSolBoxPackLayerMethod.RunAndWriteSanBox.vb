@@ -703,8 +703,7 @@ Namespace RalriLia.SanInfo
                     Dim lKey As Integer = CInt(_ListRS.Fields("키").Value)
                     SetAddMaster(Sym, lKey)
 
-                    Dim t1 As New _PipeText(Symbol)
-                    item = t1
+                    item = New _PipeText(Symbol)
                 Else
                     Dim eSys As String
                     If _IsMachine Then
@@ -1039,8 +1038,7 @@ Namespace RalriLia.SanInfo
                         End If
                         ' Example: label "L0123", entry "E1" and expression "2.5*3" give
                         ' "<L0123>E1[2.5*3]". With IsPart set, the prefix becomes "<L0123^part>".
-                        Dim t1 As String = "<" & t & ">" & cFormula.Entry & "[" & r2 & "]"
-                        cFormula.FormulaValue = t1
+                        cFormula.FormulaValue = "<" & t & ">" & cFormula.Entry & "[" & r2 & "]"
                         ' The Double result is rounded to SanBlock_DecPoint places away from zero
                         ' and stored as text.
                         cFormula.FormulaCalcValue = Math.Round(Sol.SolGlobal.gCalc.Evaluate(r2), _SanBlockQtyDecPoint, MidpointRounding.AwayFromZero)
