@@ -474,10 +474,10 @@ Public Class cQa414
                     ' reference becomes the Size-column cell of row 11.
                     Dim TargetRow = DuplicateCheckDictionary(ContainsNumber) + StartRow - 1
                     Dim Target = _PatternText & _ParenthesesLeft & ContainsNumber & _ParenthesesRight
-                    Dim T1 = FormulaColumn & CStr(TargetRow)
+                    Dim TargetCell = FormulaColumn & CStr(TargetRow)
                     If Formula.Contains(Target) Then
                         ReplaceYN = True
-                        Formula = Formula.Replace(Target, T1)
+                        Formula = Formula.Replace(Target, TargetCell)
                     End If
                 End If
             Next

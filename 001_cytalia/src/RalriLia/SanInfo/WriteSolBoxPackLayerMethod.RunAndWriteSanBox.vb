@@ -426,18 +426,18 @@ Namespace RalriLia.SanInfo
         ''' empty.
         ''' </summary>
         Private Function GetSanCode(Entry As String) As String
-            Dim k1 As String = Entry & "|" & 255.ToString
-            If _SanCodeDictionary.ContainsKey(k1) Then
-                Return _SanCodeDictionary.Item(k1)
+            Dim CacheKey As String = Entry & "|" & 255.ToString
+            If _SanCodeDictionary.ContainsKey(CacheKey) Then
+                Return _SanCodeDictionary.Item(CacheKey)
             End If
 
             _SanDicRS.Seek("=", Entry, 255)
             If _SanDicRS.NoMatch Then Return ""
 
             ' Prefixing "" turns a Null field into an empty string.
-            Dim V1 As String = "" & _SanDicRS.Fields("자재코드").Value
-            _SanCodeDictionary.Add(k1, V1)
-            Return V1
+            Dim SanCode As String = "" & _SanDicRS.Fields("자재코드").Value
+            _SanCodeDictionary.Add(CacheKey, SanCode)
+            Return SanCode
         End Function
 
         ''' <summary>
