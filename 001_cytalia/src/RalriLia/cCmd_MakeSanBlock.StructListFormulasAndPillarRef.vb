@@ -129,46 +129,46 @@ Namespace RalriLia
 				Return output
 			End Function
 			Private Sub SetSlabSet(ByRef sPolyline As Polyline, ByRef sPolylineVar As _ADDVARTEMPSTRU)
-				sPolylineVar.Area = Math.Round(CDbl(sPolyline.Area / Common.AutoCad.Unit.Area), 3, MidpointRounding.AwayFromZero).ToString
-				sPolylineVar.Length = Math.Round(CDbl(sPolyline.Length / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero).ToString
-				sPolylineVar.Thickness = Math.Round(CDbl(sPolyline.Thickness / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero).ToString
+				sPolylineVar.Area = Math.Round(sPolyline.Area / Common.AutoCad.Unit.Area, 3, MidpointRounding.AwayFromZero).ToString
+				sPolylineVar.Length = Math.Round(sPolyline.Length / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero).ToString
+				sPolylineVar.Thickness = Math.Round(sPolyline.Thickness / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero).ToString
 				Dim minPoint As Point3d = sPolyline.GeometricExtents.MinPoint
 				Dim maxPoint As Point3d = sPolyline.GeometricExtents.MaxPoint
 				' Extents are converted with the length unit and rounded to 3 decimals away from
 				' zero. For example, 1234.5 drawing units at 1000 per unit gives 1.235 after
 				' rounding (1.2345 exactly).
-				Dim t1 As Double = Math.Round(CDbl((maxPoint.X - minPoint.X) / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero)
-				Dim t2 As Double = Math.Round(CDbl((maxPoint.Y - minPoint.Y) / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero)
+				Dim t1 As Double = Math.Round((maxPoint.X - minPoint.X) / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
+				Dim t2 As Double = Math.Round((maxPoint.Y - minPoint.Y) / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
 				sPolylineVar.MaxLength = Math.Max(t1, t2)
 				' MinLength is derived from the area, not measured. For example, area 12 with
 				' extents 4 x 3 gives MaxLength 4 and MinLength 12 / 4 = 3.
 				sPolylineVar.MinLength = Math.Round(sPolylineVar.Area / sPolylineVar.MaxLength, 3, MidpointRounding.AwayFromZero)
 				' Width is always the X extent and Height the Y extent, whichever one is larger.
-				sPolylineVar.Width = Math.Round((CDbl(maxPoint.X - minPoint.X) / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero)
-				sPolylineVar.Height = Math.Round((CDbl(maxPoint.Y - minPoint.Y) / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero)
+				sPolylineVar.Width = Math.Round(((maxPoint.X - minPoint.X) / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero)
+				sPolylineVar.Height = Math.Round(((maxPoint.Y - minPoint.Y) / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero)
 			End Sub
 			Private Sub SetBoxAndLineSet(ByRef sPolyline As Polyline, ByRef sPolylineVar As _ADDVARTEMPSTRU, sIsAdd As Boolean)
 				' In add mode each polyline's value is rounded before it is summed. The total is
 				' therefore a sum of rounded parts, not a rounded sum.
 				If sIsAdd Then
 					If sPolyline.Closed Then
-						sPolylineVar.Area += Math.Round(CDbl(sPolyline.Area / Common.AutoCad.Unit.Area), 3, MidpointRounding.AwayFromZero)
-						sPolylineVar.Length += Math.Round(CDbl(sPolyline.Length / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero)
-						sPolylineVar.Thickness += Math.Round(CDbl(sPolyline.Thickness / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero)
+						sPolylineVar.Area += Math.Round(sPolyline.Area / Common.AutoCad.Unit.Area, 3, MidpointRounding.AwayFromZero)
+						sPolylineVar.Length += Math.Round(sPolyline.Length / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
+						sPolylineVar.Thickness += Math.Round(sPolyline.Thickness / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
 					Else
-						sPolylineVar.Length += Math.Round(CDbl(sPolyline.Length / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero)
-						sPolylineVar.Thickness += Math.Round(CDbl(sPolyline.Thickness / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero)
-						sPolylineVar.ConstantWidth += Math.Round(CDbl(sPolyline.ConstantWidth / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero)
+						sPolylineVar.Length += Math.Round(sPolyline.Length / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
+						sPolylineVar.Thickness += Math.Round(sPolyline.Thickness / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
+						sPolylineVar.ConstantWidth += Math.Round(sPolyline.ConstantWidth / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
 					End If
 				Else
 					If sPolyline.Closed Then
-						sPolylineVar.Area = Math.Round(CDbl(sPolyline.Area / Common.AutoCad.Unit.Area), 3, MidpointRounding.AwayFromZero).ToString
-						sPolylineVar.Length = Math.Round(CDbl(sPolyline.Length / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero).ToString
-						sPolylineVar.Thickness = Math.Round(CDbl(sPolyline.Thickness / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero).ToString
+						sPolylineVar.Area = Math.Round(sPolyline.Area / Common.AutoCad.Unit.Area, 3, MidpointRounding.AwayFromZero).ToString
+						sPolylineVar.Length = Math.Round(sPolyline.Length / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero).ToString
+						sPolylineVar.Thickness = Math.Round(sPolyline.Thickness / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero).ToString
 					Else
-						sPolylineVar.Length = Math.Round(CDbl(sPolyline.Length / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero).ToString
-						sPolylineVar.Thickness = Math.Round(CDbl(sPolyline.Thickness / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero).ToString
-						sPolylineVar.ConstantWidth = Math.Round(CDbl(sPolyline.ConstantWidth / Common.AutoCad.Unit.Length), 3, MidpointRounding.AwayFromZero).ToString
+						sPolylineVar.Length = Math.Round(sPolyline.Length / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero).ToString
+						sPolylineVar.Thickness = Math.Round(sPolyline.Thickness / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero).ToString
+						sPolylineVar.ConstantWidth = Math.Round(sPolyline.ConstantWidth / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero).ToString
 					End If
 				End If
 			End Sub

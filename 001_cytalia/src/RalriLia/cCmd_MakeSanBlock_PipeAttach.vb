@@ -299,7 +299,7 @@ Class cCmd_MakeSanBlock_PipeAttach
                     BlockHeight = _NordaToTextHeight + Symbol.WidthFormulaName + Symbol.WidthFormulaString + Symbol.WidthFormulaValue
                     BlockWidth = InsertT
                     cloneLine = New Autodesk.AutoCAD.DatabaseServices.Polyline
-                    With CType(cloneLine, Autodesk.AutoCAD.DatabaseServices.Polyline)
+                    With cloneLine
                         .SetDatabaseDefaults()
                         ' AddVertexAt(0, ...) pushes each vertex to the front, so the order is
                         ' reversed. The shape is unchanged because the polyline is closed.
