@@ -922,8 +922,8 @@ Friend Class cCmd_MakeSanBlock_SimpleOld
                         ' The material code was already looked up with the full multi-line entry.
                         ' Only the first line of the entry is kept for display and for the later
                         ' color lookups.
-                        If sEntry.Length > 0 AndAlso sEntry.Contains(Chr(13) & Chr(10)) = True Then
-                            sEntry = sEntry.Split(Chr(13) & Chr(10))(0)
+                        If sEntry.Length > 0 AndAlso sEntry.Contains(vbCrLf) = True Then
+                            sEntry = sEntry.Split(vbCrLf)(0)
                         End If
                         FormulaItem.Entry = sEntry
                         Dim sPart As String = "" & .Fields.Item("부위").Value
