@@ -207,7 +207,7 @@ Namespace RalriLia
 
                 ' 256 makes the boundary ByLayer in the basic table; color groups pass their own
                 ' color index instead.
-                WriteTexts(ItemTextList, TextStyleRecordId, ColorIndex:=256)
+                WriteTexts(ItemTextList, TextStyleRecordId, ColorIndex:=gCAD_COLOR_BYLAYER)
 
                 _Trans.Commit()
 
@@ -404,7 +404,7 @@ Namespace RalriLia
                     FirstItem = False
                     ColorIndexValue = 2
                 Else
-                    ColorIndexValue = 256
+                    ColorIndexValue = gCAD_COLOR_BYLAYER
                 End If
 
                 Dim TextObj As DBText

@@ -117,7 +117,7 @@ Namespace RalriLia
 
 					Dim LayerName As String = "!솔규격"
 					' ACI 256 is ByLayer, so the text takes its colour from the layer.
-					Dim Color_ As Integer = 256
+					Dim Color_ As Integer = gCAD_COLOR_BYLAYER
 					Dim BlockTableRecord As BlockTableRecord = Trans.GetObject(CadDB.CurrentSpaceId, OpenMode.ForWrite)
 					Dim LayerTable As LayerTable = Trans.GetObject(CadDB.LayerTableId, OpenMode.ForWrite)
 					Dim ObjectId_TextStyle As ObjectId
