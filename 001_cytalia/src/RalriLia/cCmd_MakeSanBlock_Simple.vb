@@ -1542,21 +1542,21 @@ Class cCmd_MakeSanBlock_Simple
 
                 ' Column widths track the longest text in each column over the rows kept, measured
                 ' by gfLenH.
-                Dim MTextX As Integer = Prinevik.PrinevikGeneral.gfLenH(Formula.Part)
-                Dim MTextY As Integer = Prinevik.PrinevikGeneral.gfLenH(Formula.Name)
-                Dim MTextZ As Integer = Prinevik.PrinevikGeneral.gfLenH(Formula.FormulaValue)
-                Dim MTextZZ As Integer = Prinevik.PrinevikGeneral.gfLenH(Formula.FormulaCalcValue)
-                If MTextX > PartLen Then
-                    PartLen = MTextX
+                Dim lenSanPart As Integer = Prinevik.PrinevikGeneral.gfLenH(Formula.Part)
+                Dim lenSanName As Integer = Prinevik.PrinevikGeneral.gfLenH(Formula.Name)
+                Dim lenSanFormulaValue As Integer = Prinevik.PrinevikGeneral.gfLenH(Formula.FormulaValue)
+                Dim lenSanFormulaCalcValue As Integer = Prinevik.PrinevikGeneral.gfLenH(Formula.FormulaCalcValue)
+                If lenSanPart > PartLen Then
+                    PartLen = lenSanPart
                 End If
-                If MTextY > NameLen Then
-                    NameLen = MTextY
+                If lenSanName > NameLen Then
+                    NameLen = lenSanName
                 End If
-                If MTextZ > FormulaValueLen Then
-                    FormulaValueLen = MTextZ
+                If lenSanFormulaValue > FormulaValueLen Then
+                    FormulaValueLen = lenSanFormulaValue
                 End If
-                If MTextZZ > FormulaCalcValueLen Then
-                    FormulaCalcValueLen = MTextZZ
+                If lenSanFormulaCalcValue > FormulaCalcValueLen Then
+                    FormulaCalcValueLen = lenSanFormulaCalcValue
                 End If
             Next
             ' One margin character is added to each column. Example: a longest name of 12 with a

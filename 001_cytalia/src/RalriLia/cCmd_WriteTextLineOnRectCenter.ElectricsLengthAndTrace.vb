@@ -164,16 +164,16 @@ Partial Class cCmd_WriteTextLineOnRectCenter
 
             '길이 삽입
             '==============================
-            Dim DDText As New DBText
+            Dim LengthText As New DBText
             Dim pt7 As New Point3d(LengthPointX, PointY, InsertPoint.Z)
-            DDText.TextString = C.Length
-            DDText.Layer = "!솔규격"
-            DDText.Height = _TextHeight
-            DDText.ColorIndex = gCAD_COLOR_BYLAYER
-            DDText.Position = pt7
-            DDText.SetTextStyleId(TextStyleId)
-            BTBR.AppendEntity(DDText)
-            Trans.AddNewlyCreatedDBObject(DDText, True)
+            LengthText.TextString = C.Length
+            LengthText.Layer = "!솔규격"
+            LengthText.Height = _TextHeight
+            LengthText.ColorIndex = gCAD_COLOR_BYLAYER
+            LengthText.Position = pt7
+            LengthText.SetTextStyleId(TextStyleId)
+            BTBR.AppendEntity(LengthText)
+            Trans.AddNewlyCreatedDBObject(LengthText, True)
 
             '도면레이어 생성
             '==============================
@@ -181,18 +181,18 @@ Partial Class cCmd_WriteTextLineOnRectCenter
 
             '수식 삽입
             '==============================
-            Dim DDText2 As New DBText
+            Dim FormulaText As New DBText
             Dim pt8 As New Point3d(FormulaPointX, PointY, InsertPoint.Z)
-            DDText2.TextString = C.LengthFormula
-            DDText2.Layer = C.Layer
-            DDText2.Height = _TextHeight
-            DDText2.ColorIndex = gCAD_COLOR_BYLAYER
-            DDText2.Position = pt8
-            DDText2.SetTextStyleId(TextStyleId)
-            BTBR.AppendEntity(DDText2)
-            Trans.AddNewlyCreatedDBObject(DDText2, True)
+            FormulaText.TextString = C.LengthFormula
+            FormulaText.Layer = C.Layer
+            FormulaText.Height = _TextHeight
+            FormulaText.ColorIndex = gCAD_COLOR_BYLAYER
+            FormulaText.Position = pt8
+            FormulaText.SetTextStyleId(TextStyleId)
+            BTBR.AppendEntity(FormulaText)
+            Trans.AddNewlyCreatedDBObject(FormulaText, True)
 
-            Admin.AutoCad.ExtDict.InheritSolProp(Trans, DDText2, C.Entry, C.ExtensionVars)
+            Admin.AutoCad.ExtDict.InheritSolProp(Trans, FormulaText, C.Entry, C.ExtensionVars)
 
             '길이와 집계식을 한줄에 적은 경우도, y 좌표값은 OBJECT의 높이만 사용하면 겹쳐져서 출력된다.
             PointY -= _TextHeight * 2
