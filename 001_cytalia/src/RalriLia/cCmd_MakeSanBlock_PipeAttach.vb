@@ -217,10 +217,10 @@ Class cCmd_MakeSanBlock_PipeAttach
                 Dim InsertS As Double
                 Dim InsertT As Double
                 Dim InsertZ As Double
-                Dim NextLineHeight As Double
+                Dim ColumnX As Double
                 Dim cloneLine As Autodesk.AutoCAD.DatabaseServices.Polyline
-                Dim BlockHeight As Double
                 Dim BlockWidth As Double
+                Dim BlockBottomY As Double
 
                 ' Layout per symbol: rows start one text height below the insertion point and each
                 ' row moves down two heights. With height 10 and Y=100, two rows sit at Y=80 and
@@ -237,31 +237,31 @@ Class cCmd_MakeSanBlock_PipeAttach
                         If IsSanBlockZero AndAlso Formula.FormulaValue = "0" Then
                             Continue For
                         End If
-                        ' NextLineHeight carries the X of the current column. The order is name at
+                        ' ColumnX carries the X of the current column. The order is name at
                         ' X+h, then quantity after WidthFormulaName, then the formula after
                         ' WidthFormulaValue.
-                        NextLineHeight = InsertS
+                        ColumnX = InsertS
                         InsertT -= _NordaToTextHeight
-                        NextLineHeight += _NordaToTextHeight
+                        ColumnX += _NordaToTextHeight
                         If Formula.Name.Length > 0 Then
                             Dim DbText As New Autodesk.AutoCAD.DatabaseServices.DBText
                             DbText.TextString = Formula.Name
                             DbText.Layer = "!솔박스"
                             DbText.Height = _NordaToTextHeight
                             DbText.ColorIndex = 255
-                            DbText.Position = New Autodesk.AutoCAD.Geometry.Point3d(NextLineHeight, InsertT, InsertZ)
+                            DbText.Position = New Autodesk.AutoCAD.Geometry.Point3d(ColumnX, InsertT, InsertZ)
                             cytalia.Common.AutoCad.Version.SetTextStyleId(DbText, NordaToTextStyleId)
                             oBtr.AppendEntity(DbText)
                             _Trans.AddNewlyCreatedDBObject(DbText, True)
                         End If
 
-                        NextLineHeight += Symbol.WidthFormulaName
+                        ColumnX += Symbol.WidthFormulaName
                         If Formula.FormulaValue.Trim.Length > 0 Then
                             Dim dbtext As New Autodesk.AutoCAD.DatabaseServices.DBText
                             dbtext.TextString = Formula.FormulaValue
                             dbtext.Layer = "!솔박스"
                             dbtext.Height = _NordaToTextHeight
-                            dbtext.Position = New Autodesk.AutoCAD.Geometry.Point3d(NextLineHeight, InsertT, InsertZ)
+                            dbtext.Position = New Autodesk.AutoCAD.Geometry.Point3d(ColumnX, InsertT, InsertZ)
                             dbtext.ColorIndex = 2
 
                             cytalia.Common.AutoCad.Version.SetTextStyleId(dbtext, NordaToTextStyleId)
@@ -270,13 +270,13 @@ Class cCmd_MakeSanBlock_PipeAttach
 
                         End If
 
-                        NextLineHeight += Symbol.WidthFormulaValue
+                        ColumnX += Symbol.WidthFormulaValue
                         If Formula.FormulaValue.Trim.Length > 0 Then
                             Dim dbtext As New Autodesk.AutoCAD.DatabaseServices.DBText
                             dbtext.TextString = Formula.FormulaString
                             dbtext.Layer = "-Sol-BIM"
                             dbtext.Height = _NordaToTextHeight
-                            dbtext.Position = New Autodesk.AutoCAD.Geometry.Point3d(NextLineHeight, InsertT, InsertZ)
+                            dbtext.Position = New Autodesk.AutoCAD.Geometry.Point3d(ColumnX, InsertT, InsertZ)
                             dbtext.ColorIndex = 255
 
                             cytalia.Common.AutoCad.Version.SetTextStyleId(dbtext, NordaToTextStyleId)
@@ -293,20 +293,20 @@ Class cCmd_MakeSanBlock_PipeAttach
                         i += 1
                     Next
 
-                    ' BlockHeight is the horizontal extent of the box and BlockWidth is the Y of
+                    ' BlockWidth is the horizontal extent of the box and BlockBottomY is the Y of
                     ' its bottom edge. A symbol whose rows were all skipped still gets a box one
                     ' text height tall.
-                    BlockHeight = _NordaToTextHeight + Symbol.WidthFormulaName + Symbol.WidthFormulaString + Symbol.WidthFormulaValue
-                    BlockWidth = InsertT
+                    BlockWidth = _NordaToTextHeight + Symbol.WidthFormulaName + Symbol.WidthFormulaString + Symbol.WidthFormulaValue
+                    BlockBottomY = InsertT
                     cloneLine = New Autodesk.AutoCAD.DatabaseServices.Polyline
                     With cloneLine
                         .SetDatabaseDefaults()
                         ' AddVertexAt(0, ...) pushes each vertex to the front, so the order is
                         ' reversed. The shape is unchanged because the polyline is closed.
                         .AddVertexAt(0, New Autodesk.AutoCAD.Geometry.Point2d(Symbol.InsertPoint.X, Symbol.InsertPoint.Y), 0, 0, 0)
-                        .AddVertexAt(0, New Autodesk.AutoCAD.Geometry.Point2d(Symbol.InsertPoint.X + BlockHeight, Symbol.InsertPoint.Y), 0, 0, 0)
-                        .AddVertexAt(0, New Autodesk.AutoCAD.Geometry.Point2d(Symbol.InsertPoint.X + BlockHeight, BlockWidth), 0, 0, 0)
-                        .AddVertexAt(0, New Autodesk.AutoCAD.Geometry.Point2d(Symbol.InsertPoint.X, BlockWidth), 0, 0, 0)
+                        .AddVertexAt(0, New Autodesk.AutoCAD.Geometry.Point2d(Symbol.InsertPoint.X + BlockWidth, Symbol.InsertPoint.Y), 0, 0, 0)
+                        .AddVertexAt(0, New Autodesk.AutoCAD.Geometry.Point2d(Symbol.InsertPoint.X + BlockWidth, BlockBottomY), 0, 0, 0)
+                        .AddVertexAt(0, New Autodesk.AutoCAD.Geometry.Point2d(Symbol.InsertPoint.X, BlockBottomY), 0, 0, 0)
                         .Closed = True
                         .Layer = "!솔박스"
                         .ColorIndex = 190
