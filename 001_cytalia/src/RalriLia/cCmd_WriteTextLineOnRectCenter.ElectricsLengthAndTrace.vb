@@ -53,8 +53,8 @@ Partial Class cCmd_WriteTextLineOnRectCenter
         '-----------------------------
         '길이 구하기
         '-----------------------------
-        Dim LengthBoxWidth As Double = TextWidth * 4
-        Dim EntryBoxWidth, LengthTextBoxWidth, LayerBoxWidth As Double
+        Dim LayerBoxWidth As Double = TextWidth * 4
+        Dim LengthBoxWidth, LengthTextBoxWidth, EntryBoxWidth As Double
         '-----
         Dim LengthDataList As New List(Of _LayerLengthText)
         For Each LayerKeyValue In LayerLengthDict
@@ -100,13 +100,13 @@ Partial Class cCmd_WriteTextLineOnRectCenter
         For Each LLD In LengthDataList
             ' The widest total length sets where the formula column starts.
             LengthTextBoxWidth = TextWidth * Prinevik.PrinevikGeneral.gfLenH(LLD.Length)
-            If EntryBoxWidth < LengthTextBoxWidth Then EntryBoxWidth = LengthTextBoxWidth
+            If LengthBoxWidth < LengthTextBoxWidth Then LengthBoxWidth = LengthTextBoxWidth
 
             ' The widest entry sets the width of the first column.
             LengthTextBoxWidth = TextWidth * Prinevik.PrinevikGeneral.gfLenH(LLD.Entry)
-            If LayerBoxWidth < LengthTextBoxWidth Then LayerBoxWidth = LengthTextBoxWidth
+            If EntryBoxWidth < LengthTextBoxWidth Then EntryBoxWidth = LengthTextBoxWidth
         Next
-        If EntryBoxWidth < LengthTextBoxWidth Then EntryBoxWidth = LengthTextBoxWidth
+        If LengthBoxWidth < LengthTextBoxWidth Then LengthBoxWidth = LengthTextBoxWidth
 
         '-----------------------------
         '지금 부터 한 줄에 적는다.
@@ -118,12 +118,12 @@ Partial Class cCmd_WriteTextLineOnRectCenter
         '-----------------------------
         'x, y 좌표 산정
         '-----------------------------
-        Dim LayerPointX As Double = InsertPoint.X
+        Dim EntryPointX As Double = InsertPoint.X
         ' With no entry text at all, the layer number column starts right at the insertion point.
         ' With width w per character, the length column starts 5w after the layer number column.
-        Dim EntryPointX As Double = InsertPoint.X + If(LayerBoxWidth = 0, 0, LayerBoxWidth + TextWidth)
-        Dim LengthPointX As Double = EntryPointX + LengthBoxWidth + TextWidth
-        Dim FormulaPointX As Double = LengthPointX + EntryBoxWidth + TextWidth
+        Dim LayerPointX As Double = InsertPoint.X + If(EntryBoxWidth = 0, 0, EntryBoxWidth + TextWidth)
+        Dim LengthPointX As Double = LayerPointX + LayerBoxWidth + TextWidth
+        Dim FormulaPointX As Double = LengthPointX + LengthBoxWidth + TextWidth
         ' The first baseline is one text height below the insertion point, so the tops of the
         ' first row line up with it.
         Dim PointY As Double = InsertPoint.Y - _TextHeight
@@ -144,7 +144,7 @@ Partial Class cCmd_WriteTextLineOnRectCenter
                 EntryText.Height = _TextHeight
                 ' This colour is fixed; 256 below is ByLayer.
                 EntryText.ColorIndex = 3
-                EntryText.Position = New Point3d(LayerPointX, PointY, InsertPoint.Z)
+                EntryText.Position = New Point3d(EntryPointX, PointY, InsertPoint.Z)
                 EntryText.SetTextStyleId(TextStyleId)
                 BTBR.AppendEntity(EntryText)
                 Trans.AddNewlyCreatedDBObject(EntryText, True)
@@ -152,7 +152,7 @@ Partial Class cCmd_WriteTextLineOnRectCenter
             '레이어넘버 삽입
             '==============================
             Dim LayerText As New DBText
-            Dim pt6 As New Point3d(EntryPointX, PointY, InsertPoint.Z)
+            Dim pt6 As New Point3d(LayerPointX, PointY, InsertPoint.Z)
             LayerText.TextString = Admin.AutoCad.Layer.GetNumberStringBySolTypeLayerName(C.Layer)
             LayerText.Layer = "!솔규격"
             LayerText.Height = _TextHeight
