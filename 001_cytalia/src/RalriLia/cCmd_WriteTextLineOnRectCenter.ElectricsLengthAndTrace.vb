@@ -142,7 +142,7 @@ Partial Class cCmd_WriteTextLineOnRectCenter
                 EntryText.TextString = C.Entry
                 EntryText.Layer = "!솔규격"
                 EntryText.Height = _TextHeight
-                ' This colour is fixed; 256 below is ByLayer.
+                ' This colour is fixed; the texts below are ByLayer.
                 EntryText.ColorIndex = 3
                 EntryText.Position = New Point3d(EntryPointX, PointY, InsertPoint.Z)
                 EntryText.SetTextStyleId(TextStyleId)
