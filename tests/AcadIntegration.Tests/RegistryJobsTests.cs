@@ -66,7 +66,7 @@ namespace AcadIntegration.Tests
                 reg.ISCheckPrinevikAPI = true;
                 reg.ISCheckPrinevikVLX = true;
                 reg.ISCheckPrinevikEVLX = true;
-                manager.RemoveRegistrations(reg);
+                manager.ToggleCheckedRegistrations(reg);
 
                 GetAcadReg on = f.Read();
                 Assert.True(on.ISPrinevikAPI);
@@ -87,7 +87,7 @@ namespace AcadIntegration.Tests
                 on.ISCheckPrinevikAPI = true;
                 on.ISCheckPrinevikVLX = true;
                 on.ISCheckPrinevikEVLX = true;
-                manager.RemoveRegistrations(on);
+                manager.ToggleCheckedRegistrations(on);
 
                 GetAcadReg off = f.Read();
                 Assert.False(off.ISPrinevikAPI || off.ISPrinevikVLX || off.ISPrinevikEAPI || off.ISPrinevikEVLX);
@@ -115,7 +115,7 @@ namespace AcadIntegration.Tests
                 GetAcadReg reg = f.Read();
                 reg.ISCheckPrinevikVLX = true;
 
-                new AcadRegistryManager().RemoveRegistrations(reg);
+                new AcadRegistryManager().ToggleCheckedRegistrations(reg);
 
                 var values = Enumerable.Range(1, 4).Select(n => FakeInstall.Value(startup, Numbered(n))).ToList();
                 Assert.Equal(new object[] { "D:\\Keep\\a.lsp", "D:\\Keep\\b.lsp", "D:\\Keep\\c.lsp", AcadRegistryManager.BimVlxPath }.OrderBy(v => v), values.OrderBy(v => v));

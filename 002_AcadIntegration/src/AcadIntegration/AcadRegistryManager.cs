@@ -312,7 +312,7 @@ namespace AcadIntegration
         /// Renumbering always runs afterwards, even when nothing was checked, and the result is
         /// always false.
         /// </summary>
-        public bool RemoveRegistrations(GetAcadReg data)
+        public bool ToggleCheckedRegistrations(GetAcadReg data)
         {
             bool[] checkedItems = new bool[4] { data.ISCheckPrinevikAPI, data.ISCheckPrinevikEAPI, data.ISCheckPrinevikVLX, data.ISCheckPrinevikEVLX };
             for (int i = 0; i < checkedItems.Length; i++)

@@ -425,7 +425,7 @@ namespace DravoVex
             }
         }
         /// <summary>
-        /// Saves every row. Each row's existing registrations are removed first and its primary
+        /// Saves every row. Each row's checked registrations are toggled first and its primary
         /// values set, then the elec repair and trusted paths are written from the current checkbox
         /// states. A box that is missing for a row (index above 3) counts as unchecked.
         /// </summary>
@@ -436,7 +436,7 @@ namespace DravoVex
             foreach (GetAcadReg reg in GetAcadRegList)
             {
                 Index++;
-                manager.RemoveRegistrations(reg);
+                manager.ToggleCheckedRegistrations(reg);
                 manager.SetPrimaryAcadValues(reg);
 
                 System.Windows.Controls.CheckBox api = this.GetApiCheckBox(Index);
