@@ -707,13 +707,13 @@ namespace DravoVex
             }
         }
 
-        private void SetCombo(System.Windows.Controls.ComboBox cb, string langValue)
+        private void SetCombo(System.Windows.Controls.ComboBox cb, string lispSysValue)
         {
             cb.Visibility = System.Windows.Visibility.Visible;
             int idx;
             // A value that is not a number, or is outside 0 to 2, falls back to item 1. The combo
             // has exactly three items, so the index always selects one of them.
-            if (!int.TryParse(langValue, out idx) || idx < 0 || idx > 2)
+            if (!int.TryParse(lispSysValue, out idx) || idx < 0 || idx > 2)
             {
                 idx = 1;
             }
