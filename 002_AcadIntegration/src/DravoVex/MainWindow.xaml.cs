@@ -581,7 +581,7 @@ namespace DravoVex
         /// <summary>
         /// 가장 최신 버전(GetLatestAcadIndex) 항목의 AcadPath로 만든 실행 경로를 반환합니다.
         /// </summary>
-        private string GetLatestAcadVersion()
+        private string GetLatestLauncherPath()
         {
             int index = GetLatestAcadIndex();
             if (index < 0)
