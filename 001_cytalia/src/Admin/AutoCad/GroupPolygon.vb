@@ -51,14 +51,14 @@ Friend Class GroupPolygon
             Me.DBObject = Polyline
             Me.CPolyline = New cPolyline(Polyline)
 
-            _Area = CType(Polyline, Curve).Area
-            _Layer = CType(Polyline, Autodesk.AutoCAD.DatabaseServices.Entity).Layer
+            _Area = Polyline.Area
+            _Layer = Polyline.Layer
 
             Me.Children = New List(Of RectPolygon)
             Me.RebarInfoList = New List(Of PointText)
             Me.RebarInfoBlockList = New List(Of BlockReference)
 
-            With CType(Common.AutoCad.Entity.GetBounds(Polyline), Extents3d)
+            With Common.AutoCad.Entity.GetBounds(Polyline)
                 _MinPoint = .MinPoint
                 _MaxPoint = .MaxPoint
             End With
@@ -188,7 +188,7 @@ Friend Class GroupPolygon
             Catch ex As Exception
                 Return New List(Of RectPolygon)
             Finally
-                DirectCast(Trans, Autodesk.AutoCAD.Runtime.DisposableWrapper).Dispose()
+                Trans.Dispose()
             End Try
         End Function
 
@@ -265,7 +265,7 @@ Friend Class GroupPolygon
             Catch ex As Exception
                 Return New List(Of RectPolygon)
             Finally
-                DirectCast(Trans, Autodesk.AutoCAD.Runtime.DisposableWrapper).Dispose()
+                Trans.Dispose()
             End Try
         End Function
 
@@ -402,16 +402,16 @@ Friend Class GroupPolygon
 
             ' Rounded to 3 decimals, halves away from zero. SetFormula groups children by this
             ' rounded value, so areas that differ only past the third decimal count as equal.
-            _Area = Math.Round(CType(Polyline, Curve).Area / Common.AutoCad.Unit.Area, 3, MidpointRounding.AwayFromZero)
+            _Area = Math.Round(Polyline.Area / Common.AutoCad.Unit.Area, 3, MidpointRounding.AwayFromZero)
             Dim Horizontal As Double = Common.AutoCad.Util.GetHorizontal(Polyline)
             Dim Vertical As Double = Common.AutoCad.Util.GetVertical(Polyline)
-            Dim Area As Double = CType(Polyline, Curve).Area
+            Dim Area As Double = Polyline.Area
             ' Receives the raw Curve.Area, not the unit-converted _Area.
             Rule.GetLongShortSideForUnit(Horizontal, Vertical, Area, _LongSide, _ShortSide)
 
             _Thickness = Math.Round(Polyline.Thickness / Common.AutoCad.Unit.Length, 3, MidpointRounding.AwayFromZero)
 
-            _Layer = CType(Polyline, Autodesk.AutoCAD.DatabaseServices.Entity).Layer
+            _Layer = Polyline.Layer
 
             _Entry = Entry
             Me.Children = New List(Of Polygon)

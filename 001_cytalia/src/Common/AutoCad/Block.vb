@@ -46,7 +46,7 @@ Namespace Common.AutoCad
 
                             '블록을 삭제하기전에 블럭참조을 먼저 삭제 
                             For Each brId As ObjectId In block.GetBlockReferenceIds(True, True)
-                                CType(trans.GetObject(brId, OpenMode.ForWrite), DBObject).Erase()
+                                trans.GetObject(brId, OpenMode.ForWrite).Erase()
                             Next
 
                             block.UpgradeOpen()

@@ -75,7 +75,7 @@ Namespace Common.AutoCad
         End Function
 
         Public Shared Sub ActivateApplication()
-            Misc.ActivateApplication(CType(Application.MainWindow.Handle, IntPtr))
+            Misc.ActivateApplication(Application.MainWindow.Handle)
         End Sub
 
         ''' <summary>
