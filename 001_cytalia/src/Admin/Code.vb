@@ -962,8 +962,7 @@ Friend Class Code
 
         If Strs Is Nothing OrElse String.IsNullOrWhiteSpace(Strs(0)) Then Return -1
 
-        Dim LayerNumber As Integer = Integer.Parse(Strs(0))
-        Return LayerNumber
+        Return Integer.Parse(Strs(0))
     End Function
 
 

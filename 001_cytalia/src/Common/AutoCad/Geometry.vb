@@ -553,8 +553,7 @@ Namespace Common.AutoCad
             ' Atan2 gets (dx, dy) rather than (dy, dx), so the angle is measured clockwise from
             ' +Y. Example: (0,1) gives 0° and (1,0) gives 90°. Adding 2π and taking Mod maps the
             ' result into 0 to 360. Coincident points give 0.
-            Dim Deg As Double = ((Math.Atan2(dx, dy) + full_angle) Mod full_angle) * 180 / Math.PI
-            Return Deg
+            Return ((Math.Atan2(dx, dy) + full_angle) Mod full_angle) * 180 / Math.PI
         End Function
 
         ''' <summary>
@@ -612,14 +611,12 @@ Namespace Common.AutoCad
         Public Shared Function GetCenter3d(ByVal Extents As Extents3d) As Point3d
             ' Midpoint of the box. Example: (0,0,0) to (10,4,2) gives (5,2,1).
             Dim vector As Vector3d = Extents.MaxPoint - Extents.MinPoint
-            Dim center As Point3d = Extents.MinPoint + (vector / 2.0)
-            Return center
+            Return Extents.MinPoint + (vector / 2.0)
         End Function
 
         Public Shared Function GetCenter3d(ByVal Point1 As Point3d, ByVal Point2 As Point3d) As Point3d
             Dim vector As Vector3d = Point2 - Point1
-            Dim center As Point3d = Point1 + (vector / 2.0)
-            Return center
+            Return Point1 + (vector / 2.0)
         End Function
 
         Public Shared Function GetCenter2d(ByVal Point1 As Point3d, ByVal Point2 As Point3d) As Point3d
@@ -635,8 +632,7 @@ Namespace Common.AutoCad
             Dim mxUCSMatrix As Matrix3d = Editor.CurrentUserCoordinateSystem
             '該当エンティティを前と同じ UCS 位置に複写する
             Dim ptCopyPosition As Point3d = TargetPoint.TransformBy(mxUCSMatrix)
-            Dim transformer As Matrix3d = Matrix3d.Displacement(SourcePoint.GetVectorTo(ptCopyPosition))
-            Return transformer
+            Return Matrix3d.Displacement(SourcePoint.GetVectorTo(ptCopyPosition))
         End Function
 
         ''' <summary>

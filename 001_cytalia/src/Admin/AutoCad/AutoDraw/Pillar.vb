@@ -226,8 +226,7 @@ Friend Class Pillar
             ' Rebar is attached before grouping, so a bar inside a nested outline is counted for
             ' both the outer outline and the child.
             AttachRebar(Polygons, Rebars.ToArray, DecPoint)
-            Dim FilterResult As List(Of Pillar) = Grouping(Polygons)
-            Return FilterResult
+            Return Grouping(Polygons)
         Catch ex As Exception
             Throw
         End Try

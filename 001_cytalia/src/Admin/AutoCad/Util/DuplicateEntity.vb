@@ -198,8 +198,7 @@ Namespace Admin.AutoCad.Util
         End Function
 
         Private Function GetLineKey(ByVal Line As Autodesk.AutoCAD.DatabaseServices.Line) As String
-            Dim Key As String = GetTwoPointRoundKey(Line.StartPoint, Line.EndPoint)
-            Return Key
+            Return GetTwoPointRoundKey(Line.StartPoint, Line.EndPoint)
         End Function
 
         Private Function GetTwoPointRoundKey(ByVal Point1 As Point3d, ByVal Point2 As Point3d) As String
