@@ -19,7 +19,7 @@ Friend Class SClipBoard
 
             For iLoop = 0 To st.Length - 1
                 ' A lone CR or LF inside a line is removed, not treated as a line break.
-                rtnList.Add(st(iLoop).Replace(Chr(13), String.Empty).Replace(Chr(10), String.Empty))
+                rtnList.Add(st(iLoop).Replace(vbCr, String.Empty).Replace(vbLf, String.Empty))
             Next
         Catch ex As Exception
 
@@ -42,7 +42,7 @@ Friend Class SClipBoard
             Dim st() As String = tempText.ToString.Split(New String() {vbCrLf, vbTab}, StringSplitOptions.None)
 
             For iLoop = 0 To st.Length - 1
-                rtnList.Add(st(iLoop).Replace(Chr(13), String.Empty).Replace(Chr(10), String.Empty))
+                rtnList.Add(st(iLoop).Replace(vbCr, String.Empty).Replace(vbLf, String.Empty))
             Next
         Catch ex As Exception
 
