@@ -32,7 +32,7 @@ Friend Class QtySum
 
     Public Sub SaveGrid(ByRef Grid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)
         With Grid
-            Dim RPTCom_Command As New Dictionary(Of Integer, Integer)
+            Dim SeenColorIndexes As New Dictionary(Of Integer, Integer)
             For r As Integer = .FixedRows To .Rows - 1
                 ' A row is dropped when its first column, with spaces removed, is blank, not
                 ' numeric, has a decimal point, or repeats an earlier index. The first row of a
@@ -46,10 +46,10 @@ Friend Class QtySum
                     .RowData(r) = -1
                 Else
                     Dim ColorIndex As Integer = CInt(ColorText)
-                    If RPTCom_Command.ContainsKey(ColorIndex) Then
+                    If SeenColorIndexes.ContainsKey(ColorIndex) Then
                         .RowData(r) = -1
                     Else
-                        RPTCom_Command.Add(ColorIndex, 0)
+                        SeenColorIndexes.Add(ColorIndex, 0)
                     End If
                 End If
             Next

@@ -44,7 +44,7 @@ Friend Class RebarConnect
     Public Sub SaveGrid(ByRef Grid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)
 
         With Grid
-            Dim RPTCom_Command As New Dictionary(Of Integer, Integer)
+            Dim SeenSizes As New Dictionary(Of Integer, Integer)
             For r As Integer = .FixedRows To .Rows - 1
                 ' Only the size column is checked: it must be a whole number and unique, and rows
                 ' that fail are removed before saving. The length column is saved as typed.
@@ -57,10 +57,10 @@ Friend Class RebarConnect
                     .RowData(r) = -1
                 Else
                     Dim ColorIndex As Integer = CInt(ColorText)
-                    If RPTCom_Command.ContainsKey(ColorIndex) Then
+                    If SeenSizes.ContainsKey(ColorIndex) Then
                         .RowData(r) = -1
                     Else
-                        RPTCom_Command.Add(ColorIndex, 0)
+                        SeenSizes.Add(ColorIndex, 0)
                     End If
                 End If
             Next

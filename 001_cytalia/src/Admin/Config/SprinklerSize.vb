@@ -42,7 +42,7 @@ Friend Class SprinklerSize
 
     Public Sub SaveGrid(ByRef Grid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)
         With Grid
-            Dim RPTCom_Command As New Dictionary(Of Integer, Integer)
+            Dim SeenSizes As New Dictionary(Of Integer, Integer)
             For r As Integer = .FixedRows To .Rows - 1
                 ' The pipe size in the first column must be a whole number and unique, and a
                 ' repeated size keeps only its first row. Head counts are not checked here.
@@ -55,10 +55,10 @@ Friend Class SprinklerSize
                     .RowData(r) = -1
                 Else
                     Dim ColorIndex As Integer = CInt(ColorText)
-                    If RPTCom_Command.ContainsKey(ColorIndex) Then
+                    If SeenSizes.ContainsKey(ColorIndex) Then
                         .RowData(r) = -1
                     Else
-                        RPTCom_Command.Add(ColorIndex, 0)
+                        SeenSizes.Add(ColorIndex, 0)
                     End If
                 End If
             Next
