@@ -48,19 +48,19 @@ Friend Class RebarConnect
             For r As Integer = .FixedRows To .Rows - 1
                 ' Only the size column is checked: it must be a whole number and unique, and rows
                 ' that fail are removed before saving. The length column is saved as typed.
-                Dim ColorText As String = (.TextMatrix(r, 0) & "").Replace(" ", "")
-                If ColorText.Length = 0 Then
+                Dim SizeText As String = (.TextMatrix(r, 0) & "").Replace(" ", "")
+                If SizeText.Length = 0 Then
                     .RowData(r) = -1
-                ElseIf IsNumeric(ColorText) = False Then
+                ElseIf IsNumeric(SizeText) = False Then
                     .RowData(r) = -1
-                ElseIf ColorText.Contains(".") Then
+                ElseIf SizeText.Contains(".") Then
                     .RowData(r) = -1
                 Else
-                    Dim ColorIndex As Integer = CInt(ColorText)
-                    If SeenSizes.ContainsKey(ColorIndex) Then
+                    Dim SizeValue As Integer = CInt(SizeText)
+                    If SeenSizes.ContainsKey(SizeValue) Then
                         .RowData(r) = -1
                     Else
-                        SeenSizes.Add(ColorIndex, 0)
+                        SeenSizes.Add(SizeValue, 0)
                     End If
                 End If
             Next

@@ -46,19 +46,19 @@ Friend Class SprinklerSize
             For r As Integer = .FixedRows To .Rows - 1
                 ' The pipe size in the first column must be a whole number and unique, and a
                 ' repeated size keeps only its first row. Head counts are not checked here.
-                Dim ColorText As String = (.TextMatrix(r, 0) & "").Replace(" ", "")
-                If ColorText.Length = 0 Then
+                Dim SizeText As String = (.TextMatrix(r, 0) & "").Replace(" ", "")
+                If SizeText.Length = 0 Then
                     .RowData(r) = -1
-                ElseIf IsNumeric(ColorText) = False Then
+                ElseIf IsNumeric(SizeText) = False Then
                     .RowData(r) = -1
-                ElseIf ColorText.Contains(".") Then
+                ElseIf SizeText.Contains(".") Then
                     .RowData(r) = -1
                 Else
-                    Dim ColorIndex As Integer = CInt(ColorText)
-                    If SeenSizes.ContainsKey(ColorIndex) Then
+                    Dim SizeValue As Integer = CInt(SizeText)
+                    If SeenSizes.ContainsKey(SizeValue) Then
                         .RowData(r) = -1
                     Else
-                        SeenSizes.Add(ColorIndex, 0)
+                        SeenSizes.Add(SizeValue, 0)
                     End If
                 End If
             Next
