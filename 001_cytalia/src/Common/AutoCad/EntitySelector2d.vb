@@ -58,17 +58,17 @@ Namespace Common.AutoCad
             Dim Item As New _Entity(Entity)
             ' Each entity is filed under the key of both of its corners, so it can sit in two
             ' lists, or twice in one list.
-            Dim RoundEntityding = Round(Item.MinPoint, Me._RoundDecPoint)
-            If Me._EntityDict.ContainsKey(RoundEntityding) Then
-                Me._EntityDict(RoundEntityding).Add(Item)
+            Dim RoundedCorner = Round(Item.MinPoint, Me._RoundDecPoint)
+            If Me._EntityDict.ContainsKey(RoundedCorner) Then
+                Me._EntityDict(RoundedCorner).Add(Item)
             Else
-                Me._EntityDict.Add(RoundEntityding, New List(Of _Entity) From {Item})
+                Me._EntityDict.Add(RoundedCorner, New List(Of _Entity) From {Item})
             End If
-            RoundEntityding = Round(Item.MaxPoint, Me._RoundDecPoint)
-            If Me._EntityDict.ContainsKey(RoundEntityding) Then
-                Me._EntityDict(RoundEntityding).Add(Item)
+            RoundedCorner = Round(Item.MaxPoint, Me._RoundDecPoint)
+            If Me._EntityDict.ContainsKey(RoundedCorner) Then
+                Me._EntityDict(RoundedCorner).Add(Item)
             Else
-                Me._EntityDict.Add(RoundEntityding, New List(Of _Entity) From {Item})
+                Me._EntityDict.Add(RoundedCorner, New List(Of _Entity) From {Item})
             End If
         End Sub
 
