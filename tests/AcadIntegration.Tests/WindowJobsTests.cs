@@ -74,10 +74,10 @@ namespace AcadIntegration.Tests
         {
             for (var d = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory); d != null; d = d.Parent)
             {
-                string s = Path.Combine(d.FullName, "002_AcadIntegration", "src", "DravoVex");
+                string s = Path.Combine(d.FullName, "AcadIntegration", "src", "DravoVex");
                 if (Directory.Exists(s)) return s;
             }
-            throw new DirectoryNotFoundException("002_AcadIntegration/src/DravoVex");
+            throw new DirectoryNotFoundException("AcadIntegration/src/DravoVex");
         }
 
         [Fact]
