@@ -822,18 +822,18 @@ Namespace PelroVan
             ' The record ends with one flag byte, followed by a length-prefixed string only when
             ' the flag is 1. The string is read only for texts on layer "-Sol-BIM", and the flag
             ' is 1 only when that string is not empty.
-            Dim JavaScript As String = ""
+            Dim EntryText As String = ""
             Dim Success As Boolean
             If Entity.Layer = "-Sol-BIM" Then
-                JavaScript = Admin.AutoCad.ExtDict.GetEntityValue_Entry(Trans, Entity)
-                If JavaScript.Length > 0 Then
+                EntryText = Admin.AutoCad.ExtDict.GetEntityValue_Entry(Trans, Entity)
+                If EntryText.Length > 0 Then
                     Success = True
                 End If
             End If
             TotalBytesList.AddRange(New Byte() {CByte(If(Success, 1, 0))})
             If Success Then
-                TotalBytesList.AddRange(BitConverter.GetBytes(JavaScript.Length))
-                TotalBytesList.AddRange(_EncodingUnicode.GetBytes(JavaScript))
+                TotalBytesList.AddRange(BitConverter.GetBytes(EntryText.Length))
+                TotalBytesList.AddRange(_EncodingUnicode.GetBytes(EntryText))
             End If
 
             AddLayer(Entity.LayerId, Entity.Layer)
