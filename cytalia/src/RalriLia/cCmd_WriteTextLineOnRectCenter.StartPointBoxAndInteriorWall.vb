@@ -402,15 +402,15 @@ Namespace RalriLia
                 If ln.IsThereWindowText = True Then
                     ValueText &= ln.GetFullWindowText
                 End If
-                Dim WinAddToInt As Double = Math.Round(gCalc.Evaluate(ln.GetValue("VALUE")), DecPoint, MidpointRounding.AwayFromZero)
+                Dim ValueMultiplier As Double = Math.Round(gCalc.Evaluate(ln.GetValue("VALUE")), DecPoint, MidpointRounding.AwayFromZero)
 
                 Dim CalcText As String
                 ' A VALUE that evaluates to 0 leaves the formula unmultiplied. Any other value
                 ' multiplies the whole wall formula, for example "((3+4.5)*2.4)*2" = 36.
-                If WinAddToInt = 0 Then
+                If ValueMultiplier = 0 Then
                     CalcText = ValueText
                 Else
-                    CalcText = "(" & ValueText & ")" & "*" & WinAddToInt
+                    CalcText = "(" & ValueText & ")" & "*" & ValueMultiplier
                 End If
 
                 ' CalcText, including any VALUE multiplier, is both evaluated and written as the
