@@ -101,14 +101,14 @@ Namespace RalriLia.SanInfo
                 Case RalriLia.RalriLiaGlobal.gENUM_MAKESANBLOCK.Pillar_Wall
                     WorkName = "구조수직부재(기둥/옹벽) 산출텍스트 뿌리기" & WorkName_Part
             End Select
-            Dim Sub_SapName As String = ""
+            Dim WorkTitle As String = ""
             ' With no command description the work name is printed at the start. Otherwise the
             ' combined title is used only for the final message and error boxes.
             If (CommandDescription = "") Then
-                Sub_SapName = WorkName
-                _Editor.WriteMessage(vbLf & Sub_SapName)
+                WorkTitle = WorkName
+                _Editor.WriteMessage(vbLf & WorkTitle)
             Else
-                Sub_SapName = CommandDescription & " - " & WorkName
+                WorkTitle = CommandDescription & " - " & WorkName
             End If
             Dim MasterDBFileName As String = RalriLia.mRalriLiaAutoCAD.gfGetVarDicFile()
             If (MasterDBFileName.Length = 0) Then Return False
@@ -129,7 +129,7 @@ Namespace RalriLia.SanInfo
                 ' Closes whatever was opened before the failure, recordsets before their database,
                 ' so a failed open leaves nothing open.
                 CloseMasterDB()
-                MessageBox.Show(ex.Message, Sub_SapName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(ex.Message, WorkTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             End Try
 
@@ -207,7 +207,7 @@ Namespace RalriLia.SanInfo
 
                 pm = New ProgressMeter
                 pm.SetLimit(WorkAreas.Length)
-                pm.Start(Sub_SapName)
+                pm.Start(WorkTitle)
 
                 ' The layer table is opened for write once so the output layers exist before any
                 ' area writes into them.
@@ -285,7 +285,7 @@ Namespace RalriLia.SanInfo
                 pm = Nothing
                 _Trans.Commit()
                 ' The count is the sum of what RunWorkArea returned for each processed area.
-                _Editor.WriteMessage(vbLf & Sub_SapName & " (" & WorkCount & " 개)")
+                _Editor.WriteMessage(vbLf & WorkTitle & " (" & WorkCount & " 개)")
                 Return True
             Catch ex As Exception
                 If (pm IsNot Nothing) Then
@@ -294,7 +294,7 @@ Namespace RalriLia.SanInfo
                     pm = Nothing
                 End If
 
-                _Editor.WriteMessage(vbLf & Sub_SapName & " 오류! " & ex.Message)
+                _Editor.WriteMessage(vbLf & WorkTitle & " 오류! " & ex.Message)
                 Return False
             Finally
                 Editor.SetCurrentView(SavedView)
