@@ -71,7 +71,7 @@ Partial Public Class frmSanEntryDic
             Dim iColColor As Integer = SolGrid.gfGridCol(Me.grdDic, "색상")
 
             Dim s As String
-            Dim scode As String, sProper As String
+            Dim scode As String, sColor As String
 
             Dim sName As String, sSize As String, sUnit As String
 
@@ -103,11 +103,11 @@ Partial Public Class frmSanEntryDic
 
                     s = arrSel(i)
                     scode = .TextMatrix(s, iColCode)
-                    sProper = .TextMatrix(s, iColColor)
+                    sColor = .TextMatrix(s, iColColor)
 
                     _RS.Seek("=", scode)
                     If _RS.NoMatch = False Then
-                        _DicRS.Seek("=", scode, sProper)
+                        _DicRS.Seek("=", scode, sColor)
                         If _DicRS.NoMatch = False Then
                             ' A 속성 value shorter than three characters throws here, and the Catch
                             ' below then ends the whole loop.
