@@ -287,14 +287,14 @@ Partial Public Class frmVarDic
             ' row.
             Dim HeadAndNumber As String() = gfGetHeadAndNumber(.TextMatrix(.SelectedRow(0), iGridNameCol).Trim)
 
-            Dim 남의길이 As Integer = HeadAndNumber(1).Length
-            Dim 남의값 As Long = Val(HeadAndNumber(1))
+            Dim 번호길이 As Integer = HeadAndNumber(1).Length
+            Dim 번호값 As Long = Val(HeadAndNumber(1))
 
             ' A name with no number part starts from 1.
-            If 남의길이 = 0 AndAlso 남의값 = 0 Then 남의값 = 1
+            If 번호길이 = 0 AndAlso 번호값 = 0 Then 번호값 = 1
 
             ' A start of 0 continues from the number already in the first name.
-            If iStart = 0 Then iStart = 남의값
+            If iStart = 0 Then iStart = 번호값
 
             Dim iNext As Long = iStart
             Dim iPlus As Long = iAdd
@@ -309,7 +309,7 @@ Partial Public Class frmVarDic
 
                 ' The number is zero-padded to the width of the original number part, so a part of
                 ' "007" with start 7 and step 2 gives 007, 009, 011.
-                L_명칭 = HeadAndNumber(0) & Format(iNext, StrDup(남의길이, "0"))
+                L_명칭 = HeadAndNumber(0) & Format(iNext, StrDup(번호길이, "0"))
 
                 L_목록키 = .TextMatrix(줄번호, iGridKeyCol)
 
