@@ -101,7 +101,7 @@ Public Class frmQA198
         Dim ObjectList As New List(Of String)
         Dim ImageDict As New Dictionary(Of String, Image)
 
-        Dim ToEntity As Boolean
+        Dim IsWholeDrawing As Boolean
         Dim SolAreaBoxBuffer As Admin.AutoCad.SolAreaBox
 
         Try
@@ -113,7 +113,7 @@ Public Class frmQA198
 
             gsStatus(Me, "준비...")
             If tscWorkArea.SelectedIndex = 0 Then
-                ToEntity = True
+                IsWholeDrawing = True
                 SolAreaBoxBuffer = Nothing
             Else
                 ' Index 0 of tscWorkArea is the whole drawing, so area n is at _SolAreaList(n -
@@ -141,10 +141,10 @@ Public Class frmQA198
                                 Continue For
                             End Try
 
-                            ' ToEntity is True only for the whole-drawing choice, and OrElse then
+                            ' IsWholeDrawing is True only for the whole-drawing choice, and OrElse then
                             ' skips the box test, so the Nothing buffer is never read. Otherwise
                             ' the item's box must lie inside the chosen area.
-                            If ToEntity OrElse RalriLia.RalriLiaGeometry.gfIsContainBoxBox(SolAreaBoxBuffer.MinPoint, SolAreaBoxBuffer.MaxPoint, Item.MinPoint, Item.MaxPoint) Then
+                            If IsWholeDrawing OrElse RalriLia.RalriLiaGeometry.gfIsContainBoxBox(SolAreaBoxBuffer.MinPoint, SolAreaBoxBuffer.MaxPoint, Item.MinPoint, Item.MaxPoint) Then
                                 Dim key As String = ""
                                 Select Case Item.EntityType
                                     Case _EntityType.Line
