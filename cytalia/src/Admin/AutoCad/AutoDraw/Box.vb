@@ -678,7 +678,7 @@ Class Box
         Dim w10_2 As Integer = Windows.Dpi.ConvertDpi(10) * Scale
         Dim h7 As Integer = Windows.Dpi.ConvertDpi(7) * Scale
         '7
-        Dim w13_2 As Integer = Windows.Dpi.ConvertDpi(7) * Scale
+        Dim h7_2 As Integer = Windows.Dpi.ConvertDpi(7) * Scale
         '가운데
         Dim sx As Integer = Point.X + ((Windows.Dpi.ConvertDpi(50) * Scale - w30) * 0.5)
         ' The 30-wide core is centered in a 50-wide area, offset 10. The 10 left above it holds
@@ -689,7 +689,7 @@ Class Box
         Dim rDim21 As New Rectangle(sx - w10, rDim20.Top, w10, h30) '중단
         Dim rDim22 As New Rectangle(rDim20.Right, sy, w10_2, h30)
         Dim rDim23 As New Rectangle(sx, sy - h7, w30, h7)
-        Dim rDim24 As New Rectangle(rDim20.Left, rDim20.Bottom, w30, w13_2)
+        Dim rDim24 As New Rectangle(rDim20.Left, rDim20.Bottom, w30, h7_2)
 
         If Mode = DrawMode.View Then
             DrawDim(Graphics, New Point(rDim23.Left, rDim23.Top - _DimHeightHalf), New Point(rDim23.Right, rDim23.Top - _DimHeightHalf), "A")
