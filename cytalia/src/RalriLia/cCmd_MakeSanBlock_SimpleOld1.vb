@@ -1642,10 +1642,10 @@ Friend Class cCmd_MakeSanBlock_SimpleOld1
             If SanBlock.List.VarList Is Nothing Then SanBlock.List.VarList = New List(Of _Var)
 
             Dim ColorIndex As Integer = SanBlock.ColorIndex
-            Dim FormationCountMax_Part As Integer = 0
-            Dim FormationCountMax_Name As Integer = 0
-            Dim FormationCountMax_FormulaValue As Integer = 0
-            Dim FormationCountMax_FormulaCalc As Integer = 0
+            Dim MaxPartLen As Integer = 0
+            Dim MaxNameLen As Integer = 0
+            Dim MaxFormulaValueLen As Integer = 0
+            Dim MaxFormulaCalcLen As Integer = 0
             Dim VarDictionary As New Dictionary(Of String, String)
             '//추가변수
             For Each Var As _Var In SanBlock.List.VarList
@@ -1740,19 +1740,19 @@ Friend Class cCmd_MakeSanBlock_SimpleOld1
                 Dim NameLen As Integer = gfLenH(Formula.Name)
                 Dim FormulaLen As Integer = gfLenH(Formula.FormulaValue)
                 Dim CalcLen As Integer = gfLenH(Formula.FormulaCalcValue)
-                If PartLen > FormationCountMax_Part Then FormationCountMax_Part = PartLen
-                If NameLen > FormationCountMax_Name Then FormationCountMax_Name = NameLen
-                If FormulaLen > FormationCountMax_FormulaValue Then FormationCountMax_FormulaValue = FormulaLen
-                If CalcLen > FormationCountMax_FormulaCalc Then FormationCountMax_FormulaCalc = CalcLen
+                If PartLen > MaxPartLen Then MaxPartLen = PartLen
+                If NameLen > MaxNameLen Then MaxNameLen = NameLen
+                If FormulaLen > MaxFormulaValueLen Then MaxFormulaValueLen = FormulaLen
+                If CalcLen > MaxFormulaCalcLen Then MaxFormulaCalcLen = CalcLen
 
                 ' Column widths are the running maximum length plus one margin character, times
                 ' NordaToTextDefaultWidth. A longest name of 10 with width 2.5 gives 27.5. Rows
                 ' dropped by the colour check leave the loop before this point, so they do not
                 ' widen the box. Rows later dropped for a zero result still count.
-                SanBlock.FormulaPartWidth = (FormationCountMax_Part + _MARGINCHARCOUNT) * NordaToTextDefaultWidth
-                SanBlock.FormulaNameWidth = (FormationCountMax_Name + _MARGINCHARCOUNT) * NordaToTextDefaultWidth
-                SanBlock.FormulaFormulaValueWidth = (FormationCountMax_FormulaValue + _MARGINCHARCOUNT) * NordaToTextDefaultWidth
-                SanBlock.FormulaFormulaCalcValueWidth = (FormationCountMax_FormulaCalc + _MARGINCHARCOUNT) * NordaToTextDefaultWidth
+                SanBlock.FormulaPartWidth = (MaxPartLen + _MARGINCHARCOUNT) * NordaToTextDefaultWidth
+                SanBlock.FormulaNameWidth = (MaxNameLen + _MARGINCHARCOUNT) * NordaToTextDefaultWidth
+                SanBlock.FormulaFormulaValueWidth = (MaxFormulaValueLen + _MARGINCHARCOUNT) * NordaToTextDefaultWidth
+                SanBlock.FormulaFormulaCalcValueWidth = (MaxFormulaCalcLen + _MARGINCHARCOUNT) * NordaToTextDefaultWidth
             Next
             If _IsColorUse Then
                 For Index As Integer = ExclusionList.Count - 1 To 0 Step -1
