@@ -746,7 +746,7 @@ Public Class Rectangle
         Dim AngleValue As Double
 
         Dim ChangeList As New List(Of Integer)
-        Dim InProcess As Boolean
+        Dim MidVertexRemoved As Boolean
         Dim CurIsLastForClosed As Boolean
         Dim PCount As Integer
         Dim IsClosed As Boolean = Polyline.Closed
@@ -792,7 +792,7 @@ Public Class Rectangle
                         Case Kind.ByPolygon, Kind.ByLine
                             ChangeList.Add(Idx)
                             '중점 삭제 발생했음
-                            InProcess = True
+                            MidVertexRemoved = True
                     End Select
                 ElseIf AngleValue < 10 Then
                     'SameBearingVertexes
@@ -818,7 +818,7 @@ Public Class Rectangle
 
         ' When vertices were removed from the band above 170, an open polyline is tried as closed.
         ' It is left open again if closing makes its segments cross.
-        If InProcess = True Then
+        If MidVertexRemoved = True Then
             '중간점 삭제되었으면
             If Polyline.Closed = False Then
                 Polyline.Closed = True
