@@ -260,13 +260,13 @@ Public Class frmQAToolTraceMap
     ''' </summary>
     Private Sub SetFindLineDict()
         '전체 인지를 체크
-        Dim IsGregAll As Boolean
+        Dim IsAllWorkAreas As Boolean
         Dim SelectedArea As SolAreaBox
         Dim SelectedMark As SolAreaBox
 
         ' Combo index 0 is the "(전체)" entry, so index i maps to _SolAreaList(i - 1).
         If tscWorkArea.SelectedIndex = 0 Then '전체 일 경우
-            IsGregAll = True
+            IsAllWorkAreas = True
             SelectedArea = Nothing
         Else
             SelectedMark = _SolAreaList(tscWorkArea.SelectedIndex - 1)
@@ -314,9 +314,9 @@ Public Class frmQAToolTraceMap
                             Continue For
                         End Try
 
-                        ' SelectedArea is Nothing only when IsGregAll is True, and OrElse skips
+                        ' SelectedArea is Nothing only when IsAllWorkAreas is True, and OrElse skips
                         ' the area test in that case.
-                        If IsGregAll OrElse gfIsContainBoxBox(SelectedArea.MinPoint, SelectedArea.MaxPoint, LineMin, LineMax) Then
+                        If IsAllWorkAreas OrElse gfIsContainBoxBox(SelectedArea.MinPoint, SelectedArea.MaxPoint, LineMin, LineMax) Then
                             LineList.Add(New _Line(Line))
                         End If
                     End If
@@ -345,7 +345,7 @@ Public Class frmQAToolTraceMap
                             Continue For
                         End Try
 
-                        If IsGregAll OrElse gfIsContainBoxBox(SelectedArea.MinPoint, SelectedArea.MaxPoint, BlockMin, BlockMax) Then
+                        If IsAllWorkAreas OrElse gfIsContainBoxBox(SelectedArea.MinPoint, SelectedArea.MaxPoint, BlockMin, BlockMax) Then
                             E1BlockList.Add(E1Block)
                         End If
                     End If
