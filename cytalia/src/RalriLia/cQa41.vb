@@ -56,14 +56,14 @@ Public Class cQa41 : Inherits MelteLorCommand
 
             '  분류 존재 여부
             RsFind.Index = "명칭"
-            Dim iDa = ""
+            Dim NameSuffix = ""
             Dim index = 0
             Dim title As String
 
             ' Picks the first unused name, for example "새 분류", then "새 분류 1", "새 분류 2". Seek needs
             ' the table recordset with Index set.
             Do
-                title = "새 분류" & iDa
+                title = "새 분류" & NameSuffix
 
                 RsFind.Seek("=", title)
                 If RsFind.NoMatch = True Then
@@ -71,7 +71,7 @@ Public Class cQa41 : Inherits MelteLorCommand
                 End If
 
                 index = index + 1
-                iDa = " " & index.ToString
+                NameSuffix = " " & index.ToString
             Loop
 
             Dim RsCnt = DBSan.OpenRecordset("Select Count(*) From 분류")
@@ -97,12 +97,12 @@ Public Class cQa41 : Inherits MelteLorCommand
 
             '  목록 존재 여부
             RsBook.Index = "명칭"
-            iDa = ""
+            NameSuffix = ""
             index = 0
 
             ' The name is checked across all lists, not only within the new category.
             Do
-                title = "새 목록" & iDa
+                title = "새 목록" & NameSuffix
 
                 RsBook.Seek("=", title)
                 If RsBook.NoMatch = True Then
@@ -110,7 +110,7 @@ Public Class cQa41 : Inherits MelteLorCommand
                 End If
 
                 index = index + 1
-                iDa = " " & index.ToString
+                NameSuffix = " " & index.ToString
             Loop
 
             ' The category was just created, so this count is 0 and the order is 1.
