@@ -152,17 +152,17 @@ Public Class cQa296
                 Dim TextStyleId As ObjectId = SolTextStyle.CreateStyleSolArial(Trans, Db.TextStyleTableId)
                 Dim TextWidth As Double = SolTextStyle.GetWidth(TextHeight, TextStyleId)
 
-                Dim Int As Integer = 2
+                Dim ColumnGap As Integer = 2
 
                 Dim Pos As Point3d = InsPoint.Value
                 Dim X0 As Double = Pos.X
                 ' Each column start adds two character widths of gap after the previous column.
                 ' Example: width 4 and TextWidth 80 give X1 = X0 + 480.
-                Dim X1 As Double = X0 + (NoLength + Int) * TextWidth
-                Dim X2 As Double = X1 + (TypeLength + Int) * TextWidth
-                Dim X3 As Double = X2 + (CntLength + Int) * TextWidth
-                Dim X4 As Double = X3 + (AreaLength + Int) * TextWidth
-                Dim X5 As Double = X4 + (LengthLength + Int) * TextWidth
+                Dim X1 As Double = X0 + (NoLength + ColumnGap) * TextWidth
+                Dim X2 As Double = X1 + (TypeLength + ColumnGap) * TextWidth
+                Dim X3 As Double = X2 + (CntLength + ColumnGap) * TextWidth
+                Dim X4 As Double = X3 + (AreaLength + ColumnGap) * TextWidth
+                Dim X5 As Double = X4 + (LengthLength + ColumnGap) * TextWidth
 
                 Dim TextObj As New TextWriter(Trans, BlockRecord, TextHeight, TextStyleId)
 
