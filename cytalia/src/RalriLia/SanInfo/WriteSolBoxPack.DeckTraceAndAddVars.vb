@@ -705,7 +705,7 @@ nextstep:
     ''' </summary>
     Private Function IsWithWindowGirder(ByRef GirderOrWall As cPolyline,
                                    ByRef WindowGirder As _WindowGirder) As Boolean
-        Dim GirderC As Point3d
+        Dim WindowPoint As Point3d
         Dim sPoint1 As Point3d
         Dim sPoint2 As Point3d
         Dim firstPoint As Point3d
@@ -718,11 +718,11 @@ nextstep:
         GirderPointList = GirderOrWall.GetPointArray
         GirderMaxIndex = GirderPointList.Length - 1
 
-        For Each GirderC In WindowPointList
-            sPoint1 = New Point3d(GirderC.X - 1,
-                             GirderC.Y - 1, GirderC.Z)
-            sPoint2 = New Point3d(GirderC.X + 1,
-                             GirderC.Y + 1, GirderC.Z)
+        For Each WindowPoint In WindowPointList
+            sPoint1 = New Point3d(WindowPoint.X - 1,
+                             WindowPoint.Y - 1, WindowPoint.Z)
+            sPoint2 = New Point3d(WindowPoint.X + 1,
+                             WindowPoint.Y + 1, WindowPoint.Z)
             beforePoint = GirderPointList(0)
             Dim result As Boolean
             result = False
