@@ -136,17 +136,17 @@ Namespace RalriLia
             Dim List As New List(Of _LayerSolPropText)
             For Each Slab As Slab In SlabList
                 'Extension Dictionary VALUE 
-                Dim ExtAdd As Double = Math.Round(SolGlobal.gCalc.Evaluate(Slab.GetValue("VALUE")), DecPoint, MidpointRounding.AwayFromZero)
+                Dim ValueMultiplier As Double = Math.Round(SolGlobal.gCalc.Evaluate(Slab.GetValue("VALUE")), DecPoint, MidpointRounding.AwayFromZero)
 
                 Dim AreaFormula As String
                 ' A VALUE that evaluates or rounds to 0 means no multiplier, not a zero area.
-                If ExtAdd = 0 Then
+                If ValueMultiplier = 0 Then
                     AreaFormula = Slab.AreaFormula
                 Else
                     ' The parentheses make the multiplier scale the whole formula: "3+4" with
-                    ' VALUE 2 becomes "(3+4)*2" = 14, not 11. ExtAdd is already rounded, so VALUE
+                    ' VALUE 2 becomes "(3+4)*2" = 14, not 11. ValueMultiplier is already rounded, so VALUE
                     ' 1.235 with DecPoint 2 is written as 1.24.
-                    AreaFormula = "(" & Slab.AreaFormula & ")" & "*" & CStr(ExtAdd)
+                    AreaFormula = "(" & Slab.AreaFormula & ")" & "*" & CStr(ValueMultiplier)
                 End If
 
                 Dim AreaValue As String = CStr(Math.Round(SolGlobal.gCalc.Evaluate(AreaFormula), DecPoint, MidpointRounding.AwayFromZero))
@@ -172,13 +172,13 @@ Namespace RalriLia
             Dim List As New List(Of _LayerSolPropText)
             For Each Slab As Slab In SlabList
                 'Extension Dictionary VALUE 
-                Dim ExtAdd As Double = Math.Round(SolGlobal.gCalc.Evaluate(Slab.GetValue("VALUE")), DecPoint, MidpointRounding.AwayFromZero)
+                Dim ValueMultiplier As Double = Math.Round(SolGlobal.gCalc.Evaluate(Slab.GetValue("VALUE")), DecPoint, MidpointRounding.AwayFromZero)
 
                 Dim AreaFormula As String
-                If ExtAdd = 0 Then
+                If ValueMultiplier = 0 Then
                     AreaFormula = Slab.AreaFormula
                 Else
-                    AreaFormula = "(" & Slab.AreaFormula & ")" & "*" & CStr(ExtAdd)
+                    AreaFormula = "(" & Slab.AreaFormula & ")" & "*" & CStr(ValueMultiplier)
                 End If
 
                 Dim AreaValue As String = CStr(Math.Round(SolGlobal.gCalc.Evaluate(AreaFormula), DecPoint, MidpointRounding.AwayFromZero))
