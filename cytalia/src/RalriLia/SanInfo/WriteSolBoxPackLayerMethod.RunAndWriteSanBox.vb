@@ -972,16 +972,16 @@ Namespace RalriLia.SanInfo
                 Dim ListUnsafeCodes As List(Of Integer) = Nothing
                 If _IsColorUse Then ListUnsafeCodes = New List(Of Integer)
 
-                For iCompat As Integer = 0 To SanBlock.List.FormulaList.Count - 1
+                For FormulaIndex As Integer = 0 To SanBlock.List.FormulaList.Count - 1
 
-                    Dim cFormula As _Formula = SanBlock.List.FormulaList.Item(iCompat)
+                    Dim cFormula As _Formula = SanBlock.List.FormulaList.Item(FormulaIndex)
 
                     If _IsColorUse Then
                         ' The seek uses the label's colour index, so the same entry can be kept
                         ' for one label colour and dropped for another.
                         _SanDicRS.Seek("=", cFormula.Entry, SanBlock_Color)
                         If _SanDicRS.NoMatch Then
-                            ListUnsafeCodes.Add(iCompat)
+                            ListUnsafeCodes.Add(FormulaIndex)
                             Continue For
                         End If
 
@@ -1044,7 +1044,7 @@ Namespace RalriLia.SanInfo
                         cFormula.FormulaCalcValue = Math.Round(Sol.SolGlobal.gCalc.Evaluate(r2), _SanBlockQtyDecPoint, MidpointRounding.AwayFromZero)
                     End If
 
-                    SanBlock.List.FormulaList.Item(iCompat) = cFormula
+                    SanBlock.List.FormulaList.Item(FormulaIndex) = cFormula
 
                     ' Each width is the longest text seen so far plus one margin character, times
                     ' the character width. Rows later excluded as zero still count. Example: a
