@@ -221,10 +221,10 @@ nextstep:
         GetDeckSourceSplitLine = New List(Of _DeckLine)
 
         Dim dlCntTM As Integer = DeckSourceList.Count - 1
-        For lickCnt As Integer = 0 To dlCntTM
-            StartLine = DeckSourceList(lickCnt)
+        For startCnt As Integer = 0 To dlCntTM
+            StartLine = DeckSourceList(startCnt)
 
-            For testCnt As Integer = lickCnt + 1 To dlCntTM
+            For testCnt As Integer = startCnt + 1 To dlCntTM
                 BeCutLine = DeckSourceList(testCnt)
                 TempSP = Nothing
 
@@ -253,7 +253,7 @@ nextstep:
                 End If
                 ' A meeting point at (0,0,0) equals Nothing and is dropped.
                 If TempSP <> Nothing Then
-                    ' Each pair is visited only once (testCnt starts after lickCnt), so the point
+                    ' Each pair is visited only once (testCnt starts after startCnt), so the point
                     ' is stored on both lines.
                     StartLine.CrossPointList.Add(TempSP)
                     BeCutLine.CrossPointList.Add(TempSP)
@@ -261,8 +261,8 @@ nextstep:
             Next
         Next
         '-------------------------------------------------------------------
-        For lickCnt As Integer = 0 To dlCntTM
-            StartLine = DeckSourceList(lickCnt)
+        For startCnt As Integer = 0 To dlCntTM
+            StartLine = DeckSourceList(startCnt)
             ' Rounding to 2 decimals before comparing makes points on a near-vertical line sort by
             ' Y. For example, X values of 1.004 and 1.001 both round to 1.00.
             StartLine.CrossPointList.Sort(Function(a As Point3d, b As Point3d)
