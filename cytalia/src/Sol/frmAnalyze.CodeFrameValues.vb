@@ -11,7 +11,7 @@ Partial Public Class frmAnalyze
     ''' 현재 행의 CODE 주위의 코드를 프로젝트(사전, 산목, 사전파일의 사전, 산목)에서 읽어 grdFrame 에 채운다.
     ''' 현재 코드가 가운데 오고 선택된다. 보여줄 코드가 없으면 False
     ''' </summary>
-    Private Function FrameValueTvB() As Boolean
+    Private Function FrameValueLoad() As Boolean
         If grdList.Row < grdList.FixedRows Then Return False
 
         Dim ColCode As Integer = SolGrid.gfGridCol(grdList, "CODE")

@@ -507,7 +507,7 @@ Partial Public Class frmAnalyze
             Return
         End If
 
-        Dim visibleFrame As Boolean = FrameValueTvB()
+        Dim visibleFrame As Boolean = FrameValueLoad()
         FrameRePosition(visibleFrame)
 
     End Sub
