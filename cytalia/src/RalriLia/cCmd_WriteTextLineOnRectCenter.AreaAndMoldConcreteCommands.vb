@@ -190,12 +190,12 @@ Namespace RalriLia
 			Dim Editor As Editor = AcadApp.DocumentManager.MdiActiveDocument.Editor
 			WriteMessage(Editor, CommandText)
 
-			Dim CurrentDono As Integer = Formula.GetDecCurrent
+			Dim DecPoint As Integer = Formula.GetDecCurrent
 			Dim CadDB As Database = Editor.Document.Database
 
 			Using Trans As Transaction = CadDB.TransactionManager.StartTransaction
 				Try
-					Dim SlabList As List(Of Slab) = Slab.GetListByAll(Trans, CurrentDono)
+					Dim SlabList As List(Of Slab) = Slab.GetListByAll(Trans, DecPoint)
 
 					If SlabList Is Nothing OrElse SlabList.Count = 0 Then
 						Editor.WriteMessage(vbLf & CommandText & " 산출 내용이 없습니다")
@@ -208,7 +208,7 @@ Namespace RalriLia
 					If _PPR.Status <> PromptStatus.OK Then Exit Sub
 					Dim InsertPoint As Point3d = _PPR.Value
 
-					Dim Count As Integer = WriteInteriorAreaInsertPoint(CadDB, Trans, SlabList, InsertPoint, CurrentDono)
+					Dim Count As Integer = WriteInteriorAreaInsertPoint(CadDB, Trans, SlabList, InsertPoint, DecPoint)
 					Trans.Commit()
 					Editor.WriteMessage(vbLf & CommandText & " 완료! (" & Count.ToString & " 개)")
 
@@ -229,8 +229,8 @@ Namespace RalriLia
 
 			Using Trans As Transaction = CadDB.TransactionManager.StartTransaction
 				Try
-					Dim CurrentDono As Integer = Formula.GetDecCurrent
-					Dim SlabList As List(Of Slab) = Slab.GetListByAll(Trans, CurrentDono)
+					Dim DecPoint As Integer = Formula.GetDecCurrent
+					Dim SlabList As List(Of Slab) = Slab.GetListByAll(Trans, DecPoint)
 
 					If SlabList Is Nothing OrElse SlabList.Count = 0 Then
 						Editor.WriteMessage(vbLf & CommandText & " 산출 내용이 없습니다")
@@ -242,7 +242,7 @@ Namespace RalriLia
 					If _PPR.Status <> PromptStatus.OK Then Exit Sub
 					Dim InsertPoint As Point3d = _PPR.Value
 
-					Dim Count As Integer = WriteInteriorAreaInsertPointBySolProp(CadDB, Trans, SlabList, InsertPoint, CurrentDono)
+					Dim Count As Integer = WriteInteriorAreaInsertPointBySolProp(CadDB, Trans, SlabList, InsertPoint, DecPoint)
 					Trans.Commit()
 					Editor.WriteMessage(vbLf & CommandText & " 완료! (" & Count.ToString & " 개)")
 
@@ -259,12 +259,12 @@ Namespace RalriLia
 			Dim Editor As Editor = AcadApp.DocumentManager.MdiActiveDocument.Editor
 			WriteMessage(Editor, CommandText)
 
-			Dim CurrentDono As Integer = Formula.GetDecCurrent
+			Dim DecPoint As Integer = Formula.GetDecCurrent
 			Dim CadDB As Database = Editor.Document.Database
 
 			Using Trans As Transaction = CadDB.TransactionManager.StartTransaction
 				Try
-					Dim PillarList As List(Of Pillar) = Pillar.GetList(Trans, CurrentDono)
+					Dim PillarList As List(Of Pillar) = Pillar.GetList(Trans, DecPoint)
 
 					If PillarList Is Nothing OrElse PillarList.Count = 0 Then
 						Editor.WriteMessage(vbLf & CommandText & " 산출 내용이 없습니다")
@@ -281,7 +281,7 @@ Namespace RalriLia
 						InsertPoint = _PPR.Value
 					End If
 
-					Dim Count As Integer = WritePillarSkeleton(CadDB, Trans, PillarList, IsPosition, InsertPoint, CurrentDono)
+					Dim Count As Integer = WritePillarSkeleton(CadDB, Trans, PillarList, IsPosition, InsertPoint, DecPoint)
 					Trans.Commit()
 					Editor.WriteMessage(vbLf & CommandText & " 완료! (" & Count.ToString & " 개)")
 
@@ -297,12 +297,12 @@ Namespace RalriLia
 			Dim Editor As Editor = AcadApp.DocumentManager.MdiActiveDocument.Editor
 			WriteMessage(Editor, CommandText)
 
-			Dim CurrentDono As Integer = Formula.GetDecCurrent
+			Dim DecPoint As Integer = Formula.GetDecCurrent
 			Dim CadDB As Database = Editor.Document.Database
 
 			Using Trans As Transaction = CadDB.TransactionManager.StartTransaction
 				Try
-					Dim PillarList As List(Of Pillar) = Pillar.GetList(Trans, CurrentDono)
+					Dim PillarList As List(Of Pillar) = Pillar.GetList(Trans, DecPoint)
 
 					If PillarList Is Nothing OrElse PillarList.Count = 0 Then
 						Editor.WriteMessage(vbLf & CommandText & " 산출 내용이 없습니다")
@@ -326,12 +326,12 @@ Namespace RalriLia
 			Dim Editor As Editor = AcadApp.DocumentManager.MdiActiveDocument.Editor
 			WriteMessage(Editor, CommandText)
 
-			Dim CurrentDono As Integer = Formula.GetDecCurrent
+			Dim DecPoint As Integer = Formula.GetDecCurrent
 			Dim CadDB As Database = Editor.Document.Database
 
 			Using Trans As Transaction = CadDB.TransactionManager.StartTransaction
 				Try
-					Dim SlabList As List(Of Slab) = Slab.GetListByAll(Trans, CurrentDono)
+					Dim SlabList As List(Of Slab) = Slab.GetListByAll(Trans, DecPoint)
 
 					If SlabList Is Nothing OrElse SlabList.Count = 0 Then
 						Editor.WriteMessage(vbLf & CommandText & " 산출 내용이 없습니다")
@@ -348,9 +348,9 @@ Namespace RalriLia
 
 					Dim Count As Integer
 					If IsPosition Then
-						Count = WriteSlabMoldConcreteInsertPoint(CadDB, Trans, SlabList, InsertPoint, CurrentDono)
+						Count = WriteSlabMoldConcreteInsertPoint(CadDB, Trans, SlabList, InsertPoint, DecPoint)
 					Else
-						Count = WriteSlabMoldConcreteCenter(CadDB, Trans, SlabList, CurrentDono)
+						Count = WriteSlabMoldConcreteCenter(CadDB, Trans, SlabList, DecPoint)
 					End If
 
 					Trans.Commit()
@@ -369,12 +369,12 @@ Namespace RalriLia
 			Dim Editor As Editor = AcadApp.DocumentManager.MdiActiveDocument.Editor
 			WriteMessage(Editor, CommandText)
 
-			Dim CurrentDono As Integer = Formula.GetDecCurrent
+			Dim DecPoint As Integer = Formula.GetDecCurrent
 			Dim CadDB As Database = Editor.Document.Database
 
 			Using Trans As Transaction = CadDB.TransactionManager.StartTransaction
 				Try
-					Dim GirderList As List(Of Girder) = Girder.GetList(Trans, CurrentDono)
+					Dim GirderList As List(Of Girder) = Girder.GetList(Trans, DecPoint)
 					' Assumes Girder.GetList returns a list and never Nothing.
 					If GirderList.Count = 0 Then
 						Editor.WriteMessage(vbLf & CommandText & " - 작성 대상 없음")
@@ -386,7 +386,7 @@ Namespace RalriLia
 					If _PPR.Status <> PromptStatus.OK Then Exit Sub
 					Dim InsertPoint As Point3d = _PPR.Value
 
-					Dim Count As Integer = WriteGirderMoldConcreteInsertPoint(CadDB, Trans, GirderList, InsertPoint, CurrentDono)
+					Dim Count As Integer = WriteGirderMoldConcreteInsertPoint(CadDB, Trans, GirderList, InsertPoint, DecPoint)
 					Trans.Commit()
 					Editor.WriteMessage(vbLf & CommandText & " 완료! (" & Count.ToString & " 개)")
 
@@ -403,12 +403,12 @@ Namespace RalriLia
 			Dim Editor As Editor = AcadApp.DocumentManager.MdiActiveDocument.Editor
 			WriteMessage(Editor, CommandText)
 
-			Dim CurrentDono As Integer = Formula.GetDecCurrent
+			Dim DecPoint As Integer = Formula.GetDecCurrent
 			Dim CadDB As Database = Editor.Document.Database
 
 			Using Trans As Transaction = CadDB.TransactionManager.StartTransaction
 				Try
-					Dim WallList As List(Of Wall) = AutoDraw.Wall.GetList(Trans, CurrentDono)
+					Dim WallList As List(Of Wall) = AutoDraw.Wall.GetList(Trans, DecPoint)
 					' Assumes Wall.GetList returns a list and never Nothing.
 					If WallList.Count = 0 Then
 						Editor.WriteMessage(vbLf & CommandText & " - 작성 대상 없음")
@@ -420,7 +420,7 @@ Namespace RalriLia
 					If _PPR.Status <> PromptStatus.OK Then Exit Sub
 					Dim InsertPoint As Point3d = _PPR.Value
 
-					Dim Count As Integer = WriteWallSkeletonInsertPoint(CadDB, Trans, WallList, InsertPoint, CurrentDono)
+					Dim Count As Integer = WriteWallSkeletonInsertPoint(CadDB, Trans, WallList, InsertPoint, DecPoint)
 					Trans.Commit()
 					Editor.WriteMessage(vbLf & CommandText & " 완료! (" & Count.ToString & " 개)")
 
