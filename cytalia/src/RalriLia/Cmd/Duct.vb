@@ -163,17 +163,17 @@ Namespace RalriLia.Cmd
 
                         End While
 
-                        Dim Bandwidth As Double = Double.Parse(SizeCol(0))
+                        Dim Width As Double = Double.Parse(SizeCol(0))
                         Dim Height As Double = Double.Parse(SizeCol(1))
 
                         Dim DuctText As String
 
                         ' The smaller side is written first, so 600 and 300 give "300x600" in
                         ' either order. The polyline width still takes the first number found.
-                        If Bandwidth < Height Then
-                            DuctText = Bandwidth.ToString + "x" + Height.ToString
+                        If Width < Height Then
+                            DuctText = Width.ToString + "x" + Height.ToString
                         Else
-                            DuctText = Height.ToString + "x" + Bandwidth.ToString
+                            DuctText = Height.ToString + "x" + Width.ToString
                         End If
 
                         Dim LayerTable As LayerTable = Trans.GetObject(Database.LayerTableId, OpenMode.ForWrite)
@@ -209,7 +209,7 @@ Namespace RalriLia.Cmd
                                 ' Width goes into ConstantWidth and height into Thickness.
                                 ' _DuctLine reads both back for the perimeter label and the size
                                 ' class.
-                                Polyline.ConstantWidth = Bandwidth
+                                Polyline.ConstantWidth = Width
                                 Polyline.Thickness = Height
 
                                 DrawCount += 1 ' 그린 덕트 수
@@ -827,12 +827,12 @@ Namespace RalriLia.Cmd
 
             Private Sub SetLayerName(Polyline As Polyline)
 
-                Dim Bandwidth As Double = Polyline.ConstantWidth
+                Dim Width As Double = Polyline.ConstantWidth
                 Dim Height As Double = Polyline.Thickness
                 ' The size class uses the larger side in raw drawing units, not divided by
                 ' Unit.Length. For example, 600 wide and 300 high gives 600, which puts the labels
                 ' on -0012 and the polyline on -0002.
-                Dim DuctSize As Double = Math.Max(Bandwidth, Height)
+                Dim DuctSize As Double = Math.Max(Width, Height)
 
                 If DuctSize <= 450 Then
                     _LayerName = "-0011"
