@@ -38,10 +38,10 @@ Friend Class Formula
         If iNomber.Count = 0 Then Return String.Empty
 
 
-        Dim Algoritmo As Decimal = If(Contains(iNomber, "."), 1D, 1000D)
+        Dim Divisor As Decimal = If(Contains(iNomber, "."), 1D, 1000D)
 
         For index As Integer = 0 To iNomber.Count - 1
-            iNomber(index) = Decimal.Parse(CStr(CDbl(iNomber(index)) / Convert.ToDouble(Algoritmo))).ToString()
+            iNomber(index) = Decimal.Parse(CStr(CDbl(iNomber(index)) / Convert.ToDouble(Divisor))).ToString()
         Next
 
         Return Join(iNomber.ToArray(), "*")
