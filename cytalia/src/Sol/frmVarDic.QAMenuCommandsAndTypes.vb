@@ -49,25 +49,25 @@ Namespace Sol
                     Dim O As New cCmd_WriteSymbolText
 
                     ' The outer case admits only these four items, so exactly one branch below
-                    ' always sets _Word.
-                    Dim _Word As cCmd_WriteSymbolText.WriteKindOption
+                    ' always sets WriteKind.
+                    Dim WriteKind As cCmd_WriteSymbolText.WriteKindOption
 
                     Select Case CType(sender, ToolStripMenuItem).Name
                         Case mnuQA_4.Name
-                            _Word = cCmd_WriteSymbolText.WriteKindOption.Pillar
+                            WriteKind = cCmd_WriteSymbolText.WriteKindOption.Pillar
 
                         Case mnuQA_5.Name
-                            _Word = cCmd_WriteSymbolText.WriteKindOption.Girder
+                            WriteKind = cCmd_WriteSymbolText.WriteKindOption.Girder
 
                         Case mnuQA_6.Name
-                            _Word = cCmd_WriteSymbolText.WriteKindOption.Slab
+                            WriteKind = cCmd_WriteSymbolText.WriteKindOption.Slab
 
                         Case mnuQA_7.Name
-                            _Word = cCmd_WriteSymbolText.WriteKindOption.Wall
+                            WriteKind = cCmd_WriteSymbolText.WriteKindOption.Wall
 
                     End Select
 
-                    O.Run(_Word, _ListName)
+                    O.Run(WriteKind, _ListName)
 
 
                 Case mnuQA_51.Name   '디자인 단면 글자기입
