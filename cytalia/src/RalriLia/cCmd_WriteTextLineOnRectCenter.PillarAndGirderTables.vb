@@ -107,15 +107,15 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
             ' Rows without an entry still get their value and formula; only the entry column stays
             ' blank.
             If pair.Entry.Length > 0 Then
-                Dim DataWriter1 As New DBText
-                DataWriter1.TextString = pair.Entry
-                DataWriter1.Layer = "!솔규격"
-                DataWriter1.Height = _TextHeight
-                DataWriter1.ColorIndex = 3
-                DataWriter1.Position = New Point3d(x2, BaseYMove0, InsertPoint.Z)
-                SetTextStyleId(DataWriter1, CadTextStyleID)
-                CadBTR.AppendEntity(DataWriter1)
-                Trans.AddNewlyCreatedDBObject(DataWriter1, True)
+                Dim EntryText As New DBText
+                EntryText.TextString = pair.Entry
+                EntryText.Layer = "!솔규격"
+                EntryText.Height = _TextHeight
+                EntryText.ColorIndex = 3
+                EntryText.Position = New Point3d(x2, BaseYMove0, InsertPoint.Z)
+                SetTextStyleId(EntryText, CadTextStyleID)
+                CadBTR.AppendEntity(EntryText)
+                Trans.AddNewlyCreatedDBObject(EntryText, True)
             End If
 
             Dim LengthText = New DBText
@@ -298,15 +298,15 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
             SumValue += pair.Length
 
             If pair.Entry.Length > 0 Then
-                Dim DataWriter1 As New DBText
-                DataWriter1.TextString = pair.Entry
-                DataWriter1.Layer = "!솔규격"
-                DataWriter1.Height = _TextHeight
-                DataWriter1.ColorIndex = 3
-                DataWriter1.Position = New Point3d(x2, BaseYMove0, InsertPoint.Z)
-                SetTextStyleId(DataWriter1, CadTextStyleID)
-                CadBTR.AppendEntity(DataWriter1)
-                Trans.AddNewlyCreatedDBObject(DataWriter1, True)
+                Dim EntryText As New DBText
+                EntryText.TextString = pair.Entry
+                EntryText.Layer = "!솔규격"
+                EntryText.Height = _TextHeight
+                EntryText.ColorIndex = 3
+                EntryText.Position = New Point3d(x2, BaseYMove0, InsertPoint.Z)
+                SetTextStyleId(EntryText, CadTextStyleID)
+                CadBTR.AppendEntity(EntryText)
+                Trans.AddNewlyCreatedDBObject(EntryText, True)
             End If
 
             Dim LengthText = New DBText
@@ -353,29 +353,29 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
 
         '항목이 있는 경우
         If IsThereEntry Then
-            Dim DataWriter0 As New DBText
-            DataWriter0.TextString = "계"
-            DataWriter0.Layer = "!솔규격"
-            DataWriter0.Height = _TextHeight
-            DataWriter0.ColorIndex = 255
-            DataWriter0.Position = New Point3d(EntryX, Y, 0.0R)
-            SetTextStyleId(DataWriter0, TextStyleId)
-            BlockRecord.AppendEntity(DataWriter0)
-            Trans.AddNewlyCreatedDBObject(DataWriter0, True)
+            Dim LabelText As New DBText
+            LabelText.TextString = "계"
+            LabelText.Layer = "!솔규격"
+            LabelText.Height = _TextHeight
+            LabelText.ColorIndex = 255
+            LabelText.Position = New Point3d(EntryX, Y, 0.0R)
+            SetTextStyleId(LabelText, TextStyleId)
+            BlockRecord.AppendEntity(LabelText)
+            Trans.AddNewlyCreatedDBObject(LabelText, True)
         End If
 
         'Sum를 보완한다.
         Dim NewValue = Math.Round(Sum, 3, MidpointRounding.AwayFromZero)
 
-        Dim DataWriter1 As New DBText
-        DataWriter1.TextString = NewValue
-        DataWriter1.Layer = "!솔규격"
-        DataWriter1.Height = _TextHeight
-        DataWriter1.ColorIndex = 255
-        DataWriter1.Position = New Point3d(ValueX, Y, 0.0R)
-        SetTextStyleId(DataWriter1, TextStyleId)
-        BlockRecord.AppendEntity(DataWriter1)
-        Trans.AddNewlyCreatedDBObject(DataWriter1, True)
+        Dim SumText As New DBText
+        SumText.TextString = NewValue
+        SumText.Layer = "!솔규격"
+        SumText.Height = _TextHeight
+        SumText.ColorIndex = 255
+        SumText.Position = New Point3d(ValueX, Y, 0.0R)
+        SetTextStyleId(SumText, TextStyleId)
+        BlockRecord.AppendEntity(SumText)
+        Trans.AddNewlyCreatedDBObject(SumText, True)
     End Sub
 
     ''' <summary>
@@ -389,28 +389,28 @@ Partial Friend Class cCmd_WriteTextLineOnRectCenter
                                ByVal ValueX As Double,
                                ByVal Sum As Double)
 
-        Dim DataWriter0 As New DBText
-        DataWriter0.TextString = "계"
-        DataWriter0.Layer = "!솔규격"
-        DataWriter0.Height = _TextHeight
-        DataWriter0.ColorIndex = 255
-        DataWriter0.Position = New Point3d(NameX, Y, 0.0R)
-        SetTextStyleId(DataWriter0, TextStyleId)
-        BlockRecord.AppendEntity(DataWriter0)
-        Trans.AddNewlyCreatedDBObject(DataWriter0, True)
+        Dim LabelText As New DBText
+        LabelText.TextString = "계"
+        LabelText.Layer = "!솔규격"
+        LabelText.Height = _TextHeight
+        LabelText.ColorIndex = 255
+        LabelText.Position = New Point3d(NameX, Y, 0.0R)
+        SetTextStyleId(LabelText, TextStyleId)
+        BlockRecord.AppendEntity(LabelText)
+        Trans.AddNewlyCreatedDBObject(LabelText, True)
 
         'Sum를 보완한다.
         Dim NewValue = Math.Round(Sum, 3, MidpointRounding.AwayFromZero)
 
-        Dim DataWriter1 As New DBText
-        DataWriter1.TextString = NewValue
-        DataWriter1.Layer = "!솔규격"
-        DataWriter1.Height = _TextHeight
-        DataWriter1.ColorIndex = 255
-        DataWriter1.Position = New Point3d(ValueX, Y, 0.0R)
-        SetTextStyleId(DataWriter1, TextStyleId)
-        BlockRecord.AppendEntity(DataWriter1)
-        Trans.AddNewlyCreatedDBObject(DataWriter1, True)
+        Dim SumText As New DBText
+        SumText.TextString = NewValue
+        SumText.Layer = "!솔규격"
+        SumText.Height = _TextHeight
+        SumText.ColorIndex = 255
+        SumText.Position = New Point3d(ValueX, Y, 0.0R)
+        SetTextStyleId(SumText, TextStyleId)
+        BlockRecord.AppendEntity(SumText)
+        Trans.AddNewlyCreatedDBObject(SumText, True)
     End Sub
 
     ''' <summary>
