@@ -471,12 +471,12 @@ RECHK:
     ''' </summary>
     Public Function gfGridSelectedRows(ByRef FA As C1FlexGridClassic) As Integer()
         With FA
-            Dim CaptureCount As Integer = .SelectedRows
-            If CaptureCount < 1 Then ' No Selected Rows
+            Dim SelectedRowCount As Integer = .SelectedRows
+            If SelectedRowCount < 1 Then ' No Selected Rows
                 gfGridSelectedRows = Nothing
                 Exit Function
             End If
-            Dim fArr(0 To (CaptureCount - 1)) As Integer
+            Dim fArr(0 To (SelectedRowCount - 1)) As Integer
             Dim xI = -1                                         'User code
             ' Scans bottom up, so rows come out in descending order: with rows 2, 5 and 7 selected
             ' the result is {7, 5, 2}. Fixed rows are never included.
