@@ -254,9 +254,9 @@ Public Class Excel
         Dim HKCR As RegistryKey = Registry.ClassesRoot
         ' Only the presence of the Excel.Application class key is checked. Nothing under it is
         ' read.
-        Dim HKLM As RegistryKey = HKCR.OpenSubKey(xlApplicationName)
+        Dim ExcelClassKey As RegistryKey = HKCR.OpenSubKey(xlApplicationName)
         HKCR.Close()
-        Return Not HKLM Is Nothing
+        Return Not ExcelClassKey Is Nothing
     End Function
 
     ''' <summary>
@@ -267,13 +267,13 @@ Public Class Excel
     Public Shared Function Version() As Integer
         Dim HKCR As RegistryKey = Registry.ClassesRoot
 
-        Dim HKLM As RegistryKey = HKCR.OpenSubKey(xlApplicationName)
+        Dim ExcelClassKey As RegistryKey = HKCR.OpenSubKey(xlApplicationName)
         HKCR.Close()
 
         ' 0 means "not found". It is returned when the class key is missing, when any registry
         ' step throws (for example a missing Office key), or when no numeric key has an Excel
         ' child.
-        If HKLM Is Nothing Then Return 0
+        If ExcelClassKey Is Nothing Then Return 0
         Dim AppName As String = xlExcelName.ToLower
         Dim Curver As Integer
         Try
@@ -315,8 +315,8 @@ Public Class Excel
     Public Shared Function AccessVBOM_Write() As Boolean
         ' CreateSubKey makes this path if it is missing and opens it writable. The OpenSubKey
         ' calls below open keys read-only.
-        Dim HKLM As RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey("Software").CreateSubKey("Microsoft").CreateSubKey("Office")
-        Dim VerList() As String = HKLM.GetSubKeyNames
+        Dim OfficeKey As RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey("Software").CreateSubKey("Microsoft").CreateSubKey("Office")
+        Dim VerList() As String = OfficeKey.GetSubKeyNames
         Dim Success As Boolean = True
         For i As Integer = 0 To VerList.Length - 1
             ' Only versions that already have Excel\Security are changed. No Security key is
@@ -325,7 +325,7 @@ Public Class Excel
                 ' A failure on one version, such as a non-numeric AccessVBOM value, is recorded
                 ' and the loop goes on. The function returns False if any version failed.
                 Try
-                    Dim temp As RegistryKey = HKLM.OpenSubKey(VerList(i))
+                    Dim temp As RegistryKey = OfficeKey.OpenSubKey(VerList(i))
                     If Not temp Is Nothing Then
                         Dim temp2 As RegistryKey = temp.OpenSubKey(xlExcelName)
                         If Not temp2 Is Nothing Then
@@ -338,7 +338,7 @@ Public Class Excel
                                     SecurityR.Close()
                                     ' Reopened through CreateSubKey because a handle from
                                     ' OpenSubKey cannot be written.
-                                    Dim verKey As RegistryKey = HKLM.CreateSubKey(VerList(i))
+                                    Dim verKey As RegistryKey = OfficeKey.CreateSubKey(VerList(i))
                                     Dim xlKey As RegistryKey = verKey.CreateSubKey(xlExcelName)
                                     SecurityR = xlKey.CreateSubKey("Security")
                                     xlKey.Close()
@@ -357,8 +357,8 @@ Public Class Excel
                 End Try
             End If
         Next
-        HKLM.Close()
-        HKLM = Nothing
+        OfficeKey.Close()
+        OfficeKey = Nothing
         Return Success
     End Function
 
