@@ -262,15 +262,15 @@ Namespace RalriLia
 
             For Each SelectedObject As SelectedObject In TextSels
                 Dim TextObject = CType(Trans.GetObject(SelectedObject.ObjectId, OpenMode.ForWrite), DBText)
-                Dim money = TextObject.TextString
+                Dim EditedText = TextObject.TextString
                 Dim workCount As Integer = 0
                 For Each KeyValue In VarDict
-                    Dim str As String = money
+                    Dim str As String = EditedText
                     ' Keys are replaced literally. The closing bracket keeps "면적[1]" from matching
                     ' inside "면적[10]". workCount counts keys that changed the text, not the number
                     ' of occurrences.
-                    money = money.Replace(KeyValue.Key, KeyValue.Value)
-                    If str <> money Then
+                    EditedText = EditedText.Replace(KeyValue.Key, KeyValue.Value)
+                    If str <> EditedText Then
                         workCount = workCount + 1
                     End If
                 Next
@@ -285,20 +285,20 @@ Namespace RalriLia
                 }
 
                 For Each target In targets
-                    Dim str As String = money
-                    money = money.Replace(target, "0")
-                    If str <> money Then
+                    Dim str As String = EditedText
+                    EditedText = EditedText.Replace(target, "0")
+                    If str <> EditedText Then
                         workCount = workCount + 1
                     End If
                 Next
 
                 ' A text that ends up blank is not written back and adds nothing to either count.
-                If money.Trim.Length <> 0 Then
+                If EditedText.Trim.Length <> 0 Then
                     WorkedReplaceCount += workCount
-                    If TextObject.TextString <> money Then
+                    If TextObject.TextString <> EditedText Then
                         ReplacedCount += 1
                     End If
-                    TextObject.TextString = money
+                    TextObject.TextString = EditedText
                 End If
             Next
 
@@ -313,15 +313,15 @@ Namespace RalriLia
 
             For Each objRange In Ranges
                 Dim str = CStr(objRange.Value)
-                Dim money = str
+                Dim EditedText = str
 
                 ' Empty cells are skipped and left as they are.
-                If Not String.IsNullOrEmpty(money) Then
+                If Not String.IsNullOrEmpty(EditedText) Then
                     Dim workCount As Integer = 0
                     For Each KeyValue In VarDict
-                        Dim before = money
-                        money = money.Replace(KeyValue.Key, KeyValue.Value)
-                        If before <> money Then
+                        Dim before = EditedText
+                        EditedText = EditedText.Replace(KeyValue.Key, KeyValue.Value)
+                        If before <> EditedText Then
                             workCount = workCount + 1
                         End If
                     Next
@@ -334,19 +334,19 @@ Namespace RalriLia
                     }
 
                     For Each target In targets
-                        Dim before = money
-                        money = money.Replace(target, "0")
-                        If before <> money Then
+                        Dim before = EditedText
+                        EditedText = EditedText.Replace(target, "0")
+                        If before <> EditedText Then
                             workCount = workCount + 1
                         End If
                     Next
 
                     ' Every non-blank cell is written back, even when no key matched.
                     ' ReplacedCount counts only the cells whose text actually changed.
-                    If money.Trim.Length <> 0 Then
-                        objRange.Value = money
+                    If EditedText.Trim.Length <> 0 Then
+                        objRange.Value = EditedText
                         WorkedReplaceCount += workCount
-                        If str <> money Then
+                        If str <> EditedText Then
                             ReplacedCount += 1
                         End If
                     End If
