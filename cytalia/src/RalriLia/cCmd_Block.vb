@@ -258,7 +258,7 @@ Namespace RalriLia
             ' any early return still rolls back before the lock is released.
             Using Editor.Document.LockDocument()
                 Dim Tran = DB.TransactionManager.StartTransaction
-                Dim RollID = 0
+                Dim ChangedPairCount = 0
                 Try
                     Dim Ls = New List(Of Line)
                     Dim Pls = New List(Of Polyline)
@@ -311,12 +311,12 @@ Polyline_Pass:
                             For Each L In Lss
                                 ' A line qualifies for a block when either endpoint lies in that
                                 ' block's box. One line can be handled by several blocks, and each
-                                ' success is counted, so RollID counts block–line pairs rather
+                                ' success is counted, so ChangedPairCount counts block–line pairs rather
                                 ' than distinct lines.
                                 If B.IsContainBox(L.StartPoint) OrElse
                                     B.IsContainBox(L.EndPoint) Then
                                     If B.ContactEntityOutlineToCenter(L) <> -1 Then
-                                        RollID += 1
+                                        ChangedPairCount += 1
                                     End If
                                 End If
                             Next
@@ -327,7 +327,7 @@ Polyline_Pass:
                                 If B.IsContainBox(pl.StartPoint) OrElse
                                     B.IsContainBox(pl.EndPoint) Then
                                     If B.ContactEntityOutlineToCenter(pl) <> -1 Then
-                                        RollID += 1
+                                        ChangedPairCount += 1
                                     End If
                                 End If
                             Next
@@ -339,7 +339,7 @@ Polyline_Pass:
                     ' Returns the number of pairs changed. Zero means lines and blocks were found
                     ' but none was changed. Returns -1 when there was nothing to select, no lines,
                     ' no blocks, or an error.
-                    Return RollID
+                    Return ChangedPairCount
 
                 Catch ex As Exception
                     Admin.AutoCad.Editor.WriteMessageError(Editor, CommandDescription, ex)
@@ -358,7 +358,7 @@ Polyline_Pass:
 
             Dim DB As Database = Editor.Document.Database
             Dim Tran = DB.TransactionManager.StartTransaction
-            Dim RollID = 0
+            Dim ChangedPairCount = 0
             Try
                 ' The selection prompt runs inside the open transaction. Cancelling returns -1,
                 ' and Dispose rolls back with nothing changed.
@@ -417,7 +417,7 @@ Polyline_Pass:
                             If B.IsContainBox(L.StartPoint) OrElse
                                 B.IsContainBox(L.EndPoint) Then
                                 If B.ContactEntityCenterToOutline(L) Then
-                                    RollID += 1
+                                    ChangedPairCount += 1
                                 End If
                             End If
                         Next
@@ -428,7 +428,7 @@ Polyline_Pass:
                             If B.IsContainBox(pl.StartPoint) OrElse
                                 B.IsContainBox(pl.EndPoint) Then
                                 If B.ContactEntityCenterToOutline(pl) Then
-                                    RollID += 1
+                                    ChangedPairCount += 1
                                 End If
                             End If
                         Next
@@ -437,7 +437,7 @@ Polyline_Pass:
                 Next
 
                 Tran.Commit()
-                Return RollID
+                Return ChangedPairCount
 
             Catch ex As Exception
                 Admin.AutoCad.Editor.WriteMessageError(Editor, CommandDescription, ex)
