@@ -358,18 +358,18 @@ Namespace RalriLia
                 ' boxes, whatever the order.
                 For i As Integer = LayerBox.Boxs.Length - 1 To 0 Step -1
 
-                    Dim map = LayerBox.Boxs(i)
+                    Dim BoxBounds = LayerBox.Boxs(i)
 
                     ' Zero-sized boxes are not drawn and do not raise MaxTop.
-                    If map.Width = 0 Or map.Height = 0 Then Continue For
+                    If BoxBounds.Width = 0 Or BoxBounds.Height = 0 Then Continue For
 
-                    If MaxTop < map.Top Then MaxTop = map.Top
+                    If MaxTop < BoxBounds.Top Then MaxTop = BoxBounds.Top
 
                     If i = 2 Then       '가운데 인경우
                         '글 설명을 가운데로 보내기 위한 계산
-                        Dim d = map.Right - map.Left
+                        Dim d = BoxBounds.Right - BoxBounds.Left
                         ' Midpoint of box 2, e.g. Left 1000 and Right 1600 give 1300.
-                        x2 = map.Left + d / 2
+                        x2 = BoxBounds.Left + d / 2
                     End If
 
                     Dim pl1 As New Polyline()
@@ -378,10 +378,10 @@ Namespace RalriLia
                     eh.SetDatabaseDefaults()
                     ' The corners go top-left, top-right, bottom-right, bottom-left. Closed adds
                     ' the last edge, so the first corner is not repeated.
-                    pl1.AddVertexAt(0, New Point2d(map.Left, map.Top), 0, 0, 0)
-                    pl1.AddVertexAt(1, New Point2d(map.Right, map.Top), 0, 0, 0)
-                    pl1.AddVertexAt(2, New Point2d(map.Right, map.Bottom), 0, 0, 0)
-                    pl1.AddVertexAt(3, New Point2d(map.Left, map.Bottom), 0, 0, 0)
+                    pl1.AddVertexAt(0, New Point2d(BoxBounds.Left, BoxBounds.Top), 0, 0, 0)
+                    pl1.AddVertexAt(1, New Point2d(BoxBounds.Right, BoxBounds.Top), 0, 0, 0)
+                    pl1.AddVertexAt(2, New Point2d(BoxBounds.Right, BoxBounds.Bottom), 0, 0, 0)
+                    pl1.AddVertexAt(3, New Point2d(BoxBounds.Left, BoxBounds.Bottom), 0, 0, 0)
                     eh.Layer = li.Name
                     ' A fixed colour, not ByLayer, so the outlines keep it on any layer.
                     eh.ColorIndex = 255
@@ -478,20 +478,20 @@ Namespace RalriLia
 
                     js -= 1
 
-                    Dim map = LayerBox.Boxs(i)
+                    Dim BoxBounds = LayerBox.Boxs(i)
 
-                    If map.Width = 0 Or map.Height = 0 Then Continue For
+                    If BoxBounds.Width = 0 Or BoxBounds.Height = 0 Then Continue For
 
-                    If MaxTop < map.Top Then MaxTop = map.Top
+                    If MaxTop < BoxBounds.Top Then MaxTop = BoxBounds.Top
 
                     Dim pl1 As New Polyline()
 
                     Dim eh As Entity = pl1
                     eh.SetDatabaseDefaults()
-                    pl1.AddVertexAt(0, New Point2d(map.Left, map.Top), 0, 0, 0)
-                    pl1.AddVertexAt(1, New Point2d(map.Right, map.Top), 0, 0, 0)
-                    pl1.AddVertexAt(2, New Point2d(map.Right, map.Bottom), 0, 0, 0)
-                    pl1.AddVertexAt(3, New Point2d(map.Left, map.Bottom), 0, 0, 0)
+                    pl1.AddVertexAt(0, New Point2d(BoxBounds.Left, BoxBounds.Top), 0, 0, 0)
+                    pl1.AddVertexAt(1, New Point2d(BoxBounds.Right, BoxBounds.Top), 0, 0, 0)
+                    pl1.AddVertexAt(2, New Point2d(BoxBounds.Right, BoxBounds.Bottom), 0, 0, 0)
+                    pl1.AddVertexAt(3, New Point2d(BoxBounds.Left, BoxBounds.Bottom), 0, 0, 0)
                     eh.Layer = li.Name
                     eh.ColorIndex = 255
                     pl1.Closed = True
@@ -509,10 +509,10 @@ Namespace RalriLia
 
                 If String.IsNullOrEmpty(LayerBox.Entry) = False Then        '엔트리가 있는 경우 문자열 빈칸도 있을 수 있기 때문에..
 
-                    Dim mapTop = LayerBox.Boxs(1)
+                    Dim LabelBox = LayerBox.Boxs(1)
                     ' Centre of box 1, e.g. Left 1000 and Width 600 give 1300. It is read even
                     ' when box 1 was skipped for zero size.
-                    Dim mx = mapTop.Left + mapTop.Width * 0.5
+                    Dim mx = LabelBox.Left + LabelBox.Width * 0.5
 
                     Dim r1 = w * Prinevik.PrinevikGeneral.gfLenH(LayerBox.Entry)
                     ' When the area is not written, r2 is 0, as in Type2.
