@@ -448,29 +448,29 @@ Public Class frmTextReplace
     Private Shared Function GetParseStrings(ByVal Text As String) As String()
         SetSplitter()
         Dim ReturnValue As String()
-        Dim Parser As New List(Of String)
+        Dim Tokens As New List(Of String)
         Dim Index As Integer = -1
         Dim Buffer As New System.Text.StringBuilder
         For Each C As Char In Text
             Index += 1
             If _SplitterDict.ContainsKey(C) Then
                 If Buffer.Length > 0 Then
-                    Parser.Add(Buffer.ToString)
+                    Tokens.Add(Buffer.ToString)
                     Buffer.Length = 0
                 End If
-                Parser.Add(C)
+                Tokens.Add(C)
             Else
                 Buffer.Append(C)
             End If
         Next
         If Buffer.Length > 0 Then
-            Parser.Add(Buffer.ToString)
+            Tokens.Add(Buffer.ToString)
         End If
-        If Parser.Count = 0 Then
+        If Tokens.Count = 0 Then
             ReturnValue = Nothing
         Else
-            Dim S(Parser.Count - 1) As String
-            Parser.CopyTo(S)
+            Dim S(Tokens.Count - 1) As String
+            Tokens.CopyTo(S)
             ReturnValue = S
         End If
         Return ReturnValue
