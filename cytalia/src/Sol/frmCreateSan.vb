@@ -137,7 +137,7 @@ Public Class frmCreateSan
         Dim pName As String = "" '명칭
         Dim pSize As String = "" '규격
         Dim pUnit As String = "" '단위
-        Dim pOnothing As String = ""
+        Dim pFormula As String = ""
         Dim pProperty As String = "4"
         Dim pIndex As Integer = 0
         Dim pCount As Integer = 0
@@ -196,7 +196,7 @@ Public Class frmCreateSan
                         rs.Fields("단위").Value = pUnit
                         rs.Fields("요소").Value = pID
                         rs.Fields("색상").Value = pEntryColor
-                        rs.Fields("산식").Value = pOnothing
+                        rs.Fields("산식").Value = pFormula
                         rs.Fields("속성").Value = pProperty
                         rs.Fields("화면순서").Value = pIndex
                         rs.Update(1, False)
@@ -209,7 +209,7 @@ Public Class frmCreateSan
 
                     ' The leading tab leaves column 0 empty for the picture. Rows go in one after
                     ' another from nFRow, so the inserted block is contiguous.
-                    .AddItem(vbTab & pKey & vbTab & pZCODE & vbTab & pName & vbTab & pSize & vbTab & pUnit & vbTab & pID & vbTab & pEntryColor & vbTab & pOnothing & vbTab & pProperty & vbTab & pIndex, nRow)
+                    .AddItem(vbTab & pKey & vbTab & pZCODE & vbTab & pName & vbTab & pSize & vbTab & pUnit & vbTab & pID & vbTab & pEntryColor & vbTab & pFormula & vbTab & pProperty & vbTab & pIndex, nRow)
 
                     .Cell(CellPropertySettings.flexcpPicture, nRow, 0) = SolGlobal.gImageList.Images("san")
                     .Cell(CellPropertySettings.flexcpPictureAlignment, nRow, 0) = PictureAlignmentSettings.flexPicAlignCenterCenter
