@@ -339,9 +339,9 @@ Public Class Entity
     ''' <param name="FindPoint"></param>
     ''' <returns></returns>
     Public Shared Function GetEntityAtPoint(Editor As Autodesk.AutoCAD.EditorInput.Editor, Trans As Transaction, FindPoint As Point3d) As List(Of DatabaseServices.Entity)
-        Dim Ratio As Double = 0.0001 ' 문제 발생시 사용자 정의로 변경
-        Dim MinPoint As New Point3d(FindPoint.X - Ratio, FindPoint.Y - Ratio, FindPoint.Z)
-        Dim MaxPoint As New Point3d(FindPoint.X + Ratio, FindPoint.Y + Ratio, FindPoint.Z)
+        Dim SearchMargin As Double = 0.0001 ' 문제 발생시 사용자 정의로 변경
+        Dim MinPoint As New Point3d(FindPoint.X - SearchMargin, FindPoint.Y - SearchMargin, FindPoint.Z)
+        Dim MaxPoint As New Point3d(FindPoint.X + SearchMargin, FindPoint.Y + SearchMargin, FindPoint.Z)
 
         Dim EntityList As New List(Of DatabaseServices.Entity)
 
