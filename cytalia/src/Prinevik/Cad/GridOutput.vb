@@ -39,11 +39,11 @@ Namespace Prinevik.Cad
                 Dim AutoCAD_Editor = .Editor() : Dim ThisDrawing = AutoCAD_Editor.Document.Database
                 Dim objTransaction = ThisDrawing.TransactionManager.StartTransaction() : Dim OutputCount As Integer = 0
                 Try
-                    Dim Pipe = Sol.SolDatabase.gfConfigSeps()
+                    Dim Separators = Sol.SolDatabase.gfConfigSeps()
                     ' Without configured separators nothing is written; the transaction is still
                     ' disposed in Finally.
-                    If Pipe Is Nothing Then Return 0
-                    Dim Sep3 As String = Pipe(0) : Dim Sep4 As String = Pipe(1) : Dim Sep5 As String = Pipe(2)
+                    If Separators Is Nothing Then Return 0
+                    Dim Sep3 As String = Separators(0) : Dim Sep4 As String = Separators(1) : Dim Sep5 As String = Separators(2)
                     Dim SCREENSIZE As Autodesk.AutoCAD.Geometry.Point2d = Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("SCREENSIZE")
                     Dim VIEWSIZE As Double = Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("VIEWSIZE")
                     Dim VIEWCTR As Autodesk.AutoCAD.Geometry.Point3d = Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("VIEWCTR")
