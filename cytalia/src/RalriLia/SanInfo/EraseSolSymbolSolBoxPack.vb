@@ -22,10 +22,10 @@ Friend Class EraseSolSymbolSolBoxPack
     Private Function EntitiesForTransactionOnly(Editor As Editor, Trans As Transaction, EntityList As List(Of Entity)) As Integer
         Dim nEntity As Integer = 0
         Try
-            Dim Marking As Boolean = True
+            Dim ShowMeter As Boolean = True
 
             Dim Meter As New ProgressMeter
-            If Marking = True Then Meter.SetLimit(EntityList.Count) : Meter.Start("Entity 삭제")
+            If ShowMeter = True Then Meter.SetLimit(EntityList.Count) : Meter.Start("Entity 삭제")
 
 
 
@@ -33,13 +33,13 @@ Friend Class EraseSolSymbolSolBoxPack
             Try
                 For Each Entity As Entity In EntityList
 
-                    If Marking = True Then Meter.MeterProgress()
+                    If ShowMeter = True Then Meter.MeterProgress()
 
                     ' UpgradeOpen switches the entity to write access, which Erase needs.
                     IDC.Add(Entity.ObjectId) : Entity.UpgradeOpen() : Entity.Erase() : nEntity += 1
                 Next
             Finally
-                If Marking = True Then Meter.Stop() : Meter.Dispose()
+                If ShowMeter = True Then Meter.Stop() : Meter.Dispose()
             End Try
             ' Commit runs before ReclaimMemory, so the erasures are final before the collected IDs
             ' are passed on. If anything throws before Commit, the caller's Dispose aborts the
@@ -60,10 +60,10 @@ Friend Class EraseSolSymbolSolBoxPack
     Private Function EntitiesForTransactionOnly(Editor As Editor, Trans As Transaction, EntityList As List(Of DBText)) As Integer
         Dim nEntity As Integer = 0
         Try
-            Dim Marking As Boolean = True
+            Dim ShowMeter As Boolean = True
 
             Dim Meter As New ProgressMeter
-            If Marking = True Then Meter.SetLimit(EntityList.Count) : Meter.Start("Entity 삭제")
+            If ShowMeter = True Then Meter.SetLimit(EntityList.Count) : Meter.Start("Entity 삭제")
 
 
 
@@ -71,12 +71,12 @@ Friend Class EraseSolSymbolSolBoxPack
             Try
                 For Each Entity As Entity In EntityList
 
-                    If Marking = True Then Meter.MeterProgress()
+                    If ShowMeter = True Then Meter.MeterProgress()
 
                     IDC.Add(Entity.ObjectId) : Entity.UpgradeOpen() : Entity.Erase() : nEntity += 1
                 Next
             Finally
-                If Marking = True Then Meter.Stop() : Meter.Dispose()
+                If ShowMeter = True Then Meter.Stop() : Meter.Dispose()
             End Try
             Trans.Commit() : Common.AutoCad.Erase.ReclaimMemory(Editor, IDC)
 
