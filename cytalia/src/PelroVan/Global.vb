@@ -36,7 +36,7 @@ Namespace PelroVan
         ''' Digit count passed to MathUtil.Round for every length and area. As a Shared Integer it
         ''' is 0 until it is assigned.
         ''' </summary>
-        Public Shared QtySanMinerity As Integer
+        Public Shared QtySanDecPoint As Integer
 
     End Class
 End Namespace

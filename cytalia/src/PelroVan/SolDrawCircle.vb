@@ -49,7 +49,7 @@ Namespace PelroVan
             Try
                 ' Circumference in metres: a radius of 500 mm gives 2 × 500 × π × 0.001 ≈ 3.1416
                 ' before rounding. A failure such as Decimal overflow gives 0.
-                Return Common.Util.MathUtil.Round(CDec((_Radius + _Radius) * Math.PI * _ScaleValue), [Global].QtySanMinerity, MidpointRounding.AwayFromZero)
+                Return Common.Util.MathUtil.Round(CDec((_Radius + _Radius) * Math.PI * _ScaleValue), [Global].QtySanDecPoint, MidpointRounding.AwayFromZero)
             Catch
                 Return CDec(0)
             End Try
@@ -58,7 +58,7 @@ Namespace PelroVan
         Private Function GetArea() As Decimal
             Try
                 ' The scale is squared for area: a radius of 500 mm gives 0.25 × π ≈ 0.7854 m².
-                Return Common.Util.MathUtil.Round(CDec(_Radius * _Radius * _ScaleValue * _ScaleValue * Math.PI), [Global].QtySanMinerity, MidpointRounding.AwayFromZero)
+                Return Common.Util.MathUtil.Round(CDec(_Radius * _Radius * _ScaleValue * _ScaleValue * Math.PI), [Global].QtySanDecPoint, MidpointRounding.AwayFromZero)
             Catch
                 Return CDec(0)
             End Try

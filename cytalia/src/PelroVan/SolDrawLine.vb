@@ -22,7 +22,7 @@ Namespace PelroVan
         ''' </summary>
         Private Function GetLength() As Decimal
             Try
-                Return Common.Util.MathUtil.Round(CDec(_dataPoints(0).Distance(_dataPoints(1)) * _ScaleValue), [Global].QtySanMinerity, MidpointRounding.AwayFromZero)
+                Return Common.Util.MathUtil.Round(CDec(_dataPoints(0).Distance(_dataPoints(1)) * _ScaleValue), [Global].QtySanDecPoint, MidpointRounding.AwayFromZero)
             Catch
                 Return CDec(0)
             End Try

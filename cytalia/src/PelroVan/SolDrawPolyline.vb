@@ -112,7 +112,7 @@ Friend Class SolDrawPolyline
         Try
             ' A failure gives 0 rather than an exception; for example, 5000 units at scale 0.001
             ' give 5.
-            Return Common.Util.MathUtil.Round(CDec(RalriLia.RalriLiaGeometry.gfGetPolylineLength(_dataPoints, _Bulges) * _ScaleValue), [Global].QtySanMinerity, MidpointRounding.AwayFromZero)
+            Return Common.Util.MathUtil.Round(CDec(RalriLia.RalriLiaGeometry.gfGetPolylineLength(_dataPoints, _Bulges) * _ScaleValue), [Global].QtySanDecPoint, MidpointRounding.AwayFromZero)
         Catch ex As Exception
             Return 0
         End Try
@@ -127,7 +127,7 @@ Friend Class SolDrawPolyline
 
         Try
             ' Area scales by the square of the scale: 2,000,000 at 0.001 gives 2.
-            Return Common.Util.MathUtil.Round(CDec(RalriLia.RalriLiaGeometry.gfGetAreaPolygon(_dataPoints, _Bulges) * _ScaleValue * _ScaleValue), [Global].QtySanMinerity, MidpointRounding.AwayFromZero)
+            Return Common.Util.MathUtil.Round(CDec(RalriLia.RalriLiaGeometry.gfGetAreaPolygon(_dataPoints, _Bulges) * _ScaleValue * _ScaleValue), [Global].QtySanDecPoint, MidpointRounding.AwayFromZero)
         Catch ex As Exception
             Return 0
         End Try

@@ -85,7 +85,7 @@ Friend Class SolDrawText
 
         ' The hatch becomes a text holding its scaled, rounded area, so its value is that area;
         ' for example, 3,000,000 at scale 0.001 gives 3.
-        _Text = CStr(Common.Util.MathUtil.Round(CDec(Hatch.Area * _ScaleValue * _ScaleValue), [Global].QtySanMinerity, MidpointRounding.AwayFromZero))
+        _Text = CStr(Common.Util.MathUtil.Round(CDec(Hatch.Area * _ScaleValue * _ScaleValue), [Global].QtySanDecPoint, MidpointRounding.AwayFromZero))
         ' Font, height and rotation are fixed display values, not taken from the hatch.
         _FontName = "굴림"
         _FontHeight = 200

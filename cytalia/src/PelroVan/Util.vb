@@ -414,9 +414,9 @@ Friend Class Util
             .Edit()
             .Fields("소스갯수").Value = SourceCount
             .Fields("산식").Value = sb.ToString()
-            ' Rounds to QtySanMinerity places with midpoints away from zero, so 2.345 at two
+            ' Rounds to QtySanDecPoint places with midpoints away from zero, so 2.345 at two
             ' places becomes 2.35.
-            NewQty = Common.Util.MathUtil.Round(CDec(SolGlobal.gCalc.Evaluate(Prinevik.PrinevikGeneral.gfRemoveForCalc(sb.ToString()))), QtySanMinerity, MidpointRounding.AwayFromZero)
+            NewQty = Common.Util.MathUtil.Round(CDec(SolGlobal.gCalc.Evaluate(Prinevik.PrinevikGeneral.gfRemoveForCalc(sb.ToString()))), QtySanDecPoint, MidpointRounding.AwayFromZero)
             .Fields("수량").Value = NewQty
             If SourceCount = 0 Then
                 .Fields("소스파일").Value = Nothing
@@ -449,7 +449,7 @@ Friend Class Util
                 End If
                 Dim SanSikStr As String = Prinevik.PrinevikGeneral.gfSanMaxCon(
                     Admin.MainSanUtil.SanSikUtil.TrimPlus(NewSb.ToString()), gMainSanLineMax(0), False)
-                Dim vQty As Decimal = Common.Util.MathUtil.Round(CDec(gCalc.Evaluate(Prinevik.PrinevikGeneral.gfRemoveForCalc(SanSikStr))), QtySanMinerity, MidpointRounding.AwayFromZero)
+                Dim vQty As Decimal = Common.Util.MathUtil.Round(CDec(gCalc.Evaluate(Prinevik.PrinevikGeneral.gfRemoveForCalc(SanSikStr))), QtySanDecPoint, MidpointRounding.AwayFromZero)
                 .Edit()
                 .Fields("산식").Value = SanSikStr
                 .Fields("수량").Value = vQty

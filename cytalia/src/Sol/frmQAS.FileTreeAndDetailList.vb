@@ -10,7 +10,7 @@ Partial Public Class frmQAS
     Public WithEvents grdPerDetailList As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
 
     ''' <summary>
-    ''' Returns a string: numbers are rounded to QtySanMinerity digits after dividing by the drawing
+    ''' Returns a string: numbers are rounded to QtySanDecPoint digits after dividing by the drawing
     ''' unit, DBText gives its raw text, and every entity or layer kind that does not match falls
     ''' through to "0". With a divisor of 1 and zero digits, a length of 2.5 gives "3", not "2",
     ''' because of MidpointRounding.AwayFromZero.
@@ -23,47 +23,47 @@ Partial Public Class frmQAS
                 Case TypeOf Entity Is AutoCAD.Line
                     If LayerKind = PelroVan.Global.LayerValueKindEnum.Length Then
                         Return Math.Round(CType(Entity, AutoCAD.Line).Length / Common.AutoCad.Unit.Length,
-                            PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                            PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                     End If
 
                 Case TypeOf Entity Is AutoCAD.Polyline
                     With CType(Entity, AutoCAD.Polyline)
                         If LayerKind = PelroVan.Global.LayerValueKindEnum.Area Then
                             Return Math.Round(.Area / Common.AutoCad.Unit.Area,
-                                PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                                PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                         ElseIf LayerKind = PelroVan.Global.LayerValueKindEnum.Length Then
                             Return Math.Round(.Length / Common.AutoCad.Unit.Length,
-                                PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                                PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                         End If
                     End With
 
                 Case TypeOf Entity Is AutoCAD.Arc
                     If LayerKind = PelroVan.Global.LayerValueKindEnum.Length Then
                         Return Math.Round(CType(Entity, AutoCAD.Arc).Length / Common.AutoCad.Unit.Length,
-                            PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                            PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                     End If
 
                 Case TypeOf Entity Is AutoCAD.Circle
                     With CType(Entity, AutoCAD.Circle)
                         If LayerKind = PelroVan.Global.LayerValueKindEnum.Area Then
                             Return Math.Round(.Area / Common.AutoCad.Unit.Area,
-                                PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                                PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                         ElseIf LayerKind = PelroVan.Global.LayerValueKindEnum.Length Then
                             Return Math.Round(.Circumference / Common.AutoCad.Unit.Length,
-                                PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                                PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                         End If
                     End With
 
                 Case TypeOf Entity Is AutoCAD.Ellipse
                     If LayerKind = PelroVan.Global.LayerValueKindEnum.Area Then
                         Return Math.Round(CType(Entity, AutoCAD.Ellipse).Area / Common.AutoCad.Unit.Area,
-                            PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                            PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                     ElseIf LayerKind = PelroVan.Global.LayerValueKindEnum.Length Then
                         ' The ellipse length is taken from a polyline built from the ellipse, not
                         ' from the ellipse itself.
                         Dim objPolyline As New RalriLia.cPolyline(CType(Entity, AutoCAD.Ellipse))
                         Return Math.Round(objPolyline.BasePolyline.Length / Common.AutoCad.Unit.Length,
-                            PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                            PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                     End If
 
                 Case TypeOf Entity Is AutoCAD.BlockReference
@@ -76,7 +76,7 @@ Partial Public Class frmQAS
                 Case TypeOf Entity Is AutoCAD.Hatch
                     If LayerKind = PelroVan.Global.LayerValueKindEnum.Area Then
                         Return Math.Round(CType(Entity, AutoCAD.Hatch).Area / Common.AutoCad.Unit.Area,
-                            PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                            PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                     End If
 
                 Case TypeOf Entity Is AutoCAD.DBText
@@ -91,34 +91,34 @@ Partial Public Class frmQAS
                 Case TypeOf Entity Is AutoCAD.Line
                     If LayerKind = PelroVan.Global.LayerValueKindEnum.Length Then
                         Return Math.Round(CType(Entity, AutoCAD.Line).Length / Common.AutoCad.Unit.Length,
-                            PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                            PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                     End If
 
                 Case TypeOf Entity Is AutoCAD.Polyline
                     With CType(Entity, AutoCAD.Polyline)
                         If LayerKind = PelroVan.Global.LayerValueKindEnum.Area Then
                             Return Math.Round(.Area / Common.AutoCad.Unit.Area,
-                                PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                                PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                         ElseIf LayerKind = PelroVan.Global.LayerValueKindEnum.Length Then
                             Return Math.Round(.Length / Common.AutoCad.Unit.Length,
-                                PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                                PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                         End If
                     End With
 
                 Case TypeOf Entity Is AutoCAD.Arc
                     If LayerKind = PelroVan.Global.LayerValueKindEnum.Length Then
                         Return Math.Round(CType(Entity, AutoCAD.Arc).Length / Common.AutoCad.Unit.Length,
-                            PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                            PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                     End If
 
                 Case TypeOf Entity Is AutoCAD.Circle
                     With CType(Entity, AutoCAD.Circle)
                         If LayerKind = PelroVan.Global.LayerValueKindEnum.Area Then
                             Return Math.Round(.Area / Common.AutoCad.Unit.Area,
-                                PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                                PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                         ElseIf LayerKind = PelroVan.Global.LayerValueKindEnum.Length Then
                             Return Math.Round(.Circumference / Common.AutoCad.Unit.Length,
-                                PelroVan.Global.QtySanMinerity, MidpointRounding.AwayFromZero)
+                                PelroVan.Global.QtySanDecPoint, MidpointRounding.AwayFromZero)
                         End If
                     End With
 
