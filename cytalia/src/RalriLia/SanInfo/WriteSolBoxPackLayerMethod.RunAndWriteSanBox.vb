@@ -941,10 +941,10 @@ Namespace RalriLia.SanInfo
                 If SanBlock.List.VarList Is Nothing Then SanBlock.List.VarList = New List(Of _Var)
 
                 Dim SanBlock_Color = SanBlock.ColorIndex
-                Dim PartDecimalCount As Integer
-                Dim NameDecimalCount As Integer
-                Dim FormulaValueDecimalCount As Integer
-                Dim FormulaCalcValueDecimalCount As Integer
+                Dim MaxPartLen As Integer
+                Dim MaxNameLen As Integer
+                Dim MaxFormulaValueLen As Integer
+                Dim MaxFormulaCalcLen As Integer
                 Dim VarDictionary As New Dictionary(Of String, String)
 
                 For Each cVar As _Var In SanBlock.List.VarList
@@ -1054,15 +1054,15 @@ Namespace RalriLia.SanInfo
                     Dim eLenFormulaValue As Integer = Prinevik.PrinevikGeneral.gfLenH(cFormula.FormulaValue)
                     Dim eLenFormulaCalcValue As Integer = Prinevik.PrinevikGeneral.gfLenH(cFormula.FormulaCalcValue)
 
-                    If eLenPart > PartDecimalCount Then PartDecimalCount = eLenPart
-                    If eLenName > NameDecimalCount Then NameDecimalCount = eLenName
-                    If eLenFormulaValue > FormulaValueDecimalCount Then FormulaValueDecimalCount = eLenFormulaValue
-                    If eLenFormulaCalcValue > FormulaCalcValueDecimalCount Then FormulaCalcValueDecimalCount = eLenFormulaCalcValue
+                    If eLenPart > MaxPartLen Then MaxPartLen = eLenPart
+                    If eLenName > MaxNameLen Then MaxNameLen = eLenName
+                    If eLenFormulaValue > MaxFormulaValueLen Then MaxFormulaValueLen = eLenFormulaValue
+                    If eLenFormulaCalcValue > MaxFormulaCalcLen Then MaxFormulaCalcLen = eLenFormulaCalcValue
 
-                    SanBlock.FormulaPartWidth = (PartDecimalCount + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
-                    SanBlock.FormulaNameWidth = (NameDecimalCount + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
-                    SanBlock.FormulaFormulaValueWidth = (FormulaValueDecimalCount + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
-                    SanBlock.FormulaFormulaCalcValueWidth = (FormulaCalcValueDecimalCount + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                    SanBlock.FormulaPartWidth = (MaxPartLen + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                    SanBlock.FormulaNameWidth = (MaxNameLen + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                    SanBlock.FormulaFormulaValueWidth = (MaxFormulaValueLen + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
+                    SanBlock.FormulaFormulaCalcValueWidth = (MaxFormulaCalcLen + _MARGINCHARCOUNT) * _NordaToTextDefaultWidth
                 Next
 
                 If _IsColorUse Then
