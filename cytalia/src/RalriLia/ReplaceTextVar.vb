@@ -341,12 +341,12 @@ Namespace RalriLia
                         End If
                     Next
 
-                    ' Every non-blank cell is written back, even when no key matched.
-                    ' ReplacedCount counts only the cells whose text actually changed.
+                    ' Only a cell whose text actually changed is written back, so formulas and
+                    ' numbers in the other cells stay as they are.
                     If EditedText.Trim.Length <> 0 Then
-                        objRange.Value = EditedText
                         WorkedReplaceCount += workCount
                         If str <> EditedText Then
+                            objRange.Value = EditedText
                             ReplacedCount += 1
                         End If
                     End If
