@@ -121,11 +121,11 @@ Namespace RalriLia
                 Dim sTextPolyline = Ed.GetEntity(opt)
                 If Not sTextPolyline.Status = PromptStatus.OK Then Exit Sub
 
-                Dim SolPolyline = CType(Trans.GetObject(sSolPolyline.ObjectId, OpenMode.ForWrite), Polyline)
+                Dim SolPolyline = CType(Trans.GetObject(sSolPolyline.ObjectId, OpenMode.ForRead), Polyline)
                 Dim DrawSel As SelectionSet = GetUserSelection(Ed, SolPolyline)
                 If DrawSel Is Nothing Then Exit Sub
 
-                Dim TextPolyline = CType(Trans.GetObject(sTextPolyline.ObjectId, OpenMode.ForWrite), Polyline)
+                Dim TextPolyline = CType(Trans.GetObject(sTextPolyline.ObjectId, OpenMode.ForRead), Polyline)
                 Dim TextSel As SelectionSet = GetTextUserSelection(Ed, TextPolyline)
                 If TextSel Is Nothing Then Exit Sub
 
