@@ -125,6 +125,10 @@ Public Class Jobs_MepElectricalTests
         Assert.Equal(Sorted({"-9001|KKK@4000,4000", "-9501|KKK@4550,4550", "-9999|KKK@0,0", "-9999|KKK@1000,0", "-9999|KKK@1000,800",
                       "-Sol-E1|-Sol-E1@0,0", "-Sol-E1|-Sol-E1@1000,0", "-Sol-E1|-Sol-E1@1000,800", "-Sol-E1|-Sol-E1@3000,3000"}),
                      Made(r, "A1", "A2", "A3", "B1", "E1", "E2"))
+        ' qa439 on a drawing that has no -Sol-E1 yet still places its marker
+        Dim r2 As New HostRun("BLOCK_RECORD handle=C1 name=V1", "CIRCLE owner=C1 center=0,0 radius=50", "INSERT handle=B1 layer=0 block=V1 pos=3000,3000")
+        Assert.Contains("블록에 부속 심기 완료! (1 개)", r2.Run("qa439", "h B1"))
+        Assert.Equal({"-Sol-E1|-Sol-E1@3000,3000"}, Made(r2, "B1"))
     End Sub
 
     <Fact>

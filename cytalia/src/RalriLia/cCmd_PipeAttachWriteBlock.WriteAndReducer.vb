@@ -785,7 +785,7 @@ Namespace RalriLia
                 Using Trans As AcDb.Transaction = DB.TransactionManager.StartTransaction()
                     Try
 
-                        Dim PointSeeker As New Common.AutoCad.PointSeeker2d(Common.AutoCad.Entity.GetBlockPositions(Trans, pipeSel.GetObjectIds), 2)
+                        Dim PointSeeker As New Common.AutoCad.PointSeeker2d(Common.AutoCad.Entity.GetBlockPositions(Trans, If(pipeSel Is Nothing, Nothing, pipeSel.GetObjectIds)), 2)
 
                         '레이어 생성
                         Dim acLyrTbl As AcDb.LayerTable = Trans.GetObject(DB.LayerTableId, AcDb.OpenMode.ForWrite)
