@@ -233,7 +233,7 @@ Public Class Jobs_FormulaRebarTests
         Dim out = r.Run("qa298", "all", "30000,0", "qa433", "all", "30000,-10000", "qa329", "all", "30000,-20000", "qa330", "all", "30000,-40000",
                         "qa329", "*cancel*")
         Dim t = Written(r, "!솔규격")
-        Assert.Equal({"번호", "구분", "개소", "면적", "길이", "산식", "0013", "선", "2", "0", "0", "1+1", "0013", "폴리선", "2", "0", "0", "2"}, t.Take(18).ToArray())
+        Assert.Equal({"번호", "구분", "개소", "면적", "길이", "산식", "0013", "선", "2", "0", "21", "1+1", "0013", "폴리선", "2", "0", "20", "2"}, t.Take(18).ToArray())
         Assert.Equal({"정착", "번호", "개소", "산식", "8", "2*4", "이음", "번호", "개소", "산식", "4", "2+1*2"}, t.Skip(18).Take(12).ToArray())
         ' 20 m with two 0.88 m splices from 8 m bars: 3 bars, 21.76 used, 2.24 lost
         Dim i = Array.IndexOf(t, "20*1")

@@ -377,6 +377,8 @@ Public Class cQa298 : Inherits MelteLorCommand
         Public Overrides Sub Add(Entity As Entity)
             _ChangedLength = True
             With CType(Entity, Line)
+                ' The Length column sums each piece divided by Unit.Length, rounded to _DecPoint places.
+                _Length += CDec(Math.Round(.Length / Common.AutoCad.Unit.Length, _DecPoint, MidpointRounding.AwayFromZero))
                 ' Lengths are grouped by their Decimal value, so pieces that differ slightly
                 ' become separate terms.
                 Dim L As Decimal = .Length
@@ -400,6 +402,7 @@ Public Class cQa298 : Inherits MelteLorCommand
         Public Overrides Sub Add(Entity As Entity)
             _ChangedLength = True
             With CType(Entity, Arc)
+                _Length += CDec(Math.Round(.Length / Common.AutoCad.Unit.Length, _DecPoint, MidpointRounding.AwayFromZero))
                 Dim L As Decimal = .Length
                 If FormulaDict.ContainsKey(L) Then
                     FormulaDict(L) += 1
@@ -422,6 +425,7 @@ Public Class cQa298 : Inherits MelteLorCommand
         Public Overrides Sub Add(Entity As Entity)
             _ChangedLength = True
             With CType(Entity, Polyline)
+                _Length += CDec(Math.Round(.Length / Common.AutoCad.Unit.Length, _DecPoint, MidpointRounding.AwayFromZero))
                 Dim L As Decimal = .Length
                 If FormulaDict.ContainsKey(L) Then
                     FormulaDict(L) += 1
