@@ -23,6 +23,9 @@ Public Class StartTests
         Assert.Equal("-0137", byHandle("A2").Layer)
         Assert.Equal("0", byHandle("A3").Layer)
         Assert.True(r.HasLayer("-0137"))
+        ' numbers above 8608 are commands too
+        r.Run(":select h A3", "8609")
+        Assert.Equal("-8609", r.Entities().Single(Function(e) e.Handle.ToString() = "A3").Layer)
     End Sub
 
     <Fact>
