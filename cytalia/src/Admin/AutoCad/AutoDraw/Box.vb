@@ -318,11 +318,8 @@ Class Box
         Return {rDim1, rDim2}
     End Function
 
-    ''' <summary>
-    ''' Unlike DrawIcon1, this and DrawIcon3 to DrawIcon5 do not reset Scale. After any DrawView
-    ''' call they draw at scale 6 until Scale is set back to 1.
-    ''' </summary>
     Public Sub DrawIcon2(Graphics As Graphics, Point As Point)
+        Scale = 1
         Draw2(DrawMode.Icon, Graphics, Point)
     End Sub
 
@@ -420,6 +417,7 @@ Class Box
     End Function
 
     Public Sub DrawIcon3(Graphics As Graphics, Point As Point)
+        Scale = 1
         Draw3(DrawMode.Icon, Graphics, Point)
     End Sub
 
@@ -559,6 +557,7 @@ Class Box
     End Function
 
     Public Sub DrawIcon4(Graphics As Graphics, Point As Point)
+        Scale = 1
         Draw4(DrawMode.Icon, Graphics, Point)
     End Sub
 
@@ -628,6 +627,7 @@ Class Box
     End Function
 
     Public Sub DrawIcon5(Graphics As Graphics, Point As Point)
+        Scale = 1
         Draw5(DrawMode.Icon, Graphics, Point)
     End Sub
 
