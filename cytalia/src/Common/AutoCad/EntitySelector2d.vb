@@ -92,10 +92,14 @@ Namespace Common.AutoCad
             Me._SearchCount = 0
             ' Keyed by entity so that an entity reached through both corner keys is returned once.
             Dim Dict As New Dictionary(Of Autodesk.AutoCAD.DatabaseServices.Entity, Boolean)
+            ' Keys are corners rounded like the box corners here, so a corner inside the box has
+            ' its key inside the rounded box.
+            Dim KeyMinPoint = Round(MinPoint, Me._RoundDecPoint)
+            Dim KeyMaxPoint = Round(MaxPoint, Me._RoundDecPoint)
             For Each Keyval In Me._EntityDict
-                ' A whole bucket is skipped unless its key lies in the box. The exact test on both
-                ' real corners follows.
-                If Me.ContainsPoint(MinPoint, MaxPoint, Keyval.Key) Then
+                ' A whole bucket is skipped unless its key lies in the rounded box. The exact test
+                ' on both real corners follows.
+                If Me.ContainsPoint(New Point3d(KeyMinPoint.X, KeyMinPoint.Y, 0), New Point3d(KeyMaxPoint.X, KeyMaxPoint.Y, 0), Keyval.Key) Then
                     For Each Item In Keyval.Value
                         If Me.ContainsPoint(MinPoint, MaxPoint, Item.MinPoint) _
                        AndAlso Me.ContainsPoint(MinPoint, MaxPoint, Item.MaxPoint) _
