@@ -145,6 +145,41 @@ Public Class Jobs_DictionaryDialogsTests
     End Sub
 
     <Fact>
+    Public Sub J156_Qae_refreshes_the_selected_entry_from_the_project_take_off_of_the_same_kind()
+        Dim r0 As New HostRun()
+        Using e As New frmSanEntryDic()
+            GetType(frmSanEntryDic).GetField("_AppPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(e, r0.Folder)
+            Member(e, "pfCreateNewDB", "시험")
+            Member(e, "psLoad")
+            Member(e, "psAddClass")
+            Member(e, "psAddList")
+            Member(e, "psAddDic", "4"c)
+            Member(e, "psCloseDB")
+        End Using
+        Dim san = Path.Combine(r0.Folder, "산출사전", "시험.mdb"), work = Path.Combine(r0.Folder, "공사.mdb")
+        File.Copy(Path.Combine(Path.GetDirectoryName(GetType(HostRun).Assembly.Location), "공사", "공사.mdb"), work)
+        Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(san)
+        Dim code = CStr(db.OpenRecordset("사전").Fields("자재코드").Value)
+        db.Close()
+        db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(work)
+        db.Execute("INSERT INTO 산출 (자재코드, 명칭, 규격, 단위, 속성) VALUES ('" & code & "', '기둥', '400X400', 'M3', '114')")
+        db.Close()
+        Dim r As New HostRun("XRECORD handle=F1 owner=5 entry=SOLCAD_MDBFILE_ENTRYDIC 1=""" & san & """")
+        r.Run("qae")
+        Dim f = Application.OpenForms.OfType(Of frmSanEntryDic)().Last()
+        ' the user picks the entry's row
+        f.grdDic.Select(f.grdDic.Rows - 1, 1)
+        r.Run(":click mnuTool_RefreshBlockFromMain", ":file " & work)
+        ' the entry (속성 4) and the take-off item (third 속성 character 4) are of the same kind: it takes the item's name
+        Assert.Equal("공사의 산출로 갱신 완료! (1 개)", f.tsStatus.Text)
+        r.Run(":close")
+        db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(san)
+        Dim name = CStr(db.OpenRecordset("사전").Fields("명칭").Value)
+        db.Close()
+        Assert.Equal("기둥", name)
+    End Sub
+
+    <Fact>
     Public Sub J152_Copy_and_move_go_to_the_AutoCAD_commands()
         Dim r As New HostRun("LINE handle=A1 layer=0 start=0,0 end=100,0", "CIRCLE handle=A2 layer=0 center=50,50 radius=5")
         Dim out = r.Run("qa231", "h A1 A2", "0,0", "10,0", "20,0", "", "qa232", "h A1", "0,0", "0,5", "qa232", "")

@@ -111,7 +111,7 @@ Partial Public Class frmSanEntryDic
                         If _DicRS.NoMatch = False Then
                             ' A 속성 value shorter than three characters throws here, and the Catch
                             ' below then ends the whole loop.
-                            If _RS.Fields("속성").Value.Chars(2) <> _DicRS.Fields("속성").Value Then
+                            If _RS.Fields("속성").Value.Chars(2) = _DicRS.Fields("속성").Value Then
                                 ' Concatenating with "" turns a Null field into an empty string
                                 ' before it is stored or shown.
                                 sName = "" & _RS.Fields("명칭").Value
