@@ -488,6 +488,12 @@ Partial Public Class frmSanEntryDic
             Exit Sub
         End If
 
+        ' RecordCount only counts the rows visited so far, so MoveLast makes it the full count
+        ' before GetRows reads every code.
+        rs.MoveLast() : rs.MoveFirst()
+        iCS = rs.RecordCount
+        iCE = iCS - 1
+
         Dim oaRS(,) As Object
         ' GetRows returns a field-by-row array. Field 0 is 자재코드.
         oaRS = rs.GetRows(iCE + 1)
