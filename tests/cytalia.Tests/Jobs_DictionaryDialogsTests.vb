@@ -144,11 +144,10 @@ Public Class Jobs_DictionaryDialogsTests
         Assert.Equal("기둥 | 400X400 / M3", row)
     End Sub
 
-    <Fact>
-    Public Sub J156_Qae_refreshes_the_selected_entry_from_the_project_take_off_of_the_same_kind()
-        Dim r0 As New HostRun()
+    ''' <summary>An entry dictionary with one entry of kind 4 of the given colour and a project file whose take-off holds that code as "기둥", of the same kind.</summary>
+    Private Shared Function EntryAndProject(folder As String, color As Integer) As String()
         Using e As New frmSanEntryDic()
-            GetType(frmSanEntryDic).GetField("_AppPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(e, r0.Folder)
+            GetType(frmSanEntryDic).GetField("_AppPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(e, folder)
             Member(e, "pfCreateNewDB", "시험")
             Member(e, "psLoad")
             Member(e, "psAddClass")
@@ -156,27 +155,53 @@ Public Class Jobs_DictionaryDialogsTests
             Member(e, "psAddDic", "4"c)
             Member(e, "psCloseDB")
         End Using
-        Dim san = Path.Combine(r0.Folder, "산출사전", "시험.mdb"), work = Path.Combine(r0.Folder, "공사.mdb")
+        Dim san = Path.Combine(folder, "산출사전", "시험.mdb"), work = Path.Combine(folder, "공사.mdb")
         File.Copy(Path.Combine(Path.GetDirectoryName(GetType(HostRun).Assembly.Location), "공사", "공사.mdb"), work)
         Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(san)
+        db.Execute("UPDATE 사전 SET 색상=" & color)
         Dim code = CStr(db.OpenRecordset("사전").Fields("자재코드").Value)
         db.Close()
         db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(work)
         db.Execute("INSERT INTO 산출 (자재코드, 명칭, 규격, 단위, 속성) VALUES ('" & code & "', '기둥', '400X400', 'M3', '114')")
         db.Close()
-        Dim r As New HostRun("XRECORD handle=F1 owner=5 entry=SOLCAD_MDBFILE_ENTRYDIC 1=""" & san & """")
+        Return {san, work}
+    End Function
+
+    Private Shared Function EntryName(san As String) As String
+        Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(san)
+        Try
+            Return CStr(db.OpenRecordset("사전").Fields("명칭").Value)
+        Finally
+            db.Close()
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub J156_Qae_refreshes_the_selected_entry_from_the_project_take_off_of_the_same_kind()
+        Dim r0 As New HostRun()
+        Dim files = EntryAndProject(r0.Folder, 1)
+        Dim r As New HostRun("XRECORD handle=F1 owner=5 entry=SOLCAD_MDBFILE_ENTRYDIC 1=""" & files(0) & """")
         r.Run("qae")
         Dim f = Application.OpenForms.OfType(Of frmSanEntryDic)().Last()
         ' the user picks the entry's row
         f.grdDic.Select(f.grdDic.Rows - 1, 1)
-        r.Run(":click mnuTool_RefreshBlockFromMain", ":file " & work)
+        r.Run(":click mnuTool_RefreshBlockFromMain", ":file " & files(1))
         ' the entry (속성 4) and the take-off item (third 속성 character 4) are of the same kind: it takes the item's name
         Assert.Equal("공사의 산출로 갱신 완료! (1 개)", f.tsStatus.Text)
         r.Run(":close")
-        db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(san)
-        Dim name = CStr(db.OpenRecordset("사전").Fields("명칭").Value)
-        db.Close()
-        Assert.Equal("기둥", name)
+        Assert.Equal("기둥", EntryName(files(0)))
+    End Sub
+
+    <Fact>
+    Public Sub J156_Qae_refreshes_all_colour_255_entries_from_the_project_take_off_without_a_selection()
+        Dim r0 As New HostRun()
+        Dim files = EntryAndProject(r0.Folder, 255)
+        Dim r As New HostRun("XRECORD handle=F1 owner=5 entry=SOLCAD_MDBFILE_ENTRYDIC 1=""" & files(0) & """")
+        r.Run("qae", ":click mnuTool_RefreshAllFromMain", ":file " & files(1))
+        Dim f = Application.OpenForms.OfType(Of frmSanEntryDic)().Last()
+        Assert.Equal("공사의 산출로 갱신 완료! (1 개)", f.tsStatus.Text)
+        r.Run(":close")
+        Assert.Equal("기둥", EntryName(files(0)))
     End Sub
 
     <Fact>

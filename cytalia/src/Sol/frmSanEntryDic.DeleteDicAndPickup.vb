@@ -264,8 +264,8 @@ Partial Public Class frmSanEntryDic
     End Sub
 
     ''' <summary>
-    ''' This calls the same routine as the block refresh. The only difference is that it skips the
-    ''' check for a selected grdDic row.
+    ''' Unlike the block refresh, this needs no selected grdDic row: every colour-255 entry is
+    ''' refreshed.
     ''' </summary>
     Private Sub mnuTool_RefreshAllFromMain_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTool_RefreshAllFromMain.Click
         If mnuTool.Enabled = False Then Exit Sub
@@ -277,7 +277,7 @@ Partial Public Class frmSanEntryDic
 
         gsStatus(Me, "공사의 산출로 전체 갱신하기...")
 
-        psPickupRefreshBlock_FromMain(sFile)
+        psPickupRefreshAll_FromMain(sFile)
     End Sub
 
     Private Sub mnuTool_RefreshBlockFromMain_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTool_RefreshBlockFromMain.Click

@@ -284,6 +284,7 @@ Partial Public Class frmSanEntryDic
                     End If
                 End If
             Next i
+            bProgress = True
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         Finally
