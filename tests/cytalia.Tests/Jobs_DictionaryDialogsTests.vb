@@ -158,11 +158,16 @@ Public Class Jobs_DictionaryDialogsTests
         Dim san = Path.Combine(folder, "산출사전", "시험.mdb"), work = Path.Combine(folder, "공사.mdb")
         File.Copy(Path.Combine(Path.GetDirectoryName(GetType(HostRun).Assembly.Location), "공사", "공사.mdb"), work)
         Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(san)
-        db.Execute("UPDATE 사전 SET 색상=" & color)
-        Dim code = CStr(db.OpenRecordset("사전").Fields("자재코드").Value)
+        Dim rs = db.OpenRecordset("사전")
+        Dim code = CStr(rs.Fields("자재코드").Value)
+        rs.Edit() : rs.Fields("색상").Value = color : rs.Update()
         db.Close()
         db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(work)
-        db.Execute("INSERT INTO 산출 (자재코드, 명칭, 규격, 단위, 속성) VALUES ('" & code & "', '기둥', '400X400', 'M3', '114')")
+        rs = db.OpenRecordset("산출")
+        rs.AddNew()
+        rs.Fields("자재코드").Value = code : rs.Fields("명칭").Value = "기둥" : rs.Fields("규격").Value = "400X400"
+        rs.Fields("단위").Value = "M3" : rs.Fields("속성").Value = "114"
+        rs.Update()
         db.Close()
         Return {san, work}
     End Function
