@@ -210,6 +210,28 @@ Public Class Jobs_DictionaryDialogsTests
     End Sub
 
     <Fact>
+    Public Sub J156_Qad_calculates_function_variables_whose_arguments_are_only_numbers()
+        Dim r0 As New HostRun()
+        Dim dic = MakeDictionary(r0.Folder)
+        Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(dic)
+        Dim rs = db.OpenRecordset("변수")
+        For Each func In {"=MAX(3,5)", "=1+2"}
+            rs.Edit() : rs.Fields("함수").Value = func : rs.Update() : rs.MoveNext()
+        Next
+        db.Close()
+        Dim r As New HostRun(Drawing(dic, "새목록=x"))
+        r.Run(":select h B0", "qad", ":click mnuTool_VarCalc", ":close")
+        db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(dic)
+        rs = db.OpenRecordset("Select 함수,산식 From 변수")
+        Dim values As New List(Of String)
+        Do Until rs.EOF
+            values.Add(rs.Fields("함수").Value & " " & rs.Fields("산식").Value) : rs.MoveNext()
+        Loop
+        db.Close()
+        Assert.Equal({"=MAX(3,5) 5", "=1+2 3"}, values)
+    End Sub
+
+    <Fact>
     Public Sub J152_Copy_and_move_go_to_the_AutoCAD_commands()
         Dim r As New HostRun("LINE handle=A1 layer=0 start=0,0 end=100,0", "CIRCLE handle=A2 layer=0 center=50,50 radius=5")
         Dim out = r.Run("qa231", "h A1 A2", "0,0", "10,0", "20,0", "", "qa232", "h A1", "0,0", "0,5", "qa232", "")

@@ -447,10 +447,9 @@ Namespace Sol.Calc
                         KeyArr(i) = "0"
                 End Select
             Next
-            ' When the text has no variable tokens (for example "1,2"), the result is an empty
-            ' string rather than the input.
+            ' When the text has no variable tokens (for example "1,2"), the input is kept as it is.
             If KeyList.Count = 0 Then
-                Return String.Empty
+                Return Criterion
             Else
                 Return Join(KeyArr, String.Empty)
             End If
@@ -473,7 +472,7 @@ Namespace Sol.Calc
                 End Select
             Next
             If KeyList.Count = 0 Then
-                Return String.Empty
+                Return Criterion
             Else
                 Return Join(KeyArr, String.Empty)
             End If
