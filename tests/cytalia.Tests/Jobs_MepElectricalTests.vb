@@ -526,5 +526,16 @@ Public Class Jobs_MepElectricalTests
         ClickItem(f198, "tsbRun")
         Assert.Equal("작업 내용이 없습니다", Descendants(f198).OfType(Of StatusStrip)().SelectMany(Function(ss) ss.Items.Cast(Of ToolStripItem)()).First(Function(it) it.Text <> "").Text)
         f198.Close()
+        ' a later row that is not a number stops the run: no block is moved, and the list shows no move either
+        r = New HostRun("LAYER name=-0025 color=3", "LAYER name=-Sol-E1 color=2", E1, E1c, "LINE layer=-0025 start=0,0 end=1000,0",
+                        "LINE layer=-0025 start=0,5000 end=1000,5000", "INSERT layer=-Sol-E1 block=-Sol-E1 pos=1000,0", "INSERT layer=-Sol-E1 block=-Sol-E1 pos=1000,5000")
+        r.Run("qa202")
+        Dim f202 = Modeless("frmQA202")
+        Dim g202 = Grid(f202)
+        g202.TextMatrix(1, 2) = "7" : g202.TextMatrix(2, 2) = "x"
+        ClickItem(f202, "tsbRun")
+        Assert.Equal({"-Sol-E1", "", "-Sol-E1", ""}, {CStr(g202.TextMatrix(1, 1)), CStr(g202.TextMatrix(1, 3)), CStr(g202.TextMatrix(2, 1)), CStr(g202.TextMatrix(2, 3))})
+        Assert.True(r.Entities().OfType(Of BlockReference)().All(Function(b) b.Layer = "-Sol-E1"))
+        f202.Close()
     End Sub
 End Class

@@ -294,6 +294,9 @@ Public Class frmQA202
 
                     Dim count As Integer = 0
                     Dim oldpercent As Integer
+                    ' Rows of moved blocks and their new layers. The grid shows them only after the
+                    ' commit.
+                    Dim movedRows As New Dictionary(Of Integer, String)
                     For colRow As Integer = .FixedRows To .Rows - 1
                         ' With one fixed row percenthead is 0, so for 4 data rows the first row
                         ' reports 25 and the last 100. The loop never runs when the grid has no
@@ -354,10 +357,7 @@ Public Class frmQA202
                                                                             colorIndex)
                             bob.Layer = sLayer
 
-                            .TextMatrix(colRow, 1) = sLayer
-                            ' Result 1 marks a moved block, and count feeds the total in the
-                            ' status line.
-                            .TextMatrix(colRow, 3) = "1"
+                            movedRows.Add(colRow, sLayer)
 
                             count += 1
                         End If
@@ -366,6 +366,12 @@ Public Class frmQA202
                     ' The commit comes only after every row, so all layer changes apply together
                     ' or none do.
                     tr.Commit()
+                    For Each moved As KeyValuePair(Of Integer, String) In movedRows
+                        .TextMatrix(moved.Key, 1) = moved.Value
+                        ' Result 1 marks a moved block, and count feeds the total in the
+                        ' status line.
+                        .TextMatrix(moved.Key, 3) = "1"
+                    Next
                     ed.UpdateScreen()
                     gsProgress(Me, 100)
                     gsStatus(Me, "완료! (" & count.ToString & " 개)")
