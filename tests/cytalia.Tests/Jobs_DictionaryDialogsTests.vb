@@ -216,7 +216,14 @@ Public Class Jobs_DictionaryDialogsTests
         Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(dic)
         Dim rs = db.OpenRecordset("변수")
         For Each func In {"=MAX(3,5)", "=1+2"}
-            rs.Edit() : rs.Fields("함수").Value = func : rs.Update() : rs.MoveNext()
+            rs.Edit() : rs.Fields("함수").Value = func : rs.Fields("화면순서").Value = 2 : rs.Update() : rs.MoveNext()
+        Next
+        ' T is calculated first and reaches the first variable through M, whose formula holds "3,5" as well: no loop
+        rs.MoveFirst()
+        Dim listKey = rs.Fields("목록키").Value, first = CStr(rs.Fields("변수").Value)
+        For Each v In {({"T", "=MAX(M,0)", "0"}), ({"M", "=ADD(" & first & ",3,5)", "1"})}
+            rs.AddNew() : rs.Fields("목록키").Value = listKey : rs.Fields("변수").Value = v(0) : rs.Fields("함수").Value = v(1)
+            rs.Fields("화면순서").Value = CInt(v(2)) : rs.Update()
         Next
         db.Close()
         Dim r As New HostRun(Drawing(dic, "새목록=x"))
@@ -228,7 +235,7 @@ Public Class Jobs_DictionaryDialogsTests
             values.Add(rs.Fields("함수").Value & " " & rs.Fields("산식").Value) : rs.MoveNext()
         Loop
         db.Close()
-        Assert.Equal({"=MAX(3,5) 5", "=1+2 3"}, values)
+        Assert.Equal({"=MAX(3,5) 5", "=1+2 3", "=MAX(M,0) 13", "=ADD(" & first & ",3,5) 13"}, values)
     End Sub
 
     <Fact>

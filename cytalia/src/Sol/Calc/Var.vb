@@ -304,10 +304,10 @@ Namespace Sol.Calc
                             Dim VarIndex As Integer = _VarHash(Key)
                             Dim SubFormula As String = _VarList(VarIndex).Formula
                             ' The loop check is by text: if the referenced variable's formula
-                            ' appears anywhere in the path string, it counts as a cycle. The
+                            ' is one of the formulas on the path, it counts as a cycle. The
                             ' starting variable's own formula is not in the path, so a
                             ' self-reference is caught one level deeper, on the second visit.
-                            If SubFormula.Length > 0 AndAlso FullFormula.Contains(SubFormula) Then
+                            If SubFormula.Length > 0 AndAlso (FullFormula & "\").Contains("\" & SubFormula & "\") Then
                                 Var.Value = _LOOP_ERROR_TEXT
                                 Return 0
                             Else
@@ -354,7 +354,7 @@ Namespace Sol.Calc
                         Else
                             Dim VarIndex As Integer = _VarHash(Key)
                             Dim SubFormula As String = _VarList(VarIndex).Formula
-                            If SubFormula.Length > 0 AndAlso FullFormula.Contains(SubFormula) Then
+                            If SubFormula.Length > 0 AndAlso (FullFormula & "\").Contains("\" & SubFormula & "\") Then
                                 Var.Value = _LOOP_ERROR_TEXT
                                 Return 0
                             Else
