@@ -209,33 +209,41 @@ Public Class Jobs_DictionaryDialogsTests
         Assert.Equal("기둥", EntryName(files(0)))
     End Sub
 
-    <Fact>
-    Public Sub J156_Qad_calculates_function_variables_whose_arguments_are_only_numbers()
+    ''' <summary>Gives the first two variables of a new dictionary the functions given, adds T, M and the extra rows ("{0}" is the first variable), runs the menu item and reads back each function and result.</summary>
+    Private Shared Function Calculated(menu As String, funcs As Func(Of String, String()), ParamArray extra As String()()) As String()
         Dim r0 As New HostRun()
         Dim dic = MakeDictionary(r0.Folder)
         Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(dic)
         Dim rs = db.OpenRecordset("변수")
-        For Each func In {"=MAX(3,5)", "=1+2"}
+        Dim first = CStr(rs.Fields("변수").Value)
+        For Each func In funcs(first)
             rs.Edit() : rs.Fields("함수").Value = func : rs.Fields("화면순서").Value = 2 : rs.Update() : rs.MoveNext()
         Next
         ' T is calculated first and reaches the first variable through M, whose formula holds "3,5" as well: no loop
         rs.MoveFirst()
-        Dim listKey = rs.Fields("목록키").Value, first = CStr(rs.Fields("변수").Value)
-        For Each v In {({"T", "=MAX(M,0)", "0"}), ({"M", "=ADD(" & first & ",3,5)", "1"})}
-            rs.AddNew() : rs.Fields("목록키").Value = listKey : rs.Fields("변수").Value = v(0) : rs.Fields("함수").Value = v(1)
+        Dim listKey = rs.Fields("목록키").Value
+        For Each v In {({"T", "=MAX(M,0)", "0"}), ({"M", "=ADD({0},3,5)", "1"})}.Concat(extra)
+            rs.AddNew() : rs.Fields("목록키").Value = listKey : rs.Fields("변수").Value = v(0) : rs.Fields("함수").Value = v(1).Replace("{0}", first)
             rs.Fields("화면순서").Value = CInt(v(2)) : rs.Update()
         Next
         db.Close()
         Dim r As New HostRun(Drawing(dic, "새목록=x"))
-        r.Run(":select h B0", "qad", ":click mnuTool_VarCalc", ":close")
+        r.Run(":select h B0", "qad", ":click " & menu, ":close")
         db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(dic)
         rs = db.OpenRecordset("Select 함수,산식 From 변수")
         Dim values As New List(Of String)
         Do Until rs.EOF
-            values.Add(rs.Fields("함수").Value & " " & rs.Fields("산식").Value) : rs.MoveNext()
+            values.Add(CStr(rs.Fields("함수").Value).Replace(first, "{0}") & " " & rs.Fields("산식").Value) : rs.MoveNext()
         Loop
         db.Close()
-        Assert.Equal({"=MAX(3,5) 5", "=1+2 3", "=MAX(M,0) 13", "=ADD(" & first & ",3,5) 13"}, values)
+        Return values.ToArray()
+    End Function
+
+    <Fact>
+    Public Sub J156_Qad_calculates_function_variables_whose_arguments_are_only_numbers()
+        ' P and Q go on after a parenthesis or a call: each is one expression
+        Assert.Equal({"=MAX(3,5) 5", "=1+2 3", "=MAX(M,0) 13", "=ADD({0},3,5) 13", "=({0}+2)*2 14", "=MAX({0},2)*2 10"},
+                     Calculated("mnuTool_VarCalc", Function(first) {"=MAX(3,5)", "=1+2"}, {"P", "=({0}+2)*2", "2"}, {"Q", "=MAX({0},2)*2", "3"}))
     End Sub
 
     <Fact>

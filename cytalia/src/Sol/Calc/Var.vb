@@ -295,8 +295,9 @@ Namespace Sol.Calc
                 GetParse(_CheckReplaceCharF9, Formula, KeyArr, KeyList)
                 For Each i As Integer In KeyList
                     Dim Key As String = KeyArr(i)
-                    ' Internal function names are left in the text unchanged.
-                    If Not gSolFunc.IsInternalFunc(Key) Then
+                    ' Internal function names, and names called with "(", are left in the text
+                    ' unchanged.
+                    If Not gSolFunc.IsInternalFunc(Key) AndAlso Not (i < UBound(KeyArr) AndAlso KeyArr(i + 1).StartsWith("(")) Then
                         If _VarHash.ContainsKey(Key) = False Then
                             ' References that are not in the hash become 0.
                             KeyArr(i) = "0"
@@ -327,9 +328,9 @@ Namespace Sol.Calc
                 Next
                 Formula = Join(KeyArr, String.Empty)
             End If
-            ' Commas separate function arguments. An empty formula gives no arguments, and
-            ' GetFuncCalcValue then returns 0.
-            Dim _Val() As String = Formula.Split({","c}, StringSplitOptions.RemoveEmptyEntries)
+            ' Commas separate function arguments. Without a function name the formula is one
+            ' expression. An empty formula evaluates to 0.
+            Dim _Val() As String = If(Var.Func.Length = 0, {Formula}, Formula.Split({","c}, StringSplitOptions.RemoveEmptyEntries))
             If _Val Is Nothing Then
                 _Val = New String() {"0"}
             End If
@@ -409,16 +410,22 @@ Namespace Sol.Calc
                 Return Nothing
             End Try
         End Function
-        ' "MAX(L:A,3)" gives "MAX" with ParamText "L:A,3". Text without "(" gives an empty
-        ' function name, and the whole text becomes ParamText.
+        ' "MAX(L:A,3)" gives "MAX" with ParamText "L:A,3". Text without "(", or whose first "("
+        ' is not closed by its last character ("(A+B)*2", "MAX(A,B)*2"), gives an empty function
+        ' name, and the whole text becomes ParamText.
         Private Function GetFuncAndParamText(Criterion As String, ByRef ParamText As String) As String
             Dim FuncIndex As Integer = Criterion.IndexOf("(")
-            If FuncIndex = -1 Then
+            Dim Depth As Integer = 0
+            For i As Integer = Math.Max(FuncIndex, 0) To Criterion.Length - 1
+                Depth += If(Criterion(i) = "("c, 1, If(Criterion(i) = ")"c, -1, 0))
+                If Depth = 0 AndAlso i < Criterion.Length - 1 Then FuncIndex = -1 : Exit For
+            Next
+            If FuncIndex = -1 OrElse Depth <> 0 Then
                 ParamText = Criterion
                 Return String.Empty
             Else
                 Dim Func As String = Criterion.Substring(0, FuncIndex)
-                ' Drops the last character as the closing parenthesis, whatever that character is.
+                ' The last character is the closing parenthesis of the first "(".
                 ParamText = Criterion.Remove(Criterion.Length - 1).Substring(FuncIndex + 1)
                 Return Func
             End If
@@ -433,6 +440,8 @@ Namespace Sol.Calc
             Dim KeyList As New List(Of Integer)
             GetParse(_CheckReplaceCharF9, Criterion, KeyArr, KeyList)
             For Each i As Integer In KeyList
+                ' A name called with "(" is a function name, left for the evaluator.
+                If i < UBound(KeyArr) AndAlso KeyArr(i + 1).StartsWith("(") Then Continue For
                 Dim ArrSplit() As String = KeyArr(i).Split({":"}, StringSplitOptions.None)
                 Select Case ArrSplit.Length
                     Case 1
