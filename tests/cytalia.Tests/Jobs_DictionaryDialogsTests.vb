@@ -247,6 +247,12 @@ Public Class Jobs_DictionaryDialogsTests
     End Sub
 
     <Fact>
+    Public Sub J156_Qad_F8_calculates_a_function_over_list_qualified_variables()
+        Assert.Equal({"=MAX(3,5) 5", "=MAX(새목록:{0},7) 7", "=MAX(M,0) 13", "=ADD({0},3,5) 13"},
+                     Calculated("mnuTool_VarCalc_F8", Function(first) {"=MAX(3,5)", "=MAX(새목록:" & first & ",7)"}))
+    End Sub
+
+    <Fact>
     Public Sub J152_Copy_and_move_go_to_the_AutoCAD_commands()
         Dim r As New HostRun("LINE handle=A1 layer=0 start=0,0 end=100,0", "CIRCLE handle=A2 layer=0 center=50,50 radius=5")
         Dim out = r.Run("qa231", "h A1 A2", "0,0", "10,0", "20,0", "", "qa232", "h A1", "0,0", "0,5", "qa232", "")

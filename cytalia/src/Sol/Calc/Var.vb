@@ -213,14 +213,16 @@ Namespace Sol.Calc
                         Dim VarName As String = String.Empty & .Fields.Item("변수").Value
                         Dim Formula As String = String.Empty & .Fields.Item("산식").Value
                         If Func.StartsWith("=") Then
-                            ' F8 only: a function text containing ":" is used as-is, with no
-                            ' function name and no qualification step. Its tokens must match
+                            ' F8 only: a function text containing ":" is split into function name
+                            ' and arguments, with no qualification step. Its tokens must match
                             ' "list:variable" keys exactly.
                             If Func.Contains(":") Then
                                 '참조인 경우
                                 Dim RealFunc As String = Func.Remove(0, 1).Replace(" ", String.Empty)
+                                Dim ParamText As String = String.Empty
+                                Dim FuncText As String = GetFuncAndParamText(RealFunc, ParamText)
                                 Dim HashKey As String = ListName & ":" & VarName
-                                Dim _VarItem As New _VarItem(VarName, String.Empty, RealFunc, Formula, False, True, Var)
+                                Dim _VarItem As New _VarItem(VarName, FuncText, ParamText, Formula, False, True, Var)
                                 VarNum += 1
                                 _VarList.Add(_VarItem)
                                 _VarHash.Add(HashKey, VarNum)
