@@ -983,7 +983,10 @@ Public Class frmQAToolArchiBase
 
         Dim impLDBname As String = SolGlobal.gAppPath & "\" & "공용변수사전" & "\" & "공용변수사전" & ".ldb"
         If File.Exists(impLDBname) Then
-            File.Delete(impLDBname)
+            Try
+                File.Delete(impLDBname)
+            Catch ex As IOException
+            End Try
         End If
 
         Try
