@@ -209,6 +209,18 @@ Public Class Jobs_DictionaryDialogsTests
         Assert.Equal("기둥", EntryName(files(0)))
     End Sub
 
+    <Fact>
+    Public Sub J156_Qae_imports_the_take_off_items_of_the_project_file_as_new_colour_0_entries()
+        Dim r0 As New HostRun()
+        Dim files = EntryAndProject(r0.Folder, 1)
+        Dim r As New HostRun("XRECORD handle=F1 owner=5 entry=SOLCAD_MDBFILE_ENTRYDIC 1=""" & files(0) & """")
+        r.Run("qae", ":click mnuTool_PickupSanFromMain", ":file " & files(1))
+        Dim f = Application.OpenForms.OfType(Of frmSanEntryDic)().Last()
+        ' the take-off item (third 속성 character 4) comes in beside the colour-1 entry of the same code
+        Assert.Equal("기둥", f.grdDic.TextMatrix(f.grdDic.Rows - 1, 3))
+        r.Run(":close")
+    End Sub
+
     ''' <summary>Gives the first two variables of a new dictionary the functions given, adds T, M and the extra rows ("{0}" is the first variable), runs the menu item and reads back each function and result.</summary>
     Private Shared Function Calculated(menu As String, funcs As Func(Of String, String()), ParamArray extra As String()()) As String()
         Dim r0 As New HostRun()

@@ -237,7 +237,7 @@ Partial Public Class frmSanEntryDic
 
         gsStatus(Me, "공사 산출을지에서 산목 가져오기...")
 
-        psPickup_SolData(sFile, False, _PickupKindEnum.ItemAndList)
+        psPickup_SolData(sFile, False, _PickupKindEnum.San)
 
         gsStatus(Me, "완료!")
     End Sub
@@ -258,7 +258,7 @@ Partial Public Class frmSanEntryDic
 
         gsStatus(Me, "공사 산출을지에서 자재 가져오기...")
 
-        psPickup_SolData(sFile, False, _PickupKindEnum.San)
+        psPickup_SolData(sFile, False, _PickupKindEnum.ItemAndList)
 
         gsStatus(Me, "완료!")
     End Sub
