@@ -198,6 +198,25 @@ Public Class Jobs_DictionaryDialogsTests
     End Sub
 
     <Fact>
+    Public Sub J156_Qae_numbered_run_reports_an_entry_that_cannot_be_stored_and_drops_it()
+        Dim r0 As New HostRun()
+        Dim files = EntryAndProject(r0.Folder, 255)
+        ' the stored entry's 요소 is AB0020 under colour 255 (요소색상 is unique): the run's second code cannot be stored
+        Dim db = cytalia.Common.Database.MDB.DaoDBEngine.OpenDatabase(files(0))
+        db.Execute("UPDATE 사전 SET 요소='AB0020'")
+        db.Close()
+        Dim r As New HostRun("XRECORD handle=F1 owner=5 entry=SOLCAD_MDBFILE_ENTRYDIC 1=""" & files(0) & """")
+        r.Run("qae")
+        Dim f = Application.OpenForms.OfType(Of frmSanEntryDic)().Last()
+        Dim out = r.Run(":click mnuEdit_NewItem_San_Creator", ":set txtHeader AB", ":set txtTail 0", ":set txtLengthNumber 3",
+                        ":set txtStartNumber 1", ":set txtEndNumber 3", ":set txtEntryColor 255", ":click btnCreate", ":click OK")
+        Assert.Contains("[MessageBox] 오류!", out)
+        Assert.Equal(0, f._DicRS.EditMode)
+        Assert.Equal("완료! (1 개)", f.tsStatus.Text)
+        r.Run(":close")
+    End Sub
+
+    <Fact>
     Public Sub J156_Qae_refreshes_all_colour_255_entries_from_the_project_take_off_without_a_selection()
         Dim r0 As New HostRun()
         Dim files = EntryAndProject(r0.Folder, 255)

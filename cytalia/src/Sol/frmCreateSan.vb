@@ -202,8 +202,11 @@ Public Class frmCreateSan
                         rs.Update(1, False)
                         pCount += 1
                     Catch E As Exception
-                        ' A failed database write stops the run. Entries stored before it stay in
-                        ' the grid and in pCount, and the failed one never reaches the grid.
+                        ' A failed database write stops the run with a message. Entries stored
+                        ' before it stay in the grid and in pCount, and the failed one is cancelled
+                        ' and never reaches the grid.
+                        If rs.EditMode <> DAO.EditModeEnum.dbEditNone Then rs.CancelUpdate()
+                        MsgBox(E.Message, MsgBoxStyle.Critical, "오류!")
                         Exit For
                     End Try
 
