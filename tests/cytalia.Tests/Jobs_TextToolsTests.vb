@@ -198,6 +198,24 @@ Public Class Jobs_TextToolsTests
     End Sub
 
     <Fact>
+    Public Sub J119_Editor_edits_survive_a_failed_save_and_are_written_by_the_next_OK()
+        Dim r As New HostRun("TEXT handle=C1 pos=0,100 height=10 text=A1", "TEXT handle=C2 pos=50,100 height=10 text=B1")
+        r.Run("qa310", "all")
+        Dim editor = OpenForm(Of cytalia.Prinevik.frmTextEditor)()
+        Dim grid As Object = editor.Controls.Find("grdList", True)(0)
+        grid.TextMatrix(1, 1) = "A2" : grid.TextMatrix(1, 2) = "B2"
+        ' C2 is erased while the editor is open: the save fails; after UNDO the user presses OK again
+        Dim id = TextOf(r, "C2").ObjectId
+        For Each erasing In {True, False}
+            Using tr = r.Db.TransactionManager.StartTransaction()
+                tr.GetObject(id, OpenMode.ForWrite, True).Erase(erasing) : tr.Commit()
+            End Using
+            CType(editor.Controls.Find("btnOk", True)(0), System.Windows.Forms.Button).PerformClick()
+        Next
+        Assert.Equal({"A2", "B2"}, {"C1", "C2"}.Select(Function(h) TextOf(r, h).TextString).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub J119_A_piece_replaced_in_the_replace_list_changes_every_text_holding_it()
         Dim r As New HostRun("TEXT handle=C1 pos=0,0 height=10 text=A1+B2", "TEXT handle=C2 pos=100,0 height=10 text=B2*3")
         ' the replace list is 3, A1, B2 (sorted): B2's replacement cell is typed over

@@ -447,8 +447,9 @@ Public Class frmTextEditor
 
                     ' This is keyed by ObjectId so each object is written once. Since AfterEdit
                     ' keeps duplicate cells in step, the first changed cell's text is the one
-                    ' written.
-                    Dim ModifiedText As New Dictionary(Of ObjectId, PointText)
+                    ' written. The cached texts are left as loaded, so after a failed save the
+                    ' next OK still finds the edited cells changed.
+                    Dim ModifiedText As New Dictionary(Of ObjectId, String)
                     For rIndex As Integer = 1 To grdList.Rows - 1
                         For cIndex As Integer = 1 To grdList.Cols - 1
                             If Not grdList.Cell(CellPropertySettings.flexcpData, rIndex, cIndex) Is Nothing Then
@@ -457,9 +458,8 @@ Public Class frmTextEditor
                                 Dim BeforeText As String = grdList.TextMatrix(rIndex, cIndex)
 
                                 If OneData.TextString <> BeforeText Then
-                                    OneData.TextString = BeforeText
                                     If Not ModifiedText.ContainsKey(OneData.ObjectId) Then
-                                        ModifiedText.Add(OneData.ObjectId, OneData)
+                                        ModifiedText.Add(OneData.ObjectId, BeforeText)
                                     End If
                                 End If
 
@@ -467,9 +467,9 @@ Public Class frmTextEditor
                         Next
                     Next
                     Dim Count As Integer = 0
-                    For Each OneData As PointText In ModifiedText.Values
-                        Dim MyText As DBText = CType(t.GetObject(OneData.ObjectId, OpenMode.ForWrite), DBText)
-                        MyText.TextString = OneData.TextString
+                    For Each OneData As KeyValuePair(Of ObjectId, String) In ModifiedText
+                        Dim MyText As DBText = CType(t.GetObject(OneData.Key, OpenMode.ForWrite), DBText)
+                        MyText.TextString = OneData.Value
                         Count += 1
                     Next
 
