@@ -226,9 +226,9 @@ Namespace RalriLia
                             DBObjects = Admin.AutoCad.Geometry.TraceBoundary(RectanglePolygon.GetInnerPoint, True)
                             If DBObjects.Count = 0 Then
                                 Editor.WriteMessage(vbLf & Command & " - 작성할 수 없는 공간입니다")
-                                ' Options come from the dialog shown for the first rectangle. If
-                                ' that one cannot be traced the batch stops; later failures only
-                                ' skip their rectangle.
+                                ' Options come from the dialog shown for the first rectangle with
+                                ' a wall. If the first rectangle cannot be traced the batch stops;
+                                ' later failures only skip their rectangle.
                                 If i = 0 Then
                                     Exit For
                                 Else
@@ -237,7 +237,7 @@ Namespace RalriLia
                             End If
                             RectInfo = GetRectangleInform(DBObjects)
 
-                            If i = 0 Then
+                            If RebarOption Is Nothing Then
                                 ' The original view is restored before the dialog so the user sees
                                 ' the drawing as it was.
                                 Editor.SetCurrentView(cView)
