@@ -1001,13 +1001,16 @@ Namespace RalriLia
                     End If
                 Else
                     ' Without a line pattern, one SOLID hatch at scale 1 is made for each
-                    ' boundary.
-                    HatchSetList.Add(New _HatchSet(0, New Double() {1}, RebarOption.LayerName, String.Empty, RebarOption.ColorNumberSolid, 0))
+                    ' selected boundary, or one for a traced area.
+                    HatchSetList.Add(New _HatchSet(0, Enumerable.Repeat(1.0, RebarOption.ObjectIds.Count).ToArray(), RebarOption.LayerName, String.Empty, RebarOption.ColorNumberSolid, 0))
                     Admin.AutoCad.Layer.CreateLayerSolNumberType(Trans, CadDB, LayerTable, RebarOption.LayerName)
                 End If
 
                 For Each HatchSet In HatchSetList
-                    For i = 0 To RebarOption.ObjectIds.Count - 1
+                    ' A traced area is one hatch whose loops are its outline and its islands, so
+                    ' the hatch style keeps the islands clear. Selected objects are hatched one by
+                    ' one.
+                    For i = 0 To If(RebarOption.HatchKind = HatchObjectKind.ByInnerPoint, 0, RebarOption.ObjectIds.Count - 1)
 
                         Dim ObjectId = RebarOption.ObjectIds.Item(i)
                         ' Scales(i) is read for each ObjectIds(i). Every scale array must have at
@@ -1025,7 +1028,7 @@ Namespace RalriLia
                             Dim PatternType = If(RebarOption.IsUser = True, HatchPatternType.UserDefined, HatchPatternType.PreDefined)
                             Dim HatchPatternTypeString = If(RebarOption.IsUser = True, "_USER", "SOLID")
 
-                            MakeHatch(Hatch, RebarOption.HatchStyle, PatternType, HatchPatternTypeString, HatchScale, HatchSet.Angle, New ObjectId() {ObjectId})
+                            MakeHatch(Hatch, RebarOption.HatchStyle, PatternType, HatchPatternTypeString, HatchScale, HatchSet.Angle, If(RebarOption.HatchKind = HatchObjectKind.ByInnerPoint, RebarOption.ObjectIds.Cast(Of ObjectId)().ToArray(), New ObjectId() {ObjectId}))
 
                             ' An exploded line pattern replaces the hatch with coloured lines or
                             ' polylines. The hatch is erased, and its id goes to Erased for
