@@ -196,6 +196,26 @@ Public Class Jobs_FormulaRebarTests
     End Sub
 
     <Fact>
+    Public Sub J86_Rebar_batch_without_first_wall_islands_and_several_objects()
+        Dim r As New HostRun("LAYER name=-0101",
+            "LWPOLYLINE handle=A1 layer=-0101 closed=1 pts=0,0;4000,0;4000,3000;0,3000",
+            "LWPOLYLINE handle=A2 layer=-0101 closed=1 pts=0,0;4000,0;4000,3000;0,3000",
+            "LWPOLYLINE handle=A5 layer=-0101 closed=1 pts=20000,0;21000,0;21000,3000;20000,3000",
+            "LWPOLYLINE handle=A6 layer=0 closed=1 pts=0,10000;4000,10000;4000,13000;0,13000",
+            "LWPOLYLINE handle=A7 layer=0 closed=1 pts=1000,10500;2000,10500;2000,11500;1000,11500",
+            "CIRCLE handle=C1 layer=0 center=10000,500,0 radius=500")
+        Dim opts = {":set optUser 1", ":set optDistance 1", ":set txtHoriDistance 1000", ":set chkHoriReBar 1", ":set chkVertReBar 0", ":click btnOk"}
+        ' the batch's first rectangle (A1, filled by A2) has no wall; the island A7 stays clear; SOLID and bar counts take several objects
+        r.Run({"qa355", "h A1 A2 A5"}.Concat(opts).Concat({"qa228", "3000,10200"}).Concat(opts).Concat({"*cancel*",
+              "qa228", "3000,10200", ":set optSolid 1", ":set optUseHatchSolid 1", ":click btnOk", "*cancel*", "qa229", "h A5 C1", ":set optSolid 1", ":click btnOk",
+              "qa229", "h C1 A5", ":set optUser 1", ":set optBarCount 1", ":set txtHoriBarCount 2", ":click btnOk",
+              "qa229", "h C1", ":set optDistance 1", ":click btnCancel"}).ToArray())
+        Assert.Equal({"0,11000-1000,11000", "0,12000-4000,12000", "2000,11000-4000,11000", "20000,1000-21000,1000", "20000,1500-21000,1500",
+                      "20000,2000-21000,2000", "9500,500-10500,500"}, Bars(r, "-0010"))
+        Assert.Equal({11000000.0, 3000000.0, 785398.0}, r.Entities().OfType(Of Hatch)().Select(Function(h) Math.Round(h.Area)).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub J87_Apartment_slab_rebar_lines()
         Dim r As New HostRun("LAYER name=!임시텍스트", "TEXT handle=A1 layer=0 pos=0,0 height=100 text=40-1000-200",
                              "LINE handle=A2 layer=!임시텍스트 start=0,500 end=0,2620",

@@ -816,8 +816,9 @@ Namespace RalriLia
 
         End Function
         ''' <summary>
-        ''' Only closed polylines give a box, so the result can be shorter than ObjectIds. Empty ids
-        ''' give an empty list, and an error gives Nothing.
+        ''' One box per id, so the list lines up with ObjectIds: a closed polyline gives its own box,
+        ''' any other entity the box of its extents. Empty ids give an empty list, and an error gives
+        ''' Nothing.
         ''' </summary>
         Private Function GetRectangleBoxList(ByVal ObjectIds As ObjectIdCollection) As List(Of Admin.AutoCad.RectangleBox)
 
@@ -837,12 +838,12 @@ Namespace RalriLia
                     Dim EntityClone = Entity.Clone
 
                     If Entity Is Nothing = False Then
-                        If TypeOf Entity Is Polyline Then
+                        If TypeOf Entity Is Polyline AndAlso CType(Entity, Polyline).Closed = True Then
 
                             Dim Polyline As Polyline = Entity
-                            If Polyline.Closed = True Then
-                                RectList.Add(New Admin.AutoCad.RectangleBox(Polyline))
-                            End If
+                            RectList.Add(New Admin.AutoCad.RectangleBox(Polyline))
+                        Else
+                            RectList.Add(New Admin.AutoCad.RectangleBox(Entity.GeometricExtents.MinPoint, Entity.GeometricExtents.MaxPoint))
                         End If
                     End If
                 Next
