@@ -537,5 +537,11 @@ Public Class Jobs_MepElectricalTests
         Assert.Equal({"-Sol-E1", "", "-Sol-E1", ""}, {CStr(g202.TextMatrix(1, 1)), CStr(g202.TextMatrix(1, 3)), CStr(g202.TextMatrix(2, 1)), CStr(g202.TextMatrix(2, 3))})
         Assert.True(r.Entities().OfType(Of BlockReference)().All(Function(b) b.Layer = "-Sol-E1"))
         f202.Close()
+        ' with no numbered line at all every block touches none, so qa203 lists them all
+        r = New HostRun("LAYER name=-Sol-E1 color=2", E1, E1c, "INSERT layer=-Sol-E1 block=-Sol-E1 pos=1000,0", "INSERT layer=-Sol-E1 block=-Sol-E1 pos=5000,0")
+        r.Run("qa203")
+        Dim f203 = Modeless("frmQA203")
+        Assert.Equal(3, Grid(f203).Rows)
+        f203.Close()
     End Sub
 End Class

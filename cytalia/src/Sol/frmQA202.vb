@@ -83,12 +83,13 @@ Public Class frmQA202
         Dim editor As Autodesk.AutoCAD.EditorInput.Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
         Dim seb As Autodesk.AutoCAD.EditorInput.SelectionSet = GetSelectAllBlockAtName(editor, _BlockName)
         ' Both searches return Nothing when nothing matches. The grid is then left as it was and
-        ' no status is shown.
+        ' no status is shown, except that with no numbered line the no-contact mode goes on,
+        ' since every block then qualifies.
         If seb Is Nothing Then
             Exit Sub
         End If
         Dim selc As Autodesk.AutoCAD.EditorInput.SelectionSet = GetSelectAllSolTypeLine(editor)
-        If selc Is Nothing Then
+        If selc Is Nothing AndAlso _ContactType <> ContactTypeEnum.None Then
             Exit Sub
         End If
 
@@ -120,7 +121,7 @@ Public Class frmQA202
                 Dim LayerDic As Dictionary(Of String, Boolean) = FilterLayerList(transaction, layerTable)
 
                 Dim alobClone As New List(Of Autodesk.AutoCAD.DatabaseServices.Line)
-                For Each sel As Autodesk.AutoCAD.EditorInput.SelectedObject In selc
+                For Each sel As Autodesk.AutoCAD.EditorInput.SelectedObject In If(CType(selc, System.Collections.IEnumerable), New Autodesk.AutoCAD.EditorInput.SelectedObject() {})
                     Dim lob As Autodesk.AutoCAD.DatabaseServices.Line = CType(transaction.GetObject(sel.ObjectId,
                                                                                                     Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Line)
 
@@ -147,8 +148,9 @@ Public Class frmQA202
                     End If
                 Next sel
                 ' The grid is already cleared here. Finally still restores redraw and disposes the
-                ' transaction, but SetSelectItem is not called.
-                If alobClone.Count = 0 Then
+                ' transaction, but SetSelectItem is not called. The no-contact mode goes on with an
+                ' empty array, which IsContactNotLine passes for every block.
+                If alobClone.Count = 0 AndAlso _ContactType <> ContactTypeEnum.None Then
                     gsStatus(Me, "")
                     Exit Sub
                 End If
