@@ -274,6 +274,10 @@ Public Class Jobs_MepElectricalTests
         r.Run("qa437", "h A4 A2", "h A2", ":set grdList 2,2 80", ":click tsbRun", ":close")
         Dim s = Shapes(r)
         Assert.Equal({"-0050", "-0080"}, {s("A2"), s("A4")}.Select(Function(v) v.Split("|"c)(0)).ToArray())
+        ' a lone pipe, touching no other, is listed too
+        r = New HostRun("LAYER name=-0050 color=4", "LINE handle=A1 layer=-0050 start=0,0 end=1000,0")
+        r.Run("qa437", "h A1", "h A1", ":set grdList 1,2 80", ":click tsbRun", ":close")
+        Assert.Equal("-0080", Shapes(r)("A1").Split("|"c)(0))
     End Sub
 
     <Fact>

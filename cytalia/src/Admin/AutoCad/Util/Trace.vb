@@ -152,8 +152,8 @@ Namespace Admin.AutoCad.Util
 
             Dim LineStraight As New List(Of _Line) From {_CurrentLine} 'เก็บเส้นชุดแรก
             Dim LineBranch As List(Of _Line)
-            ' If no other line touches either end, OrderedLineList and EndBlockPointList stay
-            ' unchanged.
+            ' If no other line touches either end, the first line alone is the path and both its
+            ' ends are open ends.
             If Point1Used OrElse Point2Used Then
                 Dim PointStartTrace As Point3d
                 ' The trace starts at the end that is not connected. Then the connected end
@@ -210,6 +210,11 @@ Namespace Admin.AutoCad.Util
                             EndBlockPointList.Add(itemLine.Point2)
                         End If
                     Next
+                End If
+            Else
+                OrderedLineList.Add(_CurrentLine.Line)
+                If Not EndBlockPointList Is Nothing Then
+                    EndBlockPointList.AddRange({_CurrentLine.Point1, _CurrentLine.Point2})
                 End If
             End If
         End Sub
