@@ -87,8 +87,14 @@ Public Class Jobs_LayersSelectionInfoTests
         Assert.Equal("-0101(2)", g.TextMatrix(1, 1))
         Dim picked = Function() String.Join(" ", r.Host.Document.Editor.SelectImplied().Value.GetObjectIds().Select(Function(i) i.Handle.ToString()))
         Assert.Equal("B1", picked())
-        ClickTool(f, "tsbList_MoveNext")
+        ' B2 moved meanwhile to a layer the tool window has not seen, B1 then erased: moving on still works
+        Assert.DoesNotContain("Unhandled", r.Run(":select h B2", "137", ":click tsbList_MoveNext"))
         Assert.Equal("B2", picked())
+        Using tr = r.Db.TransactionManager.StartTransaction()
+            tr.GetObject(Ents(r)("B1").ObjectId, OpenMode.ForWrite).Erase()
+            tr.Commit()
+        End Using
+        Assert.DoesNotContain("Unhandled", r.Run(":click tsbList_MovePrevious"))
         f.Close()
     End Sub
 

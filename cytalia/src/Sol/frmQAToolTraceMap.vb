@@ -557,10 +557,12 @@ Public Class frmQAToolTraceMap
             tslblCurrLineLayerName.Text = "없음"
         Else
             Dim CurrentLine As _Line = _CurrentLineList(_CurrentLIneIndex)
-            ' The name is read from the database rather than from the _Line. Only layers present
-            ' at load or created by ChanLayerNameSeletion are in _LayerColorDict.
+            ' The name is read from the database rather than from the _Line. A layer made
+            ' elsewhere after load is read into _LayerColorDict here; an erased line gives "",
+            ' which has no colour.
             LayerName = GetLayernameAtEntity(CurrentLine.ObjectId)
-            LayerColor = _LayerColorDict(LayerName).Color
+            If Not _LayerColorDict.ContainsKey(LayerName) Then Call ReadLayerColor()
+            LayerColor = If(_LayerColorDict.ContainsKey(LayerName), _LayerColorDict(LayerName).Color, Drawing.Color.WhiteSmoke)
 
             tslblCurrLineNumber.Text = _CurrentLIneIndex + 1
             tslblCurrLineLayerName.ForeColor = LayerColor
