@@ -229,6 +229,13 @@ Public Class Jobs_ToolsDialogsTests
     End Sub
 
     <Fact>
+    Public Sub J164_A_value_for_the_outside_program_written_again_longer_through_shared_memory()
+        Dim name = "cytalia-" & Guid.NewGuid().ToString("N"), v = New String("x"c, 10000)
+        Assert.Equal("ab", cytalia.Common.IO.MMF.Read(name, cytalia.Common.IO.MMF.Write(name, "ab")))
+        Assert.Equal(v, cytalia.Common.IO.MMF.Read(name, cytalia.Common.IO.MMF.Write(name, v)))
+    End Sub
+
+    <Fact>
     Public Sub J155_Environment_and_decimal_options_are_saved()
         Dim restore = KeepSettings("Config", "DecConfig")
         Dim r As New HostRun("LINE start=0,0 end=1,0")

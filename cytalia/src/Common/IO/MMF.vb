@@ -1,12 +1,19 @@
 Imports System.IO.MemoryMappedFiles
 Namespace Common.IO
 Public Class MMF
+    ''' <summary>
+    ''' Each name's map is kept open here, so readers can open it, until a later Write of that name.
+    ''' </summary>
+    Private Shared _Maps As New Dictionary(Of String, MemoryMappedFile)
     Public Shared Function Write(MemoryMapName As String, Value As String) As Integer
         Dim EncodedS As Byte() = System.Text.Encoding.UTF8.GetBytes(Value)
         Dim Size As Integer = EncodedS.Length
         ' The map is sized in UTF-8 bytes, which can exceed the character count. The size returned
-        ' is the byte count that Read needs.
-        Using accessor As MemoryMappedViewAccessor = MemoryMappedFile.CreateOrOpen(MemoryMapName, Math.Max(Size, 1)).CreateViewAccessor(0, Size)
+        ' is the byte count that Read needs. A map keeps the size it was made with, so the one an
+        ' earlier Write made is closed first and the map is made anew at this value's size.
+        If _Maps.ContainsKey(MemoryMapName) Then _Maps(MemoryMapName).Dispose()
+        _Maps(MemoryMapName) = MemoryMappedFile.CreateOrOpen(MemoryMapName, Math.Max(Size, 1))
+        Using accessor As MemoryMappedViewAccessor = _Maps(MemoryMapName).CreateViewAccessor(0, Size)
             accessor.WriteArray(Of Byte)(0, EncodedS, 0, Size)
         End Using
         Return Size
