@@ -1029,7 +1029,7 @@ Namespace RalriLia
                             Dim PatternType = If(RebarOption.IsUser = True, HatchPatternType.UserDefined, HatchPatternType.PreDefined)
                             Dim HatchPatternTypeString = If(RebarOption.IsUser = True, "_USER", "SOLID")
 
-                            MakeHatch(Hatch, RebarOption.HatchStyle, PatternType, HatchPatternTypeString, HatchScale, HatchSet.Angle, If(RebarOption.HatchKind = HatchObjectKind.ByInnerPoint, RebarOption.ObjectIds.Cast(Of ObjectId)().ToArray(), New ObjectId() {ObjectId}))
+                            MakeHatch(Hatch, RebarOption.HatchStyle, PatternType, HatchPatternTypeString, HatchScale, HatchSet.Angle, If(RebarOption.HatchKind = HatchObjectKind.ByInnerPoint, RebarOption.ObjectIds, New ObjectIdCollection({ObjectId})))
 
                             ' An exploded line pattern replaces the hatch with coloured lines or
                             ' polylines. The hatch is erased, and its id goes to Erased for
